@@ -1,0 +1,586 @@
+Imports OpenNETCF.WindowsCE
+Imports System.IO
+Imports System.Text.Encoding
+Imports System.Text
+
+Partial Public Class dalderixProductData
+    Inherits System.Windows.Forms.Form
+
+    Private Sub MenuItem76_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem76.Click
+        Dim I As Integer
+        Dim KK As Integer
+        Dim E1 As System.Drawing.Point
+        Dim ProductX As String
+        Dim ProductX1 As String
+        Dim SR1 As StreamReader
+        Dim Texto1 As String
+        Dim Texto2 As String
+        Dim Texto3 As String
+        Dim Texto4 As String
+        Dim Texto5 As String
+        Dim A As Double
+        Dim PO1 As Integer
+        Dim PO2 As Integer
+        Dim PO3 As Integer
+        Dim Byte1() As Byte
+        Dim BufferSearch() As Byte
+        Dim BufferSearchLen As Object
+        Dim SearchLocation As Integer
+        Dim SeleIndex As Integer
+        Dim DirS1 As Object
+        ' Once 30 records exist, a trial copy (NoReg = 1) cannot save any more.
+        If NoReg = 1 And DataLong >= 30 Then
+            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        TextBox5.Text = TextBox5.Text.Replace(vbCrLf, "")
+        TextBox6.Text = TextBox6.Text.Replace(vbCrLf, "")
+        ProductX1 = Trim(TextBox1.Text)
+        If ProductX1.Length > 16 Then
+            Filler = FillerSeqNoAdd("ProductNo", ThisYear)
+            Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        ' The product number becomes part of the photo path, so path characters and a few others
+        ' are refused.
+        If ProductX1.IndexOf(".") >= 0 Or ProductX1.IndexOf("\") >= 0 Or ProductX1.IndexOf("/") >= 0 Or ProductX1.IndexOf("*") >= 0 Or ProductX1.IndexOf("&") >= 0 Then
+            Filler = FillerSeqNoAdd("ProductNo", ThisYear)
+            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", ThisYear)
+            MsgBox(Filler & "(. and \ and / and * and &)", 0, Smes1)
+            Exit Sub
+        End If
+        ProductX1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
+        ProductX = ProductX1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
+        ' "~" and "|" separate fields inside a record, so these characters are refused in every
+        ' field.
+        If ProductX.IndexOf(""""c) >= 0 Or ProductX.IndexOf("*"c) >= 0 Or ProductX.IndexOf("~"c) >= 0 Or ProductX.IndexOf("|"c) >= 0 Then
+            Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
+            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & ")", 0, Smes1)
+            Exit Sub
+        End If
+        ' CRLFs in the notes are stored as "!!", because records are read back one line each with
+        ' ReadLine.
+        ProductX1 = TextBox9.Text.Replace(vbCrLf, "!!")
+        Texto1 = ""
+        ' Record layout: "^No ~|" then TextBox4, 2 and 3, the two prices, TextBox7 and 8, and the
+        ' notes. Each field ends with "~".
+        Texto1 = Texto1 & "|" & Trim(TextBox4.Text) & "~"
+        Texto1 = Texto1 & Trim(TextBox2.Text) & "~"
+        Texto1 = Texto1 & Trim(TextBox3.Text) & "~"
+        ' An empty price is stored as "0.00". Any other price is stored formatted by Dot.
+        If TextBox5.Text = "" Then
+            Texto2 = "0.00"
+        Else
+            A = TextBox5.Text
+            Texto2 = FormatNumber(A, Dot, True, True, True)
+        End If
+        Texto1 = Texto1 & Texto2 & "~"
+        If TextBox6.Text = "" Then
+            Texto2 = "0.00"
+        Else
+            A = TextBox6.Text
+            Texto2 = FormatNumber(A, Dot, True, True, True)
+        End If
+        Texto1 = Texto1 & Texto2 & "~"
+        Texto1 = Texto1 & Trim(TextBox7.Text) & "~"
+        Texto1 = Texto1 & Trim(TextBox8.Text) & "~"
+        TextBox1.Text = Trim(TextBox1.Text)
+        Texto3 = "^" & TextBox1.Text & " ~"
+        Texto4 = Texto3 & Texto1 & ProductX1 & "~"
+        ShowWaitCursor()
+        ' The number is unchanged from the current record, so this is an update in place.
+        ' Otherwise the record is saved under a new number.
+        If Texto3 = FillerSeqNotext Then
+            Texto5 = ""
+            PO3 = FillerWriteFile2(Texto5)
+            FillerWriteFile4(LView3)
+            LView2 = 1
+            ' A result of -2 is read as the key being present. Any other value ends here with
+            ' "Data not found".
+            If PO3 <> -2 Then
+                ShowWaitCursor1()
+                Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+                MsgBox(Filler, 0, Smes1)
+                Exit Sub
+            End If
+            FillerWriteFile3(LView3)
+            ShowWaitCursor1()
+            Filler = FillerSeqNoAdd("Do you want to update?", ThisYear)
+            ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
+            I = MsgBox(Filler, 4, Smes1)
+            If I = 7 Then Exit Sub
+        Else
+            Texto5 = FillerSeqNotext
+            ' Any earlier TempProductData1.txt is removed before this pass writes it.
+            If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
+                File.Delete(OpenDataDirData & "\TempProductData1.txt")
+            End If
+            OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+            OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
+            PO3 = FillerWriteFile21(ProductX1)
+            FillerWriteFile4(LView3)
+            LView2 = 2
+            If PO3 <> -2 Then
+                ReadData(Texto4)
+                ShowWaitCursor1()
+                ' OpenTextDir1 and OpenTextDir1b are shared with other code. Every early exit from
+                ' this branch must first reset them to the main data file and TempProductData.txt.
+                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+                MsgBox(Filler, 0, Smes1)
+                Exit Sub
+            End If
+            FillerWriteFile3(LView3)
+            SR1 = New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
+            KK = SR1.BaseStream.Length
+            SR1.Close()
+            ' A file of 3 bytes or fewer holds no records, because records start at offset 3.
+            If KK <= 3 Then File.Delete(OpenTextDir1b)
+            OpenTextDir1 = OpenDataDirData & "\TempProductData1.txt"
+            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            ReadData(Texto4)
+            PO3 = FillerWriteFile2(ProductX1)
+            ' On this second pass a result of -2 means the new number is already in use, so the
+            ' save stops.
+            If PO3 = -2 Then
+                ShowWaitCursor1()
+                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                Filler = FillerSeqNoAdd("Data repeat", ThisYear)
+                I = MsgBox(Filler, 0, Smes1)
+                Exit Sub
+            Else
+                FillerWriteFile1(PO3)
+            End If
+
+            ShowWaitCursor1()
+            Filler = FillerSeqNoAdd("Do you want to update?", ThisYear)
+            I = MsgBox(Filler, 4, Smes1)
+            If I = 7 Then
+                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                Exit Sub
+            End If
+            ' The key has the form "^" & number & " ~", so Substring(1, Length - 3) strips those
+            ' marks to give the number. For example, "^A12 ~" gives "A12", which names the photo
+            ' file.
+            Texto5 = Texto5.Substring(1, Texto5.Length - 3)
+            Texto5 = OpenDataDirPhoto & "\" & Trim(Texto5) & ".jpg"
+            If File.Exists(Texto5) Then
+                Texto1 = Texto3.Substring(1, Texto3.Length - 3)
+                Texto1 = OpenDataDirPhoto & "\" & Trim(Texto1) & ".jpg"
+                ' File.Move throws if the target exists, so any photo already under the new number
+                ' is removed first. This lets the old photo follow the record to its new number.
+                If File.Exists(Texto1) Then
+                    Try
+                        File.Delete(Texto1)
+                    Catch ex As Exception
+                    End Try
+                End If
+                File.Move(Texto5, Texto1)
+            End If
+        End If
+        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        ShowWaitCursor()
+        ' File.Move does not overwrite, so the data file is deleted before the temp file takes its
+        ' name.
+        File.Delete(OpenTextDir1)
+        File.Move(OpenTextDir1b, OpenTextDir1)
+
+        If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
+            File.Delete(OpenDataDirData & "\TempProductData1.txt")
+        End If
+        ComputeLength()
+        E1.X = 0
+        E1.Y = 0
+        Panelp2.Location = E1
+        Panelp2.Visible = True
+        UpButtom = 0
+        DirS0 = Texto3
+        ' The search compares raw UTF-8 bytes, so the key is searched in its byte form, and all
+        ' offsets are byte offsets.
+        DirS1 = UTF8.GetBytes(Texto3).Length
+        ReDim Byte1(DirS1)
+        Byte1 = UTF8.GetBytes(Texto3)
+        ReDim BufferSearch(100000)
+        SearchLocation = 0
+        PO2 = 0
+        PO1 = -1
+        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        PO2 = Sr23.BaseStream.Length
+        Sr23.Close()
+        LGrid1 = PO2
+        BufferSearchLen = 3
+        PO1 = -1
+        ' The key is searched in 100000-byte windows that start at byte 3 and move on by 99950.
+        ' The 50-byte overlap means a key of up to 50 bytes that crosses a window edge still lies
+        ' whole inside one window. For example, the window at 3 covers bytes 3 to 100002, and the
+        ' next one starts at 99953.
+        Do
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
+            Sr23.BaseStream.Read(BufferSearch, 0, 100000)
+            Sr23.Close()
+            PO1 = FindSequence(BufferSearch, Byte1)
+            BufferSearchLen = BufferSearchLen + 99950
+        Loop Until (PO1 >= 0 Or (BufferSearchLen >= PO2))
+        SeleIndex = 0
+        If PO1 >= 0 Then
+            ' The loop had already added the step after its last read, so that step is taken back
+            ' here. The result is the absolute byte offset of the match.
+            SearchLocation = BufferSearchLen - 99950 + PO1
+            Countd1 = ComputeLength1a(SearchLocation)
+            ' A match among the first five records restarts the view at the first record. A match
+            ' in the last five goes through EndPos. Any other match is read at its own offset.
+            If Countd1 >= 5 Then
+                If DataLong - 5 < Countd1 Then
+                    DgId1 = SearchLocation
+                    SeleIndex = 1
+                    Upbot = 1
+                    EditFillerText = Texto3
+                    EndPos()
+                Else
+                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Position = SearchLocation
+                    FillerSeq = Sr23.ReadLine.ToString
+                    DgId1 = SearchLocation
+                End If
+            Else
+                Countd1 = 0
+                DataSeqNo = 0
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = 3
+                DgId1 = 3
+                FillerSeq = Sr23.ReadLine.ToString
+            End If
+        End If
+
+        ' Only non-empty unit, class and location values are added to their remembered lists.
+        If Trim(TextBox3.Text) <> "" Then
+            WriteUnitData(OpenDataDirTemp & "\ProductUnitData.txt", Trim(TextBox3.Text))
+        End If
+        If Trim(TextBox7.Text) <> "" Then
+            WriteUnitData(OpenDataDirTemp & "\ProductClassData.txt", Trim(TextBox7.Text))
+        End If
+        If Trim(TextBox8.Text) <> "" Then
+            WriteUnitData(OpenDataDirTemp & "\ProductLocationData.txt", Trim(TextBox8.Text))
+        End If
+        ' SeleIndex stays 0 unless EndPos already drew the view, so the view is drawn here in that
+        ' case.
+        If SeleIndex = 0 Then
+            Upbot = 1
+            EditFillerText = Texto3
+            InitDraw3()
+        End If
+        Panel1.Visible = False
+        Panel4.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+        Tab21 = 0
+        Try
+            ShowWaitCursor1()
+        Catch ex As Exception
+            ShowWaitCursor1()
+            MsgBox(ex.Message, 0, Smes1)
+            Exit Sub
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' Counts the records that start between byte 3 and Pg1 by counting "^" bytes. That count is
+    ''' the index of the record found at Pg1. Each read is at most 100000 bytes, and the last one is
+    ''' cut to Pg1 - KK1 bytes.
+    ''' </summary>
+    Function ComputeLength1a(ByVal Pg1 As Integer) As Object
+        Dim KK1 As Integer
+        Dim By1 As Integer
+        Dim PP1 As Integer
+        Dim Byte1() As Byte
+        Dim XXX As Integer
+        XXX = 0
+        ReDim Byte1(100000)
+        PP1 = 0
+        KK1 = 3
+        Do
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(KK1, SeekOrigin.Begin)
+            By1 = 100000
+            If (KK1 + 100000) > Pg1 Then
+                By1 = Pg1 - KK1
+                ' ReDim gives By1 + 1 elements, and the extra element stays zero, so it is never
+                ' counted as a "^".
+                ReDim Byte1(By1)
+            End If
+            Sr23.BaseStream.Read(Byte1, 0, By1)
+            Sr23.Close()
+            By1 = FindLength1a(Byte1)
+            PP1 = PP1 + By1
+            KK1 = KK1 + 100000
+        Loop While KK1 < Pg1
+        Return PP1
+    End Function
+    ''' <summary>
+    ''' Counting a raw byte works because in UTF-8 this ASCII byte never appears inside a multi-byte
+    ''' character.
+    ''' </summary>
+    Function FindLength1a(ByVal list As Byte()) As Integer
+        Dim I As Integer
+        Dim PP As Integer
+        Dim StartupPath3 As Byte()
+        PP = 0
+
+        ReDim StartupPath3(0)
+        StartupPath3 = System.Text.Encoding.Default.GetBytes("^")
+        For I = 0 To list.Length - 1
+            If list(I) = CInt(StartupPath3(0)) Then
+                PP = PP + 1
+            End If
+        Next
+        Return PP
+    End Function
+    Private Sub MenuItem25_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
+        Dim I As Integer
+        Dim KK2 As Integer
+        Dim E1 As System.Drawing.Point
+        Dim DirS0 As String
+        If ButtomRecord = 0 Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        ElseIf FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        ShowWaitCursor()
+        ReadData(EditFillerText)
+        I = FillerWriteFile2(DirS0)
+        FillerWriteFile4(LView3)
+        LView2 = 2
+        If I <> -2 Then
+            ShowWaitCursor1()
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        FillerWriteFile3(LView3)
+        ShowWaitCursor1()
+        ' Deleting a record takes two separate confirmations.
+        Filler = FillerSeqNoAdd("Do you want to delete?", ThisYear)
+        KK2 = MsgBox(Filler, 4, Smes1)
+        If KK2 = 7 Then Exit Sub
+        Filler = FillerSeqNoAdd("Do you want to delete again?", ThisYear)
+        KK2 = MsgBox(Filler, 4, Smes1)
+        If KK2 = 7 Then Exit Sub
+        ShowWaitCursor()
+        DirS0 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        DirS0 = OpenDataDirPhoto & "\" & Trim(DirS0) & ".jpg"
+        ' The photo of the deleted record is removed as well, and any failure to do so is ignored.
+        If File.Exists(DirS0) Then
+            Try
+                File.Delete(DirS0)
+            Catch ex As Exception
+            End Try
+        End If
+
+        File.Delete(OpenTextDir1)
+        File.Move(OpenTextDir1b, OpenTextDir1)
+        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        KK2 = Sr23.BaseStream.Length
+        Sr23.Close()
+        ' At 3 bytes or fewer no records remain. The empty file is deleted and all position
+        ' counters are reset.
+        If KK2 > 3 Then
+            ComputeLength()
+        Else
+            FillerSeqNotext = ""
+            File.Delete(OpenTextDir1)
+            UpButtom = 0
+            Countd1 = 0
+            DataLong = 0
+            DataSeqNo = 0
+            DgId1 = 3
+            ButtomRecord = 0
+        End If
+        E1.X = 0
+        E1.Y = 0
+        Panelp2.Location = E1
+        Panelp2.Visible = True
+        If ButtomRecord > 0 Then
+
+            Dim M1 As Integer
+            Dim M4 As Integer
+            Dim ByteX As Integer
+            Dim TextX1 As String
+            Dim TextX As String
+            Dim Byt1() As Byte
+            Dim PO3 As Integer
+            M1 = DgId1
+            ' Reads up to 2048 bytes that end at the current record, to find where the previous
+            ' record starts. Near the start of the file the window shrinks. For example, with
+            ' DgId1 = 300, M4 becomes -1748, so 300 bytes are read from offset 0.
+            M4 = M1 - 2048
+            ByteX = 2048
+            If M4 < 0 Then
+                ByteX = 2048 + M4
+                M4 = 0
+            End If
+            ReDim Byt1(ByteX)
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(M4, SeekOrigin.Begin)
+            Sr23.BaseStream.Read(Byt1, 0, ByteX)
+            Sr23.Close()
+            TextX = System.Text.Encoding.UTF8.GetString(Byt1, 0, ByteX)
+            M4 = TextX.Length - 1
+            PO3 = 0
+            ' The first CRLF found ends the previous record, and the second one comes just before
+            ' it. If the previous record does not fit in the window, the view goes back to the
+            ' first record at offset 3.
+            Do
+                ByteX = TextX.LastIndexOf(vbCrLf, M4)
+                If ByteX > 0 Then
+                    PO3 = PO3 + 1
+                    M4 = ByteX - 1
+                End If
+            Loop While PO3 < 2 And ByteX >= 0
+            If ByteX < 0 Then
+                M1 = 3
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = 3
+                DgId1 = 3
+                Countd1 = 0
+            Else
+                TextX1 = TextX.Substring(ByteX + 2)
+                ByteX = UTF8.GetBytes(TextX1).Length
+                ' This moves back by the byte length of the previous record plus its CRLF. For
+                ' example, with DgId1 = 500 and a 40-byte record, DgId1 becomes 460.
+                M1 = M1 - ByteX - 1
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = M1 + 1
+                DgId1 = M1 + 1
+                Countd1 = Countd1 - 1
+            End If
+            FillerSeq = Sr23.ReadLine.ToString
+            InitDraw3()
+        Else
+            ' No records are left, so a blank image and a "0/0" title are shown.
+            Bmp2 = Nothing
+            Bmp2 = New Bitmap(480, 276)
+            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            Me.Text = "0/0"
+        End If
+        Panel1.Visible = False
+        Panel4.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+        Tab21 = 0
+        Try
+            ShowWaitCursor1()
+        Catch ex As Exception
+            ShowWaitCursor1()
+            MsgBox(ex.Message, 0, Nothing)
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub MenuItem23_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
+        Dim J As Integer
+        Dim Text2 As String
+        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
+
+        If Not File.Exists(Text2) Then
+            Filler = FillerSeqNoAdd("Image file not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        Filler = FillerSeqNoAdd("Do you want to delete?", ThisYear)
+        J = MsgBox(Filler, 4, Smes1)
+        If J = 7 Then Exit Sub
+        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
+        If File.Exists(Text2) Then
+            Try
+                File.Delete(Text2)
+            Catch ex As Exception
+            End Try
+        End If
+
+        Menu = MainMenu7
+
+        MenuItem77.Text = FillerSeqNoAdd("Cancel", ThisYear)
+        MenuItem12.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem76.Text = FillerSeqNoAdd("Update", ThisYear)
+        MenuItem13.Text = FillerSeqNoAdd("Import photograph", ThisYear)
+        MenuItem14.Text = FillerSeqNoAdd("Import image file", ThisYear)
+        MenuItem22.Text = FillerSeqNoAdd("View image", ThisYear)
+        MenuItem23.Text = FillerSeqNoAdd("Delete image", ThisYear)
+        Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
+        ' The image items are enabled only if the photo still exists, because a failed delete
+        ' above raises no message.
+        If File.Exists(Filler) Then
+            MenuItem22.Enabled = True
+            MenuItem23.Enabled = True
+
+        Else
+            MenuItem22.Enabled = False
+            MenuItem23.Enabled = False
+        End If
+        Tab21 = 0
+    End Sub
+    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
+        ' Only digits, "-", "." and control keys such as Backspace are let through to the price
+        ' box.
+        If Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsNumber(e.KeyChar) AndAlso e.KeyChar.ToString <> "-" AndAlso e.KeyChar.ToString <> "." Then
+            e.Handled = True
+
+        End If
+    End Sub
+    Private Sub TextBox6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox6.KeyPress
+        If Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsNumber(e.KeyChar) AndAlso e.KeyChar.ToString <> "-" AndAlso e.KeyChar.ToString <> "." Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub TextBox5_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.GotFocus
+        ' A "0.00" placeholder is cleared when the box gets focus, so typing starts on an empty
+        ' box.
+        If TextBox5.Text = "0.00" Then TextBox5.Text = ""
+    End Sub
+
+    Private Sub TextBox6_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.GotFocus
+        If TextBox6.Text = "0.00" Then TextBox6.Text = ""
+    End Sub
+
+    Private Sub TextBox5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.LostFocus
+        Dim A As Double
+        ' An empty box becomes 0. Text that cannot be read as a number is left as typed, and a
+        ' message is shown.
+        If TextBox5.Text = "" Then TextBox5.Text = "0"
+        Try
+            A = TextBox5.Text
+            TextBox5.Text = FormatNumber(A, Dot, True, True, True)
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+        End Try
+    End Sub
+
+    Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus
+        Dim A As Double
+        If TextBox6.Text = "" Then TextBox6.Text = "0"
+        Try
+            A = TextBox6.Text
+            TextBox6.Text = FormatNumber(A, Dot, True, True, True)
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,167 @@
+''' <summary>
+''' Paints a two-panel stock tile onto the shared Bmp3 when constructed: day figures in the left
+''' panel and month figures in the right. draw only copies that bitmap.
+''' </summary>
+Public Class MTotDraw
+    Public Position As Integer = 0
+    Public number As Integer
+    Dim f As New Font("Impact", 14, FontStyle.Regular)
+    Private chords As New System.Drawing.Point
+    Public Sub setLocation(ByVal loc As Integer)
+        ' The divisor is 1, so Y equals loc and x is always 0. With SubWideNO at 33, loc 3 gives
+        ' the point (0, 99).
+        Dim Y As Object = Int(loc / 1)
+
+        Dim x As Object = loc - (Y * 1)
+        Y = Y * SubWideNO
+        x = x * WideNO
+
+        chords = New System.Drawing.Point(CInt(x), CInt(Y))
+        Position = loc
+    End Sub
+
+    ''' <summary>
+    ''' DisPlayNo(100) must hold '~'-separated numeric fields. When it is empty nothing is painted,
+    ''' but number is still set.
+    ''' </summary>
+    Public Sub New(ByVal thisnumber As Integer)
+
+        Dim Gr As System.Drawing.Graphics = Graphics.FromImage(Bmp3)
+        Dim FontTitle8 As New System.Drawing.Font("Arail", 10, FontStyle.Regular)
+        f = New System.Drawing.Font("Arail", 10, FontStyle.Regular)
+        Dim GrBrush As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(Color.Blue)
+        Dim LBrush As System.Drawing.SolidBrush = New SolidBrush(Color.Black)
+        Dim GrPen As New System.Drawing.Pen(Color.Black)
+        Dim F1 As Short = 100
+
+        If DisPlayNo(F1) <> "" Then
+
+            Dim an0, an1, an2, an3, an4, an5, an6, an7, an8 As Integer
+            Dim Str0, Str1, Str2, Str13, Str3, Str4, Str5, Str6, Str7, Str8, Str9 As String '紀錄名稱
+
+            ' Each field ends at the next '~'. For "12~4~0~", an0 = 2, an1 = 4 and an2 = 6, so
+            ' Str0 = "12", Str1 = "4" and Str2 = "0".
+            an0 = DisPlayNo(F1).IndexOf("~")
+            an1 = DisPlayNo(F1).IndexOf("~", an0 + 1)
+            an2 = DisPlayNo(F1).IndexOf("~", an1 + 1)
+            an3 = DisPlayNo(F1).IndexOf("~", an2 + 1)
+            an4 = DisPlayNo(F1).IndexOf("~", an3 + 1)
+            an5 = DisPlayNo(F1).IndexOf("~", an4 + 1)
+            an6 = DisPlayNo(F1).IndexOf("~", an5 + 1)
+            an7 = DisPlayNo(F1).IndexOf("~", an6 + 1)
+            an8 = DisPlayNo(F1).IndexOf("~", an7 + 1)
+            Dim an13 As Integer = DisPlayNo(F1).IndexOf("~", an8 + 1)
+
+            ' The text needs at least one '~'. Otherwise an0 is -1 and Substring throws.
+            Str0 = DisPlayNo(F1).Substring(0, an0)
+
+            If (an1 - an0 - 1) > 0 Then Str1 = DisPlayNo(F1).Substring(an0 + 1, an1 - an0 - 1) Else Str1 = ""
+            If (an2 - an1 - 1) > 0 Then Str2 = DisPlayNo(F1).Substring(an1 + 1, an2 - an1 - 1) Else Str2 = ""
+            ' Fields after the second are not stored in order: the 3rd goes to Str8, then Str3,
+            ' Str4, Str13, Str6, Str7, and the 9th goes to Str5.
+            If (an3 - an2 - 1) > 0 Then Str8 = DisPlayNo(F1).Substring(an2 + 1, an3 - an2 - 1) Else Str8 = ""
+            If (an4 - an3 - 1) > 0 Then Str3 = DisPlayNo(F1).Substring(an3 + 1, an4 - an3 - 1) Else Str3 = ""
+            If (an5 - an4 - 1) > 0 Then Str4 = DisPlayNo(F1).Substring(an4 + 1, an5 - an4 - 1) Else Str4 = ""
+            If (an6 - an5 - 1) > 0 Then Str13 = DisPlayNo(F1).Substring(an5 + 1, an6 - an5 - 1) Else Str13 = ""
+            If (an7 - an6 - 1) > 0 Then Str6 = DisPlayNo(F1).Substring(an6 + 1, an7 - an6 - 1) Else Str6 = ""
+            If (an8 - an7 - 1) > 0 Then Str7 = DisPlayNo(F1).Substring(an7 + 1, an8 - an7 - 1) Else Str7 = ""
+            If (an13 - an8 - 1) > 0 Then Str5 = DisPlayNo(F1).Substring(an8 + 1, an13 - an8 - 1) Else Str5 = ""
+
+
+            GrBrush = New System.Drawing.SolidBrush(Color.Yellow)
+
+            ' The day panel spans x 0-117, a 2-pixel black divider sits at 118-119, and the month
+            ' panel spans 120-239. Both are 74 high.
+            gr.FillRectangle(GrBrush, 0, 0, 118, 74)
+
+            GrBrush = New System.Drawing.SolidBrush(Color.YellowGreen)
+            gr.FillRectangle(GrBrush, 120, 0, 120, 74)
+
+            gr.FillRectangle(LBrush, 118, 0, 2, 74)
+            gr.DrawString("D", f, LBrush, 0, 0)
+            gr.DrawString("a", f, LBrush, 3, 12)
+            gr.DrawString("y", f, LBrush, 3, 24)
+            GrBrush = New System.Drawing.SolidBrush(Color.Green)
+            ' Values are right-aligned by subtracting the measured width from the panel edge. Rows
+            ' sit 14 pixels apart: 0, 14, 28, 42, 56.
+            Dim cSize As SizeF = gr.MeasureString(Str0, FontTitle8)
+            gr.DrawString(Str0, FontTitle8, GrBrush, 118 - cSize.Width, 0)
+            GrBrush = New System.Drawing.SolidBrush(Color.Blue)
+            Dim cSize1 As SizeF = gr.MeasureString(Str1, FontTitle8)
+            gr.DrawString(Str1, FontTitle8, GrBrush, 118 - cSize1.Width, 14)
+            cSize1 = gr.MeasureString(Str2, FontTitle8)
+            ' Str2 must be numeric text, or CDbl throws; an empty field throws too. Positive
+            ' values show red.
+            If CDbl(Str2) > 0 Then
+                GrBrush = New System.Drawing.SolidBrush(Color.Red)
+            Else
+                GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
+            End If
+            ' This is the translated "Records" label for the ThisYear column, appended to the rows
+            ' at y 42. The key itself comes back when no translation exists.
+            Str9 = FillerSeqNoAdd("Records", ThisYear)
+            gr.DrawString(Str2, FontTitle8, GrBrush, 118 - cSize1.Width, 28)
+
+            GrBrush = New System.Drawing.SolidBrush(Color.Black)
+            Str8 = Str8 + Str9
+            cSize1 = gr.MeasureString(Str8, FontTitle8)
+            gr.DrawString(Str8, FontTitle8, GrBrush, 118 - cSize1.Width, 42)
+            If CDbl(Str3) >= 0 Then
+                GrBrush = New System.Drawing.SolidBrush(Color.Black)
+            Else
+                GrBrush = New System.Drawing.SolidBrush(Color.DarkRed)
+            End If
+            cSize1 = gr.MeasureString(Str3, FontTitle8)
+            gr.DrawString(Str3, FontTitle8, GrBrush, 118 - cSize1.Width, 56)
+
+
+            gr.DrawString("M", f, LBrush, 120, 0)
+            gr.DrawString("o", f, LBrush, 123, 12)
+            gr.DrawString("n", f, LBrush, 123, 24)
+            gr.DrawString("t", f, LBrush, 125, 36)
+            gr.DrawString("h", f, LBrush, 123, 48)
+
+            GrBrush = New System.Drawing.SolidBrush(Color.DarkGreen)
+            cSize = gr.MeasureString(Str4, FontTitle8)
+            gr.DrawString(Str4, FontTitle8, GrBrush, 240 - cSize.Width, 0)
+            GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
+            Dim cSize12 As SizeF = gr.MeasureString(Str13, FontTitle8)
+            gr.DrawString(Str13, FontTitle8, GrBrush, 240 - cSize12.Width, 14)
+            cSize1 = gr.MeasureString(Str6, FontTitle8)
+            If CDbl(Str6) > 0 Then
+                GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
+            Else
+                GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
+            End If
+            gr.DrawString(Str6, FontTitle8, GrBrush, 240 - cSize1.Width, 28)
+            GrBrush = New System.Drawing.SolidBrush(Color.DarkGreen)
+
+            Str7 = Str7 + Str9
+            cSize1 = gr.MeasureString(Str7, FontTitle8)
+
+            gr.DrawString(Str7, FontTitle8, GrBrush, 240 - cSize1.Width, 42)
+
+            cSize1 = gr.MeasureString(CStr(Str5), FontTitle8)
+            ' Here negative values are highlighted, unlike the positive test on row 28.
+            If CDbl(Str5) < 0 Then
+                GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
+            Else
+                GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
+            End If
+            gr.DrawString(Str5, FontTitle8, GrBrush, 240 - cSize1.Width, 56)
+        End If
+        Me.number = thisnumber
+
+        ' f is disposed once painting ends. draw never uses it.
+        f.Dispose()
+        Gr.Dispose()
+    End Sub
+
+
+    Public Sub draw(ByVal g As System.Drawing.Graphics)
+
+        ' Bmp3 is shared, so every instance shows the tile painted by the most recent constructor.
+        g.DrawImage(Bmp3, chords.X, chords.Y)
+    End Sub
+
+End Class

@@ -1,0 +1,580 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+Imports System.Text
+Imports System.Drawing.Point
+Partial Public Class dalderixProductData
+    Inherits System.Windows.Forms.Form
+
+
+    ''' <summary>
+    ''' Searches for the key in FillerSeqNotext and keeps EditFillerText as the record. The FSno
+    ''' argument is overwritten, and the return values match FillerWriteFile2.
+    ''' </summary>
+    Function FillerWriteFile21(ByVal FSno As String) As Integer
+        Dim A31(1) As Byte
+        A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
+        Dim A32(1) As Byte
+        A32 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
+        Dim A121(1) As Byte
+        FSno = FillerSeqNotext
+        Dim SNDt As String
+        SNDt = EditFillerText
+        DirS0 = SNDt
+        Dim LSno As Object
+        LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
+        Dim A120((LSno)) As Byte
+        A120 = System.Text.Encoding.UTF8.GetBytes(FSno)
+        Dim B5(100000) As Byte
+        Dim I1 As Integer
+        Dim FileLen As Integer
+        Dim ZSt As Integer
+        Dim FindPosData As Object
+        Dim ComExamNo As Integer
+        ShowWaitCursor()
+        ZSt = 0
+        FileLen = 0
+        ComExamNo = -1
+        ' When ButtomRecord is negative or the file is missing, the result is -1 and nothing is
+        ' searched.
+        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = Sr23.BaseStream.Length
+            Sr23.Close()
+            ' The first record starts at byte 3 (see DgId1 = 3 below), so the bytes ahead of it
+            ' are never searched.
+            FindPosData = 3
+            ComExamNo = -1
+            ' Windows are 100000 bytes long but advance by 99950, so consecutive windows overlap
+            ' by 50 bytes and a key of up to 50 bytes that straddles a window edge is still found
+            ' whole in one window.
+            Do
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B5, 0, 100000)
+                Sr23.Close()
+                ComExamNo = FindSequence(B5, A120)
+                FindPosData = FindPosData + 99950
+            Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+            If ComExamNo >= 0 Then
+                ' FindPosData has already been advanced past this window, so 99950 is subtracted
+                ' back to get an absolute byte offset. For example, a match at 120 in the second
+                ' window gives 199903 - 99950 + 120 = 100073.
+                LView3 = FindPosData - 99950 + ComExamNo
+                FillerWriteFile21 = -2
+                Exit Function
+            Else
+                ' The second pass runs only when no duplicate was found. Its hit becomes the
+                ' return value.
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                FileLen = Sr23.BaseStream.Length
+                Sr23.Close()
+                FindPosData = 3
+                ComExamNo = -1
+                Do
+                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    Sr23.BaseStream.Read(B5, 0, 100000)
+                    Sr23.Close()
+                    ComExamNo = FindSequence1(B5, A120)
+                    FindPosData = FindPosData + 99950
+                Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+                If ComExamNo >= 0 Then
+                    ComExamNo = FindPosData - 99950 + ComExamNo
+                    FillerWriteFile21 = ComExamNo
+                    Exit Function
+                End If
+            End If
+        End If
+        FillerWriteFile21 = ComExamNo
+    End Function
+    ''' <summary>
+    ''' Builds the record into DirS0 and its key into FillerSeqNotext, then searches the data file
+    ''' by raw byte offset. It returns -2 for a duplicate key (LView3 gets its offset), the offset
+    ''' found by FindSequence1, or -1 when nothing is found or the file is missing.
+    ''' </summary>
+    Function FillerWriteFile2(ByVal FSno As String) As Integer
+        Dim A31(1) As Byte
+        A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
+        Dim A32(1) As Byte
+        A32 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
+        Dim A121(1) As Byte
+        Dim ValueData As Single
+        Dim StrtC As String
+        ' Line breaks in the notes become "!!" so each record stays on one CRLF-terminated line
+        ' that ReadLine can read back.
+        StrtC = TextBox9.Text.Replace(Chr(13) & Chr(10), "!!")
+        Dim StrtF As String
+        StrtF = ""
+        StrtF = StrtF & "|" & Trim(TextBox4.Text) & "~"
+        StrtF = StrtF & Trim(TextBox2.Text) & "~"
+        StrtF = StrtF & Trim(TextBox3.Text) & "~"
+        Dim Str10 As String
+        If TextBox5.Text = "" Then
+            Str10 = "0.00"
+        Else
+            ' Text that is not a number throws InvalidCastException here.
+            ValueData = CType(TextBox5.Text, Single)
+            ' Module1.Dot sets the decimal places. The TriState arguments force a leading zero,
+            ' show negatives in parentheses and group digits.
+            Str10 = FormatNumber(ValueData, Module1.Dot, TriState.True, TriState.True, TriState.True)
+        End If
+        StrtF = StrtF & Str10 & "~"
+        If TextBox6.Text = "" Then
+            Str10 = "0.00"
+        Else
+            ValueData = CType(TextBox6.Text, Single)
+            Str10 = FormatNumber(ValueData, Module1.Dot, TriState.True, TriState.True, TriState.True)
+        End If
+        StrtF = StrtF & Str10 & "~"
+        StrtF = StrtF & Trim(TextBox7.Text) & "~"
+        StrtF = StrtF & Trim(TextBox8.Text) & "~"
+        TextBox1.Text = Trim(TextBox1.Text)
+        ' The key is "^", the number, then " ~". The trailing " ~" stops "^A1 ~" from matching
+        ' inside "^A12 ~", and the "^" ties the match to a record start.
+        FSno = "^" & TextBox1.Text & " ~"
+        FillerSeqNotext = FSno
+        Dim SNDt As String
+        SNDt = FSno & StrtF & StrtC & "~"
+        DirS0 = SNDt
+        Dim LSno As Object
+        LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
+        Dim A120((LSno)) As Byte
+        A120 = System.Text.Encoding.UTF8.GetBytes(FSno)
+        Dim B5(100000) As Byte
+        Dim I1 As Integer
+        Dim FileLen As Integer
+        Dim ZSt As Integer
+        Dim FindPosData As Object
+        Dim ComExamNo As Integer
+        ShowWaitCursor()
+        ZSt = 0
+        FileLen = 0
+        ComExamNo = -1
+        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = Sr23.BaseStream.Length
+            Sr23.Close()
+            FindPosData = 3
+            ComExamNo = -1
+            Do
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B5, 0, 100000)
+                Sr23.Close()
+                ComExamNo = FindSequence(B5, A120)
+                FindPosData = FindPosData + 99950
+            Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+            If ComExamNo >= 0 Then
+                LView3 = FindPosData - 99950 + ComExamNo
+                FillerWriteFile2 = -2
+                Exit Function
+            Else
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                FileLen = Sr23.BaseStream.Length
+                Sr23.Close()
+                FindPosData = 3
+                ComExamNo = -1
+                Do
+                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    Sr23.BaseStream.Read(B5, 0, 100000)
+                    Sr23.Close()
+                    ComExamNo = FindSequence1(B5, A120)
+                    FindPosData = FindPosData + 99950
+                Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+                If ComExamNo >= 0 Then
+                    ComExamNo = FindPosData - 99950 + ComExamNo
+                End If
+            End If
+        End If
+        FillerWriteFile2 = ComExamNo
+    End Function
+    ''' <summary>
+    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' </summary>
+    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+        Dim ArrayX As String
+        Dim A31(1) As Byte
+        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        Dim FileLen As Integer
+        FileLen = Sr23.BaseStream.Length
+        Sr23.Close()
+        A31 = System.Text.Encoding.UTF8.GetBytes("^")
+        Dim B3(100000) As Byte
+        ' Starting one byte past pg3 skips the "^" of the record at pg3 itself.
+        pg3 = pg3 + 1
+        Dim FindPos As Integer
+        FindPos = pg3
+        Dim CountA As Integer
+        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        Sr23.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
+        CountA = FileLen - FindPos
+        If CountA > 100000 Then CountA = 100000
+        Dim B4(CountA) As Byte
+        Sr23.BaseStream.Read(B4, 0, CountA)
+        Sr23.Close()
+        Dim kn As Integer
+        kn = 0
+        Dim I1 As Integer
+        For I1 = 0 To B4.Length - 1
+            If B4(I1) = A31(0) Then
+                kn = 1
+                FindPos = FindPos + I1
+                Exit For
+            End If
+        Next I1
+        ' After a full For loop, I1 is one past the last index. When the rest of the file fit in
+        ' the window, this puts LView4 beyond the file end, so FillerWriteFile3 copies no tail.
+        If kn = 0 Then
+            FindPos = FindPos + 1
+            FindPos = FindPos + I1
+        End If
+        LView4 = FindPos
+    End Function
+    ''' <summary>
+    ''' Rebuilds the file into OpenTextDir1b in file order: bytes [0, pg3) of the original, then the
+    ''' new record if LView2 is 1, then bytes from LView4 to the end. LView4 must already be set.
+    ''' When pg3 is negative, only the old copy is deleted and nothing is written.
+    ''' </summary>
+    Function FillerWriteFile3(ByVal pg3 As Integer) As String
+        Dim I As Integer
+        Dim lr As Integer
+        Dim CountA As Integer
+
+        Dim SNT As String
+        SNT = DirS0
+        ' FileMode.CreateNew throws if the file exists, so any earlier copy must go first.
+        If File.Exists(OpenTextDir1b) Then
+            File.Delete(OpenTextDir1b)
+        End If
+        If pg3 >= 0 Then
+            SNT = SNT & Chr(13) & Chr(10)
+            Dim LSno As Integer
+            LSno = System.Text.Encoding.UTF8.GetBytes(SNT).Length
+            Dim A2((LSno)) As Byte
+            A2 = System.Text.Encoding.UTF8.GetBytes(SNT)
+
+            If pg3 > 100000 Then
+                I = 0
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Dim B1(100000) As Byte
+                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B1, 0, 100000)
+                Sr23.Close()
+                Dim Fs As FileStream
+                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs.Close()
+                Dim lr1 As Integer
+                lr1 = 100000
+                Do
+                    lr1 = lr1 + 100000
+                    If lr1 > pg3 Then
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        ' This covers the last partial chunk up to pg3. With pg3 = 250000, the
+                        ' chunks are 0-100000, 100000-200000, then lr = 250000 - 300000 + 100000 =
+                        ' 50000 bytes from 200000.
+                        lr = pg3 - lr1 + 100000
+                        ReDim B1(lr)
+                        Sr23.BaseStream.Read(B1, 0, lr)
+                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs.Write(B1, 0, lr)
+                        Fs.Close()
+                        Sr23.Close()
+                    Else
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        ReDim B1(100000)
+                        Sr23.BaseStream.Read(B1, 0, 100000)
+                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs.Write(B1, 0, 100000)
+                        Fs.Close()
+                        Sr23.Close()
+                    End If
+                Loop Until lr1 > pg3
+            Else
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Dim B1(pg3) As Byte
+                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B1, 0, pg3)
+                Sr23.Close()
+                Dim Fs As FileStream
+                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Fs.Write(B1, CType(0, System.Int64), pg3)
+                Fs.Close()
+            End If
+
+            ' With any other LView2 value, the bytes from pg3 to LView4 are simply left out.
+            If Me.LView2 = 1 Then
+                Dim Fs As FileStream
+                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs.Write(A2, CType(0, System.Int64), LSno)
+                Fs.Close()
+            End If
+
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Dim FileLen As Integer
+            FileLen = Sr23.BaseStream.Length
+            Sr23.Close()
+            ' pg3 is reused here as the resume point after the replaced span.
+            pg3 = LView4
+            CountA = FileLen - pg3
+            If CountA > 100000 Then
+                I = 0
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Dim B1(100000) As Byte
+                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B1, 0, 100000)
+                Sr23.Close()
+                Dim Fs As FileStream
+                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs.Close()
+                Dim lr1 As Integer
+                lr1 = pg3 + 100000
+                Do
+                    lr1 = lr1 + 100000
+                    If lr1 > FileLen Then
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        lr = FileLen - lr1 + 100000
+                        ReDim B1(lr)
+                        Sr23.BaseStream.Read(B1, 0, lr)
+                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs.Write(B1, 0, lr)
+                        Fs.Close()
+                        Sr23.Close()
+                    Else
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        ReDim B1(100000)
+                        Sr23.BaseStream.Read(B1, 0, 100000)
+                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs.Write(B1, 0, 100000)
+                        Fs.Close()
+                        Sr23.Close()
+                    End If
+                Loop Until lr1 > FileLen
+            ElseIf CountA > 0 Then
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Dim B1(CountA) As Byte
+                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B1, 0, CountA)
+                Sr23.Close()
+                Dim Fs As FileStream
+                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs.Write(B1, CType(0, System.Int64), CountA)
+                Fs.Close()
+            End If
+        End If
+    End Function
+    Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
+        ' When NoReg is 1, saving stops once DataLong reaches 30.
+        If NoReg = 1 And DataLong >= 30 Then
+            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        ' Line breaks are stripped before the price fields reach CType in FillerWriteFile2.
+        TextBox5.Text = TextBox5.Text.Replace(Chr(13) & Chr(10), "")
+        TextBox6.Text = TextBox6.Text.Replace(Chr(13) & Chr(10), "")
+        Dim MstrCode1 As String
+        Dim MstrCodeLast As Integer
+        Dim ExamNo As Integer
+        Dim HistFSNo2 As Integer
+        Dim ExamNo3 As Integer
+        Dim DummyStr As String
+        Dim I2 As Integer
+        Dim PnlP As System.Drawing.Point
+        MstrCode1 = Trim(TextBox1.Text)
+        ' The 16-character limit is checked after trimming.
+        If MstrCode1.Length > 16 Then
+            Filler = FillerSeqNoAdd("ProductNo", ThisYear)
+            Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+
+        ElseIf MstrCode1.IndexOf(".") >= 0 Or MstrCode1.IndexOf("\") >= 0 Or MstrCode1.IndexOf("/") >= 0 Or MstrCode1.IndexOf("*") >= 0 Or MstrCode1.IndexOf("&") >= 0 Then
+            Filler = FillerSeqNoAdd("ProductNo", ThisYear)
+            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", ThisYear)
+            MsgBox(Filler & "(. and \ and / and * and &)", 0, Smes1)
+            Exit Sub
+        End If
+        MstrCode1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
+        MstrCode1 = MstrCode1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
+        ' "~" and "|" are the field separators written by FillerWriteFile2, so no field may
+        ' contain them.
+        If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Then
+            Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
+            MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & ")", 0, Smes1)
+        Else
+            MstrCode1 = ""
+            ' FillerWriteFile2 overwrites its argument, so the empty string passed here is never
+            ' used.
+            HistFSNo2 = FillerWriteFile2(MstrCode1)
+            If HistFSNo2 = -2 Then
+                ShowWaitCursor1()
+                Filler = FillerSeqNoAdd("Data repeat", ThisYear)
+                ExamNo3 = MsgBox(Filler, 0, Smes1)
+                Exit Sub
+            Else
+                FillerWriteFile1(HistFSNo2)
+                ShowWaitCursor1()
+                Filler = FillerSeqNoAdd("Do you want to save?", ThisYear)
+                ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
+                ExamNo3 = MsgBox(Filler, 4, Smes1)
+            End If
+            If ExamNo3 = 7 Then Exit Sub
+            ShowWaitCursor()
+            ' File.Move throws if the target exists, so the old file is deleted first. Between
+            ' these two lines, no data file exists under OpenTextDir1.
+            File.Delete(OpenTextDir1)
+            File.Move(OpenTextDir1b, OpenTextDir1)
+
+            ComputeLength()
+            PnlP.X = 0
+            PnlP.Y = 0
+            Panelp2.Location = PnlP
+            Me.Panelp2.Visible = True
+            Me.UpButtom = 0
+
+            DirS0 = FillerSeqNotext
+            Dim LSno As Object
+            LSno = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext).Length
+            Dim A120((LSno)) As Byte
+            A120 = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+            Dim B5(100000) As Byte
+            Dim I1 As Integer
+            Dim FileLen As Integer
+            Dim ZSt As Integer
+            Dim FindPosData As Object
+            Dim ComExamNo As Integer
+            Dim ComExamNo2 As Integer
+            Dim Drw1 As Boolean
+            ZSt = 0
+            FileLen = 0
+            ComExamNo = -1
+            ' The key is searched for again in the new file to find the saved record's byte
+            ' offset.
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = Sr23.BaseStream.Length
+            Sr23.Close()
+            LGrid1 = FileLen
+            FindPosData = 3
+            ComExamNo = -1
+            Do
+                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B5, 0, 100000)
+                Sr23.Close()
+                ComExamNo = FindSequence(B5, A120)
+                FindPosData = FindPosData + 99950
+            Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+            ComExamNo2 = 0
+            If ComExamNo >= 0 Then
+                ZSt = FindPosData - 99950 + ComExamNo
+                Countd1 = ComputeLength1a(ZSt)
+                If Countd1 >= 5 Then
+                    ' EndPos is used only when Countd1 falls within the last five of DataLong.
+                    If DataLong - 5 < Countd1 Then
+                        DgId1 = ZSt
+                        ComExamNo2 = 1
+                        Upbot = 1
+                        EditFillerText = FillerSeqNotext
+                        EndPos()
+                    Else
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        ' The position is set before the first ReadLine, so reading starts at this
+                        ' byte.
+                        Sr23.BaseStream.Position = ZSt
+                        FillerSeq = Sr23.ReadLine.ToString
+                        DgId1 = ZSt
+                    End If
+                Else
+                    Countd1 = 0
+                    DataSeqNo = 0
+                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Position = 3
+                    DgId1 = 3 'Save first record seek position 
+                    FillerSeq = Sr23.ReadLine.ToString
+                End If
+            End If
+            ' Only non-empty values are added to the recent lists.
+            If Trim(TextBox3.Text) <> "" Then
+                WriteUnitData(OpenDataDirTemp & "\ProductUnitData.txt", Trim(TextBox3.Text))
+            End If
+            If Trim(TextBox7.Text) <> "" Then
+                WriteUnitData(OpenDataDirTemp & "\ProductClassData.txt", Trim(TextBox7.Text))
+            End If
+            If Trim(TextBox8.Text) <> "" Then
+                WriteUnitData(OpenDataDirTemp & "\ProductLocationData.txt", Trim(TextBox8.Text))
+            End If
+            ' InitDraw3 runs unless the EndPos path was taken, including when the key was not
+            ' found.
+            If ComExamNo2 = 0 Then
+                Upbot = 1
+                EditFillerText = FillerSeqNotext
+                InitDraw3()
+            End If
+            Me.Panel1.Visible = False
+            Me.Panel4.Visible = False
+            Menu = MainMenu1
+            Label22.Focus()
+
+            Tab21 = 0
+            Try
+                ShowWaitCursor1()
+            Catch excp As Exception
+                ShowWaitCursor1()
+                MsgBox(excp.Message)
+            End Try
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Keeps a single line ",a,b,c," with the most recent entry first.
+    ''' </summary>
+    Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+        Dim X0 As String
+        Dim F1 As StreamWriter
+
+        Dim Str2 As String
+        Dim I5 As Integer
+        ' Wrapping the value in commas makes IndexOf match whole entries only, so ",box," never
+        ' matches inside ",boxes,".
+        Str2 = "," & Strt2 & ","
+        If Not File.Exists(Strt1) Then
+            F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+            F1.WriteLine(Str2)
+            F1.Close()
+        Else
+            Dim Sr23 As StreamReader
+            Sr23 = New StreamReader(Strt1, System.Text.Encoding.Default)
+            Filler = Sr23.ReadLine.ToString
+            Sr23.Close()
+            If Filler.IndexOf(Str2) < 0 Then
+                Filler = "," & Strt2 & Filler
+                ' Over 300 characters, exactly one entry is dropped from the end. LastIndexOf
+                ' starts before the final comma, so the cut lands after the comma that precedes
+                ' the last entry.
+                If Filler.Length > 300 Then
+                    I5 = Filler.LastIndexOf(",", Filler.Length - 2)
+                    Filler = Filler.Substring(0, I5 + 1)
+                End If
+                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                F1.WriteLine(Filler)
+                F1.Close()
+            ElseIf Filler.IndexOf(Str2) > 0 Then
+                Filler = Filler.Replace(Str2, ",")
+                Filler = "," & Strt2 & Filler
+                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                F1.WriteLine(Filler)
+                F1.Close()
+            End If
+        End If
+
+    End Function
+End Class

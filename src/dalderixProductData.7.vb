@@ -1,0 +1,928 @@
+Imports System.IO
+Imports System.Drawing.Drawing2D
+Imports System.Text
+
+Imports System.Drawing.Printing
+
+Partial Public Class dalderixProductData
+    Inherits System.Windows.Forms.Form
+    ''' <summary>
+    ''' Fills DisPlayNo with one page of up to five records and draws it. The caller must already
+    ''' have opened Sr23 at the top record's offset and read that record into FillerSeq. This reads
+    ''' the next four lines and then closes Sr23. Each entry is prefixed "B~" for the selected row
+    ''' and "W~" for the others.
+    ''' </summary>
+    Private Sub InitDraw3()
+        Dim Cp1 As Integer
+        Dim i As Integer
+        Dim p As Graphics
+        Dim m As Integer
+        Dim aa1 As String
+        Dim bb1 As String
+        Dim cc1 As String
+        Dim dd1 As String
+        Dim Filler As String
+        ' This local shadows the form field of the same name, so assignments below never reach the
+        ' field that PictureBox3_MouseDown compares.
+        Dim FillerSeqSearch As String
+        Dim rn As New System.Random
+
+        i = 0
+        i = 0
+        Do
+            DisPlayNo(i) = ""
+            i = i + 1
+
+        Loop Until i > 5
+        DisPlayNo(5) = CStr(0)
+        LineNOa1 = 1
+        i = 0
+        OverSeqGameNo = 1
+        QuantityNO = 1
+        WideNO = 480
+        SubWideNO = 276
+        GotNo1 = 1
+        ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
+        VScrollBar1.Maximum = ButtomRecord - 5 + 4
+        VScrollBar1.Value = Countd1
+        GotNo1 = 0
+        VScrollBar1.BringToFront()
+        aa1 = FillerSeq
+
+        Filler = aa1
+        ' With Upbot = 0 the selection is row UpButtom. Otherwise it follows the row whose key,
+        ' the text up to and including the first "~", equals EditFillerText, and UpButtom moves to
+        ' that row.
+        If Upbot = 0 Then
+            If UpButtom = 0 Then
+                DisPlayNo(i) = "B~" & Filler & "~"
+                ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
+                ' throws.
+                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                EditFillerText = aa1
+                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+            Else
+                DisPlayNo(i) = "W~" & Filler & "~"
+            End If
+        Else
+            dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+            If dd1 = EditFillerText Then
+                UpButtom = 0
+                DisPlayNo(i) = "B~" & Filler & "~"
+                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                EditFillerText = aa1
+                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+            Else
+                DisPlayNo(i) = "W~" & Filler & "~"
+            End If
+        End If
+
+        For i = 1 To 4
+            ' Rows past the last record stay empty, so the last page can show fewer than five.
+            If Countd1 + i < DataLong Then
+                aa1 = ""
+                bb1 = ""
+                cc1 = ""
+                DisPlayNo(i) = ""
+                aa1 = Sr23.ReadLine().ToString()
+
+                m = aa1.IndexOf("~")
+                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                Filler = aa1
+                If Upbot = 0 Then
+                    If i = UpButtom Then
+                        DisPlayNo(i) = "B~" & Filler & "~"
+                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        EditFillerText = aa1
+                        ' The title shows the 1-based position of the selected record. With
+                        ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
+                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                    Else
+                        DisPlayNo(i) = "W~" & Filler & "~"
+                    End If
+                Else
+                    dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                    If dd1 = EditFillerText Then
+                        UpButtom = i
+                        DisPlayNo(i) = "B~" & Filler & "~"
+                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        EditFillerText = aa1
+                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                    Else
+                        DisPlayNo(i) = "W~" & Filler & "~"
+                    End If
+                End If
+            End If
+        Next i
+        ' Upbot only affects the redraw just done.
+        Upbot = 0
+        Sr23.Close()
+        Cp1 = 0
+        i = 0
+        ' Define a new instance of the DataDraw class.
+        DataDrawNo(i) = New PPCDalderixInventory.DataDraw(i)
+
+        DataDrawNo(i).setLocation(0)
+
+        ' The page is drawn into Bmp2, which stays as the picture box image. Only the Graphics is
+        ' disposed.
+        p = Graphics.FromImage(Bmp2)
+        DataDrawNo(i).draw(p)
+
+        PictureBox3.Image = Bmp2
+        p.Dispose()
+
+    End Sub
+
+    Private Sub PictureBox3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseDown
+        Dim mm4 As Integer
+        Dim i3 As Integer
+        Dim j3 As Integer
+        Dim k3 As Integer
+        Dim mo1 As Integer
+        Dim qq1 As Integer
+        ' This is seconds since midnight, so taps are compared to the whole second.
+        mo1 = Now.Hour * 3600 + Now.Minute * 60 + Now.Second
+        ' A tap counts as a double tap when it comes within two seconds of the previous one and
+        ' the selected key still equals the key saved at that tap, meaning the previous tap did
+        ' not change the selection. EditMode then opens only outside search mode.
+        If TimeT3 + 2 >= mo1 Then
+            If FillerSeqSearch = FillerSeqNotext Then
+                qq1 = 1
+            Else
+                qq1 = 0
+            End If
+        Else
+            qq1 = 0
+        End If
+        FillerSeqSearch = FillerSeqNotext
+        TimeT3 = mo1
+        ' Rows are about 48 pixels high. Y = 100 gives Int(106 / 51) = 2, the third row. Deeper
+        ' taps are clamped to 5.
+        j3 = Int(e.Y * 1.06 / 51)
+        i3 = Int(e.X * 1.06 / 224)
+        If i3 >= 0 Then
+            If j3 >= 6 Then
+                j3 = 5
+            End If
+            ' Taps on a row index at or past the record count are ignored.
+            If j3 < ButtomRecord Then
+                UpButtom = j3
+                ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
+                ' reads the page from there and closes the reader.
+                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = DgId1
+                FillerSeq = Sr23.ReadLine().ToString()
+                InitDraw3()
+                If qq1 = 1 And Tab9 = 0 Then
+                    EditMode()
+                End If
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' Moves to the last page and selects its last row. DgId1 must end at the byte offset of the
+    ''' page's first record.
+    ''' </summary>
+    Public Function EndPos() As Object
+        Dim CountP As Integer
+        Dim B As Integer
+        Dim s1 As String
+        Dim ss1 As String
+        Dim n As Integer
+        Dim n2 As Integer
+        Dim ss2 As String
+        Dim bufera2 As String
+        Dim bufsnd2 As Byte()
+
+        bufera2 = "                            "
+        UpButtom = 0
+        If ButtomRecord > 4 Then
+            Countd1 = ButtomRecord - 5
+            UpButtom = 4
+            ' Reads at most the last 4096 bytes before LGrid1. A smaller file shrinks the window
+            ' to B bytes from offset 0.
+            B = LGrid1
+            n = B - 4096
+            n2 = 4096
+            If n < 0 Then
+                n2 = 4096 + n
+                n = 0
+            End If
+
+
+            ReDim bufsnd2(n2)
+
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(n, SeekOrigin.Begin)
+
+            Sr23.BaseStream.Read(bufsnd2, 0, n2)
+
+            Sr23.Close()
+
+            s1 = System.Text.Encoding.UTF8.GetString(bufsnd2, 0, n2)
+
+            n = s1.Length - 1
+
+            CountP = 0
+            ' Counts line breaks from the end. The first belongs to the last record, so the sixth
+            ' precedes the fifth-from-last record: for "...\r\nR1\r\n...R5\r\n" it stops at the
+            ' break before R1.
+            Do
+                n2 = s1.LastIndexOf(vbCrLf, n)
+                If n2 > 0 Then
+                    CountP = CountP + 1
+                    n = n2 - 1
+                End If
+
+
+            Loop Until CountP >= 6 Or n2 < 0
+
+
+            ' If fewer than six breaks lie in the window, the view falls back to the top of the
+            ' file at offset 3.
+            If n2 < 0 Then
+                B = 3
+                Countd1 = 0
+                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = 3
+                DgId1 = 3
+            Else
+                ' Re-encoding the text after that break gives its byte length, so B + 1 = LGrid1 -
+                ' length is the byte offset of the page's first record.
+                ss2 = s1.Substring(n2 + 2)
+                n2 = System.Text.Encoding.UTF8.GetBytes(ss2).Length
+
+                B = B - n2 - 1
+                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+
+                Sr23.BaseStream.Position = B + 1
+                DgId1 = B + 1
+
+            End If
+            FillerSeq = Sr23.ReadLine().ToString()
+        Else
+            Countd1 = 0
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Position = 3
+            DgId1 = 3
+            FillerSeq = Sr23.ReadLine().ToString()
+        End If
+        InitDraw3()
+
+    End Function
+
+
+    ''' <summary>
+    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching WideNO and SubWideNO.
+    ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
+    ''' 3.
+    ''' </summary>
+    Private Sub MenuItem77_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem77.Click
+        Bmp2 = Nothing
+        Bmp2 = New Bitmap(480, 276)
+
+        Count = 0
+        Dim pa1 As Point
+        pa1.X = 0
+        pa1.Y = 0
+        Panelp2.Location = pa1
+        Panelp2.Visible = True
+
+        If Countd1 >= 1 Then
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Position = DgId1
+            FillerSeq = Sr23.ReadLine().ToString()
+        Else
+            UpButtom = 0
+            UpButtom = 0
+            Countd1 = 0
+            DataSeqNo = 0
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Position = 3
+            DgId1 = 3
+            FillerSeq = Sr23.ReadLine().ToString()
+        End If
+
+        InitDraw3()
+
+        Panel1.Visible = False
+        Panel4.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+    End Sub
+
+
+    ''' <summary>
+    ''' Jumps to the last page. With no records, only the title is set.
+    ''' </summary>
+    Private Sub MenuItem16_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
+        Bmp2 = Nothing
+        Bmp2 = New Bitmap(480, 276)
+
+        UpButtom = 0
+        Count = 0
+        Dim pa1 As Point
+        pa1.X = 0
+        pa1.Y = 0
+        Panelp2.Location = pa1
+        Panelp2.Visible = True
+
+
+        If ButtomRecord > 0 Then
+            EndPos()
+        Else
+            Me.Text = FillerSeqNoAdd("Product Data", ThisYear)
+        End If
+
+        Panel1.Visible = False
+        Panel4.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+    End Sub
+    ''' <summary>
+    ''' Shows the Unit, Class or Location picker. The list file is one line of comma-separated
+    ''' entries with a leading and a trailing comma. Tab6 picks the defaults written when the file
+    ''' is missing: 103 for units, 107 for classes, 108 for locations.
+    ''' </summary>
+    Function ReadTimeData(ByVal Strt1 As String, ByVal Strt2 As String) As Object
+        Dim B1 As System.Drawing.Font
+        Dim pa1 As Point
+        Dim u As Integer
+        Dim i As Integer
+        Dim Strt As Object
+        Dim Filler As String
+        Dim Sw As System.IO.StreamWriter
+        Dim SR As System.IO.StreamReader
+
+        If System.IO.File.Exists(Strt1) = False Then
+            Sw = New System.IO.StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+
+            Select Case Tab6
+                Case 103
+                    Sw.WriteLine(",Pcs,Kg,")
+                Case 107
+                    Sw.WriteLine(",Tools,Food,")
+                Case 108
+                    Sw.WriteLine(",Factory,Warehouse,")
+            End Select
+            Sw.Close()
+
+        End If
+
+        ' Encoding.Default is passed, but this StreamReader overload still detects a UTF-8 byte
+        ' order mark, so the file written above reads back as UTF-8.
+        SR = New System.IO.StreamReader(Strt1, System.Text.Encoding.Default)
+
+        Me.Filler = SR.ReadLine().ToString()
+        SR.Close()
+
+        ' Dropping the leading comma makes each entry end at a comma, so ",Pcs,Kg," yields Pcs and
+        ' Kg. Empty entries between adjacent commas are skipped, and text after the last comma is
+        ' not listed.
+        Me.Filler = Me.Filler.Substring(1)
+        ListView1.Columns.Clear()
+        B1 = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
+        ListView1.Font = B1
+        ListView1.FullRowSelect = True
+
+        Filler = FillerSeqNoAdd(Strt2, ThisYear)
+
+        ListView1.Columns.Add(New ColHeader(Filler, 238, HorizontalAlignment.Left, True))
+        Filler = ","
+        ListView1.Items.Clear()
+        u = Me.Filler.IndexOf(Filler)
+        If u >= 0 Then
+            i = 0
+            Do
+                u = Me.Filler.IndexOf(Filler, i)
+
+                If u >= 0 Then
+                    If u > i Then
+                        Dim test() As String = {Me.Filler.Substring(i, u - i)}
+                        ListView1.Items.Add(New ListViewItem(test))
+                    End If
+                    i = u + 1
+                End If
+
+            Loop Until u < 0
+        End If
+        pa1.X = 0
+        pa1.Y = 0
+        Panel1.Visible = False
+        Panel4.Visible = False
+        Panel312.Location = pa1
+        Panel312.Visible = True
+        MenuItem314.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem315.Text = FillerSeqNoAdd("Return", ThisYear)
+        Me.Filler = FillerSeqNoAdd(Strt2, ThisYear)
+        Menu = MainMenu313
+        ' The header shows the label followed by the item count.
+        ListView1.Columns(0).Text = Me.Filler & CStr(ListView1.Items.Count)
+        Label312.Visible = False
+        Button6.Visible = False
+        ListView1.Visible = True
+        TextBox312.Visible = False
+        ListView1.Focus()
+
+        ReadTimeData = Strt
+    End Function
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+
+        Dim Strt1 As String
+        Dim Strt2 As String
+        Tab6 = 103
+        Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
+        Strt2 = "Unit"
+        ReadTimeData(Strt1, Strt2)
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim Strt1 As String
+        Dim Strt2 As String
+        Tab6 = 107
+        Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
+        Strt2 = "Class"
+        ReadTimeData(Strt1, Strt2)
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Dim Strt1 As String
+        Dim Strt2 As String
+        Tab6 = 108
+        Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
+        Strt2 = "Location"
+        ReadTimeData(Strt1, Strt2)
+    End Sub
+
+    Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+        Dim Strt1 As String
+        Dim Strt2 As String
+        If e.KeyCode = Keys.Enter Then
+            Tab6 = 103
+            Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
+            Strt2 = "Unit"
+            ReadTimeData(Strt1, Strt2)
+        End If
+
+    End Sub
+
+    Private Sub TextBox7_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox7.KeyDown
+        Dim Strt1 As String
+        Dim Strt2 As String
+        If e.KeyCode = Keys.Enter Then
+            Tab6 = 107
+            Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
+            Strt2 = "Class"
+            ReadTimeData(Strt1, Strt2)
+        End If
+    End Sub
+
+    Private Sub TextBox8_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
+        Dim Strt1 As String
+        Dim Strt2 As String
+        If e.KeyCode = Keys.Enter Then
+            Tab6 = 108
+            Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
+            Strt2 = "Location"
+            ReadTimeData(Strt1, Strt2)
+        End If
+
+    End Sub
+
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
+        Dim i3 As String
+        ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
+        If FillerSeqNotext = "" Then
+            i3 = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(i3, , Smes1)
+        Else
+            Tab3 = 8
+            Printscreen()
+        End If
+    End Sub
+
+
+    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+        Dim Cd2 As Integer
+        Dim i As Integer
+        Dim sw As System.IO.StreamWriter
+        Dim sr As System.IO.StreamReader
+
+        If FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, , Smes1)
+        Else
+            ' Tab9 = 9 keeps a double tap from opening EditMode while searching. MenuItem312 sets
+            ' it back to 0.
+            Tab9 = 9
+            Tab6 = 309
+            ' Record count, page count and file length are copied before a search points the view
+            ' at the match file.
+            Dc1 = DataLong
+            PAllcount = ButtomRecord
+            Pcount = ButtomRecord6
+            LPos1 = LGrid1
+
+            MenuItem312.Text = FillerSeqNoAdd("Done", ThisYear)
+            MenuItem313.Text = FillerSeqNoAdd("Search", ThisYear)
+            Label312.Text = FillerSeqNoAdd("Search Text", ThisYear)
+            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            ' The history file keeps the last term on its first line and the comma-delimited list
+            ' of recent terms on its second.
+            If System.IO.File.Exists(OpenTextDir1a) = False Then
+                sw = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+                sw.WriteLine("Search")
+                sw.WriteLine(",Search,text,")
+                sw.Close()
+            End If
+            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            sr = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            Filler = sr.ReadLine().ToString()
+            ' The box is prefilled with the last term searched.
+            TextBox312.Text = Filler
+            sr.Close()
+            Dim pa1 As Point
+            pa1.X = 0
+            pa1.Y = 0
+            Panel312.Location = pa1
+            Panel312.Visible = True
+            ListView1.Visible = False
+            TextBox312.Visible = True
+
+            Panelp2.Visible = False
+            Label312.Visible = True
+            Button6.Visible = True
+            Menu = MainMenu312
+            TextBox312.Focus()
+        End If
+    End Sub
+
+    Private Sub MenuItem312_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem312.Click
+
+        Tab9 = 0
+        Panel312.Visible = False
+        Panelp2.Visible = True
+        Menu = MainMenu1
+        Label22.Focus()
+    End Sub
+
+    Private Sub MenuItem313_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem313.Click
+        Dim swProductDataTemp As System.IO.StreamWriter
+        Dim swProductDataSearch As System.IO.StreamWriter
+        Dim i As Integer
+        Dim i2 As Integer
+        Dim An4 As Integer
+        Dim ss1 As String
+        Dim ss2 As String
+        Dim BufHex1 As String = "                          "
+        Dim SR As System.IO.StreamReader
+        Dim SR1 As System.IO.StreamReader
+        Dim SR2 As System.IO.StreamReader
+        Dim u As Integer
+        Dim Bufsnd2() As Byte
+        Dim Bufsnd As Byte() = New Byte(1) {}
+        Dim Strh As String()
+        Dim Bufsnd22 As Byte() = New Byte(1) {}
+        Dim Bufsnd21 As Byte() = New Byte(1) {}
+        Strh = New String(1024) {}
+        Dim u2 As Integer
+        Dim u3 As Integer
+        Dim u4 As Integer
+        Dim m As Integer
+        Dim n2 As Integer
+
+
+        Bufsnd = System.Text.Encoding.UTF8.GetBytes("^")
+        Bufsnd22 = System.Text.Encoding.UTF8.GetBytes("^")
+        If TextBox312.Text = "" Then
+            Filler = FillerSeqNoAdd("Please input search text", ThisYear)
+            MsgBox(Filler, , Smes1)
+            Exit Sub
+        End If
+        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        SR = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        Filler = SR.ReadLine().ToString()
+        Filler = SR.ReadLine().ToString()
+        If Filler = "" Then
+            Filler = ",Search,text,"
+        End If
+        SR.Close()
+
+        ' The term moves to the front of the history. With ",a,b,c," and term b, ",b," is replaced
+        ' by "," to give ",a,c,", and then ",b" is prefixed to give ",b,a,c,".
+        ss2 = "," & TextBox312.Text & ","
+
+
+        If Filler.IndexOf(ss2) >= 0 Then
+            Filler = Filler.Replace(ss2, ",")
+            Filler = "," & TextBox312.Text & Filler
+        Else
+            Filler = "," & TextBox312.Text & Filler
+        End If
+
+
+        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        swProductDataSearch = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+        swProductDataSearch.WriteLine(TextBox312.Text)
+        swProductDataSearch.WriteLine(Filler)
+
+        swProductDataSearch.Close()
+
+        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+
+        DirS0 = TextBox312.Text.ToLower
+        If DirS0 = "" Then
+            Filler = FillerSeqNoAdd("please input search text", ThisYear)
+            MsgBox(Filler, , Smes1)
+            Exit Sub
+        End If
+        u = System.Text.Encoding.UTF8.GetBytes(DirS0).Length
+        Dim Bufsnd3 As Byte() = New Byte(u) {}
+        Bufsnd3 = System.Text.Encoding.UTF8.GetBytes(DirS0)
+
+        Bufsnd2 = New Byte(100001) {}
+
+        i2 = 0
+        i = 0
+
+
+        ShowWaitCursor()
+
+        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        i = Sr23.BaseStream.Length
+        ss1 = DirS0.ToUpper
+        u3 = System.Text.Encoding.UTF8.GetBytes(ss1).Length
+        Dim Bufsnd4 As Byte() = New Byte(u3) {}
+
+        An4 = 0
+        Dim n As Integer
+        ' An4 becomes 1 when any character of the term has a code from 65 to 255. Only then does
+        ' the scan below accept uppercase bytes as well as lowercase ones. Otherwise bytes must
+        ' match exactly.
+        For n = 0 To DirS0.Length - 1
+
+            If AscW(DirS0.Substring(n, 1)) > 64 And AscW(DirS0.Substring(n, 1)) < 256 Then
+                An4 = 1
+                Exit For
+            End If
+
+        Next
+        u2 = 0
+        u = 0
+        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
+        ' A matched record is found by byte scanning, not by reading lines. Once An4 is 1, each
+        ' byte may equal either the lowercase or the uppercase form at the same position. This
+        ' gives case-insensitive matching only where both forms have the same byte length.
+        If An4 = 1 Then
+
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+
+            ss1 = DirS0.ToUpper
+            Bufsnd4 = System.Text.Encoding.UTF8.GetBytes(ss1)
+            u3 = 3
+            u = 0
+            ' Each window reads 100000 bytes, but the next one starts len - 1 bytes before this
+            ' one ends. That way a match straddling two reads is still seen. For "abc" the step is
+            ' 99998: the first window covers bytes 3 to 100002, and the next starts at 100001.
+            u4 = 100000 - System.Text.Encoding.UTF8.GetBytes(DirS0).Length + 1
+
+            i2 = 0
+            Do
+
+                ' Offsets start at 3 to skip the UTF-8 byte order mark that a StreamWriter with
+                ' Encoding.UTF8 writes.
+                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+
+                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                u = 0
+                n = 0
+                Do
+                    ' i2 holds the file offset of the latest "^" byte, which is taken as the start
+                    ' of the record a match belongs to. A first-byte candidate is only accepted
+                    ' after a "^" has been seen.
+                    If Bufsnd2(n) = Bufsnd(0) Then
+                        i2 = u3 + n
+                    End If
+
+                    If i2 > 0 Then
+                        If Bufsnd2(n) = Bufsnd3(0) Or Bufsnd2(n) = Bufsnd4(0) Then
+                            Exit Do
+                        End If
+                    End If
+
+                    n = n + 1
+                Loop Until n > 100000
+
+                u = n
+
+                Do While u <= 100000
+                    n = 0
+                    For n2 = 0 To System.Text.Encoding.UTF8.GetBytes(DirS0).Length - 1
+                        If Bufsnd3(n2) <> Bufsnd2(u + n2) And Bufsnd4(n2) <> Bufsnd2(u + n2) Then
+                            Exit For
+                        End If
+                        n = n + 1
+                    Next n2
+                    ' A full-length match copies the line starting at i2 into the temp file. The
+                    ' copy starts at the "^" byte, so "^" has to begin each record and must not
+                    ' appear inside one, or a partial line is written.
+                    If n = Bufsnd3.Length Then
+                        If i2 < i Then
+                            SR1 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR1.BaseStream.Position = i2
+                            FillerSeq = SR1.ReadLine().ToString()
+                            SR1.Close()
+                            swProductDataTemp.WriteLine(FillerSeq)
+
+                            u2 = u2 + 1
+                        End If
+
+
+                        ' Clearing i2 and requiring a fresh "^" before the next candidate means a
+                        ' record is written at most once per window, however often the term occurs
+                        ' in it.
+                        m = u + 1
+                        i2 = 0
+                        For n = m To 100000
+                            If Bufsnd2(n) = Bufsnd(0) Then
+                                i2 = u3 + n
+                            End If
+
+                            If i2 > 0 Then
+                                If Bufsnd2(n) = Bufsnd3(0) Or Bufsnd2(n) = Bufsnd4(0) Then
+                                    Exit For
+                                End If
+                            End If
+
+                        Next n
+                        u = n
+                    Else
+                        ' No match at u, so advance to the next byte equal to the term's first
+                        ' byte, still tracking "^" positions along the way.
+                        m = u + 1
+                        For n = m To 100000
+                            If Bufsnd2(n) = Bufsnd(0) Then
+                                i2 = u3 + n
+                            End If
+                            If Bufsnd2(n) = Bufsnd3(0) Or Bufsnd2(n) = Bufsnd4(0) Then
+                                Exit For
+                            End If
+
+                        Next n
+                        u = n
+                    End If
+
+                Loop
+                u3 = u3 + u4
+            Loop Until u3 >= i
+            Sr23.Close()
+
+        Else
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+
+            u3 = 3
+            u = 0
+            u4 = 100000 - System.Text.Encoding.UTF8.GetBytes(DirS0).Length + 1
+
+            i2 = 0
+            Do
+
+                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+
+                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                u = 0
+                n = 0
+                Do
+                    If Bufsnd2(n) = Bufsnd(0) Then
+                        i2 = u3 + n
+                    End If
+
+                    If i2 > 0 Then
+                        If Bufsnd2(n) = Bufsnd3(0) Then
+                            Exit Do
+                        End If
+                    End If
+
+                    n = n + 1
+                Loop Until n > 100000
+
+                u = n
+
+                Do While u <= 100000
+                    n = 0
+                    For n2 = 0 To System.Text.Encoding.UTF8.GetBytes(DirS0).Length - 1
+                        If Bufsnd3(n2) <> Bufsnd2(u + n2) Then
+                            Exit For
+                        End If
+                        n = n + 1
+                    Next n2
+                    If n = Bufsnd3.Length Then
+                        If i2 < i Then
+                            SR2 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR2.BaseStream.Position = i2
+                            FillerSeq = SR2.ReadLine().ToString()
+                            SR2.Close()
+                            swProductDataTemp.WriteLine(FillerSeq)
+
+                            u2 = u2 + 1
+                        End If
+
+                        m = u + 1
+                        i2 = 0
+                        For n = m To 100000
+                            If Bufsnd2(n) = Bufsnd(0) Then
+                                i2 = u3 + n
+                            End If
+
+                            If i2 > 0 Then
+                                If Bufsnd2(n) = Bufsnd3(0) Then
+                                    Exit For
+                                End If
+                            End If
+
+                        Next n
+                        u = n
+                    Else
+                        m = u + 1
+                        For n = m To 100000
+                            If Bufsnd2(n) = Bufsnd(0) Then
+                                i2 = u3 + n
+                            End If
+                            If Bufsnd2(n) = Bufsnd3(0) Then
+                                Exit For
+                            End If
+
+                        Next n
+                        u = n
+                    End If
+
+                Loop
+                u3 = u3 + u4
+            Loop Until u3 >= i
+            Sr23.Close()
+        End If
+        swProductDataTemp.Close()
+        Strh = Nothing
+        Bufsnd2 = Nothing
+        ShowWaitCursor1()
+        ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
+        ' main data file above and stays there on this path.
+        If u2 = 0 Then
+            Filler = FillerSeqNoAdd("Search text", ThisYear)
+            FillerNow = FillerSeqNoAdd("Not found", ThisYear)
+            MsgBox(Filler & DirS0 & " " & FillerNow, , Smes1)
+            Exit Sub
+        Else
+
+
+            DirS0 = ""
+
+            ' From here the browse screen pages through the match file. LGrid1 becomes its byte
+            ' length and the view restarts at offset 3.
+            OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
+
+            If System.IO.File.Exists(OpenTextDir1) = True Then
+                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                i = Sr23.BaseStream.Length
+                Sr23.Close()
+                LGrid1 = i
+                DgId1 = 3
+                UpButtom = 0
+                Countd1 = 0
+                DataSeqNo = 0
+
+
+                ' A length of 3 or less means the file holds only the byte order mark and no
+                ' record.
+                If i > 3 Then
+                    ComputeLength()
+                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Position = 3
+                    FillerSeq = Trim(Sr23.ReadLine().ToString())
+                End If
+            End If
+            If ButtomRecord >= 0 Then
+
+
+                InitDraw3()
+            End If
+            Panel312.Visible = False
+            Panelp2.Visible = True
+            Label312.Visible = False
+            Button6.Visible = False
+            GotNo1 = 0
+            MenuItem316.Text = FillerSeqNoAdd("Done", ThisYear)
+            MenuItem326.Text = FillerSeqNoAdd("Export", ThisYear)
+            Menu = MainMenu314
+            Label22.Focus()
+        End If
+    End Sub
+
+End Class
