@@ -60,6 +60,24 @@ Module Module1
     ''' </summary>
     Public DisPlayNo(100) As String '顯示內容字串
     ''' <summary>
+    ''' Starts one screen: "product", "inventory" or "import". Nothing registers the program, so
+    ''' it runs as the trial (NoReg = 1).
+    ''' </summary>
+    Public Sub Main(ByVal Args() As String)
+        ThisYear = "@E"
+        Smes1 = "Inventory"
+        FillerSeqNoAdd("Inventory", ThisYear)
+        If RegistOk = 0 Then NoReg = 1
+        Select Case If(Args.Length > 0, Args(0).ToLower, "")
+            Case "product"
+                Application.Run(New dalderixProductData)
+            Case "import"
+                Application.Run(New smartsaleproimport)
+            Case Else
+                Console.Error.WriteLine("usage: PPCDalderixInventory.exe product|inventory|import")
+        End Select
+    End Sub
+    ''' <summary>
     ''' Looks up the translation of key SeqNoS in Data\InvenTranslate.txt. It returns the text
     ''' between the last '~' before SeqNoL and SeqNoL itself. For the line "#records~Stuk ZZ" with
     ''' SeqNoL "ZZ", the result is "Stuk ". Every call also rebuilds the data paths and creates any
@@ -102,7 +120,7 @@ Module Module1
         StrChr2 = New Byte(1) {}
         StrChr = New Byte(1) {}
         StrChr = Encoding.UTF8.GetBytes("#")
-        FileName0 = System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase
+        FileName0 = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace("/", "\")
         OpenDataDir = FileName0.Substring(0, FileName0.LastIndexOf("\") + 1)
         OpenDataDirTemp = OpenDataDir + "Temp"
         If Not IO.Directory.Exists(OpenDataDirTemp) Then IO.Directory.CreateDirectory(OpenDataDirTemp)

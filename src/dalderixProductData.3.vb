@@ -539,6 +539,7 @@ Partial Public Class dalderixProductData
                 ' StreamWriter with Encoding.UTF8 writes the byte order mark first, which keeps
                 ' records at offset 3 where the readers start.
                 Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+                Sw2.NewLine = vbCrLf
                 Sw2.WriteLine(DirS0) : Sw2.Close()
             Else
                 Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)

@@ -130,6 +130,54 @@ Partial Public Class dalderixProductData
             Label22.Focus()
         End If
     End Sub
+    ''' <summary>
+    ''' Shows the export panel with MnuBar8: the folder tree (the program folder and \My Documents,
+    ''' as the import screen builds it) and the file name, format and columns that MenuItem108 last
+    ''' saved in OpenTextDir1a. A saved column digit 0 checks All fields.
+    ''' </summary>
+    Public Sub Printscreen()
+        Dim Setting As String = "0"
+        FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
+        FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
+        FillerDir = FillerDir0
+        TreeView1.Nodes.Clear()
+        TreeView1.Nodes.Add(New TreeNode(FillerDirName))
+        TreeView1.Nodes.Add("My Documents")
+        For Each d As DirectoryInfo In New DirectoryInfo(FillerDir).GetDirectories("*")
+            TreeView1.Nodes(0).Nodes.Add(d.Name.ToString())
+        Next
+        FillerDir2 = "\My Documents"
+        For Each d As DirectoryInfo In New DirectoryInfo(FillerDir2).GetDirectories("*")
+            TreeView1.Nodes(1).Nodes.Add(d.Name.ToString())
+        Next
+        FillerDir2 = ""
+        FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))
+
+        OpenTextDir1a = OpenDataDirTemp & "\ProductDataExport.txt"
+        TextBox18.Text = "ProductData"
+        If File.Exists(OpenTextDir1a) Then
+            Dim Sr95 As StreamReader = New StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            TextBox18.Text = Sr95.ReadLine()
+            Setting = Sr95.ReadLine() & "00"
+            Sr95.Close()
+        End If
+        CheckBox6.Checked = Setting.Substring(0, 1) = "0"
+        CheckBox7.Checked = Setting.Substring(0, 1) = "1"
+        CheckBox8.Checked = Setting.Substring(0, 1) = "2"
+        CheckBox1.Checked = Setting.Substring(1, 1) = "0"
+        CheckBox2.Checked = Setting.Substring(1, 1) = "1"
+        CheckBox3.Checked = Setting.Substring(1, 1) = "2"
+
+        MenuItem107.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem52.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem108.Text = FillerSeqNoAdd("Save", ThisYear)
+        MenuItem53.Text = FillerSeqNoAdd("Email writing file", ThisYear)
+        Panel5.Location = New Point(0, 0)
+        Panelp2.Visible = False
+        Panel5.Visible = True
+        Me.Menu = MnuBar8
+        TreeView1.Focus()
+    End Sub
 #Region "MenuItem108_Click"
     ''' <summary>
     ''' Exports all DataLong records of OpenTextDir1 to FillerDir\&lt;TextBox18&gt;.txt, .csv or

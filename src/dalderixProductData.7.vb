@@ -393,7 +393,7 @@ Partial Public Class dalderixProductData
 
         Filler = FillerSeqNoAdd(Strt2, ThisYear)
 
-        ListView1.Columns.Add(New ColHeader(Filler, 238, HorizontalAlignment.Left, True))
+        ListView1.Columns.Add(New smartsaleproimport.ColHeader(Filler, 238, HorizontalAlignment.Left, True))
         Filler = ","
         ListView1.Items.Clear()
         u = Me.Filler.IndexOf(Filler)

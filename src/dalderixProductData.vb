@@ -286,7 +286,7 @@ Partial Public Class dalderixProductData
     ''' The array is Nothing until ReDim sizes it, and indexing it before that throws
     ''' NullReferenceException.
     ''' </summary>
-    Public DataDrawNo() As DataDraw
+    Public DataDrawNo(6) As DataDraw
 
     Friend WithEvents MenuItem24 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem326 As System.Windows.Forms.MenuItem
