@@ -1,0 +1,64 @@
+''' <summary>
+''' Drives the program as a user does: fresh data folders, the start settings of Sub Main, and
+''' message boxes answered by a timer that records their texts.
+''' </summary>
+Public Module Screen
+    Public Answers As New List(Of MsgBoxResult)
+    Public Shown As New List(Of String)
+    Private WithEvents Answerer As New Timer With {.Interval = 50}
+
+    ''' <summary>Empties the program's data folders and sets what Sub Main sets.</summary>
+    Public Sub Fresh(ByVal ParamArray Folders() As String)
+        ThisYear = "@E" : Smes1 = "Inventory" : NoReg = 1
+        FillerSeqNoAdd("Inventory", ThisYear)
+        For Each Folder In New String() {"Data", "Temp", "Stock", "StockPhoto", "Photos"}
+            For Each F In Directory.GetFiles(Path.Combine(Dir, Folder))
+                If Path.GetFileName(F) <> "InvenTranslate.txt" Then File.Delete(F)
+            Next
+        Next
+        Directory.CreateDirectory("/My Documents")
+        Answers.Clear() : Shown.Clear()
+    End Sub
+
+    ''' <summary>The program's folder as a host path.</summary>
+    Public ReadOnly Property Dir As String
+        Get
+            Return Path.GetDirectoryName(GetType(Module1).Assembly.Location)
+        End Get
+    End Property
+
+    Public Function DataFile(ByVal Name As String) As String
+        Return Path.Combine(Dir, Name.Replace("\", "/"))
+    End Function
+
+    ''' <summary>Writes a record file as the program does: UTF-8 with BOM, CR LF after each line.</summary>
+    Public Sub WriteRecords(ByVal Name As String, ByVal ParamArray Lines() As String)
+        File.WriteAllText(DataFile(Name), String.Concat(Lines.Select(Function(l) l & vbCrLf)), New Text.UTF8Encoding(True))
+    End Sub
+
+    Public Function ReadRecords(ByVal Name As String) As String()
+        Return File.ReadAllText(DataFile(Name)).Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ''' <summary>Clicks a menu item, answering each message box it shows with the next answer.</summary>
+    Public Sub Click(ByVal Item As MenuItem, ByVal ParamArray Replies() As MsgBoxResult)
+        Answers.AddRange(Replies)
+        Answerer.Start()
+        Item.PerformClick()
+        Application.DoEvents()
+        Answerer.Stop()
+    End Sub
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles Answerer.Tick
+        For Each F As Form In Application.OpenForms
+            If F.GetType.FullName.Contains("MessageBox") Then
+                Shown.Add(F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F))
+                Dim Reply As MsgBoxResult = MsgBoxResult.Ok
+                If Answers.Count > 0 Then Reply = Answers(0) : Answers.RemoveAt(0)
+                F.DialogResult = CType(Reply, DialogResult)
+                F.Close()
+                Exit For
+            End If
+        Next
+    End Sub
+End Module
