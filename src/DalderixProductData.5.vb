@@ -583,4 +583,204 @@ Partial Public Class dalderixProductData
         End Try
     End Sub
 
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        ' CalRun tells the Activated handler which box gets CalNo: 1 the sale price, 2 the cost
+        ' price.
+        CalRun = 1
+        CalNo = 0
+        Dim f As New SmartCalculate
+        ' Without a window manager (Xvfb) no form gets Activated when the calculator closes, so
+        ' its closing runs the Activated handler too; a second run finds CalNo 0 and does nothing.
+        AddHandler f.Closed, AddressOf SmartDalderixProductData_Activated
+        f.Show()
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        CalRun = 2
+        CalNo = 0
+        Dim f As New SmartCalculate
+        AddHandler f.Closed, AddressOf SmartDalderixProductData_Activated
+        f.Show()
+    End Sub
+
+    Private Sub VScrollBar2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
+        Dim p As New Point
+        p.X = 0
+        ' Each scroll step moves the form up by 24 pixels.
+        p.Y = 0 - VScrollBar2.Value * 24
+        Panel1.Location = p
+    End Sub
+
+    ''' <summary>
+    ''' Shows the product's photo, Photos\No.jpg, in Panel2 with MainMenu2. Tab8 keeps where it
+    ''' came from for MenuItem18: 0 the list, 7 the edit form.
+    ''' </summary>
+    Public Function ViewImage()
+        Dim Text2 As String
+        Text2 = Trim(FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)) & ".jpg"
+        If Not File.Exists(OpenDataDirPhoto & "\" & Text2) Then
+            Filler = FillerSeqNoAdd("Image file not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Function
+        End If
+        ' The picture is read through a FileStream and copied at the box's size, so the file is
+        ' not held open.
+        Dim Fs As New FileStream(OpenDataDirPhoto & "\" & Text2, FileMode.Open, FileAccess.Read)
+        Dim Jpg As New Bitmap(Fs)
+        PictureBox1.Image = New Bitmap(Jpg, PictureBox1.Width, PictureBox1.Height)
+        Jpg.Dispose()
+        Fs.Close()
+        Label16.Text = Text2
+        MenuItem18.Text = FillerSeqNoAdd("Done", ThisYear)
+        Panel2.Location = New Point(0, 0)
+        Panelp2.Visible = False
+        Panel4.Visible = False
+        Panel2.Visible = True
+        Menu = MainMenu2
+    End Function
+
+    Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
+        If FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        Tab8 = 0
+        ViewImage()
+    End Sub
+
+    Private Sub MenuItem22_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem22.Click
+        Tab8 = 7
+        ViewImage()
+    End Sub
+
+    Private Sub MenuItem18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
+        Panel2.Visible = False
+        PictureBox1.Image = Nothing
+        If Tab8 = 7 Then
+            Panel1.Visible = True
+            Panel4.Visible = True
+            Menu = MainMenu7
+            TextBox1.Focus()
+        Else
+            Panelp2.Visible = True
+            Menu = MainMenu1
+            Label22.Focus()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Import image file: Panel3 with the folder tree of the export panel in TreeView2 and the
+    ''' .jpg files of the chosen folder in ListView2.
+    ''' </summary>
+    Private Sub MenuItem14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
+        FolderTree(TreeView2)
+        ListView2.Columns.Clear()
+        ListView2.Items.Clear()
+        ListView2.FullRowSelect = True
+        ListView2.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("File", ThisYear) & "(jpg)", 238, HorizontalAlignment.Left, True))
+        FillerSeqNoJpg = ""
+        Label12.Text = ""
+        MenuItem19.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem20.Text = FillerSeqNoAdd("Accept", ThisYear)
+        Panel3.Location = New Point(0, 0)
+        Panel4.Visible = False
+        Panel3.Visible = True
+        Menu = MainMenu3
+        TreeView2.Focus()
+    End Sub
+
+    Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
+        ' Rooted as in TreeView1_AfterSelect; FillerDir1 is the folder listed.
+        FullDir = e.Node.FullPath.ToString
+        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = FillerDir2 & "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
+        ListView2.Items.Clear()
+        FillerSeqNoJpg = ""
+        Label12.Text = ""
+        For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
+            Dim Lditem() As String = {p1.Name.ToString()}
+            ListView2.Items.Add(New ListViewItem(Lditem))
+        Next
+        ListView2.Columns(0).Text = FillerSeqNoAdd("File", ThisYear) & "(jpg):" & ListView2.Items.Count
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the chosen picture in FillerSeqNoJpg and shows its date and size in Label12, as the
+    ''' import screen does: 2560 bytes show "2KB  512Bytes".
+    ''' </summary>
+    Private Sub ListView2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
+        Dim Size_file As Integer
+        If ListView2.SelectedIndices.Count > 0 Then
+            FillerSeqNoJpg = FillerDir1 & "\" & ListView2.FocusedItem.SubItems(0).Text
+            Filler = File.GetLastWriteTime(FillerSeqNoJpg).Date.Year.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Month.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Day.ToString
+            Size_file = New FileInfo(FillerSeqNoJpg).Length
+            If Fix(Size_file / 1024) > 0 Then
+                Filler = Filler & "   " & Fix(Size_file / 1024) & "KB  " & (Size_file Mod 1024) & "Bytes"
+            Else
+                Filler = Filler & "   " & Size_file & "Bytes"
+            End If
+            Label12.Text = Filler
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Accept: copies the chosen picture as the product's photo, asking before it replaces one,
+    ''' and goes back to the edit form with View and Delete image enabled.
+    ''' </summary>
+    Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
+        Dim Text2 As String
+        If FillerSeqNoJpg = "" Then
+            Filler = FillerSeqNoAdd("File not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
+        If File.Exists(Text2) Then
+            Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", ThisYear)
+            If MsgBox(Filler, 4, Smes1) = 7 Then Exit Sub
+        End If
+        File.Copy(FillerSeqNoJpg, Text2, True)
+        MenuItem22.Enabled = True
+        MenuItem23.Enabled = True
+        MenuItem19_Click(sender, e)
+    End Sub
+
+    Private Sub MenuItem19_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
+        Panel3.Visible = False
+        Panel1.Visible = True
+        Panel4.Visible = True
+        Menu = MainMenu7
+        TextBox1.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Delete image on the list, as MenuItem23 does in edit; the list is drawn again so the pink
+    ''' photo mark goes.
+    ''' </summary>
+    Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
+        Dim Text2 As String
+        If FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
+        If Not File.Exists(Text2) Then
+            Filler = FillerSeqNoAdd("Image file not found.", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End If
+        Filler = FillerSeqNoAdd("Do you want to delete?", ThisYear)
+        If MsgBox(Filler, 4, Smes1) = 7 Then Exit Sub
+        Try
+            File.Delete(Text2)
+        Catch ex As Exception
+        End Try
+        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        Sr23.BaseStream.Position = DgId1
+        FillerSeq = Sr23.ReadLine().ToString()
+        InitDraw3()
+    End Sub
 End Class

@@ -149,8 +149,8 @@ Partial Public Class dalderixProductData
         ' This is seconds since midnight, so taps are compared to the whole second.
         mo1 = Now.Hour * 3600 + Now.Minute * 60 + Now.Second
         ' A tap counts as a double tap when it comes within two seconds of the previous one and
-        ' the selected key still equals the key saved at that tap, meaning the previous tap did
-        ' not change the selection. EditMode then opens only outside search mode.
+        ' selects the product that tap selected (the key saved after it). EditMode then opens only
+        ' outside search mode.
         If TimeT3 + 2 >= mo1 Then
             If FillerSeqSearch = FillerSeqNotext Then
                 qq1 = 1
@@ -160,7 +160,6 @@ Partial Public Class dalderixProductData
         Else
             qq1 = 0
         End If
-        FillerSeqSearch = FillerSeqNotext
         TimeT3 = mo1
         ' Rows are about 48 pixels high. Y = 100 gives Int(106 / 51) = 2, the third row. Deeper
         ' taps are clamped to 5.
@@ -179,9 +178,10 @@ Partial Public Class dalderixProductData
                 Sr23.BaseStream.Position = DgId1
                 FillerSeq = Sr23.ReadLine().ToString()
                 InitDraw3()
-                If qq1 = 1 And Tab9 = 0 Then
+                If qq1 = 1 And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then
                     EditMode()
                 End If
+                FillerSeqSearch = FillerSeqNotext
             End If
         End If
     End Sub
@@ -677,6 +677,7 @@ Partial Public Class dalderixProductData
         u = 0
         Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
+        swProductDataTemp.NewLine = vbCrLf
         ' A matched record is found by byte scanning, not by reading lines. Once An4 is 1, each
         ' byte may equal either the lowercase or the uppercase form at the same position. This
         ' gives case-insensitive matching only where both forms have the same byte length.
@@ -925,4 +926,188 @@ Partial Public Class dalderixProductData
         End If
     End Sub
 
+    Private Sub ListView1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
+        ' LView1 keeps its previous value when the selection is cleared, and MenuItem315_Click
+        ' reads it.
+        If ListView1.SelectedIndices.Count > 0 Then
+            LView1 = ListView1.FocusedItem.Index
+        End If
+    End Sub
+
+    Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
+        ' Enter does what Return does.
+        If (e.KeyCode = Keys.Return) Then MenuItem315_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Leaves the list of ReadTimeData or Button6_Click for the screen named by Tab6: 309 the
+    ''' search box; 103, 107 and 108 the add or edit form (Tab5 6 or 7) at TextBox3, 7 and 8.
+    ''' </summary>
+    Private Sub MenuItem314_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem314.Click
+        ListView1.Visible = False
+        If Tab6 = 309 Then
+            TextBox312.Visible = True
+            Label312.Visible = True
+            Button6.Visible = True
+            Menu = MainMenu312
+            TextBox312.Focus()
+            Exit Sub
+        End If
+        Panel312.Visible = False
+        If Tab5 = 6 Then
+            Menu = MainMenu6
+            Me.Text = FillerNew
+        ElseIf Tab5 = 7 Then
+            Menu = MainMenu7
+        End If
+        Panel1.Visible = True
+        Panel4.Visible = True
+        Select Case Tab6
+            Case 103
+                TextBox3.Focus()
+            Case 107
+                TextBox7.Focus()
+            Case 108
+                TextBox8.Focus()
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Copies row LView1 of the list into the box that Tab6 names, then goes back as
+    ''' MenuItem314_Click does.
+    ''' </summary>
+    Private Sub MenuItem315_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem315.Click
+        Select Case Tab6
+            Case 309
+                TextBox312.Text = ListView1.Items(LView1).SubItems(0).Text
+            Case 103
+                TextBox3.Text = ListView1.Items(LView1).SubItems(0).Text
+            Case 107
+                TextBox7.Text = ListView1.Items(LView1).SubItems(0).Text
+            Case 108
+                TextBox8.Text = ListView1.Items(LView1).SubItems(0).Text
+        End Select
+        MenuItem314_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Lists the search history, the second line of ProductDataSearchtext.txt, in ListView1.
+    ''' </summary>
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        Dim filei As Integer
+        Dim filet As Integer
+        Dim Sroption As System.IO.StreamReader
+        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        Filler = Sroption.ReadLine().ToString()
+        Filler = Sroption.ReadLine().ToString()
+        If Filler = "" Then
+            Filler = ",Search,text,"
+        End If
+        Sroption.Close()
+        ListView1.Columns.Clear()
+        ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
+        ListView1.FullRowSelect = True
+        ListView1.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("HistoryText", ThisYear), 238, HorizontalAlignment.Left, True))
+        ListView1.Items.Clear()
+        ' Terms are the texts before each comma; empty ones are skipped.
+        filet = 0
+        Do
+            filei = Filler.IndexOf(",", filet)
+            If filei > filet Then
+                Dim sia() As String = {Filler.Substring(filet, filei - filet)}
+                ListView1.Items.Add(New ListViewItem(sia))
+            End If
+            filet = filei + 1
+        Loop Until filei < 0
+        MenuItem314.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem315.Text = FillerSeqNoAdd("Return", ThisYear)
+        Menu = MainMenu313
+        ListView1.Columns(0).Text = FillerSeqNoAdd("HistoryText", ThisYear) & ListView1.Items.Count
+        Label312.Visible = False
+        Button6.Visible = False
+        ListView1.Visible = True
+        TextBox312.Visible = False
+        ListView1.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Done on the search results: the product file again with the counts MenuItem9 kept, at the
+    ''' page of the product selected in the results, which stays selected (Upbot = 1).
+    ''' </summary>
+    Public Function Com316616() As Object
+        Dim I As Integer
+        Dim K As Integer
+        Dim S0 As Integer
+        Dim CountF As Integer
+        Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+        Dim targetB(100000) As Byte
+        ShowWaitCursor()
+        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        Panelp2.Visible = True
+        UpButtom = 0
+        DirS0 = FillerSeqNotext
+        DataLong = Dc1
+        ButtomRecord = PAllcount
+        ButtomRecord6 = Pcount
+        LGrid1 = LPos1
+        ' The key is searched in 100000-byte windows that move on by 99950, as in MenuItem68.
+        S0 = 3
+        Do
+            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
+            Sr23.BaseStream.Read(targetB, 0, 100000)
+            Sr23.Close()
+            I = FindSequence(targetB, S)
+            S0 = S0 + 99950
+        Loop Until I >= 0 Or S0 >= LGrid1
+        CountF = 0
+        Upbot = 1
+        EditFillerText = FillerSeqNotext
+        If I >= 0 Then
+            K = S0 - 99950 + I
+            Countd1 = ComputeLength1a(K)
+            If Countd1 >= 5 Then
+                If DataLong - 5 < Countd1 Then
+                    DgId1 = K
+                    CountF = 1
+                    EndPos()
+                Else
+                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    Sr23.BaseStream.Position = K
+                    FillerSeq = Sr23.ReadLine().ToString()
+                    DgId1 = K
+                End If
+            Else
+                Countd1 = 0
+                DataSeqNo = 0
+                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                Sr23.BaseStream.Position = 3
+                DgId1 = 3
+                FillerSeq = Sr23.ReadLine().ToString()
+            End If
+        End If
+        If System.IO.File.Exists(OpenDataDirData & "\DalderixProductDataTemp.txt") = True Then
+            System.IO.File.Delete(OpenDataDirData & "\DalderixProductDataTemp.txt")
+        End If
+        If CountF = 0 Then InitDraw3()
+        GotNo1 = 0
+        Tab9 = 0
+        Menu = MainMenu1
+        Label22.Focus()
+        Tab21 = 0
+        ShowWaitCursor1()
+    End Function
+
+    Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
+        Com316616()
+    End Sub
+
+    ''' <summary>
+    ''' Export of the search results: Tab3 other than 8 brings MenuItem107 back to the results.
+    ''' </summary>
+    Private Sub MenuItem326_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem326.Click
+        Tab3 = 9
+        Printscreen()
+    End Sub
 End Class

@@ -40,13 +40,19 @@ Public Module Screen
         Return File.ReadAllText(DataFile(Name)).Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    ''' <summary>Clicks a menu item, answering each message box it shows with the next answer.</summary>
-    Public Sub Click(ByVal Item As MenuItem, ByVal ParamArray Replies() As MsgBoxResult)
+    ''' <summary>Clicks a menu item or button, answering each message box it shows with the next answer.</summary>
+    Public Sub Click(ByVal Item As Object, ByVal ParamArray Replies() As MsgBoxResult)
         Answers.AddRange(Replies)
         Answerer.Start()
         Item.PerformClick()
         Application.DoEvents()
         Answerer.Stop()
+    End Sub
+
+    ''' <summary>Taps a control at X, Y (a mouse down, as the device's stylus).</summary>
+    Public Sub Tap(ByVal Target As Control, ByVal X As Integer, ByVal Y As Integer)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
+        Application.DoEvents()
     End Sub
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles Answerer.Tick
