@@ -1445,6 +1445,7 @@ Public Class smartsaleproimport
                 ' StreamWriter with Encoding.UTF8 writes a byte-order mark, which gives the new
                 ' file the 3-byte prefix that every search here skips.
                 Dim sw As New StreamWriter(OpenTextDir2b, False, System.Text.Encoding.UTF8)
+                sw.NewLine = vbCrLf
                 sw.WriteLine(DirS0)
                 sw.Close()
             Else
