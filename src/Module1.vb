@@ -71,6 +71,8 @@ Module Module1
         Select Case If(Args.Length > 0, Args(0).ToLower, "")
             Case "product"
                 Application.Run(New dalderixProductData)
+            Case "inventory"
+                Application.Run(New dalderixInventorySto)
             Case "import"
                 Application.Run(New smartsaleproimport)
             Case Else

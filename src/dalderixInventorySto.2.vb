@@ -395,6 +395,7 @@ Partial Public Class dalderixInventorySto
             ' has the 3-byte head that the searches skip.
             If pg3 = 0 Then
                 Dim sw As New System.IO.StreamWriter(OpenTextDir1b, False, System.Text.Encoding.UTF8)
+                sw.NewLine = vbCrLf
                 sw.WriteLine(DirS0)
 
                 sw.Close()
@@ -533,7 +534,7 @@ Partial Public Class dalderixInventorySto
     ''' Save handler: checks the input, builds the new data file in OpenTextDir1b, asks for
     ''' confirmation, swaps it in for OpenTextDir1, then moves the view to the saved record.
     ''' </summary>
-    Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
         Dim Pll As Point
         Dim Y1, Yes, Wro, Lofind, Sloc, I2 As Integer
         Dim FSno, FSno1, Ss As String

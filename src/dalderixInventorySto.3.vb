@@ -62,7 +62,7 @@ Partial Public Class dalderixInventorySto
     ''' changed, the record is rewritten through two temp-file passes and its photo is renamed.
     ''' Afterwards the saved record is located and shown.
     ''' </summary>
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         'Save
         Dim Pnt As New System.Drawing.Point
         Dim TempNumeric As Double
@@ -472,7 +472,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Deletes the shown record and its photo, then moves the display to the previous record.
     ''' </summary>
-    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
         'Delete
         Dim Pnt As New System.Drawing.Point
         Dim Dot1 As Integer
@@ -640,24 +640,24 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' "0.00" is what Save writes for an empty field, so it is cleared to let typing start fresh.
     ''' </summary>
-    Private Sub TextBox5_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox5_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.GotFocus
         If TextBox5.Text = "0.00" Then TextBox5.Text = ""
     End Sub
 
-    Private Sub TextBox6_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox6_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox6.GotFocus
         If TextBox6.Text = "0.00" Then TextBox6.Text = ""
     End Sub
 
     ''' <summary>
     ''' Allows digits, control keys, space, "-", "#" and "."; other keys are blocked.
     ''' </summary>
-    Private Sub TextBox5_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox5_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
         If Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsNumber(e.KeyChar) AndAlso e.KeyChar.ToString <> " " And e.KeyChar.ToString <> "-" And e.KeyChar.ToString <> "#" And e.KeyChar.ToString <> "." Then
             e.Handled = True
         End If
     End Sub
 
-    Private Sub TextBox6_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox6_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox6.KeyPress
         If Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsNumber(e.KeyChar) AndAlso e.KeyChar.ToString <> " " And e.KeyChar.ToString <> "-" And e.KeyChar.ToString <> "#" And e.KeyChar.ToString <> "." Then
             e.Handled = True
         End If

@@ -618,7 +618,7 @@ Partial Public Class dalderixInventorySto
             LView1 = ListView1.FocusedItem.Index
         End If
     End Sub
-    Private Sub ListView2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListView2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
         Dim SelectedIndexLength As Integer
         Dim Openfilename3 As String
         Dim Length1, LengthAll As Integer

@@ -38,7 +38,7 @@ Partial Public Class dalderixInventorySto
     Friend WithEvents Label312 As System.Windows.Forms.Label
     Friend WithEvents Panel312 As System.Windows.Forms.Panel
 
-  Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Dim Sroption As System.IO.StreamReader
         Dim filei As Integer
         Dim filet As Integer
@@ -121,7 +121,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Mirrors Button5_Click. Keep both in step when changing how the list is built.
     ''' </summary>
-    Private Sub TextBox312_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox312_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox312.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             Dim Sroption As System.IO.StreamReader
             Dim filei As Integer
@@ -523,12 +523,12 @@ Jumpout1:
         Dim B26 As Object
         B26 = Com316616()
     End Sub
-  Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem616.Click
         Dim B26 As Object
         UpbotBoolen = 1
         B26 = Com316616()
     End Sub
-  Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus
         Dim Boxcost As Double
         Dim TextS As String
 
@@ -561,7 +561,7 @@ Jumpout1:
   ''' <summary>
   ''' Same steps as TextBox6_LostFocus, so leaving either box refreshes both values and the total.
   ''' </summary>
-  Private Sub TextBox5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub TextBox5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.LostFocus
         Dim Boxcost As Double
         Dim TextS As String
 
@@ -585,7 +585,7 @@ Jumpout1:
         TextS = FormatNumber(Boxcost, Dot, True, True, True)
         TextBox7.Text = TextS
     End Sub
-  Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' CalRun records which field opened the calculator: 1 from the TextBox5 side, 2 from the
         ' TextBox6 side. CalNo is reset to 0 on every open.
         CalRun = 1
@@ -593,7 +593,7 @@ Jumpout1:
         Dim f As New SmartCalculate
         f.Show()
     End Sub
-  Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+  Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             CalRun = 1
             CalNo = 0
@@ -601,13 +601,13 @@ Jumpout1:
             f.Show()
         End If
     End Sub
-  Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         CalRun = 2
         CalNo = 0
         Dim f As New SmartCalculate
         f.Show()
     End Sub
-  Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+  Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             CalRun = 2
             CalNo = 0

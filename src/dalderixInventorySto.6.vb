@@ -3,7 +3,7 @@ Imports System.Text
 
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Public DataDrawNo1() As DataDraw1
+    Public DataDrawNo1(6) As DataDraw1
     Private ACountd1 As Integer
     Private AButtomRecord6 As Integer
     Private AUpButtom As Integer
@@ -349,10 +349,10 @@ Partial Public Class dalderixInventorySto
         End If
     End Function
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Call ReadProductItem()
     End Sub
-    Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         If e.KeyCode = Keys.Return Then
             Call ReadProductItem()
         End If
@@ -361,7 +361,7 @@ Partial Public Class dalderixInventorySto
     ''' Closes the list without calling AReadData; Tab5 = 7 picks MainMenu7 and keeps the
     ''' FillerMeText title, any other value MainMenu6 and FillerNew.
     ''' </summary>
-    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         PanelP3.Visible = False
         Panel1.Visible = True : Panel6.Visible = True
         Me.Text = FillerMeText
@@ -373,7 +373,7 @@ Partial Public Class dalderixInventorySto
         End If
         TextBox1.Focus()
     End Sub
-    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
         ' Unlike "Done", passes the selected record text to AReadData before closing the list.
         AReadData(AEditFillerText)
         ShowWaitCursor1()
@@ -542,7 +542,7 @@ Partial Public Class dalderixInventorySto
             AReadDataA1 = SubInv1
         End If
     End Function
-    Private Sub VScrollBar2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub VScrollBar2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
         If GotNo1 = 0 Then
             If FillerPos1 = "" Then
                 ACountd1 = VScrollBar2.Value
@@ -568,9 +568,9 @@ Partial Public Class dalderixInventorySto
                     Data3 = Data3 + 1
                 Next
                 If Data3 = 0 Then
-                    DgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1 + 1, Data2, Data5)
+                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1 + 1, Data2, Data5)
                 Else
-                    DgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1, Data2, Data5)
+                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1, Data2, Data5)
                 End If
             End If
             ' No record starts before byte 3, so smaller offsets are raised to 3.
@@ -584,7 +584,7 @@ Partial Public Class dalderixInventorySto
             InitDraw31()
         End If
     End Sub
-    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         Dim XX1, YY1 As Integer
         ' Rows are 51 pixels and columns 224 after scaling by 1.06: a tap at Y 100 gives 100 ×
         ' 1.06 / 51 = 2.08, row 2. Rows past 5 are held at 5, and rows at or above AButtomRecord
@@ -678,7 +678,7 @@ Partial Public Class dalderixInventorySto
         g.Dispose()
         Return bitmap1
     End Function
-    Private Sub PICTUREBOX4_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PICTUREBOX4_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
         Dim XX1, YY1 As Integer
         Dim TXT0 As String
         Dim L1, L2 As String
@@ -713,7 +713,7 @@ Partial Public Class dalderixInventorySto
             Label15.Text = CStr(CInt(Label15.Text))
         End If
     End Sub
-    Private Sub PICTUREbox5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PICTUREbox5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
         Dim XX1, YY1 As Integer
         Dim TXT0 As String
         Dim L1, L2 As String

@@ -171,7 +171,7 @@ Partial Public Class dalderixInventorySto
             TextBox9.Text = tmp9
         End If
     End Function
-    Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click
         If MenuItem31.Checked = True Then
             MenuItem31.Checked = False
         Else
@@ -183,7 +183,7 @@ Partial Public Class dalderixInventorySto
     ''' MenuItem20 and MenuItem21 are flipped together, so exactly one of them stays checked as long
     ''' as exactly one started checked.
     ''' </summary>
-    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         If MenuItem20.Checked = True Then
             MenuItem20.Checked = False
             MenuItem21.Checked = True
@@ -193,7 +193,7 @@ Partial Public Class dalderixInventorySto
         End If
     End Sub
 
-    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
         If MenuItem21.Checked = True Then
             MenuItem21.Checked = False
             MenuItem20.Checked = True
@@ -204,7 +204,7 @@ Partial Public Class dalderixInventorySto
     End Sub
 
 
-    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
         Dim Point1 As System.Drawing.Point
         Dim tmp0, tmp5 As Int32
         Dim tmp35 As String = "                          "
@@ -312,7 +312,7 @@ Partial Public Class dalderixInventorySto
 
         Tab3 = 14
     End Sub
-    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
         Dim Point1 As System.Drawing.Point
 
         ' The current paging state is copied before the search panel replaces it.
@@ -364,7 +364,7 @@ Partial Public Class dalderixInventorySto
 
         TextBox312.Focus()
     End Sub
-    Private Sub MenuItem513_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem513_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem513.Click
         Panel312.Visible = False
         PanelP3.Visible = True
         Menu = MainMenu31
@@ -372,7 +372,7 @@ Partial Public Class dalderixInventorySto
         FillerQuantity = ""
     End Sub
 
-    Private Sub MenuItem514_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem514_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem514.Click
         Dim tmp1, tmp34, tmp35, tmp36, tmp37, tmp38, tmp39, tmp40, tmp41 As Int32
         Dim tmp33, tmp344 As String
         Dim tmp45 As String = "                          "
@@ -689,7 +689,7 @@ Partial Public Class dalderixInventorySto
         Label12.Focus()
     End Sub
 
-    Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
 
         If Dot4 = 0 Then
             ReadOpen()
@@ -713,7 +713,7 @@ Partial Public Class dalderixInventorySto
         TextBox10.Focus()
     End Sub
 
-    Private Sub MenuItem47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem47.Click
 
         If MenuItem47.Checked = True Then
             MenuItem47.Checked = False
@@ -722,7 +722,7 @@ Partial Public Class dalderixInventorySto
         End If
     End Sub
 
-    Private Sub HScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HScrollBar1.ValueChanged
 
         Dim p As New Point
         p.Y = 0
@@ -732,7 +732,7 @@ Partial Public Class dalderixInventorySto
         PictureBox3.Location = p  'Set new location 
     End Sub
 
-    Private Sub HScrollBar2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HScrollBar2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HScrollBar2.ValueChanged
 
         Dim p As New Point
         p.Y = 0
@@ -740,7 +740,7 @@ Partial Public Class dalderixInventorySto
         PictureBox1.Location = p  'Set new location 
     End Sub
 
-    Private Sub VScrollBar3_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub VScrollBar3_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar3.ValueChanged
         Dim p As New Point
         p.X = 0
         ' Each scroll step moves the panel up by 24 pixels.

@@ -1,0 +1,593 @@
+Imports System.IO
+Imports System.Text
+
+''' <summary>
+''' The stock file's list and records (JOBS I1-I5): a stock record is
+''' "^No ~yyyymmddHHmmss~|Barcode~Name~Unit~Quantity~Price~Amount~Class~Location~" and its key the
+''' text up to the second "~". OpenTextDir1 is the stock file, OpenTextDir1b the temp file,
+''' OpenTextDir2 the product file.
+''' </summary>
+Partial Public Class dalderixInventorySto
+    Inherits System.Windows.Forms.Form
+    Private TabA As Integer
+    Private FillerS3 As String
+    Private FillerPos As String
+    Private FillerSeqSearch As String
+    Private TimeT3 As Integer
+
+    Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim Point1 As New Point
+        Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
+        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
+        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        Panel2.Location = Point1 : Panel2.Visible = True
+        MenuItem20.Checked = True
+        Label11.Text = FillerSeqNoAdd("File", ThisYear)
+        Label21.Text = FillerSeqNoAdd("Create or open inventory file", ThisYear)
+        MenuItem12.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem13.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem14.Text = FillerSeqNoAdd("New", ThisYear)
+        MenuItem15.Text = FillerSeqNoAdd("List", ThisYear)
+        MenuItem50.Text = FillerSeqNoAdd("EMail this file", ThisYear)
+        MenuItem20.Text = FillerSeqNoAdd("Import Product Saleprice", ThisYear)
+        MenuItem21.Text = FillerSeqNoAdd("Import Product CostPrice", ThisYear)
+        MenuItem31.Text = FillerSeqNoAdd("Alarm(ProductNo repeat)", ThisYear)
+        MenuItem1.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem2.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem11.Text = FillerSeqNoAdd("New", ThisYear)
+        MenuItem6.Text = FillerSeqNoAdd("New(protect)", ThisYear)
+        MenuItem3.Text = FillerSeqNoAdd("Edit", ThisYear)
+        MenuItem37.Text = FillerSeqNoAdd("Image", ThisYear)
+        MenuItem55.Text = FillerSeqNoAdd("View image", ThisYear)
+        MenuItem56.Text = FillerSeqNoAdd("Import photograph", ThisYear)
+        MenuItem57.Text = FillerSeqNoAdd("Delete image", ThisYear)
+        MenuItem58.Text = FillerSeqNoAdd("MMS to", ThisYear)
+        MenuItem9.Text = FillerSeqNoAdd("Search", ThisYear)
+        MenuItem25.Text = FillerSeqNoAdd("Delete", ThisYear)
+        MenuItem8.Text = FillerSeqNoAdd("Export", ThisYear)
+        MenuItem23.Text = FillerSeqNoAdd("Total", ThisYear)
+        Label9.Text = FillerSeqNoAdd("ProductNo", ThisYear)
+        Label1.Text = FillerSeqNoAdd("ProductName", ThisYear)
+        Label2.Text = FillerSeqNoAdd("Unit", ThisYear)
+        Label7.Text = FillerSeqNoAdd("Barcode", ThisYear)
+        Label5.Text = FillerSeqNoAdd("Quantity", ThisYear)
+        Label3.Text = FillerSeqNoAdd("Price", ThisYear)
+        Label4.Text = FillerSeqNoAdd("Amount", ThisYear)
+        Label8.Text = FillerSeqNoAdd("Class", ThisYear)
+        Label6.Text = FillerSeqNoAdd("Location", ThisYear)
+        Label10.Text = FillerSeqNoAdd("Date", ThisYear)
+        FillerS7 = FillerSeqNoAdd("Inventory", ThisYear)
+        Me.Text = FillerS7
+        ReadOpen()
+        Menu = MainMenu2
+        TextBox10.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the files of Stock\ in ListView2; picking one names it in TextBox10.
+    ''' </summary>
+    Public Function ReadOpen()
+        ListView2.Columns.Clear()
+        ListView2.Items.Clear()
+        ListView2.Font = New Font("Arial", 10, FontStyle.Regular)
+        ListView2.FullRowSelect = True
+        ListView2.Columns.Add(New ColHeader(FillerSeqNoAdd("File", ThisYear), 236, HorizontalAlignment.Left, True))
+        For Each StockFile As FileInfo In New DirectoryInfo(OpenDataDirStock).GetFiles()
+            ListView2.Items.Add(New ListViewItem(StockFile.Name))
+        Next
+        ListView2.Columns(0).Text = FillerSeqNoAdd("File", ThisYear) & ":" & ListView2.Items.Count
+    End Function
+
+    ''' <summary>
+    ''' List: opens the stock file named in TextBox10 (".txt" added to a name without a dot); a file
+    ''' not there yet is created by the first save.
+    ''' </summary>
+    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
+        Dim Point1 As New Point
+        If Trim(TextBox10.Text) = "" Then Exit Sub
+        If TextBox10.Text.IndexOf(".") < 0 Then
+            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+        Else
+            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+        End If
+        OpenTextDir1c = OpenTextDir1
+        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        FillerS3 = Trim(TextBox10.Text) & " "
+        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
+        UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
+        If File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Dim FileLength As Integer = Sr23.BaseStream.Length : Sr23.Close()
+            ' Only the byte order mark: no record, so the file goes.
+            If FileLength > 3 Then
+                ComputeLength()
+                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Sr23.BaseStream.Position = 3 : FillerSeq = Trim(Sr23.ReadLine())
+            Else
+                File.Delete(OpenTextDir1)
+            End If
+        End If
+        Panel2.Visible = False
+        Panelp2.Location = Point1 : Panelp2.Visible = True
+        PictureBox3.Location = Point1
+        Bmp2 = New Bitmap(480, 264)
+        Menu = MainMenu1
+        If ButtomRecord >= 0 Then
+            InitDraw3()
+        Else
+            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            Me.Text = FillerS3 & "0/0"
+        End If
+        Label22.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Done on the list: back to the file list, which shows a file the saves created.
+    ''' </summary>
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+        ReadOpen()
+        Panelp2.Visible = False
+        Panel2.Visible = True
+        Me.Text = FillerS7
+        Menu = MainMenu2
+        TextBox10.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Done on the file list closes the screen; the search result files go first.
+    ''' </summary>
+    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+        If File.Exists(OpenDataDirData & "\DalderixProductDataTemp.txt") Then File.Delete(OpenDataDirData & "\DalderixProductDataTemp.txt")
+        If File.Exists(OpenDataDirData & "\DalderixProductDataTemp3.txt") Then File.Delete(OpenDataDirData & "\DalderixProductDataTemp3.txt")
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Counts records as CR bytes from offset 3, as the product screen's ComputeLength: DataLong,
+    ''' ButtomRecord and ButtomRecord6, LGrid1 the file length; above 1,000,000 bytes FillerPos keeps
+    ''' the running count at the end of each 100000-byte chunk in 7 digits.
+    ''' </summary>
+    Public Function ComputeLength()
+        Dim FileLength, StartFindRec, tcount As Integer
+        Dim FindArea(100000) As Byte
+        DataLong = 0 : FillerPos = ""
+        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        FileLength = Sr23.BaseStream.Length : Sr23.Close()
+        LGrid1 = FileLength : StartFindRec = 3
+        Do
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+            tcount = 100000
+            If StartFindRec + 100000 > FileLength Then
+                tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
+            End If
+            Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
+            FindLength(FindArea)
+            If FileLength > 1000000 Then FillerPos = FillerPos & DataLong.ToString("0000000")
+            StartFindRec = StartFindRec + 100000
+        Loop Until StartFindRec >= FileLength
+        ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
+    End Function
+
+    ''' <summary>
+    ''' Adds the CR bytes of list to DataLong and returns the running total.
+    ''' </summary>
+    Function FindLength(ByVal list() As Byte) As Integer
+        Dim Index As Integer
+        For Index = 0 To list.Length - 1
+            If list(Index) = 13 Then DataLong = DataLong + 1
+        Next
+        Return DataLong
+    End Function
+
+    ''' <summary>
+    ''' The product list's counts, as ComputeLength counts the stock file: ADataLong, AButtomRecord,
+    ''' AButtomRecord6, ALGrid1 and FillerPos1 of OpenTextDir2. DataLong is borrowed as the counter.
+    ''' </summary>
+    Public Function ComputeLengthA()
+        Dim FileLength, StartFindRec, tcount, KeepDataLong As Integer
+        Dim FindArea(100000) As Byte
+        KeepDataLong = DataLong
+        DataLong = 0 : FillerPos1 = ""
+        Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
+        FileLength = Sr24.BaseStream.Length : Sr24.Close()
+        ALGrid1 = FileLength : StartFindRec = 3
+        Do
+            Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
+            Sr24.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+            tcount = 100000
+            If StartFindRec + 100000 > FileLength Then
+                tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
+            End If
+            Sr24.BaseStream.Read(FindArea, 0, tcount) : Sr24.Close()
+            FindLength(FindArea)
+            If FileLength > 1000000 Then FillerPos1 = FillerPos1 & DataLong.ToString("0000000")
+            StartFindRec = StartFindRec + 100000
+        Loop Until StartFindRec >= FileLength
+        ADataLong = DataLong : AButtomRecord = DataLong : AButtomRecord6 = DataLong + 1
+        DataLong = KeepDataLong
+    End Function
+
+    ''' <summary>
+    ''' Returns the byte offset of the (Posin + 1)-th Marker after the byte order mark of Sfn, or -1.
+    ''' DataLong is borrowed as the counter and put back.
+    ''' </summary>
+    Public Function ComputeLengthBe(ByVal Sfn As String, ByVal Posin As Integer, ByVal Marker As String)
+        Dim Find1, ReadTot, linew, getchar, tempvar As Integer
+        Dim list(100000) As Byte
+        tempvar = DataLong
+        DataLong = -1
+        Dim read1 As New StreamReader(Sfn, Encoding.UTF8)
+        ReadTot = read1.BaseStream.Length : read1.Close()
+        linew = 3
+        Do
+            Dim finfo1 As New StreamReader(Sfn, Encoding.UTF8)
+            finfo1.BaseStream.Seek(linew, 0)
+            getchar = 100000
+            If linew + 100000 > ReadTot Then
+                getchar = ReadTot - linew : ReDim list(getchar)
+            End If
+            finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
+            Find1 = FindLengthBe(list, Posin, Marker)
+            If Find1 < 0 Then linew = linew + 100000
+        Loop Until linew >= ReadTot Or Find1 >= 0
+        DataLong = tempvar
+        If Find1 >= 0 Then Return linew + Find1
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' As ComputeLengthBe, from byte ComePos with the count preset to ComeBefore.
+    ''' </summary>
+    Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
+        Dim Find1, ReadTot, linew, getchar, tempvar As Integer
+        Dim list(100000) As Byte
+        tempvar = DataLong
+        DataLong = ComeBefore
+        Dim read1 As New StreamReader(Sfn, Encoding.UTF8)
+        ReadTot = read1.BaseStream.Length : read1.Close()
+        linew = ComePos
+        Do
+            Dim finfo1 As New StreamReader(Sfn, Encoding.UTF8)
+            finfo1.BaseStream.Seek(linew, 0)
+            getchar = 100000
+            If linew + 100000 > ReadTot Then
+                getchar = ReadTot - linew : ReDim list(getchar)
+            End If
+            finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
+            Find1 = FindLengthBe(list, Posin, "^")
+            If Find1 < 0 Then linew = linew + 100000
+        Loop Until linew >= ReadTot Or Find1 >= 0
+        DataLong = tempvar
+        If Find1 >= 0 Then Return linew + Find1
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Counts Marker bytes of list into DataLong; returns the index where DataLong reaches Posin1, or -1.
+    ''' </summary>
+    Public Function FindLengthBe(ByVal list() As Byte, ByVal Posin1 As Integer, ByVal Marker As String) As Int32
+        Dim lin23 As Integer
+        Dim str1() As Byte = Encoding.UTF8.GetBytes(Marker)
+        For lin23 = 0 To list.Length - 1
+            If list(lin23) = str1(0) Then
+                DataLong = DataLong + 1
+                If Posin1 = DataLong Then Return lin23
+            End If
+        Next lin23
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' As the product screen's: the index of value in list, or -1; when DirS0 holds a character from
+    ''' 65 to 255 each byte may also be the byte of DirS0 upper-cased.
+    ''' </summary>
+    Function FindSequence(ByVal list() As Byte, ByVal value() As Byte) As Integer
+        Dim index, index2, startIndex, pos, nextStart As Integer
+        Dim ToFind() As Byte = value
+        For index = 0 To DirS0.Length - 1
+            If AscW(DirS0.Substring(index, 1)) > 64 And AscW(DirS0.Substring(index, 1)) < 256 Then
+                ToFind = Encoding.UTF8.GetBytes(DirS0.ToUpper()) : Exit For
+            End If
+        Next
+        startIndex = -1
+        For index = 0 To list.Length - 1
+            If list(index) = value(0) Or list(index) = ToFind(0) Then startIndex = index : Exit For
+        Next
+        While startIndex <> -1 AndAlso list.Length - startIndex >= value.Length
+            pos = 0
+            For index2 = 0 To value.Length - 1
+                If value(index2) <> list(startIndex + index2) And ToFind(index2) <> list(startIndex + index2) Then Exit For
+                pos = pos + 1
+            Next
+            If pos = value.Length Then Return startIndex
+            nextStart = startIndex + 1 : startIndex = -1
+            For index = nextStart To list.Length - 1
+                If list(index) = value(0) Or list(index) = ToFind(0) Then startIndex = index : Exit For
+            Next
+        End While
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' The insert point of key value: the first "^" whose key's first differing byte is greater, or -1.
+    ''' </summary>
+    Function FindSequence1(ByVal list() As Byte, ByVal value() As Byte) As Integer
+        Dim index, index2, startIndex, nextStart As Integer
+        startIndex = -1
+        For index = 0 To list.Length - 1
+            If list(index) = value(0) Then startIndex = index : Exit For
+        Next
+        While startIndex <> -1 AndAlso list.Length - startIndex >= value.Length
+            For index2 = 0 To value.Length - 1
+                If value(index2) <> list(startIndex + index2) Then Exit For
+            Next
+            If value(index2) < list(startIndex + index2) Then Return startIndex
+            nextStart = startIndex + 1 : startIndex = -1
+            For index = nextStart To list.Length - 1
+                If list(index) = value(0) Then startIndex = index : Exit For
+            Next
+        End While
+        Return -1
+    End Function
+    ''' <summary>
+    ''' Fills DisPlayNo with one page of up to five stock records and draws it with DataDraw's stock
+    ''' layout (LineNOa1 0). FillerSeq holds the top record and Sr23 stands just past it; this reads
+    ''' the next four lines and closes Sr23. The selected row ("B~", the others "W~") is row UpButtom,
+    ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
+    ''' line to EditFillerText.
+    ''' </summary>
+    Private Sub InitDraw3()
+        Dim i As Integer
+        Dim p As Graphics
+        Dim aa1, dd1 As String
+        For i = 0 To 5
+            DisPlayNo(i) = ""
+        Next
+        DisPlayNo(5) = CStr(0)
+        LineNOa1 = 0
+        OverSeqGameNo = 1 : QuantityNO = 1
+        WideNO = 480 : SubWideNO = 264
+        GotNo1 = 1
+        VScrollBar1.Maximum = ButtomRecord - 5 + 4
+        VScrollBar1.Value = Countd1
+        GotNo1 = 0
+        VScrollBar1.BringToFront()
+        aa1 = FillerSeq
+        For i = 0 To 4
+            If i > 0 Then
+                If Countd1 + i >= DataLong Then Exit For
+                aa1 = Sr23.ReadLine()
+            End If
+            dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
+            If (Upbot = 0 And i = UpButtom) Or (Upbot <> 0 And dd1 = EditFillerText) Then
+                UpButtom = i
+                DisPlayNo(i) = "B~" & aa1 & "~"
+                FillerSeqNotext = dd1
+                EditFillerText = aa1
+                Me.Text = FillerS3 & CStr(Countd1 + 1 + i) & "/" & CStr(DataLong)
+            Else
+                DisPlayNo(i) = "W~" & aa1 & "~"
+            End If
+        Next i
+        Upbot = 0
+        Sr23.Close()
+        Dim Draw1 As New DataDraw(0)
+        Draw1.setLocation(0)
+        p = Graphics.FromImage(Bmp2)
+        Draw1.draw(p)
+        PictureBox3.Image = Bmp2
+        p.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Moves to the last page, as AEndPos for the product list: DgId1 ends at the page's first record.
+    ''' </summary>
+    Public Function EndPos()
+        Dim xPos1, CountLF, OldPoint, NewPoint As Int32
+        UpButtom = 0
+        Countd1 = 0
+        DgId1 = 3
+        If ButtomRecord > 4 Then
+            Countd1 = ButtomRecord - 5
+            UpButtom = 4
+            xPos1 = LGrid1
+            NewPoint = xPos1 - 4096
+            OldPoint = 4096
+            If NewPoint < 0 Then
+                OldPoint = 4096 + NewPoint
+                NewPoint = 0
+            End If
+            Dim ValviroArray(OldPoint) As Byte
+            Dim ValviroTemp As String
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Sr23.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
+            Sr23.BaseStream.Read(ValviroArray, 0, OldPoint)
+            Sr23.Close()
+            ValviroTemp = Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
+            NewPoint = ValviroTemp.Length - 1
+            CountLF = 0
+            ' The sixth CR LF from the end stands before the fifth record from the end.
+            Do
+                OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
+                If OldPoint > 0 Then
+                    CountLF = CountLF + 1
+                    NewPoint = OldPoint - 1
+                End If
+            Loop Until CountLF >= 6 Or OldPoint < 0
+            If OldPoint < 0 Then
+                Countd1 = 0
+            Else
+                OldPoint = Encoding.UTF8.GetBytes(ValviroTemp.Substring(OldPoint + 2)).Length
+                DgId1 = xPos1 - OldPoint
+            End If
+        End If
+        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        Sr23.BaseStream.Position = DgId1
+        FillerSeq = Sr23.ReadLine()
+        InitDraw3()
+    End Function
+
+    ''' <summary>
+    ''' Loads the page at the scroll position, as the product screen's; nothing while GotNo1 is set.
+    ''' </summary>
+    Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
+        Dim V, Vtemp1, ComePos, ComeBefore, LastSeekPos As Integer
+        If GotNo1 <> 0 Then Exit Sub
+        Countd1 = VScrollBar1.Value
+        If FillerPos = "" Then
+            DgId1 = ComputeLengthBe(OpenTextDir1, Countd1, "^")
+        Else
+            ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
+            ' chunk before the first count above the position.
+            For V = 0 To FillerPos.Length - 1 Step 7
+                Vtemp1 = FillerPos.Substring(V, 7)
+                If Vtemp1 > Countd1 Then
+                    ComeBefore = ComePos * 100000 + 3
+                    Exit For
+                End If
+                LastSeekPos = Vtemp1
+                ComePos = ComePos + 1
+            Next V
+            If ComePos = 0 Then
+                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+            Else
+                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+            End If
+        End If
+        If DgId1 < 3 Then DgId1 = 3
+        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        Sr23.BaseStream.Position = DgId1
+        FillerSeq = Sr23.ReadLine()
+        InitDraw3()
+    End Sub
+
+    ''' <summary>
+    ''' A tap selects the row; a second tap within 2 s that selects the record the first one selected
+    ''' opens Edit, as on the product screen.
+    ''' </summary>
+    Private Sub PictureBox3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseDown
+        Dim Row, TapTime As Integer
+        Dim Again As Boolean
+        TapTime = Now.Hour * 3600 + Now.Minute * 60 + Now.Second
+        Again = TimeT3 + 2 >= TapTime
+        TimeT3 = TapTime
+        Row = Int(e.Y * 1.06 / 51)
+        If Row >= 6 Then Row = 5
+        If Row < ButtomRecord Then
+            UpButtom = Row
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Sr23.BaseStream.Position = DgId1
+            FillerSeq = Sr23.ReadLine()
+            InitDraw3()
+            If Again And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then EditMode()
+            FillerSeqSearch = FillerSeqNotext
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the add form (Panel6 with Panel1) with MainMenu6: Done (MenuItem16), Save (MenuItem68).
+    ''' </summary>
+    Private Sub ShowAddForm()
+        Dim Point1 As New Point
+        Panel6.Location = Point1 : Panel1.Location = Point1
+        Panel6.Visible = True : Panel1.Visible = True : Panelp2.Visible = False
+        Tab5 = 6
+        MenuItem16.Text = FillerSeqNoAdd("Done", ThisYear)
+        MenuItem68.Text = FillerSeqNoAdd("Save", ThisYear)
+        FillerNew = FillerSeqNoAdd("New", ThisYear)
+        Me.Text = FillerNew : Menu = MainMenu6
+        TextBox1.Focus()
+    End Sub
+
+    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
+        TextBox1.Text = "" : TextBox2.Text = "" : TextBox3.Text = ""
+        TextBox4.Text = "" : TextBox5.Text = "" : TextBox6.Text = ""
+        TextBox7.Text = "" : TextBox8.Text = "" : TextBox9.Text = ""
+        ShowAddForm()
+    End Sub
+
+    ''' <summary>
+    ''' New(Protect): the add form filled from the selected record, its date too.
+    ''' </summary>
+    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+        If FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Label22.Focus() : Exit Sub
+        End If
+        ReadData(EditFillerText)
+        ShowAddForm()
+    End Sub
+
+    ''' <summary>
+    ''' Done on the add form: the list at its last page.
+    ''' </summary>
+    Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
+        Dim Point1 As New Point
+        Bmp2 = New Bitmap(480, 264)
+        Panelp2.Location = Point1 : Panelp2.Visible = True
+        If ButtomRecord > 0 Then
+            EndPos()
+        Else
+            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            Me.Text = FillerS3 & "0/0"
+        End If
+        Panel1.Visible = False : Panel6.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Edit: the selected record in the form with MainMenu7: Cancel (MenuItem76) and the menu
+    ''' (MenuItem77) with Update (MenuItem4) and the image items.
+    ''' </summary>
+    Public Function EditMode()
+        Dim Point1 As New Point
+        If FillerSeqNotext = "" Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Label22.Focus() : Exit Function
+        End If
+        ReadData(EditFillerText)
+        FillerMeText = Me.Text
+        Panelp2.Visible = False
+        Panel6.Location = Point1 : Panel1.Location = Point1
+        Panel6.Visible = True : Panel1.Visible = True
+        Menu = MainMenu7
+        MenuItem76.Text = FillerSeqNoAdd("Cancel", ThisYear)
+        MenuItem77.Text = FillerSeqNoAdd("Menu", ThisYear)
+        MenuItem4.Text = FillerSeqNoAdd("Update", ThisYear)
+        MenuItem10.Text = FillerSeqNoAdd("Import photograph", ThisYear)
+        MenuItem39.Text = FillerSeqNoAdd("Import image file", ThisYear)
+        MenuItem41.Text = FillerSeqNoAdd("View image", ThisYear)
+        MenuItem42.Text = FillerSeqNoAdd("Delete image", ThisYear)
+        ' The photo is named by the key without "^", spaces and "~".
+        Filler = OpenDataDirStockPhoto & "" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
+        MenuItem41.Enabled = File.Exists(Filler) : MenuItem42.Enabled = File.Exists(Filler)
+        Tab5 = 7
+        TextBox1.Focus()
+    End Function
+
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+        EditMode()
+    End Sub
+
+    ''' <summary>
+    ''' Cancel in Edit: the list again at its page, as the product screen's Cancel.
+    ''' </summary>
+    Private Sub MenuItem76_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem76.Click
+        Dim Point1 As New Point
+        Bmp2 = New Bitmap(480, 264)
+        Panelp2.Location = Point1 : Panelp2.Visible = True
+        If Countd1 < 1 Then
+            UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3
+        End If
+        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        Sr23.BaseStream.Position = DgId1
+        FillerSeq = Sr23.ReadLine()
+        InitDraw3()
+        Panel1.Visible = False : Panel6.Visible = False
+        Menu = MainMenu1
+        Label22.Focus()
+    End Sub
+End Class

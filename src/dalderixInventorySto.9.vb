@@ -1,0 +1,166 @@
+Imports System.IO
+Imports System.Text
+
+''' <summary>
+''' Writing stock records: the search for a key in the stock file (OpenTextDir1) and the temp file
+''' OpenTextDir1b that the save, update and delete handlers then swap in.
+''' </summary>
+Partial Public Class dalderixInventorySto
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Puts a stock record into the form and its date into the date picker. Fields: 0 "^No ",
+    ''' 1 yyyymmddHHmmss, 2 "|Barcode", 3 Name, 4 Unit, 5 Quantity, 6 Price, 7 Amount, 8 Class,
+    ''' 9 Location.
+    ''' </summary>
+    Public Function ReadData(ByVal Fs1 As String)
+        Dim Fields() As String = Fs1.Split("~"c)
+        TextBox1.Text = Trim(Fields(0).Substring(1))
+        m_picker.Value = New DateTime(CInt(Fields(1).Substring(0, 4)), CInt(Fields(1).Substring(4, 2)), CInt(Fields(1).Substring(6, 2)))
+        TextBox4.Text = Fields(2).Substring(1)
+        TextBox2.Text = Fields(3)
+        TextBox3.Text = Fields(4)
+        TextBox5.Text = Fields(5)
+        TextBox6.Text = Fields(6)
+        TextBox7.Text = Fields(7)
+        TextBox8.Text = Fields(8)
+        TextBox9.Text = Fields(9)
+    End Function
+
+    ''' <summary>
+    ''' Builds the form's stock record into DirS0 and its key "^No ~yyyymmddHHmmss~" (the picker's
+    ''' date, the time of saving) into FillerSeqNotext; the amount is quantity x price. Returns as
+    ''' FillerWriteFile22. The FSno argument is overwritten.
+    ''' </summary>
+    Function FillerWriteFile2(ByVal FSno As String) As Integer
+        Dim Quantity, Price As Double
+        Dim Record As String
+        If TextBox5.Text <> "" Then Quantity = CDbl(TextBox5.Text)
+        If TextBox6.Text <> "" Then Price = CDbl(TextBox6.Text)
+        TextBox7.Text = FormatNumber(Quantity * Price, Dot, -1, -1, -1)
+        Record = "|" & Trim(TextBox4.Text) & "~" & Trim(TextBox2.Text) & "~" & Trim(TextBox3.Text) & "~"
+        Record = Record & FormatNumber(Quantity, Dot, -1, -1, -1) & "~" & FormatNumber(Price, Dot, -1, -1, -1) & "~"
+        Record = Record & TextBox7.Text & "~" & Trim(TextBox8.Text) & "~" & Trim(TextBox9.Text) & "~"
+        TextBox1.Text = Trim(TextBox1.Text)
+        FSno = "^" & TextBox1.Text & " ~" & m_picker.Value.ToString("yyyyMMdd") & Now.ToString("HHmmss") & "~"
+        FillerSeqNotext = FSno
+        Return FillerWriteFile22(FSno, FSno & Record)
+    End Function
+
+    ''' <summary>
+    ''' Looks for the loaded key FillerSeqNotext, with EditFillerText as the record; returns as
+    ''' FillerWriteFile22. The FSno argument is not used.
+    ''' </summary>
+    Function FillerWriteFile21(ByVal FSno As String) As Integer
+        Return FillerWriteFile22(FillerSeqNotext, EditFillerText)
+    End Function
+
+    ''' <summary>
+    ''' As the import screen's two-argument FillerWriteFile2: S6 goes to DirS0 and key FSno is looked
+    ''' for in OpenTextDir1. Returns -2 when it is there (LView3 its offset), else the offset of the
+    ''' first later key, or -1 (none, no records, no file).
+    ''' </summary>
+    Function FillerWriteFile22(ByVal FSno As String, ByVal S6 As String) As Integer
+        Dim FileLen, FindPosData, ComExamNo As Integer
+        Dim B5(100000) As Byte
+        Dim A120() As Byte = Encoding.UTF8.GetBytes(FSno)
+        DirS0 = S6
+        ComExamNo = -1
+        ShowWaitCursor()
+        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            FileLen = Sr23.BaseStream.Length : Sr23.Close()
+            ' Windows of 100000 bytes from byte 3 step 99950, so a key up to 50 bytes long that
+            ' straddles a window edge is whole in the next one.
+            FindPosData = 3
+            Do
+                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Sr23.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B5, 0, 100000) : Sr23.Close()
+                ComExamNo = FindSequence(B5, A120)
+                FindPosData = FindPosData + 99950
+            Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+            If ComExamNo >= 0 Then
+                LView3 = FindPosData - 99950 + ComExamNo
+                Return -2
+            End If
+            FindPosData = 3
+            Do
+                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Sr23.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
+                Sr23.BaseStream.Read(B5, 0, 100000) : Sr23.Close()
+                ComExamNo = FindSequence1(B5, A120)
+                FindPosData = FindPosData + 99950
+            Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
+            If ComExamNo >= 0 Then ComExamNo = FindPosData - 99950 + ComExamNo
+        End If
+        Return ComExamNo
+    End Function
+
+    ''' <summary>
+    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' </summary>
+    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+        Dim FileLen, CountA, I1 As Integer
+        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        FileLen = Sr23.BaseStream.Length
+        pg3 = pg3 + 1
+        CountA = FileLen - pg3
+        If CountA > 100000 Then CountA = 100000
+        Dim B4(CountA) As Byte
+        Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+        Sr23.BaseStream.Read(B4, 0, CountA) : Sr23.Close()
+        For I1 = 0 To CountA - 1
+            If B4(I1) = 94 Then Exit For
+        Next I1
+        LView4 = pg3 + I1
+    End Function
+
+    ''' <summary>
+    ''' Builds OpenTextDir1b as OpenTextDir1 with DirS0 and CR LF inserted at byte pg3 (through
+    ''' FillerWriteFile3); a negative pg3 appends it, or starts a new file (byte order mark, the
+    ''' record) when there are no records or no file.
+    ''' </summary>
+    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
+        If pg3 < 0 And DataLong > 0 And File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            pg3 = Sr23.BaseStream.Length : Sr23.Close()
+        End If
+        If pg3 >= 0 Then
+            LView4 = pg3 : LView2 = 1
+            FillerWriteFile3(pg3)
+        Else
+            Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+            Sw2.NewLine = vbCrLf
+            Sw2.WriteLine(DirS0) : Sw2.Close()
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Adds the form's product to Data\DalderixProductData.txt when its number is not there
+    ''' (ProFillerWriteFile2, ProFillerWriteFile1). Returns 1, which stops the save, when the trial
+    ''' product file already holds 30 records; else 0.
+    ''' </summary>
+    Public Function WritePro(ByVal Mode As Integer) As Short
+        Dim Y1 As Integer
+        OpenTextDir2 = OpenDataDirData & "\DalderixProductData.txt"
+        AButtomRecord = -1 : ADataLong = 0
+        If File.Exists(OpenTextDir2) Then
+            Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
+            Y1 = Sr24.BaseStream.Length : Sr24.Close()
+            If Y1 > 3 Then ComputeLengthA()
+        End If
+        Y1 = ProFillerWriteFile2("")
+        If Y1 = -2 Then Return 0
+        If NoReg = 1 And ADataLong >= 30 Then
+            ShowWaitCursor1()
+            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Return 1
+        End If
+        ProFillerWriteFile1(Y1)
+        If File.Exists(OpenTextDir2) Then File.Delete(OpenTextDir2)
+        File.Move(OpenTextDir1b, OpenTextDir2)
+        Return 0
+    End Function
+End Class
