@@ -407,15 +407,16 @@ Partial Public Class dalderixInventorySto
             ValviroTemp = Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
             NewPoint = ValviroTemp.Length - 1
             CountLF = 0
-            ' The sixth CR LF from the end stands before the fifth record from the end.
+            ' The sixth CR LF from the end stands before the fifth record from the end; with fewer in
+            ' the window the page starts at the first record.
             Do
                 OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
-                If OldPoint > 0 Then
+                If OldPoint >= 0 Then
                     CountLF = CountLF + 1
                     NewPoint = OldPoint - 1
                 End If
-            Loop Until CountLF >= 6 Or OldPoint < 0
-            If OldPoint < 0 Then
+            Loop Until CountLF >= 6 Or OldPoint <= 0
+            If CountLF < 6 Then
                 Countd1 = 0
             Else
                 OldPoint = Encoding.UTF8.GetBytes(ValviroTemp.Substring(OldPoint + 2)).Length

@@ -45,6 +45,10 @@ Public Class InventoryScreenTests
         Assert.Equal("P5", F.TextBox1.Text)
         Click(F.MenuItem76)
         Assert.Equal(F.MainMenu1, F.Menu)
+        ' Done on the add form goes back to the last page.
+        Click(F.MenuItem11)
+        Click(F.MenuItem16)
+        Assert.Contains("7/7", F.Text)
         Click(F.MenuItem1)
         Assert.True(F.Panel2.Visible)
         Click(F.MenuItem12)
