@@ -368,7 +368,7 @@ Partial Public Class dalderixInventorySto
         Panel312.Visible = False
         PanelP3.Visible = True
         Menu = MainMenu31
-        Tab2 = 0
+        Tab2 = 1
         FillerQuantity = ""
     End Sub
 
@@ -463,6 +463,7 @@ Partial Public Class dalderixInventorySto
         tmp35 = 0
         tmp40 = 0
         Dim PrintFile2 As New System.IO.StreamWriter(OpenDataDirData & "\" & "DalderixProductDataTemp3.txt", False, System.Text.Encoding.UTF8)
+        PrintFile2.NewLine = vbCrLf
 
         If tmp37 = 1 Then
             tmp33 = DirS0.ToUpper()
@@ -682,7 +683,7 @@ Partial Public Class dalderixInventorySto
         Panel312.Visible = False
         PanelP3.Visible = True
         Menu = MainMenu31
-        Tab2 = 0
+        Tab2 = 1
         FillerQuantity = ""
         Tab3 = 14
 

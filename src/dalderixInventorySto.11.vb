@@ -1,0 +1,76 @@
+Imports System.IO
+Imports System.Text
+
+''' <summary>
+''' The count session (JOBS I8): the product list with the quantity keypad (Label15) and the price
+''' keypad (Label16); Save writes a stock record for the selected product.
+''' </summary>
+Partial Public Class dalderixInventorySto
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Save in the count session: one stock record for the product selected in the list
+    ''' (AEditFillerText, "^No ~|Barcode~Name~Unit~SalePrice~CostPrice~Class~Location~...") with the
+    ''' keypads' quantity and price, amount = quantity x price, and today's date and the time of
+    ''' saving in the key; inserted in key order into the stock file named in TextBox10, which is
+    ''' created when new. Keeps the trial limit and, with MenuItem31 checked, asks first when the
+    ''' product is already in the file, as MenuItem68. On success the list shows DataDraw1's yellow
+    ''' line (DisPlayNo(6), DisPlayNo(7)) until the next scroll or tap.
+    ''' </summary>
+    Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
+        Dim Fields() As String
+        Dim ProductNo, FSno, Record As String
+        Dim Quantity, Price As Double
+        Dim Y1 As Integer
+        If AButtomRecord < 0 Then
+            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+        End If
+        If TextBox10.Text.IndexOf(".") < 0 Then
+            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+        Else
+            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+        End If
+        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        DataLong = 0 : ButtomRecord = -1
+        If File.Exists(OpenTextDir1) Then
+            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Y1 = Sr23.BaseStream.Length : Sr23.Close()
+            If Y1 > 3 Then ComputeLength()
+        End If
+        If NoReg = 1 And DataLong >= 30 Then
+            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+        End If
+        Fields = AEditFillerText.Split("~"c)
+        ProductNo = Trim(Fields(0).Substring(1))
+        If MenuItem31.Checked = True Then
+            FSno = "^" & ProductNo & " ~"
+            If FillerWriteFile22(FSno, FSno) = -2 Then
+                ShowWaitCursor1()
+                Filler = FillerSeqNoAdd("Do you want to Save?", ThisYear) & FillerSeqNoAdd("Find the same product in the data.", ThisYear)
+                If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = MsgBoxResult.No Then Exit Sub
+            End If
+        End If
+        Quantity = CDbl(Label15.Text) : Price = CDbl(Label16.Text)
+        FSno = "^" & ProductNo & " ~" & Now.ToString("yyyyMMddHHmmss") & "~"
+        Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, Dot, -1, -1, -1) & "~"
+        Record = Record & FormatNumber(Price, Dot, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, Dot, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
+        Y1 = FillerWriteFile22(FSno, Record)
+        ShowWaitCursor1()
+        If Y1 = -2 Then
+            Filler = FillerSeqNoAdd("Data repeat", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+        End If
+        FillerWriteFile1(Y1)
+        If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
+        File.Move(OpenTextDir1b, OpenTextDir1)
+        DisPlayNo(6) = "successful"
+        DisPlayNo(7) = FillerSeqNoAdd("Save successful", ThisYear)
+        Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
+        Sr24.BaseStream.Position = ADgId1
+        FillerSeq = Sr24.ReadLine()
+        InitDraw31()
+        Label12.Focus()
+    End Sub
+End Class
