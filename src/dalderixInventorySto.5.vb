@@ -505,6 +505,7 @@ Jumpout1:
         End If
         GotNo1 = 0
         Tab9 = 0
+        TabA = 0
         Panelp2.Visible = True
         Menu = MainMenu1
         Label22.Focus()
@@ -591,6 +592,7 @@ Jumpout1:
         CalRun = 1
         CalNo = 0
         Dim f As New SmartCalculate
+        AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
         f.Show()
     End Sub
   Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
@@ -598,6 +600,7 @@ Jumpout1:
             CalRun = 1
             CalNo = 0
             Dim f As New SmartCalculate
+            AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
             f.Show()
         End If
     End Sub
@@ -605,6 +608,7 @@ Jumpout1:
         CalRun = 2
         CalNo = 0
         Dim f As New SmartCalculate
+        AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
         f.Show()
     End Sub
   Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
@@ -612,6 +616,7 @@ Jumpout1:
             CalRun = 2
             CalNo = 0
             Dim f As New SmartCalculate
+            AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
             f.Show()
         End If
     End Sub

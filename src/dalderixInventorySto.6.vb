@@ -148,6 +148,7 @@ Partial Public Class dalderixInventorySto
             M = 0
             J = 0
             Dim sw As New StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
+            sw.NewLine = vbCrLf
             If R1 = 1 Then ' Uppercas
                 StrData1 = DirS0.ToUpper
                 Buff5 = System.Text.Encoding.UTF8.GetBytes(StrData1)
