@@ -188,6 +188,7 @@ Partial Public Class dalderixInventorySto
         ' The results file is overwritten on every search. StreamWriter with Encoding.UTF8 writes
         ' a 3-byte byte order mark ahead of the records.
         Sr23b = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
+        Sr23b.NewLine = vbCrLf
         If CheckBox5.Checked = False Then
             ' DigNum 1 means the term holds a character from 65 to 255, so the scan compares
             ' against both lowercase and uppercase bytes. Otherwise only the lowercase bytes are

@@ -563,7 +563,7 @@ Partial Public Class dalderixInventorySto
         MenuItem41.Text = FillerSeqNoAdd("View image", ThisYear)
         MenuItem42.Text = FillerSeqNoAdd("Delete image", ThisYear)
         ' The photo is named by the key without "^", spaces and "~".
-        Filler = OpenDataDirStockPhoto & "" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
+        Filler = OpenDataDirStockPhoto & "\" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
         MenuItem41.Enabled = File.Exists(Filler) : MenuItem42.Enabled = File.Exists(Filler)
         Tab5 = 7
         TextBox1.Focus()
