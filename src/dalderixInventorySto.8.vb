@@ -148,14 +148,34 @@ Partial Public Class dalderixInventorySto
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
     Public Function ComputeLength()
+        LGrid1 = CountRecords(OpenTextDir1, FillerPos)
+        ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
+    End Function
+
+    ''' <summary>
+    ''' The product list's counts, as ComputeLength counts the stock file: ADataLong, AButtomRecord,
+    ''' AButtomRecord6, ALGrid1 and FillerPos1 of OpenTextDir2. DataLong is borrowed as the counter.
+    ''' </summary>
+    Public Function ComputeLengthA()
+        Dim KeepDataLong As Integer = DataLong
+        ALGrid1 = CountRecords(OpenTextDir2, FillerPos1)
+        ADataLong = DataLong : AButtomRecord = DataLong : AButtomRecord6 = DataLong + 1
+        DataLong = KeepDataLong
+    End Function
+
+    ''' <summary>
+    ''' Counts the CR bytes of FileName from offset 3 into DataLong in 100000-byte chunks; Pos gets
+    ''' the running count after each chunk when the file is over 1,000,000 bytes. Returns the length.
+    ''' </summary>
+    Private Function CountRecords(ByVal FileName As String, ByRef Pos As String) As Integer
         Dim FileLength, StartFindRec, tcount As Integer
         Dim FindArea(100000) As Byte
-        DataLong = 0 : FillerPos = ""
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        DataLong = 0 : Pos = ""
+        Sr23 = New StreamReader(FileName, Encoding.UTF8)
         FileLength = Sr23.BaseStream.Length : Sr23.Close()
-        LGrid1 = FileLength : StartFindRec = 3
+        StartFindRec = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Sr23 = New StreamReader(FileName, Encoding.UTF8)
             Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
             tcount = 100000
             If StartFindRec + 100000 > FileLength Then
@@ -163,10 +183,10 @@ Partial Public Class dalderixInventorySto
             End If
             Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
             FindLength(FindArea)
-            If FileLength > 1000000 Then FillerPos = FillerPos & DataLong.ToString("0000000")
+            If FileLength > 1000000 Then Pos = Pos & DataLong.ToString("0000000")
             StartFindRec = StartFindRec + 100000
         Loop Until StartFindRec >= FileLength
-        ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
+        Return FileLength
     End Function
 
     ''' <summary>
@@ -180,33 +200,6 @@ Partial Public Class dalderixInventorySto
         Return DataLong
     End Function
 
-    ''' <summary>
-    ''' The product list's counts, as ComputeLength counts the stock file: ADataLong, AButtomRecord,
-    ''' AButtomRecord6, ALGrid1 and FillerPos1 of OpenTextDir2. DataLong is borrowed as the counter.
-    ''' </summary>
-    Public Function ComputeLengthA()
-        Dim FileLength, StartFindRec, tcount, KeepDataLong As Integer
-        Dim FindArea(100000) As Byte
-        KeepDataLong = DataLong
-        DataLong = 0 : FillerPos1 = ""
-        Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
-        FileLength = Sr24.BaseStream.Length : Sr24.Close()
-        ALGrid1 = FileLength : StartFindRec = 3
-        Do
-            Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
-            Sr24.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
-            tcount = 100000
-            If StartFindRec + 100000 > FileLength Then
-                tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
-            End If
-            Sr24.BaseStream.Read(FindArea, 0, tcount) : Sr24.Close()
-            FindLength(FindArea)
-            If FileLength > 1000000 Then FillerPos1 = FillerPos1 & DataLong.ToString("0000000")
-            StartFindRec = StartFindRec + 100000
-        Loop Until StartFindRec >= FileLength
-        ADataLong = DataLong : AButtomRecord = DataLong : AButtomRecord6 = DataLong + 1
-        DataLong = KeepDataLong
-    End Function
 
     ''' <summary>
     ''' Returns the byte offset of the (Posin + 1)-th Marker after the byte order mark of Sfn, or -1.
