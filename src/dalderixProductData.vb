@@ -282,10 +282,6 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Dim Sr23 As StreamReader
 
-    ''' <summary>
-    ''' The array is Nothing until ReDim sizes it, and indexing it before that throws
-    ''' NullReferenceException.
-    ''' </summary>
     Public DataDrawNo(6) As DataDraw
 
     Friend WithEvents MenuItem24 As System.Windows.Forms.MenuItem

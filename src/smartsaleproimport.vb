@@ -924,7 +924,8 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Writer for CSV and quoted text. It parses every line the same way as ReadCsv, without
-    ''' building a table, and calls WriteProduct for each record.
+    ''' building a table, and calls WriteProduct for each record but the first when CheckBox1 is
+    ''' checked.
     ''' </summary>
     Public Function ReadCsvWrite()
         Dim L1 As Integer
@@ -1008,7 +1009,8 @@ Public Class smartsaleproimport
                 P6 = P6 + 1
                 P1 = 0
             End If
-            WriteProduct()
+            If CheckBox1.Checked = False Or L1 = 1 Then WriteProduct()
+            L1 = 1
 
             Me.Text = L5 & "/" & P7
             L5 = L5 + 1
@@ -1017,7 +1019,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Writer for plain .txt. It splits like ReadCsv1, on the ReadSep separator or on tab when
-    ''' GotNo1 = 1. S10 holds the separator here.
+    ''' GotNo1 = 1. S10 holds the separator here. A checked CheckBox1 skips the first line.
     ''' </summary>
     Public Function ReadCsv1Write()
         Dim L1 As Integer
@@ -1070,7 +1072,7 @@ Public Class smartsaleproimport
                 P1 = 0
             End If
 
-            WriteProduct()
+            If CheckBox1.Checked = False Or L5 > 1 Then WriteProduct()
 
             Me.Text = L5 & "/" & P7
             L5 = L5 + 1

@@ -78,6 +78,20 @@ Public Class ImportScreenTests
         F.Close()
     End Sub
 
+    ''' <summary>A ticked "First row is field name" leaves the header out; item 0 reads .csv, 3 comma .txt.</summary>
+    <Theory>
+    <InlineData(0, "a.csv")>
+    <InlineData(3, "a.txt")>
+    Public Sub TickedFirstRowIsNotImported(ByVal Item As Integer, ByVal Name As String)
+        Prepare(Name, "No,Name,Unit,Barcode" & vbCrLf & "T2,Tea,box,902" & vbCrLf & "T1,Milk,l,901" & vbCrLf & "T3,Salt,kg,903" & vbCrLf)
+        Dim F = Open()
+        Click(F.MenuItem2.MenuItems(Item))
+        F.CheckBox1.Checked = True
+        Click(F.MenuItem19)
+        Assert.Equal({"^T1 ~|901~Milk~l~0.00~0.00~~~~", "^T2 ~|902~Tea~box~0.00~0.00~~~~", "^T3 ~|903~Salt~kg~0.00~0.00~~~~"}, ReadRecords(Products))
+        F.Close()
+    End Sub
+
     <Theory>
     <InlineData(False, "New")>
     <InlineData(True, "Old")>
