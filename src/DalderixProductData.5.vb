@@ -674,7 +674,7 @@ Partial Public Class dalderixProductData
     ''' .jpg files of the chosen folder in ListView2.
     ''' </summary>
     Private Sub MenuItem14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
-        FolderTree(TreeView2)
+        FillerDir0 = FolderTree(TreeView2)
         ListView2.Columns.Clear()
         ListView2.Items.Clear()
         ListView2.FullRowSelect = True

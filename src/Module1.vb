@@ -245,4 +245,22 @@ Module Module1
         Cursor.Current = Cursors.Default
         Cursor.Hide()
     End Sub
+    ''' <summary>
+    ''' Fills Tree with the program folder and \My Documents and their folders, as the import screen
+    ''' does, and returns the program folder's parent: the root the screens' AfterSelect handlers
+    ''' put before a node's path outside \My Documents.
+    ''' </summary>
+    Public Function FolderTree(ByVal Tree As TreeView) As String
+        Dim Dir0 As String = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
+        Tree.Nodes.Clear()
+        Tree.Nodes.Add(New TreeNode(Dir0.Substring(Dir0.LastIndexOf("\") + 1)))
+        Tree.Nodes.Add("My Documents")
+        For Each d As IO.DirectoryInfo In New IO.DirectoryInfo(Dir0).GetDirectories("*")
+            Tree.Nodes(0).Nodes.Add(d.Name.ToString())
+        Next
+        For Each d As IO.DirectoryInfo In New IO.DirectoryInfo("\My Documents").GetDirectories("*")
+            Tree.Nodes(1).Nodes.Add(d.Name.ToString())
+        Next
+        Return Dir0.Substring(0, Dir0.LastIndexOf("\"))
+    End Function
 End Module

@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Private FillerDir, FillerDir0, FillerDir1, FillerDir2, FillerDirName, FullDir As String
+    Private FillerDir, FillerDir0, FillerDir1, FullDir As String
     Private TimeOutFile As String = ""
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click, MenuItem627.Click, MenuItem328.Click
@@ -23,7 +23,7 @@ Partial Public Class dalderixInventorySto
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FolderTree(TreeView1)
+        FillerDir0 = FolderTree(TreeView1)
         OpenTextDir1a = OpenDataDirTemp & "\InventoryExport.txt"
         TextBox18.Text = "InventoryData"
         If File.Exists(OpenTextDir1a) Then
@@ -50,29 +50,9 @@ Partial Public Class dalderixInventorySto
         TreeView1.Focus()
     End Sub
 
-    ''' <summary>
-    ''' Fills Tree with the program folder and \My Documents and their folders, as the product
-    ''' screen's FolderTree; FillerDir0 and FillerDir2 are the roots the AfterSelect handlers use.
-    ''' </summary>
-    Public Sub FolderTree(ByVal Tree As TreeView)
-        FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
-        Tree.Nodes.Clear()
-        Tree.Nodes.Add(New TreeNode(FillerDirName))
-        Tree.Nodes.Add("My Documents")
-        For Each d As DirectoryInfo In New DirectoryInfo(FillerDir0).GetDirectories("*")
-            Tree.Nodes(0).Nodes.Add(d.Name.ToString())
-        Next
-        For Each d As DirectoryInfo In New DirectoryInfo("\My Documents").GetDirectories("*")
-            Tree.Nodes(1).Nodes.Add(d.Name.ToString())
-        Next
-        FillerDir2 = ""
-        FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))
-    End Sub
-
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
         FullDir = e.Node.FullPath.ToString
-        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = FillerDir2 & "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
+        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
     End Sub
 
     ''' <summary>

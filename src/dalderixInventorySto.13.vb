@@ -131,7 +131,7 @@ Partial Public Class dalderixInventorySto
     ''' in ListView3.
     ''' </summary>
     Private Sub MenuItem39_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem39.Click
-        FolderTree(TreeView2)
+        FillerDir0 = FolderTree(TreeView2)
         ListView3.Columns.Clear()
         ListView3.Items.Clear()
         ListView3.FullRowSelect = True
@@ -150,7 +150,7 @@ Partial Public Class dalderixInventorySto
 
     Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
         FullDir = e.Node.FullPath.ToString
-        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = FillerDir2 & "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
+        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView3.Items.Clear()
         FillerSeqNoJpg = ""
         Label20.Text = ""

@@ -138,7 +138,7 @@ Partial Public Class dalderixProductData
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FolderTree(TreeView1)
+        FillerDir0 = FolderTree(TreeView1)
 
         OpenTextDir1a = OpenDataDirTemp & "\ProductDataExport.txt"
         TextBox18.Text = "ProductData"
@@ -164,26 +164,6 @@ Partial Public Class dalderixProductData
         Panel5.Visible = True
         Me.Menu = MnuBar8
         TreeView1.Focus()
-    End Sub
-    ''' <summary>
-    ''' Fills Tree with the program folder and \My Documents and their folders, as the import screen
-    ''' does. FillerDir0 ends as the program folder's parent and FillerDir2 as "": the roots that
-    ''' TreeView1_AfterSelect and TreeView2_AfterSelect put before a node's path.
-    ''' </summary>
-    Public Sub FolderTree(ByVal Tree As TreeView)
-        FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
-        Tree.Nodes.Clear()
-        Tree.Nodes.Add(New TreeNode(FillerDirName))
-        Tree.Nodes.Add("My Documents")
-        For Each d As DirectoryInfo In New DirectoryInfo(FillerDir0).GetDirectories("*")
-            Tree.Nodes(0).Nodes.Add(d.Name.ToString())
-        Next
-        For Each d As DirectoryInfo In New DirectoryInfo("\My Documents").GetDirectories("*")
-            Tree.Nodes(1).Nodes.Add(d.Name.ToString())
-        Next
-        FillerDir2 = ""
-        FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))
     End Sub
 #Region "MenuItem108_Click"
     ''' <summary>
