@@ -25,7 +25,7 @@ Public Class Memory
                                         ByVal fuFlags As Integer) As IntPtr
     End Function
 
-    Public Shared Sub TestProc(ByVal showLine As String)
+    Public Shared Sub TestProc(ByRef showLine As String)
         Dim hMem As IntPtr = IntPtr.Zero
         Dim i As Integer
 
@@ -100,7 +100,7 @@ Public NotInheritable Class MarshalPda
         End Function
 
         Public Declare Function LocalReAlloc Lib "coredll.dll" ( _
-                        ByVal hMem As IntPtr, ByVal uBytes As Long, ByVal fuFlags As Long) _
+                        ByVal hMem As IntPtr, ByVal uBytes As Integer, ByVal fuFlags As Integer) _
                         As IntPtr
 
         Private Sub New()
@@ -198,6 +198,9 @@ Public NotInheritable Class MarshalPda
         ' Create global memory pointer
         hg = AllocHLocal(cb)
         If hg.ToInt32 = 0 Then Throw New OutOfMemoryException
+
+        ' Copy the integer into the block
+        Marshal.WriteInt32(hg, s)
 
         Return hg
     End Function

@@ -146,6 +146,7 @@ Module Module1
         fileLen1 = 0
         Dim ReadF2 As New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
         fileLen1 = ReadF2.BaseStream.Length
+        ReadF2.Close()
         ReadF2 = New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
         ' Scanning starts at byte 3, the length of a UTF-8 byte order mark.
         I3 = 3
@@ -175,6 +176,7 @@ Module Module1
                     ' read, so it is ignored.
                     If I3 + I9 < fileLen1 Then
                         StartSeq = I3 + I9 - 1
+                        ReadF2.Close()
                         ReadF2 = New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
                         ' Walks back from the byte before '#' to the previous line feed. If none
                         ' is found, I5 ends at 2, so the line is read from offset 3.
@@ -183,6 +185,7 @@ Module Module1
                             StrChr2(0) = ReadF2.BaseStream.ReadByte
                             If StrChr2(0) = CrLf2(0) Then Exit For
                         Next
+                        ReadF2.Close()
                         ReadF2 = New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
                         ReadF2.BaseStream.Position = I5 + 1
                         Str5 = ReadF2.ReadLine.ToString
@@ -225,7 +228,7 @@ Module Module1
         ' A missing key is logged to Temp\Newletter.txt only once: the check searches the whole
         ' file for "#key~" first.
         If StrChr1.IndexOf("#" + SeqNoS.ToLower + "~") < 0 Then
-            Dim wr As New IO.StreamWriter(TranFileName, True, System.Text.Encoding.Default)
+            Dim wr As New IO.StreamWriter(TranFileName, True, System.Text.Encoding.UTF8)
             Str6 = SeqNoS
             Str6 = Str6.ToLower
             wr.WriteLine("#" + Str6 + "~")

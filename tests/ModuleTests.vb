@@ -5,14 +5,12 @@ Public Class ModuleTests
         Fresh()
         Dim Shipped = DataFile("Data\InvenTranslate.txt")
         Try
-            GC.Collect() : GC.WaitForPendingFinalizers() ' FillerSeqNoAdd leaves readers of the file open
             File.WriteAllText(Shipped, "#done~Klaar@E" & vbCrLf, New Text.UTF8Encoding(True))
             Assert.Equal("Klaar", FillerSeqNoAdd("Done", ThisYear))
             Assert.Equal("No such key", FillerSeqNoAdd("No such key", ThisYear))
             FillerSeqNoAdd("No such key", ThisYear)
             Assert.Single(File.ReadAllLines(DataFile("Temp\Newletter.txt")), "#no such key~")
         Finally
-            GC.Collect() : GC.WaitForPendingFinalizers()
             File.WriteAllBytes(Shipped, New Byte() {&HEF, &HBB, &HBF})
         End Try
     End Sub
