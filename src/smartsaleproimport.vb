@@ -638,7 +638,7 @@ Public Class smartsaleproimport
             End If
 
             ' The first record fixes the table's column count.
-            If L5 = 1 Then
+            If m_DataSet4.Tables.Count = 0 Then
                 Dim tb As New DataTable("Time")
                 For Lj = 1 To P6
                     tb.Columns.Add(New DataColumn(Lj, System.Type.GetType("System.String")))
@@ -914,7 +914,7 @@ Public Class smartsaleproimport
             For L1 = 0 To m_DataSet4.Tables(0).Columns.Count - 1
 
 
-                Ss1p(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1)
+                Ss1p(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1).ToString()
 
             Next
             WriteProduct()

@@ -44,6 +44,20 @@ Public Class ImportScreenTests
         F.Close()
     End Sub
 
+    ''' <summary>A .csv whose first record's quoted field runs over two lines; an .xml row without Unit.</summary>
+    <Theory>
+    <InlineData("a.csv", "M1,""Mug|large"",pc,701|M2,Cup,pc,702|", "^M1 ~|701~Mug large~pc~0.00~0.00~~~~")>
+    <InlineData("a.xml", "<P><I><No>M1</No><N>Mug</N><U>pc</U><B>701</B></I><I><No>M2</No><N>Cup</N><B>702</B></I></P>", "^M1 ~|701~Mug~pc~0.00~0.00~~~~")>
+    Public Sub CsvLineBreakInFirstRecordAndXmlMissingElementImport(ByVal Name As String, ByVal Content As String, ByVal First As String)
+        Prepare(Name, Content.Replace("|", vbCrLf))
+        Dim F = Open()
+        Click(F.MenuItem12)
+        Assert.True(F.Panel3.Visible)
+        Click(F.MenuItem19)
+        Assert.Equal({First, "^M2 ~|702~Cup~" & If(Name = "a.csv", "pc", "") & "~0.00~0.00~~~~"}, ReadRecords(Products))
+        F.Close()
+    End Sub
+
     ''' <summary>Menu position: 2 is "Import(.txt, Tab)", 3 "Import(.txt, ,)", 4 the quoted .txt.</summary>
     <Theory>
     <InlineData(3, "T2,Tea,box,902|T1,Milk,l,901", "Milk")>
