@@ -166,7 +166,8 @@ Public Class smartsaleproimport
         If Iselct <= 0 Then Exit Sub
         If Iselct > 0 Then
             ' Lview1 picks the file for the import menu items. It stays 0 until a selection is
-            ' made, so they open the first file; an empty list throws into their Catch.
+            ' made, so they open the first file; after a folder change it is -1 until a file is
+            ' picked, and an empty list or -1 throws into their Catch.
             Lview1 = ListView1.FocusedItem.Index
             p1 = FillerSeqNoAdd("File", ThisYear)
             ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (Lview1 + 1) & "/" & ListView1.Items.Count
@@ -210,6 +211,7 @@ Public Class smartsaleproimport
         ListView1.Font = font1
         ListView1.FullRowSelect = True
         ListView1.Items.Clear()
+        Lview1 = -1
 
         For Each p1 In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
@@ -563,6 +565,7 @@ Public Class smartsaleproimport
             S20 = m_StreamReader.ReadLine()
             P7 = P7 + 1
         Loop
+        m_StreamReader.Close()
         Crecord = P7
         Si10 = ","
         Si10 = ReadSep(Si10)
@@ -789,6 +792,7 @@ Public Class smartsaleproimport
             strLongString = m_StreamReader.ReadLine()
             P7 = P7 + 1
         Loop
+        m_StreamReader.Close()
         Crecord = P7
         Si10 = ","
         Si10 = ReadSep(Si10)
@@ -1212,7 +1216,7 @@ Public Class smartsaleproimport
                 Case 9
                     ' Line breaks in the description become "!!" so each record stays on one line
                     ' of the data file.
-                    LLtext9 = LLtext9.Replace(vbCrLf, "!!")
+                    LLtext9 = LLtext9.Replace(vbCrLf, "!!").Replace(vbLf, "!!")
                     Lc1 = Lc1 & LLtext9 & "~"
 
             End Select
