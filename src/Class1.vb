@@ -332,7 +332,7 @@ Public Class DataDrawinventory1
 
 
                 '/////////////////////////////////////////////////////
-                If N6 > 0 Then
+                If N6 >= 0 Then
                     '12-03 14:09-19:21
                     sss = AL.Item(N6)
                     ' Drop the three-digit sort prefix added above.

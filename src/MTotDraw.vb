@@ -90,9 +90,9 @@ Public Class MTotDraw
             Dim cSize1 As SizeF = gr.MeasureString(Str1, FontTitle8)
             gr.DrawString(Str1, FontTitle8, GrBrush, 118 - cSize1.Width, 14)
             cSize1 = gr.MeasureString(Str2, FontTitle8)
-            ' Str2 must be numeric text, or CDbl throws; an empty field throws too. Positive
-            ' values show red.
-            If CDbl(Str2) > 0 Then
+            ' Str2 must be numeric text or empty; an empty field is drawn blank in the colour of
+            ' zero. Positive values show red.
+            If Str2 <> "" AndAlso CDbl(Str2) > 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.Red)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
@@ -106,7 +106,7 @@ Public Class MTotDraw
             Str8 = Str8 + Str9
             cSize1 = gr.MeasureString(Str8, FontTitle8)
             gr.DrawString(Str8, FontTitle8, GrBrush, 118 - cSize1.Width, 42)
-            If CDbl(Str3) >= 0 Then
+            If Str3 = "" OrElse CDbl(Str3) >= 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.Black)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkRed)
@@ -128,7 +128,7 @@ Public Class MTotDraw
             Dim cSize12 As SizeF = gr.MeasureString(Str13, FontTitle8)
             gr.DrawString(Str13, FontTitle8, GrBrush, 240 - cSize12.Width, 14)
             cSize1 = gr.MeasureString(Str6, FontTitle8)
-            If CDbl(Str6) > 0 Then
+            If Str6 <> "" AndAlso CDbl(Str6) > 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
@@ -143,7 +143,7 @@ Public Class MTotDraw
 
             cSize1 = gr.MeasureString(CStr(Str5), FontTitle8)
             ' Here negative values are highlighted, unlike the positive test on row 28.
-            If CDbl(Str5) < 0 Then
+            If Str5 <> "" AndAlso CDbl(Str5) < 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
