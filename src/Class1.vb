@@ -28,6 +28,7 @@ Public Class DataDraw1
         Dim ss, sRow As String
         Dim L(20) As String
         font1 = New Font("Arial", 10, FontStyle.Regular)
+        f.Dispose()
         f = New Font("Arial", 10, FontStyle.Regular)
         p2 = New SolidBrush(Color.Blue)
         p1 = New Pen(Color.Black)
@@ -45,6 +46,9 @@ Public Class DataDraw1
             p2 = New SolidBrush(Color.Black)
             If DisPlayNo(c) <> "" Then
                 sRow = DisPlayNo(c)
+                For N3 = 0 To 20
+                    L(N3) = ""
+                Next
                 N2 = 0
                 N4 = 0
                 N3 = 0
@@ -150,6 +154,9 @@ Public Class DataDraw1
         ' The bitmap keeps the drawn text, so the font is not needed after construction; draw only
         ' copies the bitmap.
         f.Dispose()
+        font1.Dispose()
+        p1.Dispose()
+        p2.Dispose()
         G1.Dispose()
     End Sub
     Public Sub draw(ByVal g As Graphics)
@@ -191,6 +198,7 @@ Public Class DataDrawinventory1
         Dim AL As ArrayList
         font0 = New Font("Arial", 10, FontStyle.Regular)
         font1 = New Font("Arial", 10, FontStyle.Regular)
+        f.Dispose()
         f = New Font("Arial", 10, FontStyle.Regular)
         font2 = New Font("Arial", 10, FontStyle.Regular)
         p1 = New Pen(Color.Black)
@@ -210,6 +218,9 @@ Public Class DataDrawinventory1
             G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), 480, CType(RowHeight * ii, Short))
             If DisPlayNo(c) <> "" Then
                 ss = DisPlayNo(c)
+                For N3 = 0 To 20
+                    L(N3) = ""
+                Next
                 N2 = 0
                 N4 = 0
                 N3 = 0
@@ -426,6 +437,12 @@ Public Class DataDrawinventory1
         '-------------------------------
         number = thisnumber
         f.Dispose()
+        obj1.Dispose()
+        font0.Dispose()
+        font1.Dispose()
+        font2.Dispose()
+        p1.Dispose()
+        p3.Dispose()
         G1.Dispose()
     End Sub
     ''' <summary>

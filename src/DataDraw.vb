@@ -45,6 +45,7 @@ Public Class DataDraw
         Dim g As Graphics
         g = Graphics.FromImage(Bmp2)
         Dim f1 As New Font("Arial", 10, FontStyle.Regular)
+        f.Dispose()
         f = New Font("Arial", 10, FontStyle.Regular)
         Dim b As New SolidBrush(Color.Blue)
         Dim p As New Pen(Color.Black)
@@ -60,8 +61,8 @@ Public Class DataDraw
             g.FillRectangle(New SolidBrush(Color.White), 0, 0, WideNO, SubWideNO)
         End If
 
-        ' The field array is cleared only once, so a record with fewer fields keeps the later
-        ' fields of the record before it.
+        ' The field array is cleared here and again for each record below, so a record with fewer
+        ' fields shows none of the record before it.
         For x = 0 To 20
             ls(x) = ""
         Next
@@ -112,6 +113,9 @@ Public Class DataDraw
                 ds = DisPlayNo(da)
                 n = 0
                 i = 0
+                For x1 = 0 To 20
+                    ls(x1) = ""
+                Next
                 x1 = 0
                 ' Only text followed by "~" becomes a field; anything after the last "~" is
                 ' dropped, and at most 20 fields are kept.
@@ -295,6 +299,10 @@ Public Class DataDraw
         End If
         number = thisnumber
         f.Dispose()
+        f1.Dispose()
+        p.Dispose()
+        b.Dispose()
+        thisb.Dispose()
 
         g.Dispose()
     End Sub

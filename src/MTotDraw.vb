@@ -27,8 +27,9 @@ Public Class MTotDraw
     Public Sub New(ByVal thisnumber As Integer)
 
         Dim Gr As System.Drawing.Graphics = Graphics.FromImage(Bmp3)
-        Dim FontTitle8 As New System.Drawing.Font("Arail", 10, FontStyle.Regular)
-        f = New System.Drawing.Font("Arail", 10, FontStyle.Regular)
+        Dim FontTitle8 As New System.Drawing.Font("Arial", 10, FontStyle.Regular)
+        f.Dispose()
+        f = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         Dim GrBrush As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(Color.Blue)
         Dim LBrush As System.Drawing.SolidBrush = New SolidBrush(Color.Black)
         Dim GrPen As New System.Drawing.Pen(Color.Black)
@@ -154,6 +155,10 @@ Public Class MTotDraw
 
         ' f is disposed once painting ends. draw never uses it.
         f.Dispose()
+        FontTitle8.Dispose()
+        GrBrush.Dispose()
+        LBrush.Dispose()
+        GrPen.Dispose()
         Gr.Dispose()
     End Sub
 
