@@ -50,6 +50,7 @@ Partial Public Class dalderixInventorySto
                 Sr23.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 Sr23.BaseStream.Read(Mybarrary, 0, 100000)
+                Sr23.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -124,10 +125,12 @@ Partial Public Class dalderixInventorySto
 
             If Slen > 100000 Then
                 i = 0
+                Sr23.Close()
                 Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 Sr23.BaseStream.Read(Mybarrary, 0, 100000)
+                Sr23.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -419,7 +422,8 @@ Partial Public Class dalderixInventorySto
     Public Function ProFillerWriteFile2(ByVal FSno As String) As Integer
 
         'write data into text file, unicode 
-        Dim Lastp, Fpart, mc As Single
+        Dim Lastp, mc As Single
+        Dim Fpart As Double
         Dim N1, Lofind, i As Integer
         Dim N2, N3 As Object
 
@@ -568,13 +572,23 @@ Partial Public Class dalderixInventorySto
         Else
 
             FSno1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
-            FSno1 = FSno1 & TextBox9.Text & TextBox5.Text & TextBox6.Text
+            FSno1 = FSno1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox8.Text
             ' Chr(34), Chr(42) and Chr(126) are the double quote, "*" and "~"; "~" separates the
             ' record fields.
             If FSno1.IndexOf(Chr(34)) >= 0 Or FSno1.IndexOf(Chr(42)) >= 0 Or FSno1.IndexOf(Chr(126)) >= 0 Then
                 Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
                 MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & ")", MsgBoxStyle.OKOnly, Smes1)
             Else
+                ' Quantity and price that are no number ("1..2", "#") are refused before any file is
+                ' touched.
+                Try
+                    If TextBox5.Text <> "" Then S2 = CDbl(TextBox5.Text)
+                    If TextBox6.Text <> "" Then S2 = CDbl(TextBox6.Text)
+                Catch ex As Exception
+                    Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+                    MsgBox(Filler, MsgBoxStyle.OKOnly, Smes1)
+                    Exit Sub
+                End Try
 
                 ' A result of 1 from WritePro stops the save before any file is touched.
                 S1 = WritePro(0)

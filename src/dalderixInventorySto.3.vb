@@ -115,6 +115,16 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & ")", MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
+        ' Quantity and price that are no number ("1..2", "#") are refused before any file is
+        ' touched.
+        Try
+            If TextBox5.Text <> "" Then TempNumeric = CDbl(TextBox5.Text)
+            If TextBox6.Text <> "" Then TempNumeric = CDbl(TextBox6.Text)
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Exit Sub
+        End Try
         R1 = WritePro(0)
         If R1 = 1 Then Exit Sub
 
@@ -587,14 +597,14 @@ Partial Public Class dalderixInventorySto
                 ' The first CRLF found ends the previous record and the second one precedes its
                 ' start.
                 FP4 = Sr12.LastIndexOf(ControlChars.CrLf, FP3)
-                If FP4 > 0 Then
+                If FP4 >= 0 Then
                     KKpl = KKpl + 1
                     FP3 = FP4 - 1
                 End If
-            Loop Until KKpl >= 2 Or FP4 < 0
+            Loop Until KKpl >= 2 Or FP4 <= 0
             ' Fewer than two line breaks in the window sends the display back to the first record.
             ' This also happens when the previous record is longer than the window.
-            If FP4 < 0 Then
+            If KKpl < 2 Then
                 FP2 = 3
                 Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Position = 3

@@ -100,7 +100,7 @@ Partial Public Class dalderixInventorySto
                 ' Only a newly added term can push the list past 10000 characters, because a
                 ' repeated term just moves to the front.
                 If Filler.Length > 10000 Then
-                    TextC = Filler.IndexOf(",", Filler.Length - 2)
+                    TextC = Filler.LastIndexOf(",", Filler.Length - 2)
                     Filler = Filler.Substring(0, TextC + 1)
                 End If
             End If
@@ -167,6 +167,7 @@ Partial Public Class dalderixInventorySto
             FillerLength = 0
             Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             FillerLength = CInt(Sr23.BaseStream.Length)
+            Sr23.Close()
             SearchStr = DirS0.ToUpper
             Fj = System.Text.Encoding.UTF8.GetBytes(SearchStr).Length
             ReDim Dirs2(Fj)
@@ -189,6 +190,7 @@ Partial Public Class dalderixInventorySto
         ' a 3-byte byte order mark ahead of the records.
         Sr23b = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
         Sr23b.NewLine = vbCrLf
+        Sr23.Close()
         If CheckBox5.Checked = False Then
             ' DigNum 1 means the term holds a character from 65 to 255, so the scan compares
             ' against both lowercase and uppercase bytes. Otherwise only the lowercase bytes are
@@ -207,6 +209,8 @@ Partial Public Class dalderixInventorySto
                 Fj22 = 0
                 Do
                     Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                    ' A short last read must not leave the previous chunk's bytes behind it.
+                    Array.Clear(DirS, 0, DirS.Length)
                     Sr23.BaseStream.Read(DirS, 0, 100000)
                     Fj23 = 0
                     For FF1 = 0 To 100000
@@ -301,6 +305,7 @@ Partial Public Class dalderixInventorySto
                 Fj22 = 0
                 Do
                     Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                    Array.Clear(DirS, 0, DirS.Length)
                     Sr23.BaseStream.Read(DirS, 0, 100000)
                     Fj23 = 0
                     For FF1 = 0 To 100000
@@ -377,6 +382,7 @@ Partial Public Class dalderixInventorySto
                     Fj22 = 0
                     Do
                         Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                        Array.Clear(DirS, 0, DirS.Length)
                         Sr23.BaseStream.Read(DirS, 0, 100000)
                         Fj23 = 0
                         For FF1 = 0 To 100000
@@ -460,6 +466,7 @@ Partial Public Class dalderixInventorySto
                     Fj22 = 0
                     Do
                         Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                        Array.Clear(DirS, 0, DirS.Length)
                         Sr23.BaseStream.Read(DirS, 0, 100000)
                         Fj23 = 0
                         For FF1 = 0 To 100000

@@ -15,6 +15,17 @@ Public Class InventoryScreenTests
         Return F
     End Function
 
+    Private Declare Function readlink Lib "libc" (ByVal Link As String, ByVal Buffer() As Byte, ByVal Size As Integer) As Integer
+
+    ''' <summary>How many of this process's open files are the data file Name, deleted or not.</summary>
+    Private Shared Function OpenHandles(ByVal Name As String) As Integer
+        Dim Buffer(4095) As Byte
+        Return Directory.GetFileSystemEntries("/proc/self/fd").Count(Function(Fd)
+                                                                         Dim Length = readlink(Fd, Buffer, Buffer.Length)
+                                                                         Return Length > 0 AndAlso Text.Encoding.UTF8.GetString(Buffer, 0, Length).StartsWith(DataFile(Name))
+                                                                     End Function)
+    End Function
+
     Private Shared Sub SaveStock(ByVal F As dalderixInventorySto, ByVal No As String, ByVal Quantity As String, ByVal ParamArray Replies() As MsgBoxResult)
         Click(F.MenuItem11)
         F.TextBox1.Text = No : F.TextBox4.Text = "B" & No : F.TextBox2.Text = "Name" : F.TextBox3.Text = "pc"
@@ -159,6 +170,92 @@ Public Class InventoryScreenTests
         F.TextBox2.Text = "Other"
         Click(F.MenuItem68, MsgBoxResult.Yes)
         Assert.Equal({"^P1 ~|BP1~Name~pc~2.00~2.00~~~~", "^P5 ~|BP5~Name~pc~2.00~2.00~~~~"}, ReadRecords("Data\DalderixProductData.txt"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DeleteGoesBackToThePreviousRecordWhenTheLookBackStartsAtALineBreak()
+        Fresh()
+        Dim Records = Enumerable.Range(1, 7).Select(Function(i) Rec("P" & i, "2024010" & i & "101010")).ToArray()
+        ' The second record and its CR LF take 2046 bytes, so the 2048 bytes looked at before the
+        ' third begin with the first record's CR LF.
+        Records(1) = Records(1).Replace("~Name~", "~" & New String("N"c, 2048 - Records(1).Length) & "~")
+        WriteRecords("Stock\May.txt", Records)
+        Dim F = Open("May")
+        F.VScrollBar1.Value = 2 : Application.DoEvents()
+        Assert.Contains("3/7", F.Text)
+        Click(F.MenuItem25, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Assert.Equal(6, ReadRecords("Stock\May.txt").Length)
+        Assert.Contains("2/6", F.Text)
+        Assert.StartsWith("B~^P2 ~", DisPlayNo(0))
+        Assert.StartsWith("W~^P4 ~", DisPlayNo(1))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SaveRefusesTheFieldSeparatorInTheClass()
+        Fresh()
+        Dim F = Open("May")
+        Click(F.MenuItem11)
+        F.TextBox1.Text = "P1" : F.TextBox5.Text = "1" : F.TextBox8.Text = "Tools~Big"
+        Click(F.MenuItem68, MsgBoxResult.Ok)
+        Assert.Equal("Don't including characters.(" & ControlChars.Quote & " and * and ~)", Shown.Last)
+        Assert.False(File.Exists(DataFile("Stock\May.txt")))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndUpdateRefuseAQuantityOrPriceThatIsNoNumber()
+        Fresh()
+        WriteRecords("Stock\May.txt", Rec("P1", "20240105101010"))
+        Dim F = Open("May")
+        Click(F.MenuItem11)
+        F.TextBox1.Text = "P2" : F.TextBox5.Text = "1..2" : F.TextBox6.Text = "2"
+        Click(F.MenuItem68, MsgBoxResult.Ok)
+        Assert.Equal("Only numeric character", Shown.Last)
+        Click(F.MenuItem16)
+        Click(F.MenuItem3)
+        F.TextBox6.Text = "1 2"
+        Click(F.MenuItem4, MsgBoxResult.Ok)
+        Assert.Equal("Only numeric character", Shown.Last)
+        F.TextBox6.Text = "2" : F.TextBox5.Text = "#"
+        Click(F.MenuItem4, MsgBoxResult.Ok)
+        Assert.Equal("Only numeric character", Shown.Last)
+        Assert.Equal({Rec("P1", "20240105101010")}, ReadRecords("Stock\May.txt"))
+        Assert.False(File.Exists(DataFile("Data\DalderixProductData.txt")))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SearchAndUpdatesOfALargeFileLeaveItClosed()
+        Fresh()
+        Dim Wide = New String("N"c, 4000)
+        WriteRecords("Stock\May.txt", Enumerable.Range(10, 29).Select(Function(i) Rec("P" & i, "20240105101010").Replace("~Name~", "~" & Wide & "~")).ToArray())
+        Dim F = Open("May")
+        Click(F.MenuItem9)
+        F.TextBox312.Text = "p12"
+        Click(F.MenuItem313)
+        Assert.Contains("1/1", F.Text)
+        Assert.Equal(0, OpenHandles("Stock\May.txt"))
+        Click(F.MenuItem616)
+        ' The first record, with over 100000 bytes after it; the last, with over 100000 before it.
+        F.VScrollBar1.Value = 0 : Application.DoEvents()
+        Tap(F.PictureBox3, 10, 10)
+        Click(F.MenuItem3)
+        Assert.Equal("P10", F.TextBox1.Text)
+        F.TextBox5.Text = "5"
+        Click(F.MenuItem4, MsgBoxResult.Yes)
+        Assert.Equal(0, OpenHandles("Stock\May.txt"))
+        F.VScrollBar1.Value = 24 : Application.DoEvents()
+        Tap(F.PictureBox3, 10, 210)
+        Click(F.MenuItem3)
+        Assert.Equal("P38", F.TextBox1.Text)
+        F.TextBox5.Text = "6"
+        Click(F.MenuItem4, MsgBoxResult.Yes)
+        Assert.Equal(0, OpenHandles("Stock\May.txt"))
+        Dim Lines = ReadRecords("Stock\May.txt")
+        Assert.Contains("~pc~5.00~2.00~10.00~", Lines(0))
+        Assert.Contains("~pc~6.00~2.00~12.00~", Lines(28))
         F.Close()
     End Sub
 End Class
