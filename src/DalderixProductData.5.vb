@@ -53,11 +53,11 @@ Partial Public Class dalderixProductData
         End If
         ProductX1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
         ProductX = ProductX1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
-        ' "~" and "|" separate fields inside a record, so these characters are refused in every
-        ' field.
-        If ProductX.IndexOf(""""c) >= 0 Or ProductX.IndexOf("*"c) >= 0 Or ProductX.IndexOf("~"c) >= 0 Or ProductX.IndexOf("|"c) >= 0 Then
+        ' "~" and "|" separate fields inside a record and "^" opens each record, so these
+        ' characters are refused in every field.
+        If ProductX.IndexOf(""""c) >= 0 Or ProductX.IndexOf("*"c) >= 0 Or ProductX.IndexOf("~"c) >= 0 Or ProductX.IndexOf("|"c) >= 0 Or ProductX.IndexOf("^"c) >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
-            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & ")", 0, Smes1)
+            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, Smes1)
             Exit Sub
         End If
         ' CRLFs in the notes are stored as "!!", because records are read back one line each with
@@ -69,21 +69,28 @@ Partial Public Class dalderixProductData
         Texto1 = Texto1 & "|" & Trim(TextBox4.Text) & "~"
         Texto1 = Texto1 & Trim(TextBox2.Text) & "~"
         Texto1 = Texto1 & Trim(TextBox3.Text) & "~"
-        ' An empty price is stored as "0.00". Any other price is stored formatted by Dot.
-        If TextBox5.Text = "" Then
-            Texto2 = "0.00"
-        Else
-            A = TextBox5.Text
-            Texto2 = FormatNumber(A, Dot, True, True, True)
-        End If
-        Texto1 = Texto1 & Texto2 & "~"
-        If TextBox6.Text = "" Then
-            Texto2 = "0.00"
-        Else
-            A = TextBox6.Text
-            Texto2 = FormatNumber(A, Dot, True, True, True)
-        End If
-        Texto1 = Texto1 & Texto2 & "~"
+        ' An empty price is stored as "0.00". Any other price is stored formatted by Dot; text
+        ' that is no number (such as "1..2") is refused, as the price boxes refuse it on leaving.
+        Try
+            If TextBox5.Text = "" Then
+                Texto2 = "0.00"
+            Else
+                A = TextBox5.Text
+                Texto2 = FormatNumber(A, Dot, True, True, True)
+            End If
+            Texto1 = Texto1 & Texto2 & "~"
+            If TextBox6.Text = "" Then
+                Texto2 = "0.00"
+            Else
+                A = TextBox6.Text
+                Texto2 = FormatNumber(A, Dot, True, True, True)
+            End If
+            Texto1 = Texto1 & Texto2 & "~"
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+            Exit Sub
+        End Try
         Texto1 = Texto1 & Trim(TextBox7.Text) & "~"
         Texto1 = Texto1 & Trim(TextBox8.Text) & "~"
         TextBox1.Text = Trim(TextBox1.Text)
@@ -438,16 +445,16 @@ Partial Public Class dalderixProductData
             M4 = TextX.Length - 1
             PO3 = 0
             ' The first CRLF found ends the previous record, and the second one comes just before
-            ' it. If the previous record does not fit in the window, the view goes back to the
-            ' first record at offset 3.
+            ' it; a CRLF at the window's first character counts too. If the previous record does
+            ' not fit in the window, the view goes back to the first record at offset 3.
             Do
                 ByteX = TextX.LastIndexOf(vbCrLf, M4)
-                If ByteX > 0 Then
+                If ByteX >= 0 Then
                     PO3 = PO3 + 1
                     M4 = ByteX - 1
                 End If
-            Loop While PO3 < 2 And ByteX >= 0
-            If ByteX < 0 Then
+            Loop While PO3 < 2 And ByteX > 0
+            If PO3 < 2 Then
                 M1 = 3
                 Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Position = 3

@@ -405,16 +405,23 @@ Partial Public Class dalderixProductData
         End If
         MstrCode1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
         MstrCode1 = MstrCode1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
-        ' "~" and "|" are the field separators written by FillerWriteFile2, so no field may
-        ' contain them.
-        If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Then
+        ' "~" and "|" are the field separators written by FillerWriteFile2, and "^" opens each
+        ' record, so no field may contain them.
+        If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Or MstrCode1.IndexOf("^"c) >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
-            MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & ")", 0, Smes1)
+            MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, Smes1)
         Else
             MstrCode1 = ""
             ' FillerWriteFile2 overwrites its argument, so the empty string passed here is never
-            ' used.
-            HistFSNo2 = FillerWriteFile2(MstrCode1)
+            ' used. A price that is no number (such as "1..2") fails its conversion there and is
+            ' refused, as the price boxes refuse it on leaving.
+            Try
+                HistFSNo2 = FillerWriteFile2(MstrCode1)
+            Catch ex As InvalidCastException
+                Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+                MsgBox(Filler, 0, Smes1)
+                Exit Sub
+            End Try
             If HistFSNo2 = -2 Then
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Data repeat", ThisYear)

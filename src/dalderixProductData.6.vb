@@ -670,22 +670,31 @@ Partial Public Class dalderixProductData
             Dim LastSeekPos As Integer = 0
             Dim Vtemp1 As Integer = 0
 
-            ' Walks the 7-digit entries up to the first one above the position. ComePos counts the
-            ' entries passed. ComeBefore becomes ComePos * 100000 + 3, a byte offset past the byte
-            ' order mark. LastSeekPos keeps the last entry not above the position. For example,
-            ' entries 0000000, 0000412, 0000830 with position 500 give ComePos 2, ComeBefore
-            ' 200003 and LastSeekPos 412.
+            ' Walks the 7-digit entries up to the first one not below the position, the chunk
+            ' where the record before it ends, so the record itself starts in that chunk or later.
+            ' ComePos counts the entries passed. ComeBefore becomes ComePos * 100000 + 3, a byte
+            ' offset past the byte order mark. LastSeekPos keeps the last entry below the position.
+            ' For example, entries 0000000, 0000412, 0000830 with position 500 give ComePos 2,
+            ' ComeBefore 200003 and LastSeekPos 412.
             For V = 0 To FillerPos.Length - 1 Step 7
                 ' Each 7-character slice is converted to Integer, so FillerPos must hold only
                 ' digits and its length must be a multiple of 7.
                 Vtemp1 = FillerPos.Substring(V, 7)
-                If Vtemp1 > Countd1 Then
+                If Vtemp1 >= Countd1 Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
                 End If
                 LastSeekPos = Vtemp1
                 ComePos = ComePos + 1
             Next V
+            ' The count preset below takes the record that ends first in the chunk to start before
+            ' it. When the byte before the chunk is a CR or LF, that record starts in the chunk,
+            ' so one less record lies before it.
+            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            Sr23.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
+            V = Sr23.BaseStream.ReadByte()
+            Sr23.Close()
+            If V = 10 Or V = 13 Then LastSeekPos = LastSeekPos - 1
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' ComputeLengthBe, which starts counting at -1.
             If ComePos = 0 Then

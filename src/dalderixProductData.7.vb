@@ -232,21 +232,21 @@ Partial Public Class dalderixProductData
             CountP = 0
             ' Counts line breaks from the end. The first belongs to the last record, so the sixth
             ' precedes the fifth-from-last record: for "...\r\nR1\r\n...R5\r\n" it stops at the
-            ' break before R1.
+            ' break before R1. A break at the window's first character counts too.
             Do
                 n2 = s1.LastIndexOf(vbCrLf, n)
-                If n2 > 0 Then
+                If n2 >= 0 Then
                     CountP = CountP + 1
                     n = n2 - 1
                 End If
 
 
-            Loop Until CountP >= 6 Or n2 < 0
+            Loop Until CountP >= 6 Or n2 <= 0
 
 
             ' If fewer than six breaks lie in the window, the view falls back to the top of the
             ' file at offset 3.
-            If n2 < 0 Then
+            If CountP < 6 Then
                 B = 3
                 Countd1 = 0
                 Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)

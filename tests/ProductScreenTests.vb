@@ -17,6 +17,12 @@ Public Class ProductScreenTests
         Return "^" & No & " ~|B" & No & "~" & Name & "~pc~2.50~1.00~~~~"
     End Function
 
+    ''' <summary>A record of Length characters, its description filled with "x".</summary>
+    Private Function LongRec(ByVal No As String, ByVal Length As Integer) As String
+        Dim R = Rec(No, "N")
+        Return R.Substring(0, R.Length - 1) & New String("x"c, Length - R.Length) & "~"
+    End Function
+
     Private Sub Photo(ByVal Name As String)
         Using B As New Drawing.Bitmap(8, 8)
             B.Save(DataFile(Name), Drawing.Imaging.ImageFormat.Jpeg)
@@ -256,6 +262,76 @@ Public Class ProductScreenTests
         Assert.Equal({Rec("P2", "Salt"), Rec("P1", "Milk").Replace("^P1", "^P3")}, ReadRecords("Data\DalderixProductData.txt"))
         Assert.False(File.Exists(DataFile("Photos\P1.jpg")))
         Assert.True(File.Exists(DataFile("Photos\P3.jpg")))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ALineBreakAtTheStartOfTheWindowBackDoesNotHang()
+        ' Delete: the 2048 bytes before the page's top record begin with the CR LF ahead of P2.
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Rec("P1", "Milk"), LongRec("P2", 2044), Rec("P3", "Rice"), Rec("P4", "Oil"),
+                     Rec("P5", "Soap"), Rec("P6", "Tea"), Rec("P7", "Salt"))
+        Dim F = Open()
+        F.VScrollBar1.Value = 2 : Application.DoEvents()
+        Click(F.MenuItem25, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Assert.Equal(6, ReadRecords("Data\DalderixProductData.txt").Length)
+        Assert.Contains("2/6", F.Text)
+        F.Close()
+        ' Done on the add form: the last 4096 bytes begin with a CR LF and hold five of them.
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Rec("P1", "Milk"), LongRec("P2", 1021), LongRec("P3", 1021), LongRec("P4", 1021), LongRec("P5", 1023))
+        F = Open()
+        Click(F.MenuItem11)
+        Click(F.MenuItem16)
+        Assert.Contains("5/5", F.Text)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PriceThatIsNoNumberIsRefusedOnSaveAndUpdate()
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Rec("P1", "Milk"))
+        Dim F = Open()
+        Click(F.MenuItem11)
+        F.TextBox1.Text = "P2" : F.TextBox2.Text = "Tea" : F.TextBox5.Text = "1..2"
+        Click(F.MenuItem68)
+        Assert.Equal("Only numeric character", Shown.Last)
+        Click(F.MenuItem16)
+        Click(F.MenuItem3)
+        F.TextBox6.Text = "1-2"
+        Click(F.MenuItem76)
+        Assert.Equal("Only numeric character", Shown.Last)
+        Assert.Equal({Rec("P1", "Milk")}, ReadRecords("Data\DalderixProductData.txt"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CaretThatOpensRecordsIsRefusedOnSave()
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Rec("P1", "Milk"), Rec("P3", "Salt"))
+        Dim F = Open()
+        Click(F.MenuItem11)
+        F.TextBox1.Text = "P2" : F.TextBox2.Text = "Tea" : F.TextBox9.Text = "2^3 pack"
+        Click(F.MenuItem68, MsgBoxResult.Yes)
+        Assert.StartsWith("Don't including characters.", Shown.Last)
+        Assert.Equal({Rec("P1", "Milk"), Rec("P3", "Salt")}, ReadRecords("Data\DalderixProductData.txt"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ScrollInAFileOverAMillionBytesLoadsTheRecordAtEachChunkStart()
+        ' 80-byte lines: the 100000-byte chunks from byte 3 start at P1250's "^", at the LF
+        ' before P2500 and inside P3749.
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Enumerable.Range(0, 12600).Select(
+            Function(i) LongRec("P" & i.ToString("00000"), If(i = 1300, 79, If(i = 2600, 80, 78)))).ToArray())
+        Dim F = Open()
+        For Each V In {1249, 1250, 1251, 2499, 2500, 2501, 3749, 3750, 12599}
+            F.VScrollBar1.Value = V : Application.DoEvents()
+            Click(F.MenuItem3)
+            Assert.Equal("P" & V.ToString("00000"), F.TextBox1.Text)
+            Click(F.MenuItem77)
+        Next
         F.Close()
     End Sub
 
