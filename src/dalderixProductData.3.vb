@@ -241,6 +241,7 @@ Partial Public Class dalderixProductData
         Dim valueLength As Integer = value.Length
         Dim index As Integer, index2 As Integer, startIndex, pos As Integer
         Dim ToFind(valueLength) As Byte, nextStart As Integer
+        startIndex = -1
         For index = 0 To list.Length - 1
             If list(index) = value(0) Then startIndex = index : Exit For
         Next
@@ -250,7 +251,8 @@ Partial Public Class dalderixProductData
                 If value(index2) <> list(startIndex + index2) Then Exit For
                 pos = pos + 1
             Next
-            If value(index2) < list(startIndex + index2) Then
+            ' An equal key (all of it matched) is not greater, so the walk goes on.
+            If pos < value.Length AndAlso value(index2) < list(startIndex + index2) Then
                 Return startIndex
             End If
 

@@ -22,7 +22,7 @@ Partial Public Class dalderixProductData
     ''' The counter is in milliseconds and wraps to zero after 2^32 ms, about 49.7 days of uptime.
     ''' Elapsed time taken as the difference of two readings must allow for that wrap.
     ''' </summary>
-    Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Declare Function timeGetTime Lib "winmm.dll" () As UInteger
 
 
     Dim Count As Integer
