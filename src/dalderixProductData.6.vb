@@ -22,10 +22,12 @@ Partial Public Class dalderixProductData
         pixels = New Bitmap(PictureBox3.Width, PictureBox3.Height)
         g = Graphics.FromImage(pixels)
 
+        Dim br As New SolidBrush(Color.White)
         g.FillRectangle( _
-            New SolidBrush(Color.White), 0, 0, _
+            br, 0, 0, _
             PictureBox3.Width, PictureBox3.Height)
 
+        br.Dispose()
         g.Dispose()
 
         Return pixels
@@ -178,6 +180,8 @@ Partial Public Class dalderixProductData
         ' Slots 1 to 10 hold the fields of one record. A record with more than ten "~" separators
         ' runs past the array and ends in the Save Error message.
         Dim StockTakingInfo(10) As String
+        ' The export writer and the data reader, closed on the error path too.
+        Dim sw96, sw97 As StreamWriter, Sr23 As StreamReader
 
         Filler = FillerSeqNoAdd("Do you want to save file?", ThisYear)
         Filler = Filler & "(" & FillerSeqNoAdd("Folder", ThisYear)
@@ -238,11 +242,11 @@ Partial Public Class dalderixProductData
 
                     ShowWaitCursor()
 
-                    Dim sw96 As StreamWriter = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
+                    sw96 = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
                     Filler = ""
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Dim Sr23 As StreamReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         Find1 = Sr23.BaseStream.Length
                         ' A data file of 3 bytes or fewer holds nothing past the byte order mark,
                         ' so the export file is created empty.
@@ -258,6 +262,9 @@ Partial Public Class dalderixProductData
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
+                                ' Cleared for each record, so a record with fewer fields leaves
+                                ' no values of the one before it.
+                                ReDim StockTakingInfo(10)
                                 Dim STemp31 As Integer = 1
                                 Do
                                     ' Text after the last "~" is dropped. For example, "a~~b~"
@@ -331,12 +338,12 @@ Partial Public Class dalderixProductData
                         End If
                     End If
 
-                    Dim sw97 As StreamWriter = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
+                    sw97 = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
                     Filler = ""
 
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Dim Sr23 As StreamReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         Find1 = Sr23.BaseStream.Length
                         If Find1 > 3 Then
                             Sr23.BaseStream.Position = 3
@@ -345,6 +352,9 @@ Partial Public Class dalderixProductData
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
+                                ' Cleared for each record, so a record with fewer fields leaves
+                                ' no values of the one before it.
+                                ReDim StockTakingInfo(10)
                                 Dim STemp32 As Integer = 1
                                 Do
                                     Find1 = TempData.IndexOf("~", Nc1)
@@ -422,7 +432,7 @@ Partial Public Class dalderixProductData
 
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Dim Sr23 As StreamReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         Find1 = Sr23.BaseStream.Length
                         If Find1 > 3 Then
                             Sr23.BaseStream.Position = 3
@@ -431,6 +441,9 @@ Partial Public Class dalderixProductData
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
+                                ' Cleared for each record, so a record with fewer fields leaves
+                                ' no values of the one before it.
+                                ReDim StockTakingInfo(10)
                                 Dim STemp33 As Integer = 1
                                 Do
                                     Find1 = TempData.IndexOf("~", Nc1)
@@ -518,6 +531,9 @@ Partial Public Class dalderixProductData
             ' Set only after a completed export. MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
+            If Not Sr23 Is Nothing Then Sr23.Close()
+            If Not sw96 Is Nothing Then sw96.Close()
+            If Not sw97 Is Nothing Then sw97.Close()
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Save Error", ThisYear)
             Find1 = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)

@@ -656,6 +656,7 @@ Partial Public Class dalderixProductData
 
         Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         i = Sr23.BaseStream.Length
+        Sr23.Close()
         ss1 = DirS0.ToUpper
         u3 = System.Text.Encoding.UTF8.GetBytes(ss1).Length
         Dim Bufsnd4 As Byte() = New Byte(u3) {}
@@ -678,6 +679,7 @@ Partial Public Class dalderixProductData
         Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
         swProductDataTemp.NewLine = vbCrLf
+        Sr23.Close()
         ' A matched record is found by byte scanning, not by reading lines. Once An4 is 1, each
         ' byte may equal either the lowercase or the uppercase form at the same position. This
         ' gives case-insensitive matching only where both forms have the same byte length.
@@ -700,7 +702,8 @@ Partial Public Class dalderixProductData
                 ' Offsets start at 3 to skip the UTF-8 byte order mark that a StreamWriter with
                 ' Encoding.UTF8 writes.
                 Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
-
+                ' Cleared first, so a short last read leaves no bytes of the window before it.
+                ReDim Bufsnd2(100001)
                 Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
@@ -796,7 +799,8 @@ Partial Public Class dalderixProductData
             Do
 
                 Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
-
+                ' Cleared first, so a short last read leaves no bytes of the window before it.
+                ReDim Bufsnd2(100001)
                 Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
