@@ -412,13 +412,15 @@ Partial Public Class dalderixInventorySto
                 J = J + 1
             Loop
 
+            Sr23.Close()
             Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             Sr23.BaseStream.Position = S0 + J
             FillerSeq = Sr23.ReadLine().ToString
+            Sr23.Close()
 
-            ' The probed record must be at least as long as the search text, or Substring throws.
-            ' The comparison is done in lower case on both sides.
-            CodeF = FillerSeq.Substring(0, CodeS.Length)
+            ' The probed record is cut to the length of the search text; a shorter record is taken
+            ' whole. The comparison is done in lower case on both sides.
+            CodeF = Mid(FillerSeq, 1, CodeS.Length)
 
             ' If the middle record already sorts after the search text, the match can only be in
             ' the first half, so scanning restarts at byte 3. Otherwise it starts at the midpoint
@@ -444,6 +446,7 @@ Loop1:
         ' the next starts at 99953.
         S0 = S0 + 99950
         If I >= 0 Or S0 >= La1 Then GoTo Jumpout1
+        Sr23.Close()
         GoTo Loop1
 
 Jumpout1:
@@ -533,31 +536,36 @@ Jumpout1:
         Dim Boxcost As Double
         Dim TextS As String
 
-        ' Line breaks are stripped first so CDbl sees only the number. Non-numeric text still
-        ' makes CDbl throw.
+        ' Line breaks are stripped first so CDbl sees only the number. Text that cannot be read as
+        ' a number is left as typed, and a message is shown.
         TextBox5.Text = TextBox5.Text.Replace(vbCrLf, "")
         TextBox6.Text = TextBox6.Text.Replace(vbCrLf, "")
-        ' An empty box counts as zero, so the total is 0.00 rather than an error.
-        If TextBox5.Text = "" Then
-            TextS = "0.00"
-        Else
-            Boxcost = CDbl(TextBox5.Text)
+        Try
+            ' An empty box counts as zero, so the total is 0.00 rather than an error.
+            If TextBox5.Text = "" Then
+                TextS = "0.00"
+            Else
+                Boxcost = CDbl(TextBox5.Text)
+                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            End If
+            TextBox5.Text = TextS
+            If TextBox6.Text = "" Then
+                TextS = "0.00"
+            Else
+                Boxcost = CDbl(TextBox6.Text)
+                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            End If
+            TextBox6.Text = TextS
+            ' The total is computed from the texts just formatted, so it uses each value already
+            ' rounded to Dot places. Example: with Dot = 2, 3 and 2.5 are shown as 3.00 and 2.50 and
+            ' give 7.50.
+            Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
             TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        End If
-        TextBox5.Text = TextS
-        If TextBox6.Text = "" Then
-            TextS = "0.00"
-        Else
-            Boxcost = CDbl(TextBox6.Text)
-            TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        End If
-        TextBox6.Text = TextS
-        ' The total is computed from the texts just formatted, so it uses each value already
-        ' rounded to Dot places. Example: with Dot = 2, 3 and 2.5 are shown as 3.00 and 2.50 and
-        ' give 7.50.
-        Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
-        TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        TextBox7.Text = TextS
+            TextBox7.Text = TextS
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+        End Try
     End Sub
   ''' <summary>
   ''' Same steps as TextBox6_LostFocus, so leaving either box refreshes both values and the total.
@@ -568,23 +576,28 @@ Jumpout1:
 
         TextBox5.Text = TextBox5.Text.Replace(vbCrLf, "")
         TextBox6.Text = TextBox6.Text.Replace(vbCrLf, "")
-        If TextBox5.Text = "" Then
-            TextS = "0.00"
-        Else
-            Boxcost = CDbl(TextBox5.Text)
+        Try
+            If TextBox5.Text = "" Then
+                TextS = "0.00"
+            Else
+                Boxcost = CDbl(TextBox5.Text)
+                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            End If
+            TextBox5.Text = TextS
+            If TextBox6.Text = "" Then
+                TextS = "0.00"
+            Else
+                Boxcost = CDbl(TextBox6.Text)
+                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            End If
+            TextBox6.Text = TextS
+            Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
             TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        End If
-        TextBox5.Text = TextS
-        If TextBox6.Text = "" Then
-            TextS = "0.00"
-        Else
-            Boxcost = CDbl(TextBox6.Text)
-            TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        End If
-        TextBox6.Text = TextS
-        Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
-        TextS = FormatNumber(Boxcost, Dot, True, True, True)
-        TextBox7.Text = TextS
+            TextBox7.Text = TextS
+        Catch ex As Exception
+            Filler = FillerSeqNoAdd("Only numeric character", ThisYear)
+            MsgBox(Filler, 0, Smes1)
+        End Try
     End Sub
   Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' CalRun records which field opened the calculator: 1 from the TextBox5 side, 2 from the

@@ -126,6 +126,12 @@ Partial Public Class dalderixInventorySto
             ReDim ReadTextBuf(100001)
             Nb1 = 0 : L = 0
             ShowWaitCursor()
+            ' With no product file there is nothing to search: the text is not found.
+            If File.Exists(OpenTextDir2) = False Then
+                ShowWaitCursor1()
+                MsgBox(FillerSeqNoAdd("Search text", ThisYear) & DirS0 & " " & FillerSeqNoAdd("Not found", ThisYear), , Smes1)
+                Exit Function
+            End If
             Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             L = Sr24.BaseStream.Length
             Sr24.Close()
@@ -157,6 +163,9 @@ Partial Public Class dalderixInventorySto
                 ' minus one bytes.
                 L1 = 0 : GNo = 100000 - DirByte.Length + 1 : I3 = 0
                 Do
+                    ' A fresh buffer for each window, so a short last window leaves zeros, not the
+                    ' bytes of the window before, past the end of the file.
+                    ReDim ReadTextBuf(100001)
                     Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                     ' Offsets are raw byte offsets on the stream, and a fresh reader is opened for
                     ' each 100000-byte window.
@@ -188,8 +197,8 @@ Partial Public Class dalderixInventorySto
                         Next
                         If J2 = DirByte.Length Then ' true
                             ' Read fills only the bytes up to the end of the file; the rest of the
-                            ' reused buffer keeps earlier contents. A '^' there gives an offset at
-                            ' or past L, and this check keeps such lines out of the temp file.
+                            ' buffer stays zero. A '^' offset at or past L is never a record, and
+                            ' this check keeps such lines out of the temp file.
                             If I3 < L Then
                                 Dim Sr25 As StreamReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                                 Sr25.BaseStream.Position = I3
@@ -238,6 +247,7 @@ Partial Public Class dalderixInventorySto
                 ' at 3, 100001, 199999 and share 2 bytes.
                 L1 = 0 : GNo = 100000 - DirByte.Length + 1 : I3 = 0
                 Do
+                    ReDim ReadTextBuf(100001)
                     Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                     Sr24.BaseStream.Seek(Nb2, SeekOrigin.Begin)
                     Sr24.BaseStream.Read(ReadTextBuf, 0, 100000)
@@ -588,12 +598,12 @@ Partial Public Class dalderixInventorySto
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         Dim XX1, YY1 As Integer
         ' Rows are 51 pixels and columns 224 after scaling by 1.06: a tap at Y 100 gives 100 ×
-        ' 1.06 / 51 = 2.08, row 2. Rows past 5 are held at 5, and rows at or above AButtomRecord
-        ' are ignored.
+        ' 1.06 / 51 = 2.08, row 2. Rows past the fifth drawn row are held at it (row 4), and rows at
+        ' or above AButtomRecord are ignored.
         XX1 = Int((e.X * 1.06) / 224)
         YY1 = Int((e.Y * 1.06) / 51)
         If XX1 >= 0 Then
-            If YY1 >= 6 Then YY1 = 5
+            If YY1 >= 5 Then YY1 = 4
             If YY1 < AButtomRecord Then
                 DisPlayNo(6) = ""
                 DisPlayNo(7) = ""
@@ -622,8 +632,8 @@ Partial Public Class dalderixInventorySto
         Dim font1 As New Font("Arial", 12.0!, FontStyle.Regular)
         Dim brush1 As New SolidBrush(Color.Black)
         Dim pen1 As New Pen(Color.Black)
-        g.FillRectangle(New SolidBrush(Color.White), 0, 0, PictureBox4.Width, PictureBox4.Height)
-        g.FillRectangle(New SolidBrush(Color.LawnGreen), 0, 0, PictureBox4.Width, PictureBox4.Height)
+        g.FillRectangle(Brushes.White, 0, 0, PictureBox4.Width, PictureBox4.Height)
+        g.FillRectangle(Brushes.LawnGreen, 0, 0, PictureBox4.Width, PictureBox4.Height)
         g.DrawLine(pen1, 0, 18, 100, 18)
         g.DrawLine(pen1, 0, 36, 100, 36)
         g.DrawLine(pen1, 0, 54, 100, 54)
@@ -662,7 +672,7 @@ Partial Public Class dalderixInventorySto
                 ' 45.
                 g.DrawString(text1, font1, brush1, CSng((((PictureBox4.Width / 3.0) - singlef2.Width) / 2.0) + ((-1 + num7) * (PictureBox4.Width / 3.0))), CSng((((PictureBox4.Height / 4.0) - singlef2.Height) / 2.0) + (num8 * (PictureBox4.Height / 4.0))))
             Else
-                g.FillRectangle(New SolidBrush(Color.Red), 5, 60, 25, 5)
+                g.FillRectangle(Brushes.Red, 5, 60, 25, 5)
                 Dim pen2 As New Pen(Color.Red)
                 g.DrawLine(pen2, 5, 62, 15, 55)
                 g.DrawLine(pen2, 5, 62, 15, 56)
@@ -674,8 +684,10 @@ Partial Public Class dalderixInventorySto
                 g.DrawLine(pen2, 5, 62, 15, 67)
                 g.DrawLine(pen2, 5, 62, 15, 68)
                 g.DrawLine(pen2, 5, 62, 15, 69)
+                pen2.Dispose()
             End If
         Next
+        font1.Dispose() : brush1.Dispose() : pen1.Dispose()
         g.Dispose()
         Return bitmap1
     End Function
@@ -702,12 +714,13 @@ Partial Public Class dalderixInventorySto
             Label15.Text = "0"
         End If
         ' CInt drops leading zeros from the whole part: "0" then "7" gives "7", "0" then "." gives
-        ' "0.". A whole part beyond the Integer range makes CInt throw an OverflowException.
+        ' "0.". A second "." is dropped: "1." then "." stays "1.". A whole part beyond the Integer
+        ' range makes CInt throw an OverflowException.
         L1 = "" : L2 = ""
         If Label15.Text = "" Then Label15.Text = "0"
         If Label15.Text.IndexOf(".") >= 0 Then
             L1 = Label15.Text.Substring(0, Label15.Text.IndexOf("."))  '29681
-            L2 = Label15.Text.Substring(Label15.Text.IndexOf(".") + 1)  '29681
+            L2 = Label15.Text.Substring(Label15.Text.IndexOf(".") + 1).Replace(".", "")  '29681
             L1 = CStr(CInt(L1))
             Label15.Text = L1 & "." & L2
         Else
@@ -738,7 +751,7 @@ Partial Public Class dalderixInventorySto
         If Label16.Text = "" Then Label16.Text = "0"
         If Label16.Text.IndexOf(".") >= 0 Then
             L1 = Label16.Text.Substring(0, Label16.Text.IndexOf("."))  '29681
-            L2 = Label16.Text.Substring(Label16.Text.IndexOf(".") + 1)  '29681
+            L2 = Label16.Text.Substring(Label16.Text.IndexOf(".") + 1).Replace(".", "")  '29681
             L1 = CStr(CInt(L1))
             Label16.Text = L1 & "." & L2
         Else

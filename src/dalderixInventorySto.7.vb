@@ -56,17 +56,18 @@ Partial Public Class dalderixInventorySto
             CountLF = 0
             Do
                 ' The scan runs backwards from the end of the window and counts CRLF pairs until
-                ' six are found, which marks the start of the last page.
+                ' six are found, which marks the start of the last page. A CRLF at the window's
+                ' first character counts too and ends the scan.
                 OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
-                If OldPoint > 0 Then
+                If OldPoint >= 0 Then
                     CountLF = CountLF + 1
                     NewPoint = OldPoint - 1
                 End If
-            Loop Until CountLF >= 6 Or OldPoint < 0
+            Loop Until CountLF >= 6 Or OldPoint <= 0
 
             ' If the window holds fewer than six line breaks, the page falls back to the first
             ' record, which starts right after the 3-byte UTF-8 mark.
-            If OldPoint < 0 Then
+            If CountLF < 6 Then
                 xPos1 = 3  'next line
                 ACountd1 = 0
                 Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -409,7 +410,7 @@ Partial Public Class dalderixInventorySto
             ' Only newly added entries can make the history longer, so the length cap is checked
             ' on this path only.
             If Filler.Length > 10000 Then
-                tmp39 = Filler.IndexOf(",", Filler.Length - 2)
+                tmp39 = Filler.LastIndexOf(",", Filler.Length - 2)
                 Filler = Filler.Substring(0, tmp39 + 1)
             End If
         End If
@@ -440,6 +441,12 @@ Partial Public Class dalderixInventorySto
         tmp34 = 0
         ShowWaitCursor()
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductData.txt"
+        ' With no product file there is nothing to search: the text is not found.
+        If System.IO.File.Exists(OpenTextDir2) = False Then
+            ShowWaitCursor1()
+            MsgBox(FillerSeqNoAdd("Search text", ThisYear) & DirS0 & " " & FillerSeqNoAdd("Not found", ThisYear), 0, Smes1)
+            Exit Sub
+        End If
         Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
         tmp34 = Sr24.BaseStream.Length  ' max. record size
         Sr24.Close()
@@ -476,6 +483,9 @@ Partial Public Class dalderixInventorySto
             MaxLength = 100000 - F2.Length + 1
             tmp39 = 0
             Do
+                ' A fresh buffer for each window, so a short last window leaves zeros, not the
+                ' bytes of the window before, past the end of the file.
+                ReDim ValviroArray(100001)
                 Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
                 Sr24.BaseStream.Read(ValviroArray, 0, 100000)
@@ -563,6 +573,7 @@ Partial Public Class dalderixInventorySto
             MaxLength = 100000 - F2.Length + 1
             tmp39 = 0
             Do
+                ReDim ValviroArray(100001)
                 Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
                 Sr24.BaseStream.Read(ValviroArray, 0, 100000)
@@ -705,7 +716,7 @@ Partial Public Class dalderixInventorySto
 
         OpenTextDir1a = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
         If System.IO.File.Exists(OpenTextDir1a) = True Then
-            System.IO.File.Exists(OpenTextDir1a)
+            System.IO.File.Delete(OpenTextDir1a)
         End If
 
         LineNOB1 = 0

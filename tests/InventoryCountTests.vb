@@ -132,4 +132,29 @@ Public Class InventoryCountTests
         Assert.Equal("Search textnone Not found", Shown.Last)
         F.Close()
     End Sub
+
+    <Fact>
+    Public Sub SearchListsOnlyTheProductsWithTheTextInALargeFile()
+        Fresh()
+        ' 1100 products of 100 bytes: the last 100000-byte window is short; all but the last hold "zebra".
+        WriteRecords("Data\DalderixProductData.txt", Enumerable.Range(0, 1100).Select(Function(i) ("^A" & i.ToString("0000") & " ~|B~Item~pc~1.00~1.00~~~").PadRight(92, "x"c) & If(i < 1099, "zebra~", "horse~")).ToArray())
+        Dim F = Count("May")
+        Click(F.MenuItem28)
+        F.TextBox312.Text = "Zebra"
+        Click(F.MenuItem514)
+        Assert.Equal("Product1/1099", F.Text)
+        Assert.DoesNotContain(ReadRecords("Data\DalderixProductDataTemp3.txt"), Function(L) L.Contains("horse"))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithoutAProductFileFindsNothing()
+        Fresh()
+        Dim F = Count("May")
+        Click(F.MenuItem28)
+        F.TextBox312.Text = "pen"
+        Click(F.MenuItem514, MsgBoxResult.Ok)
+        Assert.Equal("Search textpen Not found", Shown.Last)
+        F.Close()
+    End Sub
 End Class

@@ -33,6 +33,18 @@ Public Class InventoryHelperTests
         F.ListView1.Items(Row).Focused = True : F.ListView1.Items(Row).Selected = True
     End Sub
 
+    ''' <summary>Leaves a box (its LostFocus) through Click, so a message box it shows is answered.</summary>
+    Private Class Leave
+        Public Box As Control
+        Public Sub PerformClick()
+            Raise(Box, "LostFocus", EventArgs.Empty)
+        End Sub
+    End Class
+
+    Private Shared Function OpenFiles() As Integer
+        Return Directory.GetFiles("/proc/self/fd").Length
+    End Function
+
     <Fact>
     Public Sub AmountIsQuantityTimesPriceOnLeavingEitherBox()
         Fresh()
@@ -184,6 +196,68 @@ Public Class InventoryHelperTests
         Assert.True(F.Panelp2.Visible And Not F.Panel312.Visible)
         Assert.Contains("2/2", F.Text)
         Assert.StartsWith("W~^P1 ~", DisPlayNo(0))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PriceBoxesSayOnlyNumbersForOtherText()
+        Fresh()
+        Dim F = Open()
+        Click(F.MenuItem11)
+        F.TextBox5.Text = "1.2.3" : F.TextBox6.Text = "2"
+        Click(New Leave With {.Box = F.TextBox5}, MsgBoxResult.Ok)
+        Assert.Equal("Only numeric character", Shown.Last)
+        Assert.Equal("1.2.3", F.TextBox5.Text)
+        F.TextBox5.Text = "3" : F.TextBox6.Text = "#4"
+        Click(New Leave With {.Box = F.TextBox6}, MsgBoxResult.Ok)
+        Assert.Equal(2, Shown.Count)
+        Assert.Equal("#4", F.TextBox6.Text)
+        F.TextBox6.Text = "4"
+        Raise(F.TextBox6, "LostFocus", EventArgs.Empty)
+        Assert.Equal({"3.00", "4.00", "12.00"}, {F.TextBox5.Text, F.TextBox6.Text, F.TextBox7.Text})
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProductLookUpWithoutAProductFileFindsNothing()
+        Fresh()
+        Dim F = Open()
+        Click(F.MenuItem11)
+        F.TextBox1.Text = "pen"
+        Click(F.Button1, MsgBoxResult.Ok)
+        Assert.Equal("Search textpen Not found", Shown.Last)
+        Assert.Equal(F.MainMenu6, F.Menu)
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProductLookUpScrollsAProductFileOverAMillionBytes()
+        Fresh()
+        WriteRecords("Data\DalderixProductData.txt", Enumerable.Range(1, 21000).Select(Function(i) "^A" & i.ToString("00000") & " ~|10" & i & "~Item" & i & "~box~1.50~1.25~Tools~Shelf~~").ToArray())
+        Dim F = Open()
+        Click(F.MenuItem11)
+        Click(F.Button1)
+        F.VScrollBar2.Value = 15000 : Application.DoEvents()
+        Assert.Contains("15001/21000", F.Text)
+        Assert.StartsWith("B~^A15001 ~", DisPlayNo(0))
+        F.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DoneOnResultsFindsTheRecordInAStockFileOverHalfAMillionBytes()
+        Fresh()
+        Dim Records = Enumerable.Range(1, 10000).Select(Function(i) Rec("P" & i.ToString("00000"), "20240101101010")).ToList()
+        Records.Add(Rec(New String("Z"c, 50), "20240301101010"))
+        Dim F = Open(Records.ToArray())
+        Click(F.MenuItem9)
+        F.TextBox312.Text = "zzzz"
+        Click(F.MenuItem313)
+        Assert.Contains("1/1", F.Text)
+        Dim Before = OpenFiles()
+        Click(F.MenuItem616)
+        Assert.Contains("10001/10001", F.Text)
+        Assert.StartsWith("B~^ZZZZ", DisPlayNo(4))
+        Assert.Equal(Before, OpenFiles())
         F.Close()
     End Sub
 End Class
