@@ -573,11 +573,11 @@ Partial Public Class dalderixInventorySto
 
             FSno1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
             FSno1 = FSno1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox8.Text
-            ' Chr(34), Chr(42) and Chr(126) are the double quote, "*" and "~"; "~" separates the
-            ' record fields.
-            If FSno1.IndexOf(Chr(34)) >= 0 Or FSno1.IndexOf(Chr(42)) >= 0 Or FSno1.IndexOf(Chr(126)) >= 0 Then
+            ' Chr(34), Chr(42), Chr(126) and Chr(94) are the double quote, "*", "~" and "^"; "~"
+            ' separates the record fields and "^" opens each record.
+            If FSno1.IndexOf(Chr(34)) >= 0 Or FSno1.IndexOf(Chr(42)) >= 0 Or FSno1.IndexOf(Chr(126)) >= 0 Or FSno1.IndexOf(Chr(94)) >= 0 Then
                 Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
-                MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & ")", MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & " and " & Chr(94) & ")", MsgBoxStyle.OKOnly, Smes1)
             Else
                 ' Quantity and price that are no number ("1..2", "#") are refused before any file is
                 ' touched.

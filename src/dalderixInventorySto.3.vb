@@ -109,10 +109,11 @@ Partial Public Class dalderixInventorySto
 
         TempField = TempField & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
 
-        ' "~" separates the record's fields, so it cannot appear in any field.
-        If TempField.IndexOf(ControlChars.Quote) >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("~") >= 0 Then
+        ' "~" separates the record's fields and "^" opens each record, so neither can appear in
+        ' any field.
+        If TempField.IndexOf(ControlChars.Quote) >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("~") >= 0 Or TempField.IndexOf("^") >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", ThisYear)
-            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & ")", MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & " and " & "^" & ")", MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
         ' Quantity and price that are no number ("1..2", "#") are refused before any file is

@@ -315,7 +315,7 @@ Partial Public Class dalderixInventorySto
             For index2 = 0 To value.Length - 1
                 If value(index2) <> list(startIndex + index2) Then Exit For
             Next
-            If value(index2) < list(startIndex + index2) Then Return startIndex
+            If index2 < value.Length AndAlso value(index2) < list(startIndex + index2) Then Return startIndex
             nextStart = startIndex + 1 : startIndex = -1
             For index = nextStart To list.Length - 1
                 If list(index) = value(0) Then startIndex = index : Exit For

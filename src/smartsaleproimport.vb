@@ -1846,6 +1846,7 @@ Public Class smartsaleproimport
         Dim byteArr1(length) As Byte
 
 
+        start = -1
         For i = 0 To list.Length - 1
             If list(i) = value(0) Then
                 start = i
@@ -1860,8 +1861,9 @@ Public Class smartsaleproimport
                 match += 1
             Next
 
-            ' After the inner loop, j is the first index where the bytes differ.
-            If value(j) < list(start + j) Then
+            ' After the inner loop, j is the first index where the bytes differ; an equal key is
+            ' not greater, so the walk goes on.
+            If match < value.Length AndAlso value(j) < list(start + j) Then
                 Return start
             Else
                 Dim nextStart As Integer = (start + 1)

@@ -192,14 +192,16 @@ Public Class InventoryScreenTests
         F.Close()
     End Sub
 
-    <Fact>
-    Public Sub SaveRefusesTheFieldSeparatorInTheClass()
+    <Theory>
+    <InlineData("Tools~Big", "Name")>
+    <InlineData("Tools", "2^3 pack")>
+    Public Sub SaveRefusesTheFieldSeparatorAndTheRecordMark(ByVal ClassText As String, ByVal Name As String)
         Fresh()
         Dim F = Open("May")
         Click(F.MenuItem11)
-        F.TextBox1.Text = "P1" : F.TextBox5.Text = "1" : F.TextBox8.Text = "Tools~Big"
+        F.TextBox1.Text = "P1" : F.TextBox2.Text = Name : F.TextBox5.Text = "1" : F.TextBox8.Text = ClassText
         Click(F.MenuItem68, MsgBoxResult.Ok)
-        Assert.Equal("Don't including characters.(" & ControlChars.Quote & " and * and ~)", Shown.Last)
+        Assert.Equal("Don't including characters.(" & ControlChars.Quote & " and * and ~ and ^)", Shown.Last)
         Assert.False(File.Exists(DataFile("Stock\May.txt")))
         F.Close()
     End Sub
