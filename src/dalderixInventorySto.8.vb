@@ -467,7 +467,7 @@ Partial Public Class dalderixInventorySto
         Again = TimeT3 + 2 >= TapTime
         TimeT3 = TapTime
         Row = Int(e.Y * 1.06 / 51)
-        If Row >= 6 Then Row = 5
+        If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
             UpButtom = Row
             Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)

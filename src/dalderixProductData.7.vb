@@ -162,12 +162,12 @@ Partial Public Class dalderixProductData
         End If
         TimeT3 = mo1
         ' Rows are about 48 pixels high. Y = 100 gives Int(106 / 51) = 2, the third row. Deeper
-        ' taps are clamped to 5.
+        ' taps are clamped to 4, the fifth and last drawn row.
         j3 = Int(e.Y * 1.06 / 51)
         i3 = Int(e.X * 1.06 / 224)
         If i3 >= 0 Then
-            If j3 >= 6 Then
-                j3 = 5
+            If j3 >= 5 Then
+                j3 = 4
             End If
             ' Taps on a row index at or past the record count are ignored.
             If j3 < ButtomRecord Then
