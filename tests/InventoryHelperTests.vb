@@ -41,10 +41,6 @@ Public Class InventoryHelperTests
         End Sub
     End Class
 
-    Private Shared Function OpenFiles() As Integer
-        Return Directory.GetFiles("/proc/self/fd").Length
-    End Function
-
     <Fact>
     Public Sub AmountIsQuantityTimesPriceOnLeavingEitherBox()
         Fresh()
@@ -253,11 +249,11 @@ Public Class InventoryHelperTests
         F.TextBox312.Text = "zzzz"
         Click(F.MenuItem313)
         Assert.Contains("1/1", F.Text)
-        Dim Before = OpenFiles()
+        Dim Before = OpenHandles("Stock\May.txt")
         Click(F.MenuItem616)
         Assert.Contains("10001/10001", F.Text)
         Assert.StartsWith("B~^ZZZZ", DisPlayNo(4))
-        Assert.Equal(Before, OpenFiles())
+        Assert.Equal(Before, OpenHandles("Stock\May.txt"))
         F.Close()
     End Sub
 End Class

@@ -15,17 +15,6 @@ Public Class InventoryScreenTests
         Return F
     End Function
 
-    Private Declare Function readlink Lib "libc" (ByVal Link As String, ByVal Buffer() As Byte, ByVal Size As Integer) As Integer
-
-    ''' <summary>How many of this process's open files are the data file Name, deleted or not.</summary>
-    Private Shared Function OpenHandles(ByVal Name As String) As Integer
-        Dim Buffer(4095) As Byte
-        Return Directory.GetFileSystemEntries("/proc/self/fd").Count(Function(Fd)
-                                                                         Dim Length = readlink(Fd, Buffer, Buffer.Length)
-                                                                         Return Length > 0 AndAlso Text.Encoding.UTF8.GetString(Buffer, 0, Length).StartsWith(DataFile(Name))
-                                                                     End Function)
-    End Function
-
     Private Shared Sub SaveStock(ByVal F As dalderixInventorySto, ByVal No As String, ByVal Quantity As String, ByVal ParamArray Replies() As MsgBoxResult)
         Click(F.MenuItem11)
         F.TextBox1.Text = No : F.TextBox4.Text = "B" & No : F.TextBox2.Text = "Name" : F.TextBox3.Text = "pc"

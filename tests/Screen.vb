@@ -31,6 +31,17 @@ Public Module Screen
         Return Path.Combine(Dir, Name.Replace("\", "/"))
     End Function
 
+    Private Declare Function readlink Lib "libc" (ByVal Link As String, ByVal Buffer() As Byte, ByVal Size As Integer) As Integer
+
+    ''' <summary>How many of this process's open files are the data file Name, deleted or not.</summary>
+    Public Function OpenHandles(ByVal Name As String) As Integer
+        Dim Buffer(4095) As Byte
+        Return Directory.GetFileSystemEntries("/proc/self/fd").Count(Function(Fd)
+                                                                         Dim Length = readlink(Fd, Buffer, Buffer.Length)
+                                                                         Return Length > 0 AndAlso Text.Encoding.UTF8.GetString(Buffer, 0, Length).StartsWith(DataFile(Name))
+                                                                     End Function)
+    End Function
+
     ''' <summary>Writes a record file as the program does: UTF-8 with BOM, CR LF after each line.</summary>
     Public Sub WriteRecords(ByVal Name As String, ByVal ParamArray Lines() As String)
         File.WriteAllText(DataFile(Name), String.Concat(Lines.Select(Function(l) l & vbCrLf)), New Text.UTF8Encoding(True))
