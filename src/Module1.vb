@@ -108,7 +108,6 @@ Module Module1
         Dim I8 As Integer
         Dim I9 As Integer
         Dim Str5 As String
-        Dim Str6 As String
         Dim EmptyStr As String = "                          "
         Dim ReadByte() As Byte
         ' When SeqNoL is Nothing, the key returns unchanged without touching any file.
@@ -188,7 +187,7 @@ Module Module1
                         ReadF2.Close()
                         ReadF2 = New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
                         ReadF2.BaseStream.Position = I5 + 1
-                        Str5 = ReadF2.ReadLine.ToString
+                        Str5 = ReadF2.ReadLine
                         FindStart = Str5.IndexOf(SeqNoL)   '從第二個字開始找
                         ' A marker at index 0 counts as not found, and the key is returned.
                         If FindStart > 0 Then
@@ -222,16 +221,14 @@ Module Module1
         TranFileName = OpenDataDirTemp + "\Newletter.txt"
         If System.IO.File.Exists(TranFileName) Then
             Dim ReadF3 As New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
-            StrChr1 = ReadF3.ReadToEnd.ToString
+            StrChr1 = ReadF3.ReadToEnd
             ReadF3.Close()
         End If
         ' A missing key is logged to Temp\Newletter.txt only once: the check searches the whole
         ' file for "#key~" first.
         If StrChr1.IndexOf("#" + SeqNoS.ToLower + "~") < 0 Then
             Dim wr As New IO.StreamWriter(TranFileName, True, System.Text.Encoding.UTF8)
-            Str6 = SeqNoS
-            Str6 = Str6.ToLower
-            wr.WriteLine("#" + Str6 + "~")
+            wr.WriteLine("#" + SeqNoS.ToLower + "~")
             wr.Close()
         End If
         Return SeqNoS
@@ -259,10 +256,10 @@ Module Module1
         Tree.Nodes.Add(New TreeNode(Dir0.Substring(Dir0.LastIndexOf("\") + 1)))
         Tree.Nodes.Add("My Documents")
         For Each d As IO.DirectoryInfo In New IO.DirectoryInfo(Dir0).GetDirectories("*")
-            Tree.Nodes(0).Nodes.Add(d.Name.ToString())
+            Tree.Nodes(0).Nodes.Add(d.Name)
         Next
         For Each d As IO.DirectoryInfo In New IO.DirectoryInfo("\My Documents").GetDirectories("*")
-            Tree.Nodes(1).Nodes.Add(d.Name.ToString())
+            Tree.Nodes(1).Nodes.Add(d.Name)
         Next
         Return Dir0.Substring(0, Dir0.LastIndexOf("\"))
     End Function
