@@ -9,7 +9,7 @@ Public Class Utilities
         nchars = s.Length
         ' Two bytes per char plus a terminator, so "abc" takes (1+3)*2 = 8 bytes.
         cm = (1 + nchars) * 2
-        hLocal = Memory.LocalAlloc(0, cm)
+        hLocal = Memory.LocalAlloc(Memory.LMEM_FIXED, cm)
         If hLocal.ToInt32() = IntPtr.Zero.ToInt32() Then
             Throw New OutOfMemoryException
         End If
