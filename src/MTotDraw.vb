@@ -98,9 +98,9 @@ Public Class MTotDraw
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
             End If
-            ' This is the translated "Records" label for the ThisYear column, appended to the rows
+            ' This is the translated "Records" label for the LanguageMark column, appended to the rows
             ' at y 42. The key itself comes back when no translation exists.
-            Str9 = FillerSeqNoAdd("Records", ThisYear)
+            Str9 = FillerSeqNoAdd("Records", LanguageMark)
             gr.DrawString(Str2, FontTitle8, GrBrush, 118 - cSize1.Width, 28)
 
             GrBrush = New System.Drawing.SolidBrush(Color.Black)

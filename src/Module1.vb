@@ -4,7 +4,7 @@ Imports System.Drawing
 Imports System.Text
 
 Module Module1
-    Public ThisYear As String
+    Public LanguageMark As String
     Public OverSeqno As String = ""
     Public OverSeqGameNo As Short = 24
     Public QuantityNO As Short = 25
@@ -64,9 +64,9 @@ Module Module1
     ''' it runs as the trial (NoReg = 1).
     ''' </summary>
     Public Sub Main(ByVal Args() As String)
-        ThisYear = "@E"
+        LanguageMark = "@E"
         Smes1 = "Inventory"
-        FillerSeqNoAdd("Inventory", ThisYear)
+        FillerSeqNoAdd("Inventory", LanguageMark)
         If RegistOk = 0 Then NoReg = 1
         Select Case If(Args.Length > 0, Args(0).ToLower, "")
             Case "product"

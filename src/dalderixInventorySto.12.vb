@@ -39,10 +39,10 @@ Partial Public Class dalderixInventorySto
         CheckBox2.Checked = Setting.Substring(1, 1) = "1"
         CheckBox3.Checked = Setting.Substring(1, 1) = "2"
         CheckBox4.Checked = Setting.Substring(1, 1) = "3"
-        MenuItem107.Text = FillerSeqNoAdd("Done", ThisYear)
-        MenuItem52.Text = FillerSeqNoAdd("Menu", ThisYear)
-        MenuItem108.Text = FillerSeqNoAdd("Save", ThisYear)
-        MenuItem53.Text = FillerSeqNoAdd("Email writing file", ThisYear)
+        MenuItem107.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem52.Text = FillerSeqNoAdd("Menu", LanguageMark)
+        MenuItem108.Text = FillerSeqNoAdd("Save", LanguageMark)
+        MenuItem53.Text = FillerSeqNoAdd("Email writing file", LanguageMark)
         Panel5.Location = New Point(0, 0)
         Panelp2.Visible = False : Panel4.Visible = False
         Panel5.Visible = True
@@ -80,8 +80,8 @@ Partial Public Class dalderixInventorySto
         Dim Extensions() As String = {".txt", ".csv", ".xml"}
         Dim Names() As String = {"ProductNo", "Date", "Barcode", "ProductName", "Unit", "Quantity", "Price", "Amount", "Class", "Location"}
         Dim ColumnSets()() As Integer = {New Integer() {0, 1, 2, 3, 4, 5, 6, 7, 8, 9}, New Integer() {0, 5}, New Integer() {2, 5}, New Integer() {0, 2, 5}, New Integer() {0}}
-        Filler = FillerSeqNoAdd("Do you want to save file?", ThisYear)
-        Filler = Filler & "(" & FillerSeqNoAdd("Folder", ThisYear) & ":" & FillerDir & ")"
+        Filler = FillerSeqNoAdd("Do you want to save file?", LanguageMark)
+        Filler = Filler & "(" & FillerSeqNoAdd("Folder", LanguageMark) & ":" & FillerDir & ")"
         If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = vbNo Then Exit Sub
         If CheckBox8.Checked Then
             CountVal = 2
@@ -97,7 +97,7 @@ Partial Public Class dalderixInventorySto
             sw95.Close()
             Datef = FillerDir & "\" & TextBox18.Text & Extensions(CountVal)
             If File.Exists(Datef) Then
-                Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", ThisYear)
+                Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = vbNo Then Exit Sub
                 File.Delete(Datef)
             End If
@@ -130,12 +130,12 @@ Partial Public Class dalderixInventorySto
             End If
             If CountVal < 2 Then sw96.Close() Else Xdoc.Save(Datef)
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save successful", ThisYear), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Save successful", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
             ' MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save Error", ThisYear), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Save Error", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
         End Try
     End Sub
 #End Region
@@ -147,7 +147,7 @@ Partial Public Class dalderixInventorySto
     Public Sub MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
         Dim Lines() As String = {"", "", ""}
         If File.Exists(Os1) = False Then
-            MsgBox(FillerSeqNoAdd("File not found.", ThisYear), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
             Exit Sub
         End If
         If File.Exists(Os2) = False Then

@@ -62,30 +62,30 @@ Partial Public Class dalderixProductData
             PictureBox3.Location = tpoint1
             Bmp2 = Nothing : Bmp2 = New Bitmap(480, 276)
 
-            MenuItem11.Text = FillerSeqNoAdd("New", ThisYear)
-            MenuItem2.Text = FillerSeqNoAdd("Menu", ThisYear)
-            MenuItem3.Text = FillerSeqNoAdd("Edit", ThisYear)
-            MenuItem1.Text = FillerSeqNoAdd("Done", ThisYear)
-            MenuItem25.Text = FillerSeqNoAdd("Delete", ThisYear)
-            MenuItem6.Text = FillerSeqNoAdd("New(protect)", ThisYear)
-            MenuItem8.Text = FillerSeqNoAdd("Export", ThisYear)
-            MenuItem9.Text = FillerSeqNoAdd("Search", ThisYear)
-            MenuItem15.Text = FillerSeqNoAdd("Image", ThisYear)
-            MenuItem26.Text = FillerSeqNoAdd("View image", ThisYear)
-            MenuItem27.Text = FillerSeqNoAdd("Import photograph", ThisYear)
-            MenuItem29.Text = FillerSeqNoAdd("Delete image", ThisYear)
-            MenuItem30.Text = FillerSeqNoAdd("MMS to", ThisYear)
-            Label9.Text = FillerSeqNoAdd("ProductNo", ThisYear)
-            Label1.Text = FillerSeqNoAdd("ProductName", ThisYear)
-            Label2.Text = FillerSeqNoAdd("Unit", ThisYear)
-            Label3.Text = FillerSeqNoAdd("CostPrice", ThisYear)
-            Label7.Text = FillerSeqNoAdd("Barcode", ThisYear)
-            Label5.Text = FillerSeqNoAdd("SalePrice", ThisYear)
-            Label4.Text = FillerSeqNoAdd("Description", ThisYear)
-            Label8.Text = FillerSeqNoAdd("Class", ThisYear)
-            Label6.Text = FillerSeqNoAdd("Location", ThisYear)
-            Me.Text = FillerSeqNoAdd("Product Data", ThisYear)
-            FillerS3 = FillerSeqNoAdd("Product", ThisYear)
+            MenuItem11.Text = FillerSeqNoAdd("New", LanguageMark)
+            MenuItem2.Text = FillerSeqNoAdd("Menu", LanguageMark)
+            MenuItem3.Text = FillerSeqNoAdd("Edit", LanguageMark)
+            MenuItem1.Text = FillerSeqNoAdd("Done", LanguageMark)
+            MenuItem25.Text = FillerSeqNoAdd("Delete", LanguageMark)
+            MenuItem6.Text = FillerSeqNoAdd("New(protect)", LanguageMark)
+            MenuItem8.Text = FillerSeqNoAdd("Export", LanguageMark)
+            MenuItem9.Text = FillerSeqNoAdd("Search", LanguageMark)
+            MenuItem15.Text = FillerSeqNoAdd("Image", LanguageMark)
+            MenuItem26.Text = FillerSeqNoAdd("View image", LanguageMark)
+            MenuItem27.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
+            MenuItem29.Text = FillerSeqNoAdd("Delete image", LanguageMark)
+            MenuItem30.Text = FillerSeqNoAdd("MMS to", LanguageMark)
+            Label9.Text = FillerSeqNoAdd("ProductNo", LanguageMark)
+            Label1.Text = FillerSeqNoAdd("ProductName", LanguageMark)
+            Label2.Text = FillerSeqNoAdd("Unit", LanguageMark)
+            Label3.Text = FillerSeqNoAdd("CostPrice", LanguageMark)
+            Label7.Text = FillerSeqNoAdd("Barcode", LanguageMark)
+            Label5.Text = FillerSeqNoAdd("SalePrice", LanguageMark)
+            Label4.Text = FillerSeqNoAdd("Description", LanguageMark)
+            Label8.Text = FillerSeqNoAdd("Class", LanguageMark)
+            Label6.Text = FillerSeqNoAdd("Location", LanguageMark)
+            Me.Text = FillerSeqNoAdd("Product Data", LanguageMark)
+            FillerS3 = FillerSeqNoAdd("Product", LanguageMark)
             Menu = MainMenu1
             ' ButtomRecord stays at -1 unless ComputeLength counted a non-empty file, so nothing
             ' is drawn without data.
@@ -96,7 +96,7 @@ Partial Public Class dalderixProductData
         Catch ex As Exception
             ' Any failure while loading ends here and shows the message followed by the exception
             ' text.
-            ShowWaitCursor1() : Filler = FillerSeqNoAdd("Create data before run this program", ThisYear)
+            ShowWaitCursor1() : Filler = FillerSeqNoAdd("Create data before run this program", LanguageMark)
             MsgBox(Filler & ex.ToString, MsgBoxStyle.OkOnly, Smes1)
         End Try
     End Sub
@@ -277,9 +277,9 @@ Partial Public Class dalderixProductData
         TextBox7.Text = "" : TextBox8.Text = ""
         TextBox9.Text = ""
         ' Tab5 = 6 is the same value the protected-new path sets; edit mode sets 7.
-        Tab5 = 6 : MenuItem16.Text = FillerSeqNoAdd("Done", ThisYear)
-        MenuItem68.Text = FillerSeqNoAdd("Save", ThisYear) : ScrCls()
-        FillerNew = FillerSeqNoAdd("New", ThisYear)
+        Tab5 = 6 : MenuItem16.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem68.Text = FillerSeqNoAdd("Save", LanguageMark) : ScrCls()
+        FillerNew = FillerSeqNoAdd("New", LanguageMark)
         Me.Text = FillerNew : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
@@ -299,7 +299,7 @@ Partial Public Class dalderixProductData
 
     Public Function EditMode()
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Label22.Focus() : Exit Function
         End If
@@ -309,13 +309,13 @@ Partial Public Class dalderixProductData
         tpoint1.X = 0 : tpoint1.Y = 0
         Panel1.Location = tpoint1 : Panel1.Visible = True
         Panel4.Visible = True : Menu = MainMenu7
-        MenuItem77.Text = FillerSeqNoAdd("Cancel", ThisYear)
-        MenuItem12.Text = FillerSeqNoAdd("Menu", ThisYear)
-        MenuItem76.Text = FillerSeqNoAdd("Update", ThisYear)
-        MenuItem13.Text = FillerSeqNoAdd("Import photograph", ThisYear)
-        MenuItem14.Text = FillerSeqNoAdd("Import image file", ThisYear)
-        MenuItem22.Text = FillerSeqNoAdd("View image", ThisYear)
-        MenuItem23.Text = FillerSeqNoAdd("Delete image", ThisYear)
+        MenuItem77.Text = FillerSeqNoAdd("Cancel", LanguageMark)
+        MenuItem12.Text = FillerSeqNoAdd("Menu", LanguageMark)
+        MenuItem76.Text = FillerSeqNoAdd("Update", LanguageMark)
+        MenuItem13.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
+        MenuItem14.Text = FillerSeqNoAdd("Import image file", LanguageMark)
+        MenuItem22.Text = FillerSeqNoAdd("View image", LanguageMark)
+        MenuItem23.Text = FillerSeqNoAdd("Delete image", LanguageMark)
 
         ' Drops the first character and the last two of the key to form the photo file name. For
         ' example, a 10-character key yields characters 2 to 8. Keys shorter than 3 characters
@@ -339,7 +339,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Label22.Focus() : Exit Sub
         End If
         Dim NewData1(1) As Byte : NewData1 = Encoding.UTF8.GetBytes(vbCr)
@@ -366,7 +366,7 @@ Partial Public Class dalderixProductData
             FoundPos = FoundPos + 99950
         Loop Until FoundPos1 >= 0 Or FoundPos >= FileLength
         If FoundPos1 < 0 Then
-            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
             Label22.Focus() : Exit Sub
         End If
@@ -386,9 +386,9 @@ Partial Public Class dalderixProductData
         tpoint1.X = 0 : tpoint1.Y = 0
         Panel1.Location = tpoint1 : Panel1.Visible = True
         Panel4.Visible = True
-        MenuItem16.Text = FillerSeqNoAdd("Done", ThisYear)
-        MenuItem68.Text = FillerSeqNoAdd("Save", ThisYear) : Menu = MainMenu6
-        FillerNew = FillerSeqNoAdd("New", ThisYear) : Me.Text = FillerNew
+        MenuItem16.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem68.Text = FillerSeqNoAdd("Save", LanguageMark) : Menu = MainMenu6
+        FillerNew = FillerSeqNoAdd("New", LanguageMark) : Me.Text = FillerNew
         Tab5 = 6 : ScrCls() : TextBox1.Focus()
     End Sub
 

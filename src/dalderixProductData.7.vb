@@ -337,7 +337,7 @@ Partial Public Class dalderixProductData
         If ButtomRecord > 0 Then
             EndPos()
         Else
-            Me.Text = FillerSeqNoAdd("Product Data", ThisYear)
+            Me.Text = FillerSeqNoAdd("Product Data", LanguageMark)
         End If
 
         Panel1.Visible = False
@@ -391,7 +391,7 @@ Partial Public Class dalderixProductData
         ListView1.Font = B1
         ListView1.FullRowSelect = True
 
-        Filler = FillerSeqNoAdd(Strt2, ThisYear)
+        Filler = FillerSeqNoAdd(Strt2, LanguageMark)
 
         ListView1.Columns.Add(New smartsaleproimport.ColHeader(Filler, 238, HorizontalAlignment.Left, True))
         Filler = ","
@@ -418,9 +418,9 @@ Partial Public Class dalderixProductData
         Panel4.Visible = False
         Panel312.Location = pa1
         Panel312.Visible = True
-        MenuItem314.Text = FillerSeqNoAdd("Done", ThisYear)
-        MenuItem315.Text = FillerSeqNoAdd("Return", ThisYear)
-        Me.Filler = FillerSeqNoAdd(Strt2, ThisYear)
+        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)
+        Me.Filler = FillerSeqNoAdd(Strt2, LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
         ListView1.Columns(0).Text = Me.Filler & CStr(ListView1.Items.Count)
@@ -499,7 +499,7 @@ Partial Public Class dalderixProductData
         Dim i3 As String
         ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
         If FillerSeqNotext = "" Then
-            i3 = FillerSeqNoAdd("Data not found.", ThisYear)
+            i3 = FillerSeqNoAdd("Data not found.", LanguageMark)
             MsgBox(i3, , Smes1)
         Else
             Tab3 = 8
@@ -515,7 +515,7 @@ Partial Public Class dalderixProductData
         Dim sr As System.IO.StreamReader
 
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", ThisYear)
+            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
             MsgBox(Filler, , Smes1)
         Else
             ' Tab9 = 9 keeps a double tap from opening EditMode while searching. MenuItem312 sets
@@ -529,9 +529,9 @@ Partial Public Class dalderixProductData
             Pcount = ButtomRecord6
             LPos1 = LGrid1
 
-            MenuItem312.Text = FillerSeqNoAdd("Done", ThisYear)
-            MenuItem313.Text = FillerSeqNoAdd("Search", ThisYear)
-            Label312.Text = FillerSeqNoAdd("Search Text", ThisYear)
+            MenuItem312.Text = FillerSeqNoAdd("Done", LanguageMark)
+            MenuItem313.Text = FillerSeqNoAdd("Search", LanguageMark)
+            Label312.Text = FillerSeqNoAdd("Search Text", LanguageMark)
             OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
             ' The history file keeps the last term on its first line and the comma-delimited list
             ' of recent terms on its second.
@@ -601,7 +601,7 @@ Partial Public Class dalderixProductData
         Bufsnd = System.Text.Encoding.UTF8.GetBytes("^")
         Bufsnd22 = System.Text.Encoding.UTF8.GetBytes("^")
         If TextBox312.Text = "" Then
-            Filler = FillerSeqNoAdd("Please input search text", ThisYear)
+            Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
             MsgBox(Filler, , Smes1)
             Exit Sub
         End If
@@ -638,7 +638,7 @@ Partial Public Class dalderixProductData
 
         DirS0 = TextBox312.Text.ToLower
         If DirS0 = "" Then
-            Filler = FillerSeqNoAdd("please input search text", ThisYear)
+            Filler = FillerSeqNoAdd("please input search text", LanguageMark)
             MsgBox(Filler, , Smes1)
             Exit Sub
         End If
@@ -880,8 +880,8 @@ Partial Public Class dalderixProductData
         ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
         ' main data file above and stays there on this path.
         If u2 = 0 Then
-            Filler = FillerSeqNoAdd("Search text", ThisYear)
-            FillerNow = FillerSeqNoAdd("Not found", ThisYear)
+            Filler = FillerSeqNoAdd("Search text", LanguageMark)
+            FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
             MsgBox(Filler & DirS0 & " " & FillerNow, , Smes1)
             Exit Sub
         Else
@@ -923,8 +923,8 @@ Partial Public Class dalderixProductData
             Label312.Visible = False
             Button6.Visible = False
             GotNo1 = 0
-            MenuItem316.Text = FillerSeqNoAdd("Done", ThisYear)
-            MenuItem326.Text = FillerSeqNoAdd("Export", ThisYear)
+            MenuItem316.Text = FillerSeqNoAdd("Done", LanguageMark)
+            MenuItem326.Text = FillerSeqNoAdd("Export", LanguageMark)
             Menu = MainMenu314
             Label22.Focus()
         End If
@@ -1012,7 +1012,7 @@ Partial Public Class dalderixProductData
         ListView1.Columns.Clear()
         ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
-        ListView1.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("HistoryText", ThisYear), 238, HorizontalAlignment.Left, True))
+        ListView1.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("HistoryText", LanguageMark), 238, HorizontalAlignment.Left, True))
         ListView1.Items.Clear()
         ' Terms are the texts before each comma; empty ones are skipped.
         filet = 0
@@ -1024,10 +1024,10 @@ Partial Public Class dalderixProductData
             End If
             filet = filei + 1
         Loop Until filei < 0
-        MenuItem314.Text = FillerSeqNoAdd("Done", ThisYear)
-        MenuItem315.Text = FillerSeqNoAdd("Return", ThisYear)
+        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)
         Menu = MainMenu313
-        ListView1.Columns(0).Text = FillerSeqNoAdd("HistoryText", ThisYear) & ListView1.Items.Count
+        ListView1.Columns(0).Text = FillerSeqNoAdd("HistoryText", LanguageMark) & ListView1.Items.Count
         Label312.Visible = False
         Button6.Visible = False
         ListView1.Visible = True
