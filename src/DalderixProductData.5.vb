@@ -31,7 +31,7 @@ Partial Public Class dalderixProductData
         ' Once 30 records exist, a trial copy (NoReg = 1) cannot save any more.
         If NoReg = 1 And DataLong >= 30 Then
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         TextBox5.Text = TextBox5.Text.Replace(vbCrLf, "")
@@ -40,7 +40,7 @@ Partial Public Class dalderixProductData
         If ProductX1.Length > 16 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         ' The product number becomes part of the photo path, so path characters and a few others
@@ -48,7 +48,7 @@ Partial Public Class dalderixProductData
         If ProductX1.IndexOf(".") >= 0 Or ProductX1.IndexOf("\") >= 0 Or ProductX1.IndexOf("/") >= 0 Or ProductX1.IndexOf("*") >= 0 Or ProductX1.IndexOf("&") >= 0 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(. and \ and / and * and &)", 0, Smes1)
+            MsgBox(Filler & "(. and \ and / and * and &)", 0, MessageTitle)
             Exit Sub
         End If
         ProductX1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
@@ -57,7 +57,7 @@ Partial Public Class dalderixProductData
         ' characters are refused in every field.
         If ProductX.IndexOf(""""c) >= 0 Or ProductX.IndexOf("*"c) >= 0 Or ProductX.IndexOf("~"c) >= 0 Or ProductX.IndexOf("|"c) >= 0 Or ProductX.IndexOf("^"c) >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, Smes1)
+            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
             Exit Sub
         End If
         ' CRLFs in the notes are stored as "!!", because records are read back one line each with
@@ -88,7 +88,7 @@ Partial Public Class dalderixProductData
             Texto1 = Texto1 & Texto2 & "~"
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End Try
         Texto1 = Texto1 & Trim(TextBox7.Text) & "~"
@@ -109,14 +109,14 @@ Partial Public Class dalderixProductData
             If PO3 <> -2 Then
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-                MsgBox(Filler, 0, Smes1)
+                MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
-            I = MsgBox(Filler, 4, Smes1)
+            I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then Exit Sub
         Else
             Texto5 = FillerSeqNotext
@@ -137,7 +137,7 @@ Partial Public Class dalderixProductData
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-                MsgBox(Filler, 0, Smes1)
+                MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
@@ -157,7 +157,7 @@ Partial Public Class dalderixProductData
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
-                I = MsgBox(Filler, 0, Smes1)
+                I = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
                 FillerWriteFile1(PO3)
@@ -165,7 +165,7 @@ Partial Public Class dalderixProductData
 
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
-            I = MsgBox(Filler, 4, Smes1)
+            I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
@@ -292,7 +292,7 @@ Partial Public Class dalderixProductData
             ShowWaitCursor1()
         Catch ex As Exception
             ShowWaitCursor1()
-            MsgBox(ex.Message, 0, Smes1)
+            MsgBox(ex.Message, 0, MessageTitle)
             Exit Sub
         End Try
 
@@ -356,11 +356,11 @@ Partial Public Class dalderixProductData
         Dim DirS0 As String
         If ButtomRecord = 0 Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         ElseIf FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         ShowWaitCursor()
@@ -371,17 +371,17 @@ Partial Public Class dalderixProductData
         If I <> -2 Then
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         FillerWriteFile3(LView3)
         ShowWaitCursor1()
         ' Deleting a record takes two separate confirmations.
         Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
-        KK2 = MsgBox(Filler, 4, Smes1)
+        KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
         Filler = FillerSeqNoAdd("Do you want to delete again?", LanguageMark)
-        KK2 = MsgBox(Filler, 4, Smes1)
+        KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
         ShowWaitCursor()
         DirS0 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
@@ -502,11 +502,11 @@ Partial Public Class dalderixProductData
 
         If Not File.Exists(Text2) Then
             Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
-        J = MsgBox(Filler, 4, Smes1)
+        J = MsgBox(Filler, 4, MessageTitle)
         If J = 7 Then Exit Sub
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
@@ -574,7 +574,7 @@ Partial Public Class dalderixProductData
             TextBox5.Text = FormatNumber(A, Dot, True, True, True)
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
 
@@ -586,7 +586,7 @@ Partial Public Class dalderixProductData
             TextBox6.Text = FormatNumber(A, Dot, True, True, True)
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
 
@@ -627,7 +627,7 @@ Partial Public Class dalderixProductData
         Text2 = Trim(FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)) & ".jpg"
         If Not File.Exists(OpenDataDirPhoto & "\" & Text2) Then
             Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Function
         End If
         ' The picture is read through a FileStream and copied at the box's size, so the file is
@@ -649,7 +649,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Tab8 = 0
@@ -738,14 +738,14 @@ Partial Public Class dalderixProductData
         Dim Text2 As String
         If FillerSeqNoJpg = "" Then
             Filler = FillerSeqNoAdd("File not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
             Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
-            If MsgBox(Filler, 4, Smes1) = 7 Then Exit Sub
+            If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, Text2, True)
         MenuItem22.Enabled = True
@@ -769,18 +769,18 @@ Partial Public Class dalderixProductData
         Dim Text2 As String
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If Not File.Exists(Text2) Then
             Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
-        If MsgBox(Filler, 4, Smes1) = 7 Then Exit Sub
+        If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         Try
             File.Delete(Text2)
         Catch ex As Exception

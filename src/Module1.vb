@@ -15,7 +15,7 @@ Module Module1
     Public OpenDataDirCustPhoto As String
     Public OpenDataDirPhoto As String
     Public OpenDataDirData As String
-    Public Smes1 As String                        '替換字串
+    Public MessageTitle As String                        '替換字串
     Public RegistOk As Short = 0                 '用來判斷軟體是否被啟動
     Public NoReg As Short 
     Public RegistDate As Date
@@ -65,7 +65,7 @@ Module Module1
     ''' </summary>
     Public Sub Main(ByVal Args() As String)
         LanguageMark = "@E"
-        Smes1 = "Inventory"
+        MessageTitle = "Inventory"
         FillerSeqNoAdd("Inventory", LanguageMark)
         If RegistOk = 0 Then NoReg = 1
         Select Case If(Args.Length > 0, Args(0).ToLower, "")

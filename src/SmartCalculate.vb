@@ -33,7 +33,7 @@ Public Class SmartCalculate
             CalNo = CDbl(New DataTable().Compute(TextBox1.Text, ""))
             Close()
         Catch ex As Exception
-            MsgBox(FillerSeqNoAdd("Only numeric character", LanguageMark), 0, Smes1)
+            MsgBox(FillerSeqNoAdd("Only numeric character", LanguageMark), 0, MessageTitle)
         End Try
     End Sub
 

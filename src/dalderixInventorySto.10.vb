@@ -105,7 +105,7 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
         Tab9 = 9

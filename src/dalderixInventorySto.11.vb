@@ -24,7 +24,7 @@ Partial Public Class dalderixInventorySto
         Dim Y1 As Integer
         If AButtomRecord < 0 Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         If TextBox10.Text.IndexOf(".") < 0 Then
             OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
@@ -40,7 +40,7 @@ Partial Public Class dalderixInventorySto
         End If
         If NoReg = 1 And DataLong >= 30 Then
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         Fields = AEditFillerText.Split("~"c)
         ProductNo = Trim(Fields(0).Substring(1))
@@ -49,7 +49,7 @@ Partial Public Class dalderixInventorySto
             If FillerWriteFile22(FSno, FSno) = -2 Then
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Do you want to Save?", LanguageMark) & FillerSeqNoAdd("Find the same product in the data.", LanguageMark)
-                If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = MsgBoxResult.No Then Exit Sub
+                If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
             End If
         End If
         Quantity = CDbl(Label15.Text) : Price = CDbl(Label16.Text)
@@ -60,7 +60,7 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor1()
         If Y1 = -2 Then
             Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Exit Sub
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         FillerWriteFile1(Y1)
         If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)

@@ -82,7 +82,7 @@ Partial Public Class dalderixInventorySto
         Dim ColumnSets()() As Integer = {New Integer() {0, 1, 2, 3, 4, 5, 6, 7, 8, 9}, New Integer() {0, 5}, New Integer() {2, 5}, New Integer() {0, 2, 5}, New Integer() {0}}
         Filler = FillerSeqNoAdd("Do you want to save file?", LanguageMark)
         Filler = Filler & "(" & FillerSeqNoAdd("Folder", LanguageMark) & ":" & FillerDir & ")"
-        If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = vbNo Then Exit Sub
+        If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = vbNo Then Exit Sub
         If CheckBox8.Checked Then
             CountVal = 2
         ElseIf CheckBox7.Checked Then
@@ -98,7 +98,7 @@ Partial Public Class dalderixInventorySto
             Datef = FillerDir & "\" & TextBox18.Text & Extensions(CountVal)
             If File.Exists(Datef) Then
                 Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
-                If MsgBox(Filler, MsgBoxStyle.YesNo, Smes1) = vbNo Then Exit Sub
+                If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = vbNo Then Exit Sub
                 File.Delete(Datef)
             End If
             ShowWaitCursor()
@@ -130,12 +130,12 @@ Partial Public Class dalderixInventorySto
             End If
             If CountVal < 2 Then sw96.Close() Else Xdoc.Save(Datef)
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save successful", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Save successful", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             ' MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save Error", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Save Error", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 #End Region
@@ -147,7 +147,7 @@ Partial Public Class dalderixInventorySto
     Public Sub MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
         Dim Lines() As String = {"", "", ""}
         If File.Exists(Os1) = False Then
-            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(Os2) = False Then

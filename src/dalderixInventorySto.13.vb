@@ -25,7 +25,7 @@ Partial Public Class dalderixInventorySto
         ' Day in slots 0 to 3, month in 4 to 7: quantity, amount, records, the product's quantity.
         Dim Sums(7) As Double
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Fields = EditFillerText.Split("~"c)
@@ -82,11 +82,11 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Sub ViewImage()
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If Not File.Exists(StockPhoto()) Then
-            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Dim Fs As New FileStream(StockPhoto(), FileMode.Open, FileAccess.Read)
@@ -183,11 +183,11 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem45_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
         If FillerSeqNoJpg = "" Then
-            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
-            If MsgBox(FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark), 4, Smes1) = 7 Then Exit Sub
+            If MsgBox(FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, StockPhoto(), True)
         MenuItem41.Enabled = True
@@ -208,14 +208,14 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem57_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem57.Click, MenuItem42.Click
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If Not File.Exists(StockPhoto()) Then
-            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If MsgBox(FillerSeqNoAdd("Do you want to delete?", LanguageMark), 4, Smes1) = 7 Then Exit Sub
+        If MsgBox(FillerSeqNoAdd("Do you want to delete?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
         Try
             File.Delete(StockPhoto())
         Catch ex As Exception

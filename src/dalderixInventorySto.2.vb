@@ -547,7 +547,7 @@ Partial Public Class dalderixInventorySto
         ' When NoReg = 1, saving stops once DataLong reaches 30.
         If NoReg = 1 And DataLong >= 30 Then
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
             Exit Sub
         End If
         ' Line breaks are stripped so the record stays on one line of the data file.
@@ -559,7 +559,7 @@ Partial Public Class dalderixInventorySto
             Aod = m_picker.Value
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Date error", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
             Exit Sub
         End Try
         ' A blank product number does nothing and shows no message.
@@ -568,7 +568,7 @@ Partial Public Class dalderixInventorySto
         ElseIf TextBox1.Text.IndexOf(".") >= 0 Or TextBox1.Text.IndexOf("\") >= 0 Or TextBox1.Text.IndexOf("/") >= 0 Or TextBox1.Text.IndexOf("*") >= 0 Or TextBox1.Text.IndexOf("&") >= 0 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OKOnly, MessageTitle)
         Else
 
             FSno1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
@@ -577,7 +577,7 @@ Partial Public Class dalderixInventorySto
             ' separates the record fields and "^" opens each record.
             If FSno1.IndexOf(Chr(34)) >= 0 Or FSno1.IndexOf(Chr(42)) >= 0 Or FSno1.IndexOf(Chr(126)) >= 0 Or FSno1.IndexOf(Chr(94)) >= 0 Then
                 Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
-                MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & " and " & Chr(94) & ")", MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & " and " & Chr(94) & ")", MsgBoxStyle.OKOnly, MessageTitle)
             Else
                 ' Quantity and price that are no number ("1..2", "#") are refused before any file is
                 ' touched.
@@ -586,7 +586,7 @@ Partial Public Class dalderixInventorySto
                     If TextBox6.Text <> "" Then S2 = CDbl(TextBox6.Text)
                 Catch ex As Exception
                     Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-                    MsgBox(Filler, MsgBoxStyle.OKOnly, Smes1)
+                    MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                     Exit Sub
                 End Try
 
@@ -606,7 +606,7 @@ Partial Public Class dalderixInventorySto
                 If Y1 = -2 Then
                     ShowWaitCursor1()
                     Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
-                    Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, Smes1)
+                    Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                 Else
                     ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
                     ' confirms, so answering No leaves the data unchanged.
@@ -627,7 +627,7 @@ Partial Public Class dalderixInventorySto
                             Filler = FillerSeqNoAdd("Do you want to Save?", LanguageMark)
 
                             Ss = FillerSeqNoAdd("Find the same product in the data.", LanguageMark)
-                            Wro = MsgBox(Filler & Ss, MsgBoxStyle.YesNo, Smes1)
+                            Wro = MsgBox(Filler & Ss, MsgBoxStyle.YesNo, MessageTitle)
                             ' Yes = 1 marks that the user has already confirmed, so the plain
                             ' question below is not asked again.
                             Yes = 1
@@ -639,7 +639,7 @@ Partial Public Class dalderixInventorySto
                     If Yes = 0 Then
                         ShowWaitCursor1()
                         Filler = FillerSeqNoAdd("Do you want to save?", LanguageMark)
-                        Wro = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+                        Wro = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Wro = MsgBoxResult.No Then
                             Exit Sub
                         End If

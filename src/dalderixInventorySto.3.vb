@@ -72,7 +72,7 @@ Partial Public Class dalderixInventorySto
         ' Trial mode stops at 30 records.
         If NoReg = 1 And DataLong >= 30 Then
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         ' Line breaks are removed before CDbl parses price and quantity.
@@ -84,7 +84,7 @@ Partial Public Class dalderixInventorySto
             dtmDate = m_picker.Value
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Date error", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End Try
 
@@ -101,7 +101,7 @@ Partial Public Class dalderixInventorySto
         If TempField.IndexOf(".") >= 0 Or TempField.IndexOf("\") >= 0 Or TempField.IndexOf("/") >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("&") >= 0 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -113,7 +113,7 @@ Partial Public Class dalderixInventorySto
         ' any field.
         If TempField.IndexOf(ControlChars.Quote) >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("~") >= 0 Or TempField.IndexOf("^") >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & " and " & "^" & ")", MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & " and " & "^" & ")", MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         ' Quantity and price that are no number ("1..2", "#") are refused before any file is
@@ -123,7 +123,7 @@ Partial Public Class dalderixInventorySto
             If TextBox6.Text <> "" Then TempNumeric = CDbl(TextBox6.Text)
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End Try
         R1 = WritePro(0)
@@ -208,14 +208,14 @@ Partial Public Class dalderixInventorySto
             If R1 <> -2 Then
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
             Sr23.Close()
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
-            Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+            Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then Exit Sub
 
         Else
@@ -239,7 +239,7 @@ Partial Public Class dalderixInventorySto
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-                MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
                 Exit Sub
@@ -267,13 +267,13 @@ Partial Public Class dalderixInventorySto
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
-                Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile1(R1)
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
-            Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+            Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
                 Sr23.Close()
                 OpenTextDir1 = OpenTextDir1c
@@ -426,7 +426,7 @@ Partial Public Class dalderixInventorySto
             ShowWaitCursor1()
         Catch ex As Exception
             ShowWaitCursor1()
-            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
 
     End Sub
@@ -489,13 +489,13 @@ Partial Public Class dalderixInventorySto
         Dim Dot1 As Integer
         If ButtomRecord = 0 Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
@@ -510,7 +510,7 @@ Partial Public Class dalderixInventorySto
         If R1 <> -2 Then
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         FillerWriteFile3(LView3)
@@ -520,10 +520,10 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor1()
         Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
         ' Two confirmations are required.
-        Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+        Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
         Filler = FillerSeqNoAdd("Do you want to delete again?", LanguageMark)
-        Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+        Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
         ShowWaitCursor()
         Filler = FillerSeqNotext.Replace("~", "")

@@ -66,13 +66,13 @@ Partial Public Class dalderixInventorySto
             End If
         Catch ex1 As Exception
             Filler = FillerSeqNoAdd("Date error", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
             Exit Sub
         End Try
         ' A search needs typed text, the date filter, or both.
         If TextBox312.Text = "" And CheckBox5.Checked = False Then
             Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
         ' The history file holds two lines: the last search, then a comma-wrapped list of past
@@ -155,7 +155,7 @@ Partial Public Class dalderixInventorySto
             DirS0 = TextBox312.Text.ToLower
             If DirS0 = "" Then
                 Filler = FillerSeqNoAdd("please input search text", LanguageMark)
-                MsgBox(Filler, , Smes1)
+                MsgBox(Filler, , MessageTitle)
                 Exit Sub
             End If
             SearchL = System.Text.Encoding.UTF8.GetBytes(DirS0).Length
@@ -566,7 +566,7 @@ Partial Public Class dalderixInventorySto
         If Srcount = 0 Then
             Filler = FillerSeqNoAdd("Search text", LanguageMark)
             FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
-            MsgBox(Filler & DirS0 & " " & FillerNow, , Smes1)
+            MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Exit Sub
 
 

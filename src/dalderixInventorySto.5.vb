@@ -519,7 +519,7 @@ Jumpout1:
             ShowWaitCursor1()
         Catch ex As System.Exception
             ShowWaitCursor1()
-            MsgBox(ex.Message, , Smes1)
+            MsgBox(ex.Message, , MessageTitle)
         End Try
         ' ************End of Procedure
     End Function
@@ -564,7 +564,7 @@ Jumpout1:
             TextBox7.Text = TextS
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
   ''' <summary>
@@ -596,7 +596,7 @@ Jumpout1:
             TextBox7.Text = TextS
         Catch ex As Exception
             Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
   Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click

@@ -129,7 +129,7 @@ Partial Public Class dalderixInventorySto
             ' With no product file there is nothing to search: the text is not found.
             If File.Exists(OpenTextDir2) = False Then
                 ShowWaitCursor1()
-                MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), , Smes1)
+                MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), , MessageTitle)
                 Exit Function
             End If
             Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -316,7 +316,7 @@ Partial Public Class dalderixInventorySto
             If J = 0 Then
                 Filler = FillerSeqNoAdd("Search text", LanguageMark)
                 FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
-                MsgBox(Filler & DirS0 & " " & FillerNow, , Smes1)
+                MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Else
                 DirS0 = ""
                 ' From here on OpenTextDir2 names the result file, so scrolling and row taps read

@@ -222,7 +222,7 @@ Partial Public Class dalderixInventorySto
 
         Filler = FillerSeqNoAdd("The inventory data will be saved in the file", LanguageMark)
         Filler = Filler & "(" & TextBox10.Text & ")"
-        tmp0 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+        tmp0 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         ' MsgBox returns 7 for No.
         If tmp0 = 7 Then
             Exit Sub
@@ -386,7 +386,7 @@ Partial Public Class dalderixInventorySto
 
         If TextBox312.Text = ("") Then
             Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
 
@@ -428,7 +428,7 @@ Partial Public Class dalderixInventorySto
         DirS0 = TextBox312.Text.ToLower()
         If DirS0 = Nothing Then
             Filler = FillerSeqNoAdd("please input search text", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
 
@@ -444,7 +444,7 @@ Partial Public Class dalderixInventorySto
         ' With no product file there is nothing to search: the text is not found.
         If System.IO.File.Exists(OpenTextDir2) = False Then
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), 0, Smes1)
+            MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), 0, MessageTitle)
             Exit Sub
         End If
         Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -654,7 +654,7 @@ Partial Public Class dalderixInventorySto
         If tmp40 = 0 Then
             Filler = FillerSeqNoAdd("Search text", LanguageMark)
             FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
-            MsgBox(Filler & DirS0 & " " & FillerNow, 0, Smes1)
+            MsgBox(Filler & DirS0 & " " & FillerNow, 0, MessageTitle)
             Exit Sub
         End If
 

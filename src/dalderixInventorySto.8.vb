@@ -507,7 +507,7 @@ Partial Public Class dalderixInventorySto
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Label22.Focus() : Exit Sub
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
         ReadData(EditFillerText)
         ShowAddForm()
@@ -539,7 +539,7 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
         ReadData(EditFillerText)

@@ -155,7 +155,7 @@ Partial Public Class dalderixInventorySto
         If NoReg = 1 And ADataLong >= 30 Then
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Return 1
         End If
         ProFillerWriteFile1(Y1)

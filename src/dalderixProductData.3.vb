@@ -97,7 +97,7 @@ Partial Public Class dalderixProductData
             ' Any failure while loading ends here and shows the message followed by the exception
             ' text.
             ShowWaitCursor1() : Filler = FillerSeqNoAdd("Create data before run this program", LanguageMark)
-            MsgBox(Filler & ex.ToString, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler & ex.ToString, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 
@@ -300,7 +300,7 @@ Partial Public Class dalderixProductData
     Public Function EditMode()
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
         Call ReadData(EditFillerText) : ShowWaitCursor1()
@@ -340,7 +340,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1) : Label22.Focus() : Exit Sub
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
         Dim NewData1(1) As Byte : NewData1 = Encoding.UTF8.GetBytes(vbCr)
         Dim NewData2(1) As Byte : NewData2 = Encoding.UTF8.GetBytes(vbLf)
@@ -367,7 +367,7 @@ Partial Public Class dalderixProductData
         Loop Until FoundPos1 >= 0 Or FoundPos >= FileLength
         If FoundPos1 < 0 Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Sub
         End If
         ' Undo the last advance to turn the chunk-relative hit into a file offset. For example, a

@@ -375,7 +375,7 @@ Partial Public Class dalderixProductData
         ' When NoReg is 1, saving stops once DataLong reaches 30.
         If NoReg = 1 And DataLong >= 30 Then
             Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         ' Line breaks are stripped before the price fields reach CType in FillerWriteFile2.
@@ -394,13 +394,13 @@ Partial Public Class dalderixProductData
         If MstrCode1.Length > 16 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", LanguageMark)
-            MsgBox(Filler, 0, Smes1)
+            MsgBox(Filler, 0, MessageTitle)
             Exit Sub
 
         ElseIf MstrCode1.IndexOf(".") >= 0 Or MstrCode1.IndexOf("\") >= 0 Or MstrCode1.IndexOf("/") >= 0 Or MstrCode1.IndexOf("*") >= 0 Or MstrCode1.IndexOf("&") >= 0 Then
             Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
             Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(. and \ and / and * and &)", 0, Smes1)
+            MsgBox(Filler & "(. and \ and / and * and &)", 0, MessageTitle)
             Exit Sub
         End If
         MstrCode1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
@@ -409,7 +409,7 @@ Partial Public Class dalderixProductData
         ' record, so no field may contain them.
         If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Or MstrCode1.IndexOf("^"c) >= 0 Then
             Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
-            MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, Smes1)
+            MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
         Else
             MstrCode1 = ""
             ' FillerWriteFile2 overwrites its argument, so the empty string passed here is never
@@ -419,20 +419,20 @@ Partial Public Class dalderixProductData
                 HistFSNo2 = FillerWriteFile2(MstrCode1)
             Catch ex As InvalidCastException
                 Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
-                MsgBox(Filler, 0, Smes1)
+                MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End Try
             If HistFSNo2 = -2 Then
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
-                ExamNo3 = MsgBox(Filler, 0, Smes1)
+                ExamNo3 = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
                 FillerWriteFile1(HistFSNo2)
                 ShowWaitCursor1()
                 Filler = FillerSeqNoAdd("Do you want to save?", LanguageMark)
                 ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
-                ExamNo3 = MsgBox(Filler, 4, Smes1)
+                ExamNo3 = MsgBox(Filler, 4, MessageTitle)
             End If
             If ExamNo3 = 7 Then Exit Sub
             ShowWaitCursor()

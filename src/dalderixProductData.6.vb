@@ -186,7 +186,7 @@ Partial Public Class dalderixProductData
         Filler = FillerSeqNoAdd("Do you want to save file?", LanguageMark)
         Filler = Filler & "(" & FillerSeqNoAdd("Folder", LanguageMark)
         Filler = Filler & ":" & FillerDir & ")"
-        Ans2 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+        Ans2 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Ans2 = vbNo Then
             Exit Sub
         End If
@@ -232,7 +232,7 @@ Partial Public Class dalderixProductData
                     ' TimeOutFile.
                     If File.Exists(Datef) Then
                         Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
-                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
                         Else
@@ -322,7 +322,7 @@ Partial Public Class dalderixProductData
                     sw96.Close()
                     ShowWaitCursor1()
                     Filler = FillerSeqNoAdd("Save successful", LanguageMark)
-                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
                 Case 1
@@ -330,7 +330,7 @@ Partial Public Class dalderixProductData
                     Datef = FillerDir & "\" & TextBox18.Text & ".csv"
                     If File.Exists(Datef) Then
                         Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
-                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
                         Else
@@ -405,7 +405,7 @@ Partial Public Class dalderixProductData
                     sw97.Close()
                     ShowWaitCursor1()
                     Filler = FillerSeqNoAdd("Save successful", LanguageMark)
-                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
                 Case 2 'Xml
@@ -422,7 +422,7 @@ Partial Public Class dalderixProductData
                     Datef = FillerDir & "\" & TextBox18.Text & ".xml"
                     If File.Exists(Datef) Then
                         Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
-                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, Smes1)
+                        Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
                         Else
@@ -525,7 +525,7 @@ Partial Public Class dalderixProductData
                     Xdoc.Save(Datef)
                     ShowWaitCursor1()
                     Filler = FillerSeqNoAdd("Save successful", LanguageMark)
-                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+                    Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
             End Select
             ' Set only after a completed export. MenuItem53 mails this path.
@@ -536,7 +536,7 @@ Partial Public Class dalderixProductData
             If Not sw97 Is Nothing Then sw97.Close()
             ShowWaitCursor1()
             Filler = FillerSeqNoAdd("Save Error", LanguageMark)
-            Find1 = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Find1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 #End Region
@@ -549,7 +549,7 @@ Partial Public Class dalderixProductData
 
         If File.Exists(Os1) = False Then
             Filler = FillerSeqNoAdd("File not found.", LanguageMark)
-            Dim ansx = MsgBox(Filler, MsgBoxStyle.OkOnly, Smes1)
+            Dim ansx = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Function
         End If
 

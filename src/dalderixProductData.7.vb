@@ -500,7 +500,7 @@ Partial Public Class dalderixProductData
         ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
         If FillerSeqNotext = "" Then
             i3 = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(i3, , Smes1)
+            MsgBox(i3, , MessageTitle)
         Else
             Tab3 = 8
             Printscreen()
@@ -516,7 +516,7 @@ Partial Public Class dalderixProductData
 
         If FillerSeqNotext = "" Then
             Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
         Else
             ' Tab9 = 9 keeps a double tap from opening EditMode while searching. MenuItem312 sets
             ' it back to 0.
@@ -602,7 +602,7 @@ Partial Public Class dalderixProductData
         Bufsnd22 = System.Text.Encoding.UTF8.GetBytes("^")
         If TextBox312.Text = "" Then
             Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
         OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
@@ -639,7 +639,7 @@ Partial Public Class dalderixProductData
         DirS0 = TextBox312.Text.ToLower
         If DirS0 = "" Then
             Filler = FillerSeqNoAdd("please input search text", LanguageMark)
-            MsgBox(Filler, , Smes1)
+            MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
         u = System.Text.Encoding.UTF8.GetBytes(DirS0).Length
@@ -882,7 +882,7 @@ Partial Public Class dalderixProductData
         If u2 = 0 Then
             Filler = FillerSeqNoAdd("Search text", LanguageMark)
             FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
-            MsgBox(Filler & DirS0 & " " & FillerNow, , Smes1)
+            MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Exit Sub
         Else
 

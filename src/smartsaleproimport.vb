@@ -435,7 +435,7 @@ Public Class smartsaleproimport
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
@@ -463,7 +463,7 @@ Public Class smartsaleproimport
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
 
@@ -486,7 +486,7 @@ Public Class smartsaleproimport
             ' 错误处理代码
             ShowWaitCursor1()
             p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-            MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
 
@@ -501,7 +501,7 @@ Public Class smartsaleproimport
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
@@ -518,7 +518,7 @@ Public Class smartsaleproimport
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             pp.X = 0
@@ -540,7 +540,7 @@ Public Class smartsaleproimport
             ' 错误处理代码
             ShowWaitCursor1()
             p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-            MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
         End Try
 
     End Sub
@@ -672,7 +672,7 @@ Public Class smartsaleproimport
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
@@ -690,7 +690,7 @@ Public Class smartsaleproimport
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
 
@@ -714,7 +714,7 @@ Public Class smartsaleproimport
             ' 错误处理代码
             ShowWaitCursor1()
             p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-            MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
     End Sub
@@ -728,7 +728,7 @@ Public Class smartsaleproimport
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
@@ -746,7 +746,7 @@ Public Class smartsaleproimport
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
                 p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-                MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
 
@@ -770,7 +770,7 @@ Public Class smartsaleproimport
             ' 错误处理代码
             ShowWaitCursor1()
             p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
-            MsgBox(p1, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
     End Sub
@@ -1936,7 +1936,7 @@ Public Class smartsaleproimport
             Next
             If L0 > 0 Then
                 LLtext = FillerSeqNoAdd("Data error", LanguageMark)
-                MsgBox(LLtext, MsgBoxStyle.OKOnly, Smes1)
+                MsgBox(LLtext, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
 
@@ -1981,12 +1981,12 @@ Public Class smartsaleproimport
             End Select
             ShowWaitCursor1()
             LLtext = FillerSeqNoAdd("Successful", LanguageMark)
-            MsgBox(LLtext, MsgBoxStyle.OKOnly, Smes1)
+            MsgBox(LLtext, MsgBoxStyle.OKOnly, MessageTitle)
 
         Catch ex As Exception
             ' Rows written before the exception remain in the data file.
             ShowWaitCursor1()
-            MsgBox(ex.ToString, 0 + 0, Smes1)
+            MsgBox(ex.ToString, 0 + 0, MessageTitle)
         End Try
 
 

@@ -9,7 +9,7 @@ Public Module Screen
 
     ''' <summary>Empties the program's data folders and sets what Sub Main sets.</summary>
     Public Sub Fresh(ByVal ParamArray Folders() As String)
-        LanguageMark = "@E" : Smes1 = "Inventory" : NoReg = 1
+        LanguageMark = "@E" : MessageTitle = "Inventory" : NoReg = 1
         FillerSeqNoAdd("Inventory", LanguageMark)
         For Each Folder In New String() {"Data", "Temp", "Stock", "StockPhoto", "Photos"}
             For Each F In Directory.GetFiles(Path.Combine(Dir, Folder))
