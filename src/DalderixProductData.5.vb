@@ -30,7 +30,7 @@ Partial Public Class dalderixProductData
         Dim DirS1 As Object
         ' Once 30 records exist, a trial copy (NoReg = 1) cannot save any more.
         If NoReg = 1 And DataLong >= 30 Then
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -38,16 +38,16 @@ Partial Public Class dalderixProductData
         TextBox6.Text = TextBox6.Text.Replace(vbCrLf, "")
         ProductX1 = Trim(TextBox1.Text)
         If ProductX1.Length > 16 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Up to 16 characters", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         ' The product number becomes part of the photo path, so path characters and a few others
         ' are refused.
         If ProductX1.IndexOf(".") >= 0 Or ProductX1.IndexOf("\") >= 0 Or ProductX1.IndexOf("/") >= 0 Or ProductX1.IndexOf("*") >= 0 Or ProductX1.IndexOf("&") >= 0 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(. and \ and / and * and &)", 0, MessageTitle)
             Exit Sub
         End If
@@ -56,7 +56,7 @@ Partial Public Class dalderixProductData
         ' "~" and "|" separate fields inside a record and "^" opens each record, so these
         ' characters are refused in every field.
         If ProductX.IndexOf(""""c) >= 0 Or ProductX.IndexOf("*"c) >= 0 Or ProductX.IndexOf("~"c) >= 0 Or ProductX.IndexOf("|"c) >= 0 Or ProductX.IndexOf("^"c) >= 0 Then
-            Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
             Exit Sub
         End If
@@ -87,7 +87,7 @@ Partial Public Class dalderixProductData
             End If
             Texto1 = Texto1 & Texto2 & "~"
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End Try
@@ -108,13 +108,13 @@ Partial Public Class dalderixProductData
             ' "Data not found".
             If PO3 <> -2 Then
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+                Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
+            Filler = Translate("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then Exit Sub
@@ -136,7 +136,7 @@ Partial Public Class dalderixProductData
                 ' this branch must first reset them to the main data file and TempProductData.txt.
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
-                Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+                Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
@@ -156,7 +156,7 @@ Partial Public Class dalderixProductData
                 ShowWaitCursor1()
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
-                Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
+                Filler = Translate("Data repeat", LanguageMark)
                 I = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
@@ -164,7 +164,7 @@ Partial Public Class dalderixProductData
             End If
 
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
+            Filler = Translate("Do you want to update?", LanguageMark)
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
@@ -355,11 +355,11 @@ Partial Public Class dalderixProductData
         Dim E1 As System.Drawing.Point
         Dim DirS0 As String
         If ButtomRecord = 0 Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         ElseIf FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -370,17 +370,17 @@ Partial Public Class dalderixProductData
         LView2 = 2
         If I <> -2 Then
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         FillerWriteFile3(LView3)
         ShowWaitCursor1()
         ' Deleting a record takes two separate confirmations.
-        Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
+        Filler = Translate("Do you want to delete?", LanguageMark)
         KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
-        Filler = FillerSeqNoAdd("Do you want to delete again?", LanguageMark)
+        Filler = Translate("Do you want to delete again?", LanguageMark)
         KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
         ShowWaitCursor()
@@ -501,11 +501,11 @@ Partial Public Class dalderixProductData
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
 
         If Not File.Exists(Text2) Then
-            Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
+            Filler = Translate("Image file not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
+        Filler = Translate("Do you want to delete?", LanguageMark)
         J = MsgBox(Filler, 4, MessageTitle)
         If J = 7 Then Exit Sub
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
@@ -519,13 +519,13 @@ Partial Public Class dalderixProductData
 
         Menu = MainMenu7
 
-        MenuItem77.Text = FillerSeqNoAdd("Cancel", LanguageMark)
-        MenuItem12.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem76.Text = FillerSeqNoAdd("Update", LanguageMark)
-        MenuItem13.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
-        MenuItem14.Text = FillerSeqNoAdd("Import image file", LanguageMark)
-        MenuItem22.Text = FillerSeqNoAdd("View image", LanguageMark)
-        MenuItem23.Text = FillerSeqNoAdd("Delete image", LanguageMark)
+        MenuItem77.Text = Translate("Cancel", LanguageMark)
+        MenuItem12.Text = Translate("Menu", LanguageMark)
+        MenuItem76.Text = Translate("Update", LanguageMark)
+        MenuItem13.Text = Translate("Import photograph", LanguageMark)
+        MenuItem14.Text = Translate("Import image file", LanguageMark)
+        MenuItem22.Text = Translate("View image", LanguageMark)
+        MenuItem23.Text = Translate("Delete image", LanguageMark)
         Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
         ' The image items are enabled only if the photo still exists, because a failed delete
@@ -573,7 +573,7 @@ Partial Public Class dalderixProductData
             A = TextBox5.Text
             TextBox5.Text = FormatNumber(A, Dot, True, True, True)
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
@@ -585,7 +585,7 @@ Partial Public Class dalderixProductData
             A = TextBox6.Text
             TextBox6.Text = FormatNumber(A, Dot, True, True, True)
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
@@ -626,7 +626,7 @@ Partial Public Class dalderixProductData
         Dim Text2 As String
         Text2 = Trim(FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)) & ".jpg"
         If Not File.Exists(OpenDataDirPhoto & "\" & Text2) Then
-            Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
+            Filler = Translate("Image file not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Function
         End If
@@ -638,7 +638,7 @@ Partial Public Class dalderixProductData
         Jpg.Dispose()
         Fs.Close()
         Label16.Text = Text2
-        MenuItem18.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem18.Text = Translate("Done", LanguageMark)
         Panel2.Location = New Point(0, 0)
         Panelp2.Visible = False
         Panel4.Visible = False
@@ -648,7 +648,7 @@ Partial Public Class dalderixProductData
 
     Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -685,11 +685,11 @@ Partial Public Class dalderixProductData
         ListView2.Columns.Clear()
         ListView2.Items.Clear()
         ListView2.FullRowSelect = True
-        ListView2.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("File", LanguageMark) & "(jpg)", 238, HorizontalAlignment.Left, True))
+        ListView2.Columns.Add(New smartsaleproimport.ColHeader(Translate("File", LanguageMark) & "(jpg)", 238, HorizontalAlignment.Left, True))
         FillerSeqNoJpg = ""
         Label12.Text = ""
-        MenuItem19.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem20.Text = FillerSeqNoAdd("Accept", LanguageMark)
+        MenuItem19.Text = Translate("Done", LanguageMark)
+        MenuItem20.Text = Translate("Accept", LanguageMark)
         Panel3.Location = New Point(0, 0)
         Panel4.Visible = False
         Panel3.Visible = True
@@ -708,7 +708,7 @@ Partial Public Class dalderixProductData
             Dim Lditem() As String = {p1.Name.ToString()}
             ListView2.Items.Add(New ListViewItem(Lditem))
         Next
-        ListView2.Columns(0).Text = FillerSeqNoAdd("File", LanguageMark) & "(jpg):" & ListView2.Items.Count
+        ListView2.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView2.Items.Count
     End Sub
 
     ''' <summary>
@@ -737,14 +737,14 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         Dim Text2 As String
         If FillerSeqNoJpg = "" Then
-            Filler = FillerSeqNoAdd("File not found.", LanguageMark)
+            Filler = Translate("File not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
-            Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
+            Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
             If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, Text2, True)
@@ -768,18 +768,18 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
         Dim Text2 As String
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If Not File.Exists(Text2) Then
-            Filler = FillerSeqNoAdd("Image file not found.", LanguageMark)
+            Filler = Translate("Image file not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
+        Filler = Translate("Do you want to delete?", LanguageMark)
         If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         Try
             File.Delete(Text2)

@@ -100,7 +100,7 @@ Public Class MTotDraw
             End If
             ' This is the translated "Records" label for the LanguageMark column, appended to the rows
             ' at y 42. The key itself comes back when no translation exists.
-            Str9 = FillerSeqNoAdd("Records", LanguageMark)
+            Str9 = Translate("Records", LanguageMark)
             gr.DrawString(Str2, FontTitle8, GrBrush, 118 - cSize1.Width, 28)
 
             GrBrush = New System.Drawing.SolidBrush(Color.Black)

@@ -66,7 +66,7 @@ Module Module1
     Public Sub Main(ByVal Args() As String)
         LanguageMark = "@E"
         MessageTitle = "Inventory"
-        FillerSeqNoAdd("Inventory", LanguageMark)
+        Translate("Inventory", LanguageMark)
         If RegistOk = 0 Then NoReg = 1
         Select Case If(Args.Length > 0, Args(0).ToLower, "")
             Case "product"
@@ -85,7 +85,7 @@ Module Module1
     ''' SeqNoL "ZZ", the result is "Stuk ". Every call also rebuilds the data paths and creates any
     ''' missing folders.
     ''' </summary>
-    Public Function FillerSeqNoAdd(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
+    Public Function Translate(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
 
         Dim FindStart As Integer
         Dim StartSeq As Integer

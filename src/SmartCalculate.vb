@@ -17,14 +17,14 @@ Public Class SmartCalculate
         TextBox1.Font = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Regular)
         TextBox1.Location = New System.Drawing.Point(0, 0)
         TextBox1.Size = New System.Drawing.Size(240, 22)
-        MenuItem1.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem2.Text = FillerSeqNoAdd("OK", LanguageMark)
+        MenuItem1.Text = Translate("Done", LanguageMark)
+        MenuItem2.Text = Translate("OK", LanguageMark)
         MainMenu1.MenuItems.Add(MenuItem1)
         MainMenu1.MenuItems.Add(MenuItem2)
         Controls.Add(TextBox1)
         ClientSize = New System.Drawing.Size(240, 268)
         Menu = MainMenu1
-        Text = FillerSeqNoAdd("Calculator", LanguageMark)
+        Text = Translate("Calculator", LanguageMark)
     End Sub
 
     Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
@@ -33,7 +33,7 @@ Public Class SmartCalculate
             CalNo = CDbl(New DataTable().Compute(TextBox1.Text, ""))
             Close()
         Catch ex As Exception
-            MsgBox(FillerSeqNoAdd("Only numeric character", LanguageMark), 0, MessageTitle)
+            MsgBox(Translate("Only numeric character", LanguageMark), 0, MessageTitle)
         End Try
     End Sub
 

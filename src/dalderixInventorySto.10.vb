@@ -53,7 +53,7 @@ Partial Public Class dalderixInventorySto
         ListView1.Columns.Clear()
         ListView1.Font = New Font("Arial", 10, FontStyle.Regular)
         ListView1.FullRowSelect = True
-        ListView1.Columns.Add(New ColHeader(FillerSeqNoAdd(Strt2, LanguageMark), 238, HorizontalAlignment.Left, True))
+        ListView1.Columns.Add(New ColHeader(Translate(Strt2, LanguageMark), 238, HorizontalAlignment.Left, True))
         ListView1.Items.Clear()
         i = 0
         Do
@@ -65,11 +65,11 @@ Partial Public Class dalderixInventorySto
         Panel6.Visible = False
         Panel312.Location = Point1
         Panel312.Visible = True
-        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)
+        MenuItem314.Text = Translate("Done", LanguageMark)
+        MenuItem315.Text = Translate("Return", LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
-        ListView1.Columns(0).Text = FillerSeqNoAdd(Strt2, LanguageMark) & CStr(ListView1.Items.Count)
+        ListView1.Columns(0).Text = Translate(Strt2, LanguageMark) & CStr(ListView1.Items.Count)
         Label312.Visible = False
         Button5.Visible = False
         Label314.Visible = False
@@ -104,7 +104,7 @@ Partial Public Class dalderixInventorySto
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         Dim Point1 As New Point
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
@@ -114,11 +114,11 @@ Partial Public Class dalderixInventorySto
         PAllcount = ButtomRecord
         Pcount = ButtomRecord6
         LPos1 = LGrid1
-        MenuItem312.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem313.Text = FillerSeqNoAdd("Search", LanguageMark)
-        Label312.Text = FillerSeqNoAdd("Search Text", LanguageMark)
-        Label314.Text = FillerSeqNoAdd("To", LanguageMark)
-        CheckBox5.Text = FillerSeqNoAdd("Period", LanguageMark)
+        MenuItem312.Text = Translate("Done", LanguageMark)
+        MenuItem313.Text = Translate("Search", LanguageMark)
+        Label312.Text = Translate("Search Text", LanguageMark)
+        Label314.Text = Translate("To", LanguageMark)
+        CheckBox5.Text = Translate("Period", LanguageMark)
         ' The history file keeps the last search on its first line and the terms on its second.
         OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
         If File.Exists(OpenTextDir1a) = False Then

@@ -23,7 +23,7 @@ Partial Public Class dalderixInventorySto
         Dim Quantity, Price As Double
         Dim Y1 As Integer
         If AButtomRecord < 0 Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         If TextBox10.Text.IndexOf(".") < 0 Then
@@ -39,7 +39,7 @@ Partial Public Class dalderixInventorySto
             If Y1 > 3 Then ComputeLength()
         End If
         If NoReg = 1 And DataLong >= 30 Then
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         Fields = AEditFillerText.Split("~"c)
@@ -48,7 +48,7 @@ Partial Public Class dalderixInventorySto
             FSno = "^" & ProductNo & " ~"
             If FillerWriteFile22(FSno, FSno) = -2 Then
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("Do you want to Save?", LanguageMark) & FillerSeqNoAdd("Find the same product in the data.", LanguageMark)
+                Filler = Translate("Do you want to Save?", LanguageMark) & Translate("Find the same product in the data.", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
             End If
         End If
@@ -59,14 +59,14 @@ Partial Public Class dalderixInventorySto
         Y1 = FillerWriteFile22(FSno, Record)
         ShowWaitCursor1()
         If Y1 = -2 Then
-            Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
+            Filler = Translate("Data repeat", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         FillerWriteFile1(Y1)
         If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
         File.Move(OpenTextDir1b, OpenTextDir1)
         DisPlayNo(6) = "successful"
-        DisPlayNo(7) = FillerSeqNoAdd("Save successful", LanguageMark)
+        DisPlayNo(7) = Translate("Save successful", LanguageMark)
         Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
         Sr24.BaseStream.Position = ADgId1
         FillerSeq = Sr24.ReadLine()

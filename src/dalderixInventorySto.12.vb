@@ -39,10 +39,10 @@ Partial Public Class dalderixInventorySto
         CheckBox2.Checked = Setting.Substring(1, 1) = "1"
         CheckBox3.Checked = Setting.Substring(1, 1) = "2"
         CheckBox4.Checked = Setting.Substring(1, 1) = "3"
-        MenuItem107.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem52.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem108.Text = FillerSeqNoAdd("Save", LanguageMark)
-        MenuItem53.Text = FillerSeqNoAdd("Email writing file", LanguageMark)
+        MenuItem107.Text = Translate("Done", LanguageMark)
+        MenuItem52.Text = Translate("Menu", LanguageMark)
+        MenuItem108.Text = Translate("Save", LanguageMark)
+        MenuItem53.Text = Translate("Email writing file", LanguageMark)
         Panel5.Location = New Point(0, 0)
         Panelp2.Visible = False : Panel4.Visible = False
         Panel5.Visible = True
@@ -80,8 +80,8 @@ Partial Public Class dalderixInventorySto
         Dim Extensions() As String = {".txt", ".csv", ".xml"}
         Dim Names() As String = {"ProductNo", "Date", "Barcode", "ProductName", "Unit", "Quantity", "Price", "Amount", "Class", "Location"}
         Dim ColumnSets()() As Integer = {New Integer() {0, 1, 2, 3, 4, 5, 6, 7, 8, 9}, New Integer() {0, 5}, New Integer() {2, 5}, New Integer() {0, 2, 5}, New Integer() {0}}
-        Filler = FillerSeqNoAdd("Do you want to save file?", LanguageMark)
-        Filler = Filler & "(" & FillerSeqNoAdd("Folder", LanguageMark) & ":" & FillerDir & ")"
+        Filler = Translate("Do you want to save file?", LanguageMark)
+        Filler = Filler & "(" & Translate("Folder", LanguageMark) & ":" & FillerDir & ")"
         If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = vbNo Then Exit Sub
         If CheckBox8.Checked Then
             CountVal = 2
@@ -97,7 +97,7 @@ Partial Public Class dalderixInventorySto
             sw95.Close()
             Datef = FillerDir & "\" & TextBox18.Text & Extensions(CountVal)
             If File.Exists(Datef) Then
-                Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
+                Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = vbNo Then Exit Sub
                 File.Delete(Datef)
             End If
@@ -130,12 +130,12 @@ Partial Public Class dalderixInventorySto
             End If
             If CountVal < 2 Then sw96.Close() Else Xdoc.Save(Datef)
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save successful", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Save successful", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             ' MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Save Error", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Save Error", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
 #End Region
@@ -147,7 +147,7 @@ Partial Public Class dalderixInventorySto
     Public Sub MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
         Dim Lines() As String = {"", "", ""}
         If File.Exists(Os1) = False Then
-            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(Os2) = False Then

@@ -25,7 +25,7 @@ Partial Public Class dalderixInventorySto
         ' Day in slots 0 to 3, month in 4 to 7: quantity, amount, records, the product's quantity.
         Dim Sums(7) As Double
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Fields = EditFillerText.Split("~"c)
@@ -54,9 +54,9 @@ Partial Public Class dalderixInventorySto
         Bmp3 = MakeBitmap1(Color.White, 10, 30)
         Dim Tile As New MTotDraw(0)
         PictureBox2.Image = Bmp3
-        Label23.Text = FillerSeqNoAdd("Total", LanguageMark)
-        MenuItem327.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem328.Text = FillerSeqNoAdd("Export", LanguageMark)
+        Label23.Text = Translate("Total", LanguageMark)
+        MenuItem327.Text = Translate("Done", LanguageMark)
+        MenuItem328.Text = Translate("Export", LanguageMark)
         Panel4.Location = New Point(0, 0)
         Panelp2.Visible = False
         Panel4.Visible = True
@@ -82,11 +82,11 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Sub ViewImage()
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If Not File.Exists(StockPhoto()) Then
-            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         Dim Fs As New FileStream(StockPhoto(), FileMode.Open, FileAccess.Read)
@@ -95,7 +95,7 @@ Partial Public Class dalderixInventorySto
         Jpg.Dispose()
         Fs.Close()
         Label23.Text = Path.GetFileName(StockPhoto())
-        MenuItem46.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem46.Text = Translate("Done", LanguageMark)
         Panel4.Location = New Point(0, 0)
         Panelp2.Visible = False : Panel6.Visible = False
         Panel4.Visible = True
@@ -135,12 +135,12 @@ Partial Public Class dalderixInventorySto
         ListView3.Columns.Clear()
         ListView3.Items.Clear()
         ListView3.FullRowSelect = True
-        ListView3.Columns.Add(New ColHeader(FillerSeqNoAdd("File", LanguageMark) & "(jpg)", 236, HorizontalAlignment.Left, True))
+        ListView3.Columns.Add(New ColHeader(Translate("File", LanguageMark) & "(jpg)", 236, HorizontalAlignment.Left, True))
         FillerSeqNoJpg = ""
         Label20.Text = ""
-        Label19.Text = FillerSeqNoAdd("Folder", LanguageMark)
-        MenuItem44.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem45.Text = FillerSeqNoAdd("Accept", LanguageMark)
+        Label19.Text = Translate("Folder", LanguageMark)
+        MenuItem44.Text = Translate("Done", LanguageMark)
+        MenuItem45.Text = Translate("Accept", LanguageMark)
         Panel3.Location = New Point(0, 0)
         Panel6.Visible = False
         Panel3.Visible = True
@@ -157,7 +157,7 @@ Partial Public Class dalderixInventorySto
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
             ListView3.Items.Add(New ListViewItem(p1.Name.ToString()))
         Next
-        ListView3.Columns(0).Text = FillerSeqNoAdd("File", LanguageMark) & "(jpg):" & ListView3.Items.Count
+        ListView3.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView3.Items.Count
     End Sub
 
     ''' <summary>
@@ -183,11 +183,11 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem45_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
         If FillerSeqNoJpg = "" Then
-            MsgBox(FillerSeqNoAdd("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
-            If MsgBox(FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+            If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, StockPhoto(), True)
         MenuItem41.Enabled = True
@@ -208,14 +208,14 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem57_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem57.Click, MenuItem42.Click
         If FillerSeqNotext = "" Then
-            MsgBox(FillerSeqNoAdd("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If Not File.Exists(StockPhoto()) Then
-            MsgBox(FillerSeqNoAdd("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
+            MsgBox(Translate("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If MsgBox(FillerSeqNoAdd("Do you want to delete?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+        If MsgBox(Translate("Do you want to delete?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
         Try
             File.Delete(StockPhoto())
         Catch ex As Exception

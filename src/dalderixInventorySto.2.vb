@@ -546,7 +546,7 @@ Partial Public Class dalderixInventorySto
         Dim S2, S3, FillerText1, mexact As Object
         ' When NoReg = 1, saving stops once DataLong reaches 30.
         If NoReg = 1 And DataLong >= 30 Then
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
             Exit Sub
         End If
@@ -558,7 +558,7 @@ Partial Public Class dalderixInventorySto
         Try
             Aod = m_picker.Value
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Date error", LanguageMark)
+            Filler = Translate("Date error", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
             Exit Sub
         End Try
@@ -566,8 +566,8 @@ Partial Public Class dalderixInventorySto
         If Trim(TextBox1.Text) = "" Then
 
         ElseIf TextBox1.Text.IndexOf(".") >= 0 Or TextBox1.Text.IndexOf("\") >= 0 Or TextBox1.Text.IndexOf("/") >= 0 Or TextBox1.Text.IndexOf("*") >= 0 Or TextBox1.Text.IndexOf("&") >= 0 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OKOnly, MessageTitle)
         Else
 
@@ -576,7 +576,7 @@ Partial Public Class dalderixInventorySto
             ' Chr(34), Chr(42), Chr(126) and Chr(94) are the double quote, "*", "~" and "^"; "~"
             ' separates the record fields and "^" opens each record.
             If FSno1.IndexOf(Chr(34)) >= 0 Or FSno1.IndexOf(Chr(42)) >= 0 Or FSno1.IndexOf(Chr(126)) >= 0 Or FSno1.IndexOf(Chr(94)) >= 0 Then
-                Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
+                Filler = Translate("Don't including characters.", LanguageMark)
                 MsgBox(Filler & "(" & Chr(34) & " and " & Chr(42) & " and " & Chr(126) & " and " & Chr(94) & ")", MsgBoxStyle.OKOnly, MessageTitle)
             Else
                 ' Quantity and price that are no number ("1..2", "#") are refused before any file is
@@ -585,7 +585,7 @@ Partial Public Class dalderixInventorySto
                     If TextBox5.Text <> "" Then S2 = CDbl(TextBox5.Text)
                     If TextBox6.Text <> "" Then S2 = CDbl(TextBox6.Text)
                 Catch ex As Exception
-                    Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+                    Filler = Translate("Only numeric character", LanguageMark)
                     MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                     Exit Sub
                 End Try
@@ -605,7 +605,7 @@ Partial Public Class dalderixInventorySto
                 ' -2 means the number is already in the file; nothing is written.
                 If Y1 = -2 Then
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
+                    Filler = Translate("Data repeat", LanguageMark)
                     Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                 Else
                     ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
@@ -624,9 +624,9 @@ Partial Public Class dalderixInventorySto
 
                             ShowWaitCursor1()
 
-                            Filler = FillerSeqNoAdd("Do you want to Save?", LanguageMark)
+                            Filler = Translate("Do you want to Save?", LanguageMark)
 
-                            Ss = FillerSeqNoAdd("Find the same product in the data.", LanguageMark)
+                            Ss = Translate("Find the same product in the data.", LanguageMark)
                             Wro = MsgBox(Filler & Ss, MsgBoxStyle.YesNo, MessageTitle)
                             ' Yes = 1 marks that the user has already confirmed, so the plain
                             ' question below is not asked again.
@@ -638,7 +638,7 @@ Partial Public Class dalderixInventorySto
                     End If
                     If Yes = 0 Then
                         ShowWaitCursor1()
-                        Filler = FillerSeqNoAdd("Do you want to save?", LanguageMark)
+                        Filler = Translate("Do you want to save?", LanguageMark)
                         Wro = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Wro = MsgBoxResult.No Then
                             Exit Sub

@@ -71,7 +71,7 @@ Partial Public Class dalderixInventorySto
 
         ' Trial mode stops at 30 records.
         If NoReg = 1 And DataLong >= 30 Then
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -83,7 +83,7 @@ Partial Public Class dalderixInventorySto
         Try
             dtmDate = m_picker.Value
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Date error", LanguageMark)
+            Filler = Translate("Date error", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End Try
@@ -99,8 +99,8 @@ Partial Public Class dalderixInventorySto
         ' The item number becomes part of the photo file name (see the StockPhotoSave path below),
         ' which is why these characters are refused.
         If TempField.IndexOf(".") >= 0 Or TempField.IndexOf("\") >= 0 Or TempField.IndexOf("/") >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("&") >= 0 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(. and \ and / and * and &)", MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -112,7 +112,7 @@ Partial Public Class dalderixInventorySto
         ' "~" separates the record's fields and "^" opens each record, so neither can appear in
         ' any field.
         If TempField.IndexOf(ControlChars.Quote) >= 0 Or TempField.IndexOf("*") >= 0 Or TempField.IndexOf("~") >= 0 Or TempField.IndexOf("^") >= 0 Then
-            Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(" & ControlChars.Quote & " and " & "*" & " and " & "~" & " and " & "^" & ")", MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -122,7 +122,7 @@ Partial Public Class dalderixInventorySto
             If TextBox5.Text <> "" Then TempNumeric = CDbl(TextBox5.Text)
             If TextBox6.Text <> "" Then TempNumeric = CDbl(TextBox6.Text)
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End Try
@@ -207,14 +207,14 @@ Partial Public Class dalderixInventorySto
             ' FillerWriteFile22 returns -2 when the key is found.
             If R1 <> -2 Then
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+                Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
             Sr23.Close()
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
+            Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then Exit Sub
 
@@ -238,7 +238,7 @@ Partial Public Class dalderixInventorySto
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
-                Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+                Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
@@ -266,13 +266,13 @@ Partial Public Class dalderixInventorySto
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
-                Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
+                Filler = Translate("Data repeat", LanguageMark)
                 Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile1(R1)
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Do you want to update?", LanguageMark)
+            Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
                 Sr23.Close()
@@ -488,13 +488,13 @@ Partial Public Class dalderixInventorySto
         Dim Pnt As New System.Drawing.Point
         Dim Dot1 As Integer
         If ButtomRecord = 0 Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -509,7 +509,7 @@ Partial Public Class dalderixInventorySto
         LView2 = 2
         If R1 <> -2 Then
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -518,11 +518,11 @@ Partial Public Class dalderixInventorySto
         Dim CountX As Integer
 
         ShowWaitCursor1()
-        Filler = FillerSeqNoAdd("Do you want to delete?", LanguageMark)
+        Filler = Translate("Do you want to delete?", LanguageMark)
         ' Two confirmations are required.
         Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
-        Filler = FillerSeqNoAdd("Do you want to delete again?", LanguageMark)
+        Filler = Translate("Do you want to delete again?", LanguageMark)
         Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
         ShowWaitCursor()

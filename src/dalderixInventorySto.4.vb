@@ -65,13 +65,13 @@ Partial Public Class dalderixInventorySto
 
             End If
         Catch ex1 As Exception
-            Filler = FillerSeqNoAdd("Date error", LanguageMark)
+            Filler = Translate("Date error", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End Try
         ' A search needs typed text, the date filter, or both.
         If TextBox312.Text = "" And CheckBox5.Checked = False Then
-            Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
+            Filler = Translate("Please input search text", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
@@ -154,7 +154,7 @@ Partial Public Class dalderixInventorySto
             ' The term is lowercased here, and the scan also builds an uppercase copy of it.
             DirS0 = TextBox312.Text.ToLower
             If DirS0 = "" Then
-                Filler = FillerSeqNoAdd("please input search text", LanguageMark)
+                Filler = Translate("please input search text", LanguageMark)
                 MsgBox(Filler, , MessageTitle)
                 Exit Sub
             End If
@@ -564,8 +564,8 @@ Partial Public Class dalderixInventorySto
         ' With no hits the screen is not switched. DirS0 is empty for a date-only search, so the
         ' message then names no term.
         If Srcount = 0 Then
-            Filler = FillerSeqNoAdd("Search text", LanguageMark)
-            FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
+            Filler = Translate("Search text", LanguageMark)
+            FillerNow = Translate("Not found", LanguageMark)
             MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Exit Sub
 
@@ -606,10 +606,10 @@ Partial Public Class dalderixInventorySto
         GotNo1 = 0
         Menu = MainMenu614
         TabA = 313
-        MenuItem616.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem626.Text = FillerSeqNoAdd("Total", LanguageMark)
-        MenuItem625.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem627.Text = FillerSeqNoAdd("Export", LanguageMark)
+        MenuItem616.Text = Translate("Done", LanguageMark)
+        MenuItem626.Text = Translate("Total", LanguageMark)
+        MenuItem625.Text = Translate("Menu", LanguageMark)
+        MenuItem627.Text = Translate("Export", LanguageMark)
         Label22.Focus()
     End Sub
 

@@ -72,7 +72,7 @@ Partial Public Class dalderixInventorySto
         Colm = 238
         ListView1.FullRowSelect = True
 
-        strd = FillerSeqNoAdd("HistoryText", LanguageMark)
+        strd = Translate("HistoryText", LanguageMark)
         ListView1.Columns.Add(New ColHeader(strd, Colm, System.Windows.Forms.HorizontalAlignment.Left, True))
 
         'Insert the items in the ListView.
@@ -100,9 +100,9 @@ Partial Public Class dalderixInventorySto
             Loop
         End If
 
-        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)  '"Done.."
-        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)  '"Return..."
-        Filler = FillerSeqNoAdd("HistoryText", LanguageMark)
+        MenuItem314.Text = Translate("Done", LanguageMark)  '"Done.."
+        MenuItem315.Text = Translate("Return", LanguageMark)  '"Return..."
+        Filler = Translate("HistoryText", LanguageMark)
         Menu = MainMenu313
         ' The header shows the caption followed by the number of terms loaded.
         ListView1.Columns(0).Text = Filler & ListView1.Items.Count
@@ -153,7 +153,7 @@ Partial Public Class dalderixInventorySto
             Colm = 238
             ListView1.FullRowSelect = True
 
-            strd = FillerSeqNoAdd("HistoryText", LanguageMark)
+            strd = Translate("HistoryText", LanguageMark)
             ListView1.Columns.Add(New ColHeader(strd, Colm, System.Windows.Forms.HorizontalAlignment.Left, True))
 
             'Insert the items in the ListView.
@@ -178,9 +178,9 @@ Partial Public Class dalderixInventorySto
                 Loop
             End If
 
-            MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)  '"Done.."
-            MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)  '"Return..."
-            Filler = FillerSeqNoAdd("HistoryText", LanguageMark)
+            MenuItem314.Text = Translate("Done", LanguageMark)  '"Done.."
+            MenuItem315.Text = Translate("Return", LanguageMark)  '"Return..."
+            Filler = Translate("HistoryText", LanguageMark)
             Menu = MainMenu313
             ListView1.Columns(0).Text = Filler & ListView1.Items.Count
             Label312.Visible = False
@@ -563,7 +563,7 @@ Jumpout1:
             TextS = FormatNumber(Boxcost, Dot, True, True, True)
             TextBox7.Text = TextS
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub
@@ -595,7 +595,7 @@ Jumpout1:
             TextS = FormatNumber(Boxcost, Dot, True, True, True)
             TextBox7.Text = TextS
         Catch ex As Exception
-            Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+            Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
         End Try
     End Sub

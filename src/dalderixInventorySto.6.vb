@@ -58,7 +58,7 @@ Partial Public Class dalderixInventorySto
         Buff2 = System.Text.Encoding.UTF8.GetBytes("^")
         Dim Buff3(1) As Byte
         Tab3 = 1
-        FillerS4 = FillerSeqNoAdd("Product", LanguageMark)
+        FillerS4 = Translate("Product", LanguageMark)
         If TextBox1.Text = "" Then
             ShowWaitCursor1()
             AButtomRecord = -1
@@ -99,8 +99,8 @@ Partial Public Class dalderixInventorySto
             Bmp1 = Nothing
             Bmp1 = New Bitmap(480, 268)
             Me.Menu = Me.MainMenu3
-            Me.MenuItem18.Text = FillerSeqNoAdd("Return", LanguageMark)
-            Me.MenuItem17.Text = FillerSeqNoAdd("Done", LanguageMark)
+            Me.MenuItem18.Text = Translate("Return", LanguageMark)
+            Me.MenuItem17.Text = Translate("Done", LanguageMark)
             ' AButtomRecord was reset to -1 above; the list is drawn only once it has been set to
             ' 0 or more since.
             If AButtomRecord >= 0 Then
@@ -129,7 +129,7 @@ Partial Public Class dalderixInventorySto
             ' With no product file there is nothing to search: the text is not found.
             If File.Exists(OpenTextDir2) = False Then
                 ShowWaitCursor1()
-                MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), , MessageTitle)
+                MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), , MessageTitle)
                 Exit Function
             End If
             Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -314,8 +314,8 @@ Partial Public Class dalderixInventorySto
             ReadTextBuf = Nothing
             ShowWaitCursor1()
             If J = 0 Then
-                Filler = FillerSeqNoAdd("Search text", LanguageMark)
-                FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
+                Filler = Translate("Search text", LanguageMark)
+                FillerNow = Translate("Not found", LanguageMark)
                 MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Else
                 DirS0 = ""
@@ -351,8 +351,8 @@ Partial Public Class dalderixInventorySto
                 DisPlayNo(6) = ""
                 DisPlayNo(7) = ""
                 Me.Menu = Me.MainMenu3 '255
-                Me.MenuItem18.Text = FillerSeqNoAdd("Return", LanguageMark) '255
-                Me.MenuItem17.Text = FillerSeqNoAdd("Done", LanguageMark) '255
+                Me.MenuItem18.Text = Translate("Return", LanguageMark) '255
+                Me.MenuItem17.Text = Translate("Done", LanguageMark) '255
                 If AButtomRecord >= 0 Then
                     Call InitDraw31() 'this is where the data is drawn.
                 End If

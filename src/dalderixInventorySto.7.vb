@@ -220,7 +220,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        Filler = FillerSeqNoAdd("The inventory data will be saved in the file", LanguageMark)
+        Filler = Translate("The inventory data will be saved in the file", LanguageMark)
         Filler = Filler & "(" & TextBox10.Text & ")"
         tmp0 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         ' MsgBox returns 7 for No.
@@ -228,7 +228,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        FillerS4 = FillerSeqNoAdd("Product", LanguageMark)
+        FillerS4 = Translate("Product", LanguageMark)
         ShowWaitCursor1()
         ' AButtomRecord is set to -1 so that InitDraw31 below runs only if something raises it
         ' while the file is opened.
@@ -293,11 +293,11 @@ Partial Public Class dalderixInventorySto
         Tab2 = 0
         LineNOB1 = 14
         FillerQuantity = ""
-        MenuItem26.Text = FillerSeqNoAdd("Save", LanguageMark)
-        MenuItem27.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem28.Text = FillerSeqNoAdd("Search", LanguageMark)
-        MenuItem29.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem47.Text = FillerSeqNoAdd("Import photograph(checked)", LanguageMark)
+        MenuItem26.Text = Translate("Save", LanguageMark)
+        MenuItem27.Text = Translate("Menu", LanguageMark)
+        MenuItem28.Text = Translate("Search", LanguageMark)
+        MenuItem29.Text = Translate("Done", LanguageMark)
+        MenuItem47.Text = Translate("Import photograph(checked)", LanguageMark)
         Label15.Text = "1"
         PanelA4.Visible = True
         PictureBox4.Image = MakeBitmap(Color.Black, 10, 10)
@@ -323,12 +323,12 @@ Partial Public Class dalderixInventorySto
         Pcount = ButtomRecord6
         LPos1 = LGrid1
 
-        MenuItem513.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem514.Text = FillerSeqNoAdd("Search", LanguageMark)
+        MenuItem513.Text = Translate("Done", LanguageMark)
+        MenuItem514.Text = Translate("Search", LanguageMark)
 
-        Label312.Text = FillerSeqNoAdd("Search Text", LanguageMark)
+        Label312.Text = Translate("Search Text", LanguageMark)
 
-        Label314.Text = FillerSeqNoAdd("To", LanguageMark)
+        Label314.Text = Translate("To", LanguageMark)
 
         OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
         If System.IO.File.Exists(OpenTextDir1a) = False Then
@@ -385,7 +385,7 @@ Partial Public Class dalderixInventorySto
         Dim SF3 As Byte() = New Byte(1) {}
 
         If TextBox312.Text = ("") Then
-            Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
+            Filler = Translate("Please input search text", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -427,7 +427,7 @@ Partial Public Class dalderixInventorySto
 
         DirS0 = TextBox312.Text.ToLower()
         If DirS0 = Nothing Then
-            Filler = FillerSeqNoAdd("please input search text", LanguageMark)
+            Filler = Translate("please input search text", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -444,7 +444,7 @@ Partial Public Class dalderixInventorySto
         ' With no product file there is nothing to search: the text is not found.
         If System.IO.File.Exists(OpenTextDir2) = False Then
             ShowWaitCursor1()
-            MsgBox(FillerSeqNoAdd("Search text", LanguageMark) & DirS0 & " " & FillerSeqNoAdd("Not found", LanguageMark), 0, MessageTitle)
+            MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), 0, MessageTitle)
             Exit Sub
         End If
         Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -652,8 +652,8 @@ Partial Public Class dalderixInventorySto
         ' When nothing matches, the method returns before OpenTextDir2 is switched. Paging then
         ' stays on the previous data.
         If tmp40 = 0 Then
-            Filler = FillerSeqNoAdd("Search text", LanguageMark)
-            FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
+            Filler = Translate("Search text", LanguageMark)
+            FillerNow = Translate("Not found", LanguageMark)
             MsgBox(Filler & DirS0 & " " & FillerNow, 0, MessageTitle)
             Exit Sub
         End If

@@ -22,41 +22,41 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
-        Label11.Text = FillerSeqNoAdd("File", LanguageMark)
-        Label21.Text = FillerSeqNoAdd("Create or open inventory file", LanguageMark)
-        MenuItem12.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem13.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem14.Text = FillerSeqNoAdd("New", LanguageMark)
-        MenuItem15.Text = FillerSeqNoAdd("List", LanguageMark)
-        MenuItem50.Text = FillerSeqNoAdd("EMail this file", LanguageMark)
-        MenuItem20.Text = FillerSeqNoAdd("Import Product Saleprice", LanguageMark)
-        MenuItem21.Text = FillerSeqNoAdd("Import Product CostPrice", LanguageMark)
-        MenuItem31.Text = FillerSeqNoAdd("Alarm(ProductNo repeat)", LanguageMark)
-        MenuItem1.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem2.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem11.Text = FillerSeqNoAdd("New", LanguageMark)
-        MenuItem6.Text = FillerSeqNoAdd("New(protect)", LanguageMark)
-        MenuItem3.Text = FillerSeqNoAdd("Edit", LanguageMark)
-        MenuItem37.Text = FillerSeqNoAdd("Image", LanguageMark)
-        MenuItem55.Text = FillerSeqNoAdd("View image", LanguageMark)
-        MenuItem56.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
-        MenuItem57.Text = FillerSeqNoAdd("Delete image", LanguageMark)
-        MenuItem58.Text = FillerSeqNoAdd("MMS to", LanguageMark)
-        MenuItem9.Text = FillerSeqNoAdd("Search", LanguageMark)
-        MenuItem25.Text = FillerSeqNoAdd("Delete", LanguageMark)
-        MenuItem8.Text = FillerSeqNoAdd("Export", LanguageMark)
-        MenuItem23.Text = FillerSeqNoAdd("Total", LanguageMark)
-        Label9.Text = FillerSeqNoAdd("ProductNo", LanguageMark)
-        Label1.Text = FillerSeqNoAdd("ProductName", LanguageMark)
-        Label2.Text = FillerSeqNoAdd("Unit", LanguageMark)
-        Label7.Text = FillerSeqNoAdd("Barcode", LanguageMark)
-        Label5.Text = FillerSeqNoAdd("Quantity", LanguageMark)
-        Label3.Text = FillerSeqNoAdd("Price", LanguageMark)
-        Label4.Text = FillerSeqNoAdd("Amount", LanguageMark)
-        Label8.Text = FillerSeqNoAdd("Class", LanguageMark)
-        Label6.Text = FillerSeqNoAdd("Location", LanguageMark)
-        Label10.Text = FillerSeqNoAdd("Date", LanguageMark)
-        FillerS7 = FillerSeqNoAdd("Inventory", LanguageMark)
+        Label11.Text = Translate("File", LanguageMark)
+        Label21.Text = Translate("Create or open inventory file", LanguageMark)
+        MenuItem12.Text = Translate("Done", LanguageMark)
+        MenuItem13.Text = Translate("Menu", LanguageMark)
+        MenuItem14.Text = Translate("New", LanguageMark)
+        MenuItem15.Text = Translate("List", LanguageMark)
+        MenuItem50.Text = Translate("EMail this file", LanguageMark)
+        MenuItem20.Text = Translate("Import Product Saleprice", LanguageMark)
+        MenuItem21.Text = Translate("Import Product CostPrice", LanguageMark)
+        MenuItem31.Text = Translate("Alarm(ProductNo repeat)", LanguageMark)
+        MenuItem1.Text = Translate("Done", LanguageMark)
+        MenuItem2.Text = Translate("Menu", LanguageMark)
+        MenuItem11.Text = Translate("New", LanguageMark)
+        MenuItem6.Text = Translate("New(protect)", LanguageMark)
+        MenuItem3.Text = Translate("Edit", LanguageMark)
+        MenuItem37.Text = Translate("Image", LanguageMark)
+        MenuItem55.Text = Translate("View image", LanguageMark)
+        MenuItem56.Text = Translate("Import photograph", LanguageMark)
+        MenuItem57.Text = Translate("Delete image", LanguageMark)
+        MenuItem58.Text = Translate("MMS to", LanguageMark)
+        MenuItem9.Text = Translate("Search", LanguageMark)
+        MenuItem25.Text = Translate("Delete", LanguageMark)
+        MenuItem8.Text = Translate("Export", LanguageMark)
+        MenuItem23.Text = Translate("Total", LanguageMark)
+        Label9.Text = Translate("ProductNo", LanguageMark)
+        Label1.Text = Translate("ProductName", LanguageMark)
+        Label2.Text = Translate("Unit", LanguageMark)
+        Label7.Text = Translate("Barcode", LanguageMark)
+        Label5.Text = Translate("Quantity", LanguageMark)
+        Label3.Text = Translate("Price", LanguageMark)
+        Label4.Text = Translate("Amount", LanguageMark)
+        Label8.Text = Translate("Class", LanguageMark)
+        Label6.Text = Translate("Location", LanguageMark)
+        Label10.Text = Translate("Date", LanguageMark)
+        FillerS7 = Translate("Inventory", LanguageMark)
         Me.Text = FillerS7
         ReadOpen()
         Menu = MainMenu2
@@ -71,11 +71,11 @@ Partial Public Class dalderixInventorySto
         ListView2.Items.Clear()
         ListView2.Font = New Font("Arial", 10, FontStyle.Regular)
         ListView2.FullRowSelect = True
-        ListView2.Columns.Add(New ColHeader(FillerSeqNoAdd("File", LanguageMark), 236, HorizontalAlignment.Left, True))
+        ListView2.Columns.Add(New ColHeader(Translate("File", LanguageMark), 236, HorizontalAlignment.Left, True))
         For Each StockFile As FileInfo In New DirectoryInfo(OpenDataDirStock).GetFiles()
             ListView2.Items.Add(New ListViewItem(StockFile.Name))
         Next
-        ListView2.Columns(0).Text = FillerSeqNoAdd("File", LanguageMark) & ":" & ListView2.Items.Count
+        ListView2.Columns(0).Text = Translate("File", LanguageMark) & ":" & ListView2.Items.Count
     End Function
 
     ''' <summary>
@@ -487,9 +487,9 @@ Partial Public Class dalderixInventorySto
         Panel6.Location = Point1 : Panel1.Location = Point1
         Panel6.Visible = True : Panel1.Visible = True : Panelp2.Visible = False
         Tab5 = 6
-        MenuItem16.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem68.Text = FillerSeqNoAdd("Save", LanguageMark)
-        FillerNew = FillerSeqNoAdd("New", LanguageMark)
+        MenuItem16.Text = Translate("Done", LanguageMark)
+        MenuItem68.Text = Translate("Save", LanguageMark)
+        FillerNew = Translate("New", LanguageMark)
         Me.Text = FillerNew : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
@@ -506,7 +506,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
         ReadData(EditFillerText)
@@ -538,7 +538,7 @@ Partial Public Class dalderixInventorySto
     Public Function EditMode()
         Dim Point1 As New Point
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
@@ -548,13 +548,13 @@ Partial Public Class dalderixInventorySto
         Panel6.Location = Point1 : Panel1.Location = Point1
         Panel6.Visible = True : Panel1.Visible = True
         Menu = MainMenu7
-        MenuItem76.Text = FillerSeqNoAdd("Cancel", LanguageMark)
-        MenuItem77.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem4.Text = FillerSeqNoAdd("Update", LanguageMark)
-        MenuItem10.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
-        MenuItem39.Text = FillerSeqNoAdd("Import image file", LanguageMark)
-        MenuItem41.Text = FillerSeqNoAdd("View image", LanguageMark)
-        MenuItem42.Text = FillerSeqNoAdd("Delete image", LanguageMark)
+        MenuItem76.Text = Translate("Cancel", LanguageMark)
+        MenuItem77.Text = Translate("Menu", LanguageMark)
+        MenuItem4.Text = Translate("Update", LanguageMark)
+        MenuItem10.Text = Translate("Import photograph", LanguageMark)
+        MenuItem39.Text = Translate("Import image file", LanguageMark)
+        MenuItem41.Text = Translate("View image", LanguageMark)
+        MenuItem42.Text = Translate("Delete image", LanguageMark)
         ' The photo is named by the key without "^", spaces and "~".
         Filler = OpenDataDirStockPhoto & "\" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
         MenuItem41.Enabled = File.Exists(Filler) : MenuItem42.Enabled = File.Exists(Filler)

@@ -154,7 +154,7 @@ Partial Public Class dalderixInventorySto
         If Y1 = -2 Then Return 0
         If NoReg = 1 And ADataLong >= 30 Then
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Return 1
         End If

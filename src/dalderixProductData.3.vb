@@ -62,30 +62,30 @@ Partial Public Class dalderixProductData
             PictureBox3.Location = tpoint1
             Bmp2 = Nothing : Bmp2 = New Bitmap(480, 276)
 
-            MenuItem11.Text = FillerSeqNoAdd("New", LanguageMark)
-            MenuItem2.Text = FillerSeqNoAdd("Menu", LanguageMark)
-            MenuItem3.Text = FillerSeqNoAdd("Edit", LanguageMark)
-            MenuItem1.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem25.Text = FillerSeqNoAdd("Delete", LanguageMark)
-            MenuItem6.Text = FillerSeqNoAdd("New(protect)", LanguageMark)
-            MenuItem8.Text = FillerSeqNoAdd("Export", LanguageMark)
-            MenuItem9.Text = FillerSeqNoAdd("Search", LanguageMark)
-            MenuItem15.Text = FillerSeqNoAdd("Image", LanguageMark)
-            MenuItem26.Text = FillerSeqNoAdd("View image", LanguageMark)
-            MenuItem27.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
-            MenuItem29.Text = FillerSeqNoAdd("Delete image", LanguageMark)
-            MenuItem30.Text = FillerSeqNoAdd("MMS to", LanguageMark)
-            Label9.Text = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Label1.Text = FillerSeqNoAdd("ProductName", LanguageMark)
-            Label2.Text = FillerSeqNoAdd("Unit", LanguageMark)
-            Label3.Text = FillerSeqNoAdd("CostPrice", LanguageMark)
-            Label7.Text = FillerSeqNoAdd("Barcode", LanguageMark)
-            Label5.Text = FillerSeqNoAdd("SalePrice", LanguageMark)
-            Label4.Text = FillerSeqNoAdd("Description", LanguageMark)
-            Label8.Text = FillerSeqNoAdd("Class", LanguageMark)
-            Label6.Text = FillerSeqNoAdd("Location", LanguageMark)
-            Me.Text = FillerSeqNoAdd("Product Data", LanguageMark)
-            FillerS3 = FillerSeqNoAdd("Product", LanguageMark)
+            MenuItem11.Text = Translate("New", LanguageMark)
+            MenuItem2.Text = Translate("Menu", LanguageMark)
+            MenuItem3.Text = Translate("Edit", LanguageMark)
+            MenuItem1.Text = Translate("Done", LanguageMark)
+            MenuItem25.Text = Translate("Delete", LanguageMark)
+            MenuItem6.Text = Translate("New(protect)", LanguageMark)
+            MenuItem8.Text = Translate("Export", LanguageMark)
+            MenuItem9.Text = Translate("Search", LanguageMark)
+            MenuItem15.Text = Translate("Image", LanguageMark)
+            MenuItem26.Text = Translate("View image", LanguageMark)
+            MenuItem27.Text = Translate("Import photograph", LanguageMark)
+            MenuItem29.Text = Translate("Delete image", LanguageMark)
+            MenuItem30.Text = Translate("MMS to", LanguageMark)
+            Label9.Text = Translate("ProductNo", LanguageMark)
+            Label1.Text = Translate("ProductName", LanguageMark)
+            Label2.Text = Translate("Unit", LanguageMark)
+            Label3.Text = Translate("CostPrice", LanguageMark)
+            Label7.Text = Translate("Barcode", LanguageMark)
+            Label5.Text = Translate("SalePrice", LanguageMark)
+            Label4.Text = Translate("Description", LanguageMark)
+            Label8.Text = Translate("Class", LanguageMark)
+            Label6.Text = Translate("Location", LanguageMark)
+            Me.Text = Translate("Product Data", LanguageMark)
+            FillerS3 = Translate("Product", LanguageMark)
             Menu = MainMenu1
             ' ButtomRecord stays at -1 unless ComputeLength counted a non-empty file, so nothing
             ' is drawn without data.
@@ -96,7 +96,7 @@ Partial Public Class dalderixProductData
         Catch ex As Exception
             ' Any failure while loading ends here and shows the message followed by the exception
             ' text.
-            ShowWaitCursor1() : Filler = FillerSeqNoAdd("Create data before run this program", LanguageMark)
+            ShowWaitCursor1() : Filler = Translate("Create data before run this program", LanguageMark)
             MsgBox(Filler & ex.ToString, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
@@ -277,9 +277,9 @@ Partial Public Class dalderixProductData
         TextBox7.Text = "" : TextBox8.Text = ""
         TextBox9.Text = ""
         ' Tab5 = 6 is the same value the protected-new path sets; edit mode sets 7.
-        Tab5 = 6 : MenuItem16.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem68.Text = FillerSeqNoAdd("Save", LanguageMark) : ScrCls()
-        FillerNew = FillerSeqNoAdd("New", LanguageMark)
+        Tab5 = 6 : MenuItem16.Text = Translate("Done", LanguageMark)
+        MenuItem68.Text = Translate("Save", LanguageMark) : ScrCls()
+        FillerNew = Translate("New", LanguageMark)
         Me.Text = FillerNew : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
@@ -299,7 +299,7 @@ Partial Public Class dalderixProductData
 
     Public Function EditMode()
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
@@ -309,13 +309,13 @@ Partial Public Class dalderixProductData
         tpoint1.X = 0 : tpoint1.Y = 0
         Panel1.Location = tpoint1 : Panel1.Visible = True
         Panel4.Visible = True : Menu = MainMenu7
-        MenuItem77.Text = FillerSeqNoAdd("Cancel", LanguageMark)
-        MenuItem12.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem76.Text = FillerSeqNoAdd("Update", LanguageMark)
-        MenuItem13.Text = FillerSeqNoAdd("Import photograph", LanguageMark)
-        MenuItem14.Text = FillerSeqNoAdd("Import image file", LanguageMark)
-        MenuItem22.Text = FillerSeqNoAdd("View image", LanguageMark)
-        MenuItem23.Text = FillerSeqNoAdd("Delete image", LanguageMark)
+        MenuItem77.Text = Translate("Cancel", LanguageMark)
+        MenuItem12.Text = Translate("Menu", LanguageMark)
+        MenuItem76.Text = Translate("Update", LanguageMark)
+        MenuItem13.Text = Translate("Import photograph", LanguageMark)
+        MenuItem14.Text = Translate("Import image file", LanguageMark)
+        MenuItem22.Text = Translate("View image", LanguageMark)
+        MenuItem23.Text = Translate("Delete image", LanguageMark)
 
         ' Drops the first character and the last two of the key to form the photo file name. For
         ' example, a 10-character key yields characters 2 to 8. Keys shorter than 3 characters
@@ -339,7 +339,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
         Dim NewData1(1) As Byte : NewData1 = Encoding.UTF8.GetBytes(vbCr)
@@ -366,7 +366,7 @@ Partial Public Class dalderixProductData
             FoundPos = FoundPos + 99950
         Loop Until FoundPos1 >= 0 Or FoundPos >= FileLength
         If FoundPos1 < 0 Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Sub
         End If
@@ -386,9 +386,9 @@ Partial Public Class dalderixProductData
         tpoint1.X = 0 : tpoint1.Y = 0
         Panel1.Location = tpoint1 : Panel1.Visible = True
         Panel4.Visible = True
-        MenuItem16.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem68.Text = FillerSeqNoAdd("Save", LanguageMark) : Menu = MainMenu6
-        FillerNew = FillerSeqNoAdd("New", LanguageMark) : Me.Text = FillerNew
+        MenuItem16.Text = Translate("Done", LanguageMark)
+        MenuItem68.Text = Translate("Save", LanguageMark) : Menu = MainMenu6
+        FillerNew = Translate("New", LanguageMark) : Me.Text = FillerNew
         Tab5 = 6 : ScrCls() : TextBox1.Focus()
     End Sub
 

@@ -374,7 +374,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
         ' When NoReg is 1, saving stops once DataLong reaches 30.
         If NoReg = 1 And DataLong >= 30 Then
-            Filler = FillerSeqNoAdd("The trail version is limited to 30 records", LanguageMark)
+            Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
@@ -392,14 +392,14 @@ Partial Public Class dalderixProductData
         MstrCode1 = Trim(TextBox1.Text)
         ' The 16-character limit is checked after trimming.
         If MstrCode1.Length > 16 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Up to 16 characters", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Up to 16 characters", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
 
         ElseIf MstrCode1.IndexOf(".") >= 0 Or MstrCode1.IndexOf("\") >= 0 Or MstrCode1.IndexOf("/") >= 0 Or MstrCode1.IndexOf("*") >= 0 Or MstrCode1.IndexOf("&") >= 0 Then
-            Filler = FillerSeqNoAdd("ProductNo", LanguageMark)
-            Filler = Filler & " " & FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("ProductNo", LanguageMark)
+            Filler = Filler & " " & Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(. and \ and / and * and &)", 0, MessageTitle)
             Exit Sub
         End If
@@ -408,7 +408,7 @@ Partial Public Class dalderixProductData
         ' "~" and "|" are the field separators written by FillerWriteFile2, and "^" opens each
         ' record, so no field may contain them.
         If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Or MstrCode1.IndexOf("^"c) >= 0 Then
-            Filler = FillerSeqNoAdd("Don't including characters.", LanguageMark)
+            Filler = Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
         Else
             MstrCode1 = ""
@@ -418,19 +418,19 @@ Partial Public Class dalderixProductData
             Try
                 HistFSNo2 = FillerWriteFile2(MstrCode1)
             Catch ex As InvalidCastException
-                Filler = FillerSeqNoAdd("Only numeric character", LanguageMark)
+                Filler = Translate("Only numeric character", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End Try
             If HistFSNo2 = -2 Then
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("Data repeat", LanguageMark)
+                Filler = Translate("Data repeat", LanguageMark)
                 ExamNo3 = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
                 FillerWriteFile1(HistFSNo2)
                 ShowWaitCursor1()
-                Filler = FillerSeqNoAdd("Do you want to save?", LanguageMark)
+                Filler = Translate("Do you want to save?", LanguageMark)
                 ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
                 ExamNo3 = MsgBox(Filler, 4, MessageTitle)
             End If

@@ -125,8 +125,8 @@ Partial Public Class dalderixProductData
 
             GotNo1 = 0
 
-            Me.MenuItem316.Text = FillerSeqNoAdd("Done", LanguageMark)
-            Me.MenuItem326.Text = FillerSeqNoAdd("Export", LanguageMark)
+            Me.MenuItem316.Text = Translate("Done", LanguageMark)
+            Me.MenuItem326.Text = Translate("Export", LanguageMark)
             Me.Menu = MainMenu314
 
             Label22.Focus()
@@ -157,10 +157,10 @@ Partial Public Class dalderixProductData
         CheckBox2.Checked = Setting.Substring(1, 1) = "1"
         CheckBox3.Checked = Setting.Substring(1, 1) = "2"
 
-        MenuItem107.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem52.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        MenuItem108.Text = FillerSeqNoAdd("Save", LanguageMark)
-        MenuItem53.Text = FillerSeqNoAdd("Email writing file", LanguageMark)
+        MenuItem107.Text = Translate("Done", LanguageMark)
+        MenuItem52.Text = Translate("Menu", LanguageMark)
+        MenuItem108.Text = Translate("Save", LanguageMark)
+        MenuItem53.Text = Translate("Email writing file", LanguageMark)
         Panel5.Location = New Point(0, 0)
         Panelp2.Visible = False
         Panel5.Visible = True
@@ -183,8 +183,8 @@ Partial Public Class dalderixProductData
         ' The export writer and the data reader, closed on the error path too.
         Dim sw96, sw97 As StreamWriter, Sr23 As StreamReader
 
-        Filler = FillerSeqNoAdd("Do you want to save file?", LanguageMark)
-        Filler = Filler & "(" & FillerSeqNoAdd("Folder", LanguageMark)
+        Filler = Translate("Do you want to save file?", LanguageMark)
+        Filler = Filler & "(" & Translate("Folder", LanguageMark)
         Filler = Filler & ":" & FillerDir & ")"
         Ans2 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Ans2 = vbNo Then
@@ -231,7 +231,7 @@ Partial Public Class dalderixProductData
                     ' Declining leaves the existing file in place and exits without updating
                     ' TimeOutFile.
                     If File.Exists(Datef) Then
-                        Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
+                        Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
                         Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
@@ -321,7 +321,7 @@ Partial Public Class dalderixProductData
                     End If
                     sw96.Close()
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Save successful", LanguageMark)
+                    Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
@@ -329,7 +329,7 @@ Partial Public Class dalderixProductData
 
                     Datef = FillerDir & "\" & TextBox18.Text & ".csv"
                     If File.Exists(Datef) Then
-                        Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
+                        Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
                         Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
@@ -404,7 +404,7 @@ Partial Public Class dalderixProductData
                     End If
                     sw97.Close()
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Save successful", LanguageMark)
+                    Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
 
@@ -421,7 +421,7 @@ Partial Public Class dalderixProductData
 
                     Datef = FillerDir & "\" & TextBox18.Text & ".xml"
                     If File.Exists(Datef) Then
-                        Filler = FillerSeqNoAdd("Do you want to overwrite existing file?", LanguageMark)
+                        Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
                         Find1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Find1 = vbNo Then
                             Exit Sub
@@ -524,7 +524,7 @@ Partial Public Class dalderixProductData
                     ' root element.
                     Xdoc.Save(Datef)
                     ShowWaitCursor1()
-                    Filler = FillerSeqNoAdd("Save successful", LanguageMark)
+                    Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
             End Select
@@ -535,7 +535,7 @@ Partial Public Class dalderixProductData
             If Not sw96 Is Nothing Then sw96.Close()
             If Not sw97 Is Nothing Then sw97.Close()
             ShowWaitCursor1()
-            Filler = FillerSeqNoAdd("Save Error", LanguageMark)
+            Filler = Translate("Save Error", LanguageMark)
             Find1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
@@ -548,7 +548,7 @@ Partial Public Class dalderixProductData
     Public Function MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
 
         If File.Exists(Os1) = False Then
-            Filler = FillerSeqNoAdd("File not found.", LanguageMark)
+            Filler = Translate("File not found.", LanguageMark)
             Dim ansx = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Function
         End If

@@ -337,7 +337,7 @@ Partial Public Class dalderixProductData
         If ButtomRecord > 0 Then
             EndPos()
         Else
-            Me.Text = FillerSeqNoAdd("Product Data", LanguageMark)
+            Me.Text = Translate("Product Data", LanguageMark)
         End If
 
         Panel1.Visible = False
@@ -391,7 +391,7 @@ Partial Public Class dalderixProductData
         ListView1.Font = B1
         ListView1.FullRowSelect = True
 
-        Filler = FillerSeqNoAdd(Strt2, LanguageMark)
+        Filler = Translate(Strt2, LanguageMark)
 
         ListView1.Columns.Add(New smartsaleproimport.ColHeader(Filler, 238, HorizontalAlignment.Left, True))
         Filler = ","
@@ -418,9 +418,9 @@ Partial Public Class dalderixProductData
         Panel4.Visible = False
         Panel312.Location = pa1
         Panel312.Visible = True
-        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)
-        Me.Filler = FillerSeqNoAdd(Strt2, LanguageMark)
+        MenuItem314.Text = Translate("Done", LanguageMark)
+        MenuItem315.Text = Translate("Return", LanguageMark)
+        Me.Filler = Translate(Strt2, LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
         ListView1.Columns(0).Text = Me.Filler & CStr(ListView1.Items.Count)
@@ -499,7 +499,7 @@ Partial Public Class dalderixProductData
         Dim i3 As String
         ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
         If FillerSeqNotext = "" Then
-            i3 = FillerSeqNoAdd("Data not found.", LanguageMark)
+            i3 = Translate("Data not found.", LanguageMark)
             MsgBox(i3, , MessageTitle)
         Else
             Tab3 = 8
@@ -515,7 +515,7 @@ Partial Public Class dalderixProductData
         Dim sr As System.IO.StreamReader
 
         If FillerSeqNotext = "" Then
-            Filler = FillerSeqNoAdd("Data not found.", LanguageMark)
+            Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, , MessageTitle)
         Else
             ' Tab9 = 9 keeps a double tap from opening EditMode while searching. MenuItem312 sets
@@ -529,9 +529,9 @@ Partial Public Class dalderixProductData
             Pcount = ButtomRecord6
             LPos1 = LGrid1
 
-            MenuItem312.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem313.Text = FillerSeqNoAdd("Search", LanguageMark)
-            Label312.Text = FillerSeqNoAdd("Search Text", LanguageMark)
+            MenuItem312.Text = Translate("Done", LanguageMark)
+            MenuItem313.Text = Translate("Search", LanguageMark)
+            Label312.Text = Translate("Search Text", LanguageMark)
             OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
             ' The history file keeps the last term on its first line and the comma-delimited list
             ' of recent terms on its second.
@@ -601,7 +601,7 @@ Partial Public Class dalderixProductData
         Bufsnd = System.Text.Encoding.UTF8.GetBytes("^")
         Bufsnd22 = System.Text.Encoding.UTF8.GetBytes("^")
         If TextBox312.Text = "" Then
-            Filler = FillerSeqNoAdd("Please input search text", LanguageMark)
+            Filler = Translate("Please input search text", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
@@ -638,7 +638,7 @@ Partial Public Class dalderixProductData
 
         DirS0 = TextBox312.Text.ToLower
         If DirS0 = "" Then
-            Filler = FillerSeqNoAdd("please input search text", LanguageMark)
+            Filler = Translate("please input search text", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
@@ -880,8 +880,8 @@ Partial Public Class dalderixProductData
         ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
         ' main data file above and stays there on this path.
         If u2 = 0 Then
-            Filler = FillerSeqNoAdd("Search text", LanguageMark)
-            FillerNow = FillerSeqNoAdd("Not found", LanguageMark)
+            Filler = Translate("Search text", LanguageMark)
+            FillerNow = Translate("Not found", LanguageMark)
             MsgBox(Filler & DirS0 & " " & FillerNow, , MessageTitle)
             Exit Sub
         Else
@@ -923,8 +923,8 @@ Partial Public Class dalderixProductData
             Label312.Visible = False
             Button6.Visible = False
             GotNo1 = 0
-            MenuItem316.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem326.Text = FillerSeqNoAdd("Export", LanguageMark)
+            MenuItem316.Text = Translate("Done", LanguageMark)
+            MenuItem326.Text = Translate("Export", LanguageMark)
             Menu = MainMenu314
             Label22.Focus()
         End If
@@ -1012,7 +1012,7 @@ Partial Public Class dalderixProductData
         ListView1.Columns.Clear()
         ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
-        ListView1.Columns.Add(New smartsaleproimport.ColHeader(FillerSeqNoAdd("HistoryText", LanguageMark), 238, HorizontalAlignment.Left, True))
+        ListView1.Columns.Add(New smartsaleproimport.ColHeader(Translate("HistoryText", LanguageMark), 238, HorizontalAlignment.Left, True))
         ListView1.Items.Clear()
         ' Terms are the texts before each comma; empty ones are skipped.
         filet = 0
@@ -1024,10 +1024,10 @@ Partial Public Class dalderixProductData
             End If
             filet = filei + 1
         Loop Until filei < 0
-        MenuItem314.Text = FillerSeqNoAdd("Done", LanguageMark)
-        MenuItem315.Text = FillerSeqNoAdd("Return", LanguageMark)
+        MenuItem314.Text = Translate("Done", LanguageMark)
+        MenuItem315.Text = Translate("Return", LanguageMark)
         Menu = MainMenu313
-        ListView1.Columns(0).Text = FillerSeqNoAdd("HistoryText", LanguageMark) & ListView1.Items.Count
+        ListView1.Columns(0).Text = Translate("HistoryText", LanguageMark) & ListView1.Items.Count
         Label312.Visible = False
         Button6.Visible = False
         ListView1.Visible = True

@@ -66,7 +66,7 @@ Public Class smartsaleproimport
         ListView1.Font = font1
         ListView1.FullRowSelect = True
 
-        p1 = FillerSeqNoAdd("File", LanguageMark)
+        p1 = Translate("File", LanguageMark)
         ListView1.Columns.Add(New ColHeader(p1, 300, HorizontalAlignment.Left, True))
 
         For Each file As System.IO.FileInfo In dir.GetFiles("*.txt")
@@ -87,7 +87,7 @@ Public Class smartsaleproimport
         Next
 
 
-        p1 = FillerSeqNoAdd("File", LanguageMark)
+        p1 = Translate("File", LanguageMark)
         ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & ListView1.Items.Count
 
         Dim dirs As DirectoryInfo()
@@ -119,18 +119,18 @@ Public Class smartsaleproimport
         FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))  'no last name for root
 
         Menu = MainMenu1
-        MenuItem1.Text = FillerSeqNoAdd("Done", LanguageMark)
+        MenuItem1.Text = Translate("Done", LanguageMark)
 
-        MenuItem2.Text = FillerSeqNoAdd("Menu", LanguageMark)
-        p1 = FillerSeqNoAdd("Import", LanguageMark)
+        MenuItem2.Text = Translate("Menu", LanguageMark)
+        p1 = Translate("Import", LanguageMark)
         Me.Text = p1
         MenuItem12.Text = p1 & "(csv,xml)"
         MenuItem13.Text = p1 & "(.txt, Tab)"
         MenuItem4.Text = p1 & "(.txt, ,)"
         MenuItem5.Text = p1 & "(.txt, " & """" & """" & ",)"
 
-        CheckBox1.Text = FillerSeqNoAdd("First row is field name", LanguageMark)
-        Label1.Text = FillerSeqNoAdd("Folder", LanguageMark)
+        CheckBox1.Text = Translate("First row is field name", LanguageMark)
+        Label1.Text = Translate("Folder", LanguageMark)
 
         MenuItem3.Checked = True
         TreeView1.Focus()
@@ -140,15 +140,15 @@ Public Class smartsaleproimport
     ''' other boxes, though TextBox11 is still validated and saved.
     ''' </summary>
     Public Function ReadLabel()
-        Label3.Text = FillerSeqNoAdd("ProductNo", LanguageMark)
-        Label4.Text = FillerSeqNoAdd("ProductName", LanguageMark)
-        Label5.Text = FillerSeqNoAdd("Unit", LanguageMark)
-        Label6.Text = FillerSeqNoAdd("Barcode", LanguageMark)
-        Label7.Text = FillerSeqNoAdd("SalePrice", LanguageMark)
-        Label8.Text = FillerSeqNoAdd("CostPrice", LanguageMark)
-        Label9.Text = FillerSeqNoAdd("Description", LanguageMark)
-        Label10.Text = FillerSeqNoAdd("Class", LanguageMark)
-        Label11.Text = FillerSeqNoAdd("Location", LanguageMark)
+        Label3.Text = Translate("ProductNo", LanguageMark)
+        Label4.Text = Translate("ProductName", LanguageMark)
+        Label5.Text = Translate("Unit", LanguageMark)
+        Label6.Text = Translate("Barcode", LanguageMark)
+        Label7.Text = Translate("SalePrice", LanguageMark)
+        Label8.Text = Translate("CostPrice", LanguageMark)
+        Label9.Text = Translate("Description", LanguageMark)
+        Label10.Text = Translate("Class", LanguageMark)
+        Label11.Text = Translate("Location", LanguageMark)
         Label13.Visible = False
         TextBox11.Visible = False
 
@@ -169,7 +169,7 @@ Public Class smartsaleproimport
             ' made, so they open the first file; after a folder change it is -1 until a file is
             ' picked, and an empty list or -1 throws into their Catch.
             Lview1 = ListView1.FocusedItem.Index
-            p1 = FillerSeqNoAdd("File", LanguageMark)
+            p1 = Translate("File", LanguageMark)
             ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (Lview1 + 1) & "/" & ListView1.Items.Count
 
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
@@ -231,7 +231,7 @@ Public Class smartsaleproimport
         Next
 
         Dim p2 As String
-        p2 = FillerSeqNoAdd("File", LanguageMark)
+        p2 = Translate("File", LanguageMark)
         ListView1.Columns.Item(0).Text = p2 & "(xml;txt;csv):" & ListView1.Items.Count
     End Sub
     ''' <summary>
@@ -434,7 +434,7 @@ Public Class smartsaleproimport
         Try
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -462,7 +462,7 @@ Public Class smartsaleproimport
             If mm1 = 0 Then
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -473,10 +473,10 @@ Public Class smartsaleproimport
             Panel3.Visible = True : Panel1.Visible = False
             Menu = MainMenu3
 
-            MenuItem14.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem15.Text = FillerSeqNoAdd("Menu", LanguageMark)
-            MenuItem19.Text = FillerSeqNoAdd("Start", LanguageMark)
-            MenuItem3.Text = FillerSeqNoAdd("No repeat overwrite(Checked)", LanguageMark)
+            MenuItem14.Text = Translate("Done", LanguageMark)
+            MenuItem15.Text = Translate("Menu", LanguageMark)
+            MenuItem19.Text = Translate("Start", LanguageMark)
+            MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
             Distext()
@@ -485,7 +485,7 @@ Public Class smartsaleproimport
         Catch ex As System.Exception
             ' 错误处理代码
             ShowWaitCursor1()
-            p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+            p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
@@ -500,7 +500,7 @@ Public Class smartsaleproimport
         Try
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -517,7 +517,7 @@ Public Class smartsaleproimport
             If mm1 = 0 Then
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -527,10 +527,10 @@ Public Class smartsaleproimport
             Panel3.Visible = True : Panel1.Visible = False
             Menu = MainMenu3
 
-            MenuItem14.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem15.Text = FillerSeqNoAdd("Menu", LanguageMark)
-            MenuItem19.Text = FillerSeqNoAdd("Start", LanguageMark)
-            MenuItem3.Text = FillerSeqNoAdd("No repeat overwrite(Checked)", LanguageMark)
+            MenuItem14.Text = Translate("Done", LanguageMark)
+            MenuItem15.Text = Translate("Menu", LanguageMark)
+            MenuItem19.Text = Translate("Start", LanguageMark)
+            MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
             InitDraw3()
             GotNo2 = 2
             Distext()
@@ -539,7 +539,7 @@ Public Class smartsaleproimport
         Catch ex As System.Exception
             ' 错误处理代码
             ShowWaitCursor1()
-            p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+            p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
         End Try
 
@@ -671,7 +671,7 @@ Public Class smartsaleproimport
         Try
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -689,7 +689,7 @@ Public Class smartsaleproimport
             If mm1 = 0 Then
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -700,10 +700,10 @@ Public Class smartsaleproimport
             Panel3.Visible = True : Panel1.Visible = False
             Menu = MainMenu3
 
-            MenuItem14.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem15.Text = FillerSeqNoAdd("Menu", LanguageMark)
-            MenuItem19.Text = FillerSeqNoAdd("Start", LanguageMark)
-            MenuItem3.Text = FillerSeqNoAdd("No repeat overwrite(Checked)", LanguageMark)
+            MenuItem14.Text = Translate("Done", LanguageMark)
+            MenuItem15.Text = Translate("Menu", LanguageMark)
+            MenuItem19.Text = Translate("Start", LanguageMark)
+            MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
             GotNo2 = 3
@@ -713,7 +713,7 @@ Public Class smartsaleproimport
         Catch ex As System.Exception
             ' 错误处理代码
             ShowWaitCursor1()
-            p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+            p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
@@ -727,7 +727,7 @@ Public Class smartsaleproimport
         Try
             OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -745,7 +745,7 @@ Public Class smartsaleproimport
             If mm1 = 0 Then
                 ShowWaitCursor1()
                 Me.Text = FillerMeText
-                p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+                p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -756,10 +756,10 @@ Public Class smartsaleproimport
             Panel3.Visible = True : Panel1.Visible = False
             Menu = MainMenu3
 
-            MenuItem14.Text = FillerSeqNoAdd("Done", LanguageMark)
-            MenuItem15.Text = FillerSeqNoAdd("Menu", LanguageMark)
-            MenuItem19.Text = FillerSeqNoAdd("Start", LanguageMark)
-            MenuItem3.Text = FillerSeqNoAdd("No repeat overwrite(Checked)", LanguageMark)
+            MenuItem14.Text = Translate("Done", LanguageMark)
+            MenuItem15.Text = Translate("Menu", LanguageMark)
+            MenuItem19.Text = Translate("Start", LanguageMark)
+            MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
             GotNo2 = 4
@@ -769,7 +769,7 @@ Public Class smartsaleproimport
         Catch ex As System.Exception
             ' 错误处理代码
             ShowWaitCursor1()
-            p1 = FillerSeqNoAdd("File cannot open", LanguageMark)
+            p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
         End Try
@@ -1935,7 +1935,7 @@ Public Class smartsaleproimport
                 Next
             Next
             If L0 > 0 Then
-                LLtext = FillerSeqNoAdd("Data error", LanguageMark)
+                LLtext = Translate("Data error", LanguageMark)
                 MsgBox(LLtext, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
@@ -1980,7 +1980,7 @@ Public Class smartsaleproimport
                     ReadCsv1Write()
             End Select
             ShowWaitCursor1()
-            LLtext = FillerSeqNoAdd("Successful", LanguageMark)
+            LLtext = Translate("Successful", LanguageMark)
             MsgBox(LLtext, MsgBoxStyle.OKOnly, MessageTitle)
 
         Catch ex As Exception

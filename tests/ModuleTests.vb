@@ -6,9 +6,9 @@ Public Class ModuleTests
         Dim Shipped = DataFile("Data\InvenTranslate.txt")
         Try
             File.WriteAllText(Shipped, "#done~Klaar@E" & vbCrLf, New Text.UTF8Encoding(True))
-            Assert.Equal("Klaar", FillerSeqNoAdd("Done", LanguageMark))
-            Assert.Equal("No such key", FillerSeqNoAdd("No such key", LanguageMark))
-            FillerSeqNoAdd("No such key", LanguageMark)
+            Assert.Equal("Klaar", Translate("Done", LanguageMark))
+            Assert.Equal("No such key", Translate("No such key", LanguageMark))
+            Translate("No such key", LanguageMark)
             Assert.Single(File.ReadAllLines(DataFile("Temp\Newletter.txt")), "#no such key~")
         Finally
             File.WriteAllBytes(Shipped, New Byte() {&HEF, &HBB, &HBF})

@@ -10,7 +10,7 @@ Public Module Screen
     ''' <summary>Empties the program's data folders and sets what Sub Main sets.</summary>
     Public Sub Fresh(ByVal ParamArray Folders() As String)
         LanguageMark = "@E" : MessageTitle = "Inventory" : NoReg = 1
-        FillerSeqNoAdd("Inventory", LanguageMark)
+        Translate("Inventory", LanguageMark)
         For Each Folder In New String() {"Data", "Temp", "Stock", "StockPhoto", "Photos"}
             For Each F In Directory.GetFiles(Path.Combine(Dir, Folder))
                 If Path.GetFileName(F) <> "InvenTranslate.txt" Then File.Delete(F)
