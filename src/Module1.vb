@@ -80,12 +80,12 @@ Module Module1
         End Select
     End Sub
     ''' <summary>
-    ''' Looks up the translation of key SeqNoS in Data\InvenTranslate.txt. It returns the text
+    ''' Looks up the translation of key CaptionKey in Data\InvenTranslate.txt. It returns the text
     ''' between the last '~' before SeqNoL and SeqNoL itself. For the line "#records~Stuk ZZ" with
     ''' SeqNoL "ZZ", the result is "Stuk ". Every call also rebuilds the data paths and creates any
     ''' missing folders.
     ''' </summary>
-    Public Function Translate(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
+    Public Function Translate(ByVal CaptionKey As String, ByVal SeqNoL As String) As String
 
         Dim FindStart As Integer
         Dim StartSeq As Integer
@@ -111,7 +111,7 @@ Module Module1
         Dim EmptyStr As String = "                          "
         Dim ReadByte() As Byte
         ' When SeqNoL is Nothing, the key returns unchanged without touching any file.
-        If SeqNoL Is Nothing Then Return SeqNoS
+        If SeqNoL Is Nothing Then Return CaptionKey
         Dim TranFileName As String
         Dim FindStr As String
 
@@ -134,7 +134,7 @@ Module Module1
         OpenDataDirData = OpenDataDir + "Data"
         If Not IO.Directory.Exists(OpenDataDirData) Then IO.Directory.CreateDirectory(OpenDataDirData)
         ' Keys are matched in lower case, so keys in the file must be lower case.
-        StrChr1 = SeqNoS.ToLower
+        StrChr1 = CaptionKey.ToLower
         FindStr = "#" + StrChr1 + "~"
         TranFileName = OpenDataDirData + "\InvenTranslate.txt"
         I4 = Encoding.UTF8.GetBytes(FindStr).Length
@@ -198,11 +198,11 @@ Module Module1
                                 Return StrChr1
                             Else
                                 ReadF2.Close()
-                                Return SeqNoS
+                                Return CaptionKey
                             End If
                         Else
                             ReadF2.Close()
-                            Return SeqNoS
+                            Return CaptionKey
                         End If
                     End If
                 Else
@@ -226,12 +226,12 @@ Module Module1
         End If
         ' A missing key is logged to Temp\Newletter.txt only once: the check searches the whole
         ' file for "#key~" first.
-        If StrChr1.IndexOf("#" + SeqNoS.ToLower + "~") < 0 Then
+        If StrChr1.IndexOf("#" + CaptionKey.ToLower + "~") < 0 Then
             Dim wr As New IO.StreamWriter(TranFileName, True, System.Text.Encoding.UTF8)
-            wr.WriteLine("#" + SeqNoS.ToLower + "~")
+            wr.WriteLine("#" + CaptionKey.ToLower + "~")
             wr.Close()
         End If
-        Return SeqNoS
+        Return CaptionKey
     End Function
     ''' <summary>
     ''' Pairs with ShowWaitCursor1, which restores the default cursor and hides it.
