@@ -81,11 +81,11 @@ Module Module1
     End Sub
     ''' <summary>
     ''' Looks up the translation of key CaptionKey in Data\InvenTranslate.txt. It returns the text
-    ''' between the last '~' before SeqNoL and SeqNoL itself. For the line "#records~Stuk ZZ" with
-    ''' SeqNoL "ZZ", the result is "Stuk ". Every call also rebuilds the data paths and creates any
+    ''' between the last '~' before Mark and Mark itself. For the line "#records~Stuk ZZ" with
+    ''' Mark "ZZ", the result is "Stuk ". Every call also rebuilds the data paths and creates any
     ''' missing folders.
     ''' </summary>
-    Public Function Translate(ByVal CaptionKey As String, ByVal SeqNoL As String) As String
+    Public Function Translate(ByVal CaptionKey As String, ByVal Mark As String) As String
 
         Dim FindStart As Integer
         Dim StartSeq As Integer
@@ -110,8 +110,8 @@ Module Module1
         Dim Str5 As String
         Dim EmptyStr As String = "                          "
         Dim ReadByte() As Byte
-        ' When SeqNoL is Nothing, the key returns unchanged without touching any file.
-        If SeqNoL Is Nothing Then Return CaptionKey
+        ' When Mark is Nothing, the key returns unchanged without touching any file.
+        If Mark Is Nothing Then Return CaptionKey
         Dim TranFileName As String
         Dim FindStr As String
 
@@ -188,7 +188,7 @@ Module Module1
                         ReadF2 = New IO.StreamReader(TranFileName, System.Text.Encoding.UTF8)
                         ReadF2.BaseStream.Position = I5 + 1
                         Str5 = ReadF2.ReadLine
-                        FindStart = Str5.IndexOf(SeqNoL)   '從第二個字開始找
+                        FindStart = Str5.IndexOf(Mark)   '從第二個字開始找
                         ' A marker at index 0 counts as not found, and the key is returned.
                         If FindStart > 0 Then
                             VspcA = Str5.LastIndexOf("~", FindStart)
