@@ -107,13 +107,13 @@ Partial Public Class dalderixProductData
             ' A result of -2 is read as the key being present. Any other value ends here with
             ' "Data not found".
             If PO3 <> -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
             I = MsgBox(Filler, 4, MessageTitle)
@@ -131,7 +131,7 @@ Partial Public Class dalderixProductData
             LView2 = 2
             If PO3 <> -2 Then
                 ReadData(Texto4)
-                ShowWaitCursor1()
+                HideWaitCursor()
                 ' OpenTextDir1 and OpenTextDir1b are shared with other code. Every early exit from
                 ' this branch must first reset them to the main data file and TempProductData.txt.
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
@@ -153,7 +153,7 @@ Partial Public Class dalderixProductData
             ' On this second pass a result of -2 means the new number is already in use, so the
             ' save stops.
             If PO3 = -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data repeat", LanguageMark)
@@ -163,7 +163,7 @@ Partial Public Class dalderixProductData
                 FillerWriteFile1(PO3)
             End If
 
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
@@ -289,9 +289,9 @@ Partial Public Class dalderixProductData
         Label22.Focus()
         Tab21 = 0
         Try
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.Message, 0, MessageTitle)
             Exit Sub
         End Try
@@ -369,13 +369,13 @@ Partial Public Class dalderixProductData
         FillerWriteFile4(LView3)
         LView2 = 2
         If I <> -2 Then
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         FillerWriteFile3(LView3)
-        ShowWaitCursor1()
+        HideWaitCursor()
         ' Deleting a record takes two separate confirmations.
         Filler = Translate("Do you want to delete?", LanguageMark)
         KK2 = MsgBox(Filler, 4, MessageTitle)
@@ -486,9 +486,9 @@ Partial Public Class dalderixProductData
         Label22.Focus()
         Tab21 = 0
         Try
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.Message, 0, Nothing)
             Exit Sub
         End Try

@@ -234,13 +234,13 @@ Module Module1
         Return CaptionKey
     End Function
     ''' <summary>
-    ''' Pairs with ShowWaitCursor1, which restores the default cursor and hides it.
+    ''' Pairs with HideWaitCursor, which restores the default cursor and hides it.
     ''' </summary>
     Public Sub ShowWaitCursor() 
         Cursor.Current = Cursors.WaitCursor
         Cursor.Show()
     End Sub
-    Public Sub ShowWaitCursor1() 
+    Public Sub HideWaitCursor() 
 
         Cursor.Current = Cursors.Default
         Cursor.Hide()

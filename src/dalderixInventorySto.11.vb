@@ -47,7 +47,7 @@ Partial Public Class dalderixInventorySto
         If MenuItem31.Checked = True Then
             FSno = "^" & ProductNo & " ~"
             If FillerWriteFile22(FSno, FSno) = -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("Do you want to Save?", LanguageMark) & Translate("Find the same product in the data.", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
             End If
@@ -57,7 +57,7 @@ Partial Public Class dalderixInventorySto
         Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, Dot, -1, -1, -1) & "~"
         Record = Record & FormatNumber(Price, Dot, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, Dot, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
         Y1 = FillerWriteFile22(FSno, Record)
-        ShowWaitCursor1()
+        HideWaitCursor()
         If Y1 = -2 Then
             Filler = Translate("Data repeat", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub

@@ -129,12 +129,12 @@ Partial Public Class dalderixInventorySto
                 Sr96.Close()
             End If
             If CountVal < 2 Then sw96.Close() Else Xdoc.Save(Datef)
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(Translate("Save successful", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             ' MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(Translate("Save Error", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub

@@ -604,14 +604,14 @@ Partial Public Class dalderixInventorySto
 
                 ' -2 means the number is already in the file; nothing is written.
                 If Y1 = -2 Then
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Data repeat", LanguageMark)
                     Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                 Else
                     ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
                     ' confirms, so answering No leaves the data unchanged.
                     FillerWriteFile1(Y1)
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Yes = 0
                     If MenuItem31.Checked = True Then
 
@@ -622,7 +622,7 @@ Partial Public Class dalderixInventorySto
                         Y1 = FillerWriteFile22(FSno, FSno1)
                         If Y1 = -2 Then
 
-                            ShowWaitCursor1()
+                            HideWaitCursor()
 
                             Filler = Translate("Do you want to Save?", LanguageMark)
 
@@ -637,7 +637,7 @@ Partial Public Class dalderixInventorySto
                         End If
                     End If
                     If Yes = 0 Then
-                        ShowWaitCursor1()
+                        HideWaitCursor()
                         Filler = Translate("Do you want to save?", LanguageMark)
                         Wro = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
                         If Wro = MsgBoxResult.No Then
@@ -763,10 +763,10 @@ Partial Public Class dalderixInventorySto
 
 
                     Try
-                        ShowWaitCursor1()
+                        HideWaitCursor()
 
                     Catch ex As Exception
-                        ShowWaitCursor1()
+                        HideWaitCursor()
 
                         MsgBox(ex.Message)
                     End Try

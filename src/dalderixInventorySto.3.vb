@@ -206,14 +206,14 @@ Partial Public Class dalderixInventorySto
             LView2 = 1
             ' FillerWriteFile22 returns -2 when the key is found.
             If R1 <> -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
             Sr23.Close()
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then Exit Sub
@@ -234,7 +234,7 @@ Partial Public Class dalderixInventorySto
 
             If R1 <> -2 Then
                 ReadData(MStore4)
-                ShowWaitCursor1()
+                HideWaitCursor()
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
@@ -261,7 +261,7 @@ Partial Public Class dalderixInventorySto
             R1 = FillerWriteFile22(MStore2, MStore4)
             ' Here -2 means the new key already exists.
             If R1 = -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Sr23.Close()
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
@@ -271,7 +271,7 @@ Partial Public Class dalderixInventorySto
                 Exit Sub
             End If
             FillerWriteFile1(R1)
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
@@ -423,9 +423,9 @@ Partial Public Class dalderixInventorySto
         Label22.Focus()
         Tab21 = 0
         Try
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
 
@@ -508,7 +508,7 @@ Partial Public Class dalderixInventorySto
         FillerWriteFile4(LView3)
         LView2 = 2
         If R1 <> -2 Then
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
@@ -517,7 +517,7 @@ Partial Public Class dalderixInventorySto
         Sr23.Close()
         Dim CountX As Integer
 
-        ShowWaitCursor1()
+        HideWaitCursor()
         Filler = Translate("Do you want to delete?", LanguageMark)
         ' Two confirmations are required.
         Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
@@ -640,9 +640,9 @@ Partial Public Class dalderixInventorySto
         Label22.Focus()
         Tab21 = 0
         Try
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.Message)
         End Try
 

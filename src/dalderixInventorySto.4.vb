@@ -181,7 +181,7 @@ Partial Public Class dalderixInventorySto
                 End If
             Next Fj
         End If
-        ' This is paired with ShowWaitCursor1 once the results file is closed.
+        ' This is paired with HideWaitCursor once the results file is closed.
         ShowWaitCursor()
         FF1 = 0
         Srcount = 0
@@ -560,7 +560,7 @@ Partial Public Class dalderixInventorySto
         Sr23b.Close()
         SearchF = Nothing
         DirS = Nothing
-        ShowWaitCursor1()
+        HideWaitCursor()
         ' With no hits the screen is not switched. DirS0 is empty for a date-only search, so the
         ' message then names no term.
         If Srcount = 0 Then

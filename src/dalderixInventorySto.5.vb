@@ -513,12 +513,12 @@ Jumpout1:
         Menu = MainMenu1
         Label22.Focus()
         Tab21 = 0
-        ' ShowWaitCursor1 is called on both paths, so the wait cursor is restored even when the
+        ' HideWaitCursor is called on both paths, so the wait cursor is restored even when the
         ' call throws.
         Try
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As System.Exception
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.Message, , MessageTitle)
         End Try
         ' ************End of Procedure

@@ -60,7 +60,7 @@ Partial Public Class dalderixInventorySto
         Tab3 = 1
         FillerS4 = Translate("Product", LanguageMark)
         If TextBox1.Text = "" Then
-            ShowWaitCursor1()
+            HideWaitCursor()
             AButtomRecord = -1
             ADataLong = 0
             AButtomRecord6 = 0
@@ -108,7 +108,7 @@ Partial Public Class dalderixInventorySto
             End If
             Label12.Focus()
         Else
-            ShowWaitCursor1()
+            HideWaitCursor()
             AButtomRecord = -1
             ADataLong = 0
             AButtomRecord6 = 0
@@ -128,7 +128,7 @@ Partial Public Class dalderixInventorySto
             ShowWaitCursor()
             ' With no product file there is nothing to search: the text is not found.
             If File.Exists(OpenTextDir2) = False Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), , MessageTitle)
                 Exit Function
             End If
@@ -312,7 +312,7 @@ Partial Public Class dalderixInventorySto
             sw.Close()
             words = Nothing
             ReadTextBuf = Nothing
-            ShowWaitCursor1()
+            HideWaitCursor()
             If J = 0 Then
                 Filler = Translate("Search text", LanguageMark)
                 FillerNow = Translate("Not found", LanguageMark)
@@ -387,7 +387,7 @@ Partial Public Class dalderixInventorySto
     Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
         ' Unlike "Done", passes the selected record text to AReadData before closing the list.
         AReadData(AEditFillerText)
-        ShowWaitCursor1()
+        HideWaitCursor()
         PanelP3.Visible = False
         Dim APoint1 As New Point
         APoint1.X = 0

@@ -229,7 +229,7 @@ Partial Public Class dalderixInventorySto
         End If
 
         FillerS4 = Translate("Product", LanguageMark)
-        ShowWaitCursor1()
+        HideWaitCursor()
         ' AButtomRecord is set to -1 so that InitDraw31 below runs only if something raises it
         ' while the file is opened.
         AButtomRecord = -1
@@ -443,7 +443,7 @@ Partial Public Class dalderixInventorySto
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductData.txt"
         ' With no product file there is nothing to search: the text is not found.
         If System.IO.File.Exists(OpenTextDir2) = False Then
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), 0, MessageTitle)
             Exit Sub
         End If
@@ -647,7 +647,7 @@ Partial Public Class dalderixInventorySto
 
         SF1 = Nothing
         ValviroArray = Nothing
-        ShowWaitCursor1()
+        HideWaitCursor()
 
         ' When nothing matches, the method returns before OpenTextDir2 is switched. Paging then
         ' stays on the previous data.

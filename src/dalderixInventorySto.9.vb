@@ -153,7 +153,7 @@ Partial Public Class dalderixInventorySto
         Y1 = ProFillerWriteFile2("")
         If Y1 = -2 Then Return 0
         If NoReg = 1 And ADataLong >= 30 Then
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("The trail version is limited to 30 records", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Return 1

@@ -35,7 +35,7 @@ Partial Public Class dalderixProductData
         Try
             UpButtom = 0 : Countd1 = 0
             DataSeqNo = 0 : ButtomRecord = -1
-            ShowWaitCursor1()
+            HideWaitCursor()
             OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
             If File.Exists(OpenTextDir1) = True Then
@@ -96,7 +96,7 @@ Partial Public Class dalderixProductData
         Catch ex As Exception
             ' Any failure while loading ends here and shows the message followed by the exception
             ' text.
-            ShowWaitCursor1() : Filler = Translate("Create data before run this program", LanguageMark)
+            HideWaitCursor() : Filler = Translate("Create data before run this program", LanguageMark)
             MsgBox(Filler & ex.ToString, MsgBoxStyle.OkOnly, MessageTitle)
         End Try
     End Sub
@@ -303,7 +303,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
-        Call ReadData(EditFillerText) : ShowWaitCursor1()
+        Call ReadData(EditFillerText) : HideWaitCursor()
         TextBox1.Focus() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0
@@ -381,7 +381,7 @@ Partial Public Class dalderixProductData
             FillerSeq = Sr23.ReadLine().ToString() : Sr23.Close()
         End If
         Call ReadData(FillerSeq)
-        ShowWaitCursor1() : Panelp2.Visible = False
+        HideWaitCursor() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0
         Panel1.Location = tpoint1 : Panel1.Visible = True

@@ -423,13 +423,13 @@ Partial Public Class dalderixProductData
                 Exit Sub
             End Try
             If HistFSNo2 = -2 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("Data repeat", LanguageMark)
                 ExamNo3 = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
                 FillerWriteFile1(HistFSNo2)
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Filler = Translate("Do you want to save?", LanguageMark)
                 ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
                 ExamNo3 = MsgBox(Filler, 4, MessageTitle)
@@ -533,9 +533,9 @@ Partial Public Class dalderixProductData
 
             Tab21 = 0
             Try
-                ShowWaitCursor1()
+                HideWaitCursor()
             Catch excp As Exception
-                ShowWaitCursor1()
+                HideWaitCursor()
                 MsgBox(excp.Message)
             End Try
         End If

@@ -320,7 +320,7 @@ Partial Public Class dalderixProductData
                         End If
                     End If
                     sw96.Close()
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
@@ -403,7 +403,7 @@ Partial Public Class dalderixProductData
                         End If
                     End If
                     sw97.Close()
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
@@ -523,7 +523,7 @@ Partial Public Class dalderixProductData
                     ' With no records read, this still writes the XML declaration and an empty
                     ' root element.
                     Xdoc.Save(Datef)
-                    ShowWaitCursor1()
+                    HideWaitCursor()
                     Filler = Translate("Save successful", LanguageMark)
                     Dim Ans1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
 
@@ -534,7 +534,7 @@ Partial Public Class dalderixProductData
             If Not Sr23 Is Nothing Then Sr23.Close()
             If Not sw96 Is Nothing Then sw96.Close()
             If Not sw97 Is Nothing Then sw97.Close()
-            ShowWaitCursor1()
+            HideWaitCursor()
             Filler = Translate("Save Error", LanguageMark)
             Find1 = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
         End Try

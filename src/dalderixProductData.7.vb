@@ -876,7 +876,7 @@ Partial Public Class dalderixProductData
         swProductDataTemp.Close()
         Strh = Nothing
         Bufsnd2 = Nothing
-        ShowWaitCursor1()
+        HideWaitCursor()
         ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
         ' main data file above and stays there on this path.
         If u2 = 0 Then
@@ -1100,7 +1100,7 @@ Partial Public Class dalderixProductData
         Menu = MainMenu1
         Label22.Focus()
         Tab21 = 0
-        ShowWaitCursor1()
+        HideWaitCursor()
     End Function
 
     Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click

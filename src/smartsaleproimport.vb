@@ -460,7 +460,7 @@ Public Class smartsaleproimport
             End If
 
             If mm1 = 0 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Me.Text = FillerMeText
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -481,10 +481,10 @@ Public Class smartsaleproimport
             InitDraw3()
             Distext()
             TextBox1.Focus()
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As System.Exception
             ' 错误处理代码
-            ShowWaitCursor1()
+            HideWaitCursor()
             p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
@@ -515,7 +515,7 @@ Public Class smartsaleproimport
             End If
 
             If mm1 = 0 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Me.Text = FillerMeText
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -535,10 +535,10 @@ Public Class smartsaleproimport
             GotNo2 = 2
             Distext()
             TextBox1.Focus()
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As System.Exception
             ' 错误处理代码
-            ShowWaitCursor1()
+            HideWaitCursor()
             p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
         End Try
@@ -687,7 +687,7 @@ Public Class smartsaleproimport
             End If
 
             If mm1 = 0 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Me.Text = FillerMeText
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -709,10 +709,10 @@ Public Class smartsaleproimport
             GotNo2 = 3
             Distext()
             TextBox1.Focus()
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As System.Exception
             ' 错误处理代码
-            ShowWaitCursor1()
+            HideWaitCursor()
             p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
@@ -743,7 +743,7 @@ Public Class smartsaleproimport
             End If
 
             If mm1 = 0 Then
-                ShowWaitCursor1()
+                HideWaitCursor()
                 Me.Text = FillerMeText
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -765,10 +765,10 @@ Public Class smartsaleproimport
             GotNo2 = 4
             Distext()
             TextBox1.Focus()
-            ShowWaitCursor1()
+            HideWaitCursor()
         Catch ex As System.Exception
             ' 错误处理代码
-            ShowWaitCursor1()
+            HideWaitCursor()
             p1 = Translate("File cannot open", LanguageMark)
             MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
 
@@ -1979,13 +1979,13 @@ Public Class smartsaleproimport
                 Case 4
                     ReadCsv1Write()
             End Select
-            ShowWaitCursor1()
+            HideWaitCursor()
             LLtext = Translate("Successful", LanguageMark)
             MsgBox(LLtext, MsgBoxStyle.OKOnly, MessageTitle)
 
         Catch ex As Exception
             ' Rows written before the exception remain in the data file.
-            ShowWaitCursor1()
+            HideWaitCursor()
             MsgBox(ex.ToString, 0 + 0, MessageTitle)
         End Try
 
