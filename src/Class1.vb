@@ -39,13 +39,13 @@ Public Class DataDraw1
         Next
         ii = 0
         RowHeight = 50
-        ' Draws five records, DisPlayNo(thisnumber) to DisPlayNo(thisnumber + 4), in 50-pixel
+        ' Draws five records, DisplayText(thisnumber) to DisplayText(thisnumber + 4), in 50-pixel
         ' rows. An empty entry leaves its row blank but still takes its space.
         For c = thisnumber To thisnumber + 4
             G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), WideNO, CType(RowHeight * ii, Short))
             p2 = New SolidBrush(Color.Black)
-            If DisPlayNo(c) <> "" Then
-                sRow = DisPlayNo(c)
+            If DisplayText(c) <> "" Then
+                sRow = DisplayText(c)
                 For N3 = 0 To 20
                     L(N3) = ""
                 Next
@@ -139,11 +139,11 @@ Public Class DataDraw1
         '-------------------------------
         G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), WideNO, CType(RowHeight * ii, Short))
         '-------------------------------
-        If DisPlayNo(6) = "successful" Then
+        If DisplayText(6) = "successful" Then
             p2 = New SolidBrush(Color.Yellow)
             G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) - 16, WideNO, 16)
             p2 = New SolidBrush(Color.Red)
-            ss = DisPlayNo(7)
+            ss = DisplayText(7)
             Dim sizef4 As SizeF = G1.MeasureString(ss, f)
             G1.DrawString(ss, f, p2, 0, CType(RowHeight * ii, Short) - 15)
             If sizef4.Width < 220 Then
@@ -216,8 +216,8 @@ Public Class DataDrawinventory1
         For c = thisnumber To thisnumber + 4
             AL = New ArrayList
             G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), 480, CType(RowHeight * ii, Short))
-            If DisPlayNo(c) <> "" Then
-                ss = DisPlayNo(c)
+            If DisplayText(c) <> "" Then
+                ss = DisplayText(c)
                 For N3 = 0 To 20
                     L(N3) = ""
                 Next

@@ -73,14 +73,14 @@ Public Class DataDraw
         If LineNOa1 = 2 Or LineNOa1 = 3 Then
             hpx = 20
             x = 1
-            n5 = DisPlayNo(5)
+            n5 = DisplayText(5)
             ' Column width is truncated, e.g. WideNO 480 with 7 columns gives 68, leaving 4 pixels
             ' unused on the right.
             n6 = Fix(WideNO / n5)
         Else
             hpx = 50
             ' This green fill replaces the background chosen above for the whole bitmap.
-            If DisPlayNo(5) = 223 Then
+            If DisplayText(5) = 223 Then
                 g.FillRectangle(New SolidBrush(Color.LightGreen), 0, 0, WideNO, SubWideNO)
             End If
         End If
@@ -109,8 +109,8 @@ Public Class DataDraw
         For da = thisnumber To thisnumber + 4
             g.DrawLine(p, 0, hpx * x, WideNO, hpx * x)
             thisb = New SolidBrush(Color.Black)
-            If DisPlayNo(da) <> "" Then
-                ds = DisPlayNo(da)
+            If DisplayText(da) <> "" Then
+                ds = DisplayText(da)
                 n = 0
                 i = 0
                 For x1 = 0 To 20
@@ -192,7 +192,7 @@ Public Class DataDraw
                     g.DrawString(ls(9), f, b, 226, hpx * x + 33)
 
                 ElseIf LineNOa1 = 2 Or LineNOa1 = 3 Then
-                    ' DisPlayNo(5) must convert to an integer from 1 to 20, because column x1
+                    ' DisplayText(5) must convert to an integer from 1 to 20, because column x1
                     ' reads ls(x1) from a 21-slot array.
                     For x1 = 1 To n5
                         b = New SolidBrush(Color.DarkGreen)

@@ -58,7 +58,7 @@ Module Module1
     ''' <summary>
     ''' The upper bound 100 gives 101 slots. MTotDraw reads slot 100.
     ''' </summary>
-    Public DisPlayNo(100) As String '顯示內容字串
+    Public DisplayText(100) As String '顯示內容字串
     ''' <summary>
     ''' Starts one screen: "product", "inventory" or "import". Nothing registers the program, so
     ''' it runs as the trial (NoReg = 1).

@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
     ''' saving in the key; inserted in key order into the stock file named in TextBox10, which is
     ''' created when new. Keeps the trial limit and, with MenuItem31 checked, asks first when the
     ''' product is already in the file, as MenuItem68. On success the list shows DataDraw1's yellow
-    ''' line (DisPlayNo(6), DisPlayNo(7)) until the next scroll or tap.
+    ''' line (DisplayText(6), DisplayText(7)) until the next scroll or tap.
     ''' </summary>
     Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
         Dim Fields() As String
@@ -65,8 +65,8 @@ Partial Public Class dalderixInventorySto
         FillerWriteFile1(Y1)
         If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
         File.Move(OpenTextDir1b, OpenTextDir1)
-        DisPlayNo(6) = "successful"
-        DisPlayNo(7) = Translate("Save successful", LanguageMark)
+        DisplayText(6) = "successful"
+        DisplayText(7) = Translate("Save successful", LanguageMark)
         Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
         Sr24.BaseStream.Position = ADgId1
         FillerSeq = Sr24.ReadLine()

@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
     Private Tab8 As Integer
 
     ''' <summary>
-    ''' Total of the records listed for the selected record's day and month: DisPlayNo(100) holds
+    ''' Total of the records listed for the selected record's day and month: DisplayText(100) holds
     ''' MTotDraw's ten fields, for the day then the month: the date (yyyy/m/d, yyyy/m), total
     ''' quantity, total amount, number of records, quantity of the selected record's product.
     ''' </summary>
@@ -46,10 +46,10 @@ Partial Public Class dalderixInventorySto
         Sr96.Close()
         Filler = Day.Substring(0, 4) & "/" & CInt(Day.Substring(4, 2))
         Dim Dates() As String = {Filler & "/" & CInt(Day.Substring(6, 2)), Filler}
-        DisPlayNo(100) = ""
+        DisplayText(100) = ""
         For Panel As Integer = 0 To 4 Step 4
-            DisPlayNo(100) = DisPlayNo(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), Dot, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), Dot, -1, -1, -1) & "~"
-            DisPlayNo(100) = DisPlayNo(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), Dot, -1, -1, -1) & "~"
+            DisplayText(100) = DisplayText(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), Dot, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), Dot, -1, -1, -1) & "~"
+            DisplayText(100) = DisplayText(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), Dot, -1, -1, -1) & "~"
         Next
         Bmp3 = MakeBitmap1(Color.White, 10, 30)
         Dim Tile As New MTotDraw(0)

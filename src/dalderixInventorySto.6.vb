@@ -348,8 +348,8 @@ Partial Public Class dalderixInventorySto
                 PictureBox1.Location = APoint1
                 Bmp1 = Nothing
                 Bmp1 = New Bitmap(480, 268)
-                DisPlayNo(6) = ""
-                DisPlayNo(7) = ""
+                DisplayText(6) = ""
+                DisplayText(7) = ""
                 Me.Menu = Me.MainMenu3 '255
                 Me.MenuItem18.Text = Translate("Return", LanguageMark) '255
                 Me.MenuItem17.Text = Translate("Done", LanguageMark) '255
@@ -418,7 +418,7 @@ Partial Public Class dalderixInventorySto
         R1 = 0
         R1 = 0
         Do While R1 <= 5
-            DisPlayNo(R1) = ""
+            DisplayText(R1) = ""
             R1 = R1 + 1
         Loop
         LineNOa1 = 11
@@ -442,7 +442,7 @@ Partial Public Class dalderixInventorySto
         TextData1 = FillerSeq
         TextData2 = TextData1
         If AUpButtom = 0 Then
-            DisPlayNo(R1) = "B~" & TextData2 & "~"
+            DisplayText(R1) = "B~" & TextData2 & "~"
             AFillerSeqNoText = Trim(TextData1.Substring(0, TextData1.IndexOf("~") + 1))
             AEditFillerText = TextData1
             ' Title shows the 1-based record number and the total: ACountd1 10 and ADataLong 40
@@ -452,7 +452,7 @@ Partial Public Class dalderixInventorySto
             TextData3 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
             If Tab2 = 1 Then Label16.Text = AReadDataA1(AEditFillerText)
         Else
-            DisPlayNo(R1) = "W~" & TextData2 & "~"
+            DisplayText(R1) = "W~" & TextData2 & "~"
         End If
         For R1 = 1 To 4
             ' Rows past ADataLong keep the empty text from the clearing loop. Every line read must
@@ -461,14 +461,14 @@ Partial Public Class dalderixInventorySto
                 TextData2 = ""
                 TextData3 = ""
                 TextData4 = ""
-                DisPlayNo(R1) = ""
+                DisplayText(R1) = ""
                 TextData1 = Sr24.ReadLine.ToString()
                 J = TextData1.IndexOf("~")
                 TextData3 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
                 TextData4 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
                 TextData2 = TextData1
                 If R1 = AUpButtom Then
-                    DisPlayNo(R1) = "B~" & TextData2 & "~"
+                    DisplayText(R1) = "B~" & TextData2 & "~"
                     AFillerSeqNoText = Trim(TextData1.Substring(0, TextData1.IndexOf("~") + 1))
                     AEditFillerText = TextData1
                     ' Row 2 selected with ACountd1 10 and ADataLong 40 gives "13/40".
@@ -477,7 +477,7 @@ Partial Public Class dalderixInventorySto
                     TextData3 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
                     If Tab2 = 1 Then Label16.Text = AReadDataA1(AEditFillerText)
                 Else
-                    DisPlayNo(R1) = "W~" & TextData2 & "~"
+                    DisplayText(R1) = "W~" & TextData2 & "~"
                 End If
             End If
         Next R1
@@ -586,7 +586,7 @@ Partial Public Class dalderixInventorySto
             End If
             ' No record starts before byte 3, so smaller offsets are raised to 3.
             If ADgId1 < 3 Then ADgId1 = 3
-            DisPlayNo(6) = "" : DisPlayNo(7) = ""
+            DisplayText(6) = "" : DisplayText(7) = ""
             ' Sr24 stays open after this line; InitDraw31 reads the next rows from it and closes
             ' it.
             Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
@@ -605,8 +605,8 @@ Partial Public Class dalderixInventorySto
         If XX1 >= 0 Then
             If YY1 >= 5 Then YY1 = 4
             If YY1 < AButtomRecord Then
-                DisPlayNo(6) = ""
-                DisPlayNo(7) = ""
+                DisplayText(6) = ""
+                DisplayText(7) = ""
                 AUpButtom = YY1
                 Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' Reloads from the top row's offset, so only the highlighted row changes.

@@ -286,8 +286,8 @@ Partial Public Class dalderixInventorySto
         Bmp1 = Nothing
         Bmp1 = New Bitmap(480, 268)
 
-        DisPlayNo(6) = ""
-        DisPlayNo(7) = ""
+        DisplayText(6) = ""
+        DisplayText(7) = ""
 
         Menu = MainMenu31
         Tab2 = 0
@@ -684,8 +684,8 @@ Partial Public Class dalderixInventorySto
         Bmp1 = Nothing
         Bmp1 = New Bitmap(480, 268)
 
-        DisPlayNo(6) = ""
-        DisPlayNo(7) = ""
+        DisplayText(6) = ""
+        DisplayText(7) = ""
 
         If AButtomRecord >= 0 Then
             InitDraw31()

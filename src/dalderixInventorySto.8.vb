@@ -324,7 +324,7 @@ Partial Public Class dalderixInventorySto
         Return -1
     End Function
     ''' <summary>
-    ''' Fills DisPlayNo with one page of up to five stock records and draws it with DataDraw's stock
+    ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
     ''' layout (LineNOa1 0). FillerSeq holds the top record and Sr23 stands just past it; this reads
     ''' the next four lines and closes Sr23. The selected row ("B~", the others "W~") is row UpButtom,
     ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
@@ -335,9 +335,9 @@ Partial Public Class dalderixInventorySto
         Dim p As Graphics
         Dim aa1, dd1 As String
         For i = 0 To 5
-            DisPlayNo(i) = ""
+            DisplayText(i) = ""
         Next
-        DisPlayNo(5) = CStr(0)
+        DisplayText(5) = CStr(0)
         LineNOa1 = 0
         OverSeqGameNo = 1 : QuantityNO = 1
         WideNO = 480 : SubWideNO = 264
@@ -355,12 +355,12 @@ Partial Public Class dalderixInventorySto
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
             If (Upbot = 0 And i = UpButtom) Or (Upbot <> 0 And dd1 = EditFillerText) Then
                 UpButtom = i
-                DisPlayNo(i) = "B~" & aa1 & "~"
+                DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1 + i) & "/" & CStr(DataLong)
             Else
-                DisPlayNo(i) = "W~" & aa1 & "~"
+                DisplayText(i) = "W~" & aa1 & "~"
             End If
         Next i
         Upbot = 0

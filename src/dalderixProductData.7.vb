@@ -7,7 +7,7 @@ Imports System.Drawing.Printing
 Partial Public Class dalderixProductData
     Inherits System.Windows.Forms.Form
     ''' <summary>
-    ''' Fills DisPlayNo with one page of up to five records and draws it. The caller must already
+    ''' Fills DisplayText with one page of up to five records and draws it. The caller must already
     ''' have opened Sr23 at the top record's offset and read that record into FillerSeq. This reads
     ''' the next four lines and then closes Sr23. Each entry is prefixed "B~" for the selected row
     ''' and "W~" for the others.
@@ -30,11 +30,11 @@ Partial Public Class dalderixProductData
         i = 0
         i = 0
         Do
-            DisPlayNo(i) = ""
+            DisplayText(i) = ""
             i = i + 1
 
         Loop Until i > 5
-        DisPlayNo(5) = CStr(0)
+        DisplayText(5) = CStr(0)
         LineNOa1 = 1
         i = 0
         OverSeqGameNo = 1
@@ -55,7 +55,7 @@ Partial Public Class dalderixProductData
         ' that row.
         If Upbot = 0 Then
             If UpButtom = 0 Then
-                DisPlayNo(i) = "B~" & Filler & "~"
+                DisplayText(i) = "B~" & Filler & "~"
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
                 ' throws.
                 FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
@@ -63,19 +63,19 @@ Partial Public Class dalderixProductData
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
-                DisPlayNo(i) = "W~" & Filler & "~"
+                DisplayText(i) = "W~" & Filler & "~"
             End If
         Else
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
             If dd1 = EditFillerText Then
                 UpButtom = 0
-                DisPlayNo(i) = "B~" & Filler & "~"
+                DisplayText(i) = "B~" & Filler & "~"
                 FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
-                DisPlayNo(i) = "W~" & Filler & "~"
+                DisplayText(i) = "W~" & Filler & "~"
             End If
         End If
 
@@ -85,7 +85,7 @@ Partial Public Class dalderixProductData
                 aa1 = ""
                 bb1 = ""
                 cc1 = ""
-                DisPlayNo(i) = ""
+                DisplayText(i) = ""
                 aa1 = Sr23.ReadLine().ToString()
 
                 m = aa1.IndexOf("~")
@@ -94,7 +94,7 @@ Partial Public Class dalderixProductData
                 Filler = aa1
                 If Upbot = 0 Then
                     If i = UpButtom Then
-                        DisPlayNo(i) = "B~" & Filler & "~"
+                        DisplayText(i) = "B~" & Filler & "~"
                         FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
                         ' The title shows the 1-based position of the selected record. With
@@ -102,19 +102,19 @@ Partial Public Class dalderixProductData
                         Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
-                        DisPlayNo(i) = "W~" & Filler & "~"
+                        DisplayText(i) = "W~" & Filler & "~"
                     End If
                 Else
                     dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                     If dd1 = EditFillerText Then
                         UpButtom = i
-                        DisPlayNo(i) = "B~" & Filler & "~"
+                        DisplayText(i) = "B~" & Filler & "~"
                         FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
                         Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
-                        DisPlayNo(i) = "W~" & Filler & "~"
+                        DisplayText(i) = "W~" & Filler & "~"
                     End If
                 End If
             End If

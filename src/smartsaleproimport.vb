@@ -235,8 +235,8 @@ Public Class smartsaleproimport
         ListView1.Columns.Item(0).Text = p2 & "(xml;txt;csv):" & ListView1.Items.Count
     End Sub
     ''' <summary>
-    ''' Draws a preview of up to five rows into Bmp2 through DataDrawNo(0). DisPlayNo(0..4) receive
-    ''' the rows as "W~" followed by each cell and "~", for example "W~A01~Pen~". DisPlayNo(5)
+    ''' Draws a preview of up to five rows into Bmp2 through DataDrawNo(0). DisplayText(0..4) receive
+    ''' the rows as "W~" followed by each cell and "~", for example "W~A01~Pen~". DisplayText(5)
     ''' receives the column count.
     ''' </summary>
     Private Sub InitDraw3()
@@ -254,7 +254,7 @@ Public Class smartsaleproimport
         iw1 = 0
         ' Clears the slots first so a file with fewer rows shows none of the previous file's rows.
         For iw1 = 0 To 5
-            DisPlayNo(iw1) = ""
+            DisplayText(iw1) = ""
         Next
 
         Bmp2 = Nothing
@@ -266,7 +266,7 @@ Public Class smartsaleproimport
         WideNO = 720 : SubWideNO = 120
 
         'Data number
-        DisPlayNo(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
+        DisplayText(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
         Dim iStartColum, iEndColum As Integer
         iStartColum = 0
         For iRowNo As Integer = 0 To m_DataSet4.Tables(0).Rows.Count - 1
@@ -277,7 +277,7 @@ Public Class smartsaleproimport
                 strValue = strValue & m_DataSet4.Tables(0).Rows(iRowNo).Item(iColumnNo) & "~"
 
             Next
-            DisPlayNo(iRowNo) = strValue
+            DisplayText(iRowNo) = strValue
             ' Stops after index 4 because slot 5 holds the column count.
             If iRowNo = 4 Then
                 Exit For
@@ -317,7 +317,7 @@ Public Class smartsaleproimport
         Dim lq1, lq2, strPrice As String
         iw1 = 0
         For iw1 = 0 To 5
-            DisPlayNo(iw1) = ""
+            DisplayText(iw1) = ""
         Next
 
         Bmp2 = Nothing
@@ -329,7 +329,7 @@ Public Class smartsaleproimport
         WideNO = 720 : SubWideNO = 120
 
         'Data number
-        DisPlayNo(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
+        DisplayText(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
         Dim iStartColum, iEndColum As Integer
         iStartColum = 0
         For iRowNo As Integer = 0 To m_DataSet4.Tables(0).Rows.Count - 1
@@ -340,7 +340,7 @@ Public Class smartsaleproimport
                 strValue = strValue & m_DataSet4.Tables(0).Rows(iRowNo).Item(iColumnNo) & "~"
 
             Next
-            DisPlayNo(iRowNo) = strValue
+            DisplayText(iRowNo) = strValue
             If iRowNo = 4 Then
                 Exit For
             End If

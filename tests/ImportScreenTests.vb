@@ -37,7 +37,7 @@ Public Class ImportScreenTests
         Dim F = Open()
         Click(F.MenuItem12)
         Assert.True(F.Panel3.Visible)
-        Assert.Equal("W~P2~Pen, blue~pcs~222~1,234.50~1~Blue ink~Office~Shelf~", DisPlayNo(0))
+        Assert.Equal("W~P2~Pen, blue~pcs~222~1,234.50~1~Blue ink~Office~Shelf~", DisplayText(0))
         Click(F.MenuItem19)
         Assert.Equal("Successful", Shown.Last)
         Assert.Equal({"^P1 ~|111~Pad~pcs~2.00~1.50~Office~Shelf~A5~", "^P2 ~|222~Pen, blue~pcs~1,234.50~1.00~Office~Shelf~Blue ink~"}, ReadRecords(Products))
@@ -140,7 +140,7 @@ Public Class ImportScreenTests
         Prepare("a.txt", "T1~Milk, cold~l" & vbCrLf & "T2~Tea, hot~box" & vbCrLf & Third & vbCrLf)
         Dim F = Open()
         Click(F.MenuItem4)
-        Assert.Equal(Preview, DisPlayNo(0))
+        Assert.Equal(Preview, DisplayText(0))
         F.Close()
     End Sub
 

@@ -142,12 +142,12 @@ Public Class InventoryHelperTests
         Click(F.MenuItem313)
         Assert.Equal(F.MainMenu614, F.Menu)
         Assert.Contains("1/2", F.Text)
-        Assert.StartsWith("W~^Q6 ~", DisPlayNo(1))
+        Assert.StartsWith("W~^Q6 ~", DisplayText(1))
         Tap(F.PictureBox3, 10, 60)
         Click(F.MenuItem616)
         Assert.Equal(F.MainMenu1, F.Menu)
         Assert.Contains("6/7", F.Text)
-        Assert.StartsWith("B~^Q6 ~", DisPlayNo(3))
+        Assert.StartsWith("B~^Q6 ~", DisplayText(3))
         ' Period only, then period and text.
         Click(F.MenuItem9)
         Assert.Equal("q", F.TextBox312.Text)
@@ -155,13 +155,13 @@ Public Class InventoryHelperTests
         Pickers(0).Value = New Date(2024, 2, 3) : Pickers(1).Value = New Date(2024, 3, 1)
         Click(F.MenuItem313)
         Assert.Contains("1/4", F.Text)
-        Assert.Equal({"P2", "P3", "Q4", "P5"}, DisPlayNo.Take(4).Select(Function(D) D.Substring(3, 2)))
+        Assert.Equal({"P2", "P3", "Q4", "P5"}, DisplayText.Take(4).Select(Function(D) D.Substring(3, 2)))
         Click(F.MenuItem616)
         Click(F.MenuItem9)
         F.TextBox312.Text = "bp"
         Click(F.MenuItem313)
-        Assert.Equal({"P2", "P3", "P5"}, DisPlayNo.Take(3).Select(Function(D) D.Substring(3, 2)))
-        Assert.Equal("", DisPlayNo(3))
+        Assert.Equal({"P2", "P3", "P5"}, DisplayText.Take(3).Select(Function(D) D.Substring(3, 2)))
+        Assert.Equal("", DisplayText(3))
         Click(F.MenuItem616)
         Assert.Contains("2/7", F.Text)
         F.Close()
@@ -191,7 +191,7 @@ Public Class InventoryHelperTests
         Assert.Equal(F.MainMenu1, F.Menu)
         Assert.True(F.Panelp2.Visible And Not F.Panel312.Visible)
         Assert.Contains("2/2", F.Text)
-        Assert.StartsWith("W~^P1 ~", DisPlayNo(0))
+        Assert.StartsWith("W~^P1 ~", DisplayText(0))
         F.Close()
     End Sub
 
@@ -235,7 +235,7 @@ Public Class InventoryHelperTests
         Click(F.Button1)
         F.VScrollBar2.Value = 15000 : Application.DoEvents()
         Assert.Contains("15001/21000", F.Text)
-        Assert.StartsWith("B~^A15001 ~", DisPlayNo(0))
+        Assert.StartsWith("B~^A15001 ~", DisplayText(0))
         F.Close()
     End Sub
 
@@ -252,7 +252,7 @@ Public Class InventoryHelperTests
         Dim Before = OpenHandles("Stock\May.txt")
         Click(F.MenuItem616)
         Assert.Contains("10001/10001", F.Text)
-        Assert.StartsWith("B~^ZZZZ", DisPlayNo(4))
+        Assert.StartsWith("B~^ZZZZ", DisplayText(4))
         Assert.Equal(Before, OpenHandles("Stock\May.txt"))
         F.Close()
     End Sub

@@ -34,7 +34,7 @@ Public Class InventoryScreenTests
         Click(F.MenuItem15)
         Assert.Equal(F.MainMenu1, F.Menu)
         Assert.Contains("1/7", F.Text)
-        Assert.StartsWith("B~^P1 ~20240101101010~|BP1~", DisPlayNo(0))
+        Assert.StartsWith("B~^P1 ~20240101101010~|BP1~", DisplayText(0))
         F.VScrollBar1.Value = 2 : Application.DoEvents()
         Assert.Contains("3/7", F.Text)
         Tap(F.PictureBox3, 10, 110)
@@ -66,8 +66,8 @@ Public Class InventoryScreenTests
         Assert.Equal(2, Lines.Length)
         Assert.Matches("^\^P1 ~" & Today.ToString("yyyyMMdd") & "\d{6}~\|BP1~Name~pc~1\.50~2\.00~3\.00~~~$", Lines(0))
         Assert.StartsWith("^P2 ~", Lines(1))
-        Assert.StartsWith("B~" & Lines(0), DisPlayNo(0))
-        Assert.StartsWith("W~" & Lines(1), DisPlayNo(1))
+        Assert.StartsWith("B~" & Lines(0), DisplayText(0))
+        Assert.StartsWith("W~" & Lines(1), DisplayText(1))
         Assert.Contains("1/2", F.Text)
         ' New(Protect) fills the form from the selected record; Done goes back to the list.
         Click(F.MenuItem6)
@@ -176,8 +176,8 @@ Public Class InventoryScreenTests
         Click(F.MenuItem25, MsgBoxResult.Yes, MsgBoxResult.Yes)
         Assert.Equal(6, ReadRecords("Stock\May.txt").Length)
         Assert.Contains("2/6", F.Text)
-        Assert.StartsWith("B~^P2 ~", DisPlayNo(0))
-        Assert.StartsWith("W~^P4 ~", DisPlayNo(1))
+        Assert.StartsWith("B~^P2 ~", DisplayText(0))
+        Assert.StartsWith("W~^P4 ~", DisplayText(1))
         F.Close()
     End Sub
 
