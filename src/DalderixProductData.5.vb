@@ -591,9 +591,9 @@ Partial Public Class dalderixProductData
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        ' CalRun tells the Activated handler which box gets CalNo: 1 the sale price, 2 the cost
+        ' CalculatorTarget tells the Activated handler which box gets CalNo: 1 the sale price, 2 the cost
         ' price.
-        CalRun = 1
+        CalculatorTarget = 1
         CalNo = 0
         Dim f As New SmartCalculate
         ' Without a window manager (Xvfb) no form gets Activated when the calculator closes, so
@@ -603,7 +603,7 @@ Partial Public Class dalderixProductData
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        CalRun = 2
+        CalculatorTarget = 2
         CalNo = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf SmartDalderixProductData_Activated

@@ -49,7 +49,7 @@ Module Module1
     Public LineNOB1 As Short = 0
     Public LineNOa1 As Short = 0
     Public LineNOC1 As Short = 0
-    Public CalRun As Short = 0
+    Public CalculatorTarget As Short = 0
     Public CalNo As Double
     Public DotTax As Short = 50        '調整小數點以後的數字
     Public Run3 As Short = 0           '補上所有調整小數點以後的數字開始 

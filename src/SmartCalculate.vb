@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The calculator of the price boxes: the user types a number or an arithmetic
 ''' expression such as 12*3+1.5 and accepts with OK or Enter. The result goes to CalNo and the form
-''' closes, so the opener's Activated handler puts it into the box that CalRun names. Done closes
+''' closes, so the opener's Activated handler puts it into the box that CalculatorTarget names. Done closes
 ''' it without a result.
 ''' </summary>
 Public Class SmartCalculate

@@ -600,9 +600,9 @@ Jumpout1:
         End Try
     End Sub
   Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        ' CalRun records which field opened the calculator: 1 from the TextBox5 side, 2 from the
+        ' CalculatorTarget records which field opened the calculator: 1 from the TextBox5 side, 2 from the
         ' TextBox6 side. CalNo is reset to 0 on every open.
-        CalRun = 1
+        CalculatorTarget = 1
         CalNo = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
@@ -610,7 +610,7 @@ Jumpout1:
     End Sub
   Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
-            CalRun = 1
+            CalculatorTarget = 1
             CalNo = 0
             Dim f As New SmartCalculate
             AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
@@ -618,7 +618,7 @@ Jumpout1:
         End If
     End Sub
   Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
-        CalRun = 2
+        CalculatorTarget = 2
         CalNo = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
@@ -626,7 +626,7 @@ Jumpout1:
     End Sub
   Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
-            CalRun = 2
+            CalculatorTarget = 2
             CalNo = 0
             Dim f As New SmartCalculate
             AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
