@@ -591,20 +591,20 @@ Partial Public Class dalderixProductData
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        ' CalculatorTarget tells the Activated handler which box gets CalNo: 1 the sale price, 2 the cost
+        ' CalculatorTarget tells the Activated handler which box gets CalculatorResult: 1 the sale price, 2 the cost
         ' price.
         CalculatorTarget = 1
-        CalNo = 0
+        CalculatorResult = 0
         Dim f As New SmartCalculate
         ' Without a window manager (Xvfb) no form gets Activated when the calculator closes, so
-        ' its closing runs the Activated handler too; a second run finds CalNo 0 and does nothing.
+        ' its closing runs the Activated handler too; a second run finds CalculatorResult 0 and does nothing.
         AddHandler f.Closed, AddressOf SmartDalderixProductData_Activated
         f.Show()
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         CalculatorTarget = 2
-        CalNo = 0
+        CalculatorResult = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf SmartDalderixProductData_Activated
         f.Show()

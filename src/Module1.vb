@@ -50,7 +50,7 @@ Module Module1
     Public LineNOa1 As Short = 0
     Public LineNOC1 As Short = 0
     Public CalculatorTarget As Short = 0
-    Public CalNo As Double
+    Public CalculatorResult As Double
     Public DotTax As Short = 50        '調整小數點以後的數字
     Public Run3 As Short = 0           '補上所有調整小數點以後的數字開始 
     Public SubWideNO As Short = 33

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The calculator of the price boxes: the user types a number or an arithmetic
-''' expression such as 12*3+1.5 and accepts with OK or Enter. The result goes to CalNo and the form
+''' expression such as 12*3+1.5 and accepts with OK or Enter. The result goes to CalculatorResult and the form
 ''' closes, so the opener's Activated handler puts it into the box that CalculatorTarget names. Done closes
 ''' it without a result.
 ''' </summary>
@@ -30,7 +30,7 @@ Public Class SmartCalculate
     Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         ' DataTable.Compute works the expression out; text that is no expression is refused.
         Try
-            CalNo = CDbl(New DataTable().Compute(TextBox1.Text, ""))
+            CalculatorResult = CDbl(New DataTable().Compute(TextBox1.Text, ""))
             Close()
         Catch ex As Exception
             MsgBox(Translate("Only numeric character", LanguageMark), 0, MessageTitle)

@@ -9,19 +9,19 @@ Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' As the product screen's: CalculatorTarget picks which box receives CalNo, TextBox5 for 1, TextBox6 for
-    ''' 2. Both are reset so the value is applied once; a zero CalNo changes nothing. The calculator's
+    ''' As the product screen's: CalculatorTarget picks which box receives CalculatorResult, TextBox5 for 1, TextBox6 for
+    ''' 2. Both are reset so the value is applied once; a zero CalculatorResult changes nothing. The calculator's
     ''' Closed event runs this too (no Activated without a window manager).
     ''' </summary>
     Private Sub dalderixInventorySto_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        If CalculatorTarget = 1 And CalNo <> 0 Then
-            TextBox5.Text = FormatNumber(CalNo, 2, TriState.True, TriState.True, TriState.True)
-            CalculatorTarget = 0 : CalNo = 0
+        If CalculatorTarget = 1 And CalculatorResult <> 0 Then
+            TextBox5.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            CalculatorTarget = 0 : CalculatorResult = 0
             TextBox5.Focus()
         End If
-        If CalculatorTarget = 2 And CalNo <> 0 Then
-            TextBox6.Text = FormatNumber(CalNo, 2, TriState.True, TriState.True, TriState.True)
-            CalculatorTarget = 0 : CalNo = 0
+        If CalculatorTarget = 2 And CalculatorResult <> 0 Then
+            TextBox6.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            CalculatorTarget = 0 : CalculatorResult = 0
             TextBox6.Focus()
         End If
     End Sub

@@ -601,9 +601,9 @@ Jumpout1:
     End Sub
   Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' CalculatorTarget records which field opened the calculator: 1 from the TextBox5 side, 2 from the
-        ' TextBox6 side. CalNo is reset to 0 on every open.
+        ' TextBox6 side. CalculatorResult is reset to 0 on every open.
         CalculatorTarget = 1
-        CalNo = 0
+        CalculatorResult = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
         f.Show()
@@ -611,7 +611,7 @@ Jumpout1:
   Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             CalculatorTarget = 1
-            CalNo = 0
+            CalculatorResult = 0
             Dim f As New SmartCalculate
             AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
             f.Show()
@@ -619,7 +619,7 @@ Jumpout1:
     End Sub
   Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         CalculatorTarget = 2
-        CalNo = 0
+        CalculatorResult = 0
         Dim f As New SmartCalculate
         AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
         f.Show()
@@ -627,7 +627,7 @@ Jumpout1:
   Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
             CalculatorTarget = 2
-            CalNo = 0
+            CalculatorResult = 0
             Dim f As New SmartCalculate
             AddHandler f.Closed, AddressOf dalderixInventorySto_Activated
             f.Show()

@@ -11,19 +11,19 @@ Partial Public Class dalderixProductData
 
     Private Sub SmartDalderixProductData_Activated(ByVal sender As Object, _
                          ByVal e As System.EventArgs) Handles Me.Activated
-        ' CalculatorTarget picks which box receives CalNo: TextBox5 for 1, TextBox6 for 2. Both are reset so
-        ' the value is applied once. A zero CalNo leaves the box and CalculatorTarget unchanged.
-        If CalculatorTarget = 1 And CalNo <> 0 Then
+        ' CalculatorTarget picks which box receives CalculatorResult: TextBox5 for 1, TextBox6 for 2. Both are reset so
+        ' the value is applied once. A zero CalculatorResult leaves the box and CalculatorTarget unchanged.
+        If CalculatorTarget = 1 And CalculatorResult <> 0 Then
             ' Formats with two decimals, a leading zero, parentheses for negatives and grouped
             ' digits. So 1234.5 shows as "1,234.50" and -3 as "(3.00)", using the device's
             ' separators.
-            TextBox5.Text = FormatNumber(CalNo, 2, TriState.True, TriState.True, TriState.True)
-            CalculatorTarget = 0 : CalNo = 0
+            TextBox5.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            CalculatorTarget = 0 : CalculatorResult = 0
             TextBox5.Focus()
         End If
-        If CalculatorTarget = 2 And CalNo <> 0 Then
-            TextBox6.Text = FormatNumber(CalNo, 2, TriState.True, TriState.True, TriState.True)
-            CalculatorTarget = 0 : CalNo = 0
+        If CalculatorTarget = 2 And CalculatorResult <> 0 Then
+            TextBox6.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            CalculatorTarget = 0 : CalculatorResult = 0
             TextBox6.Focus()
         End If
     End Sub
