@@ -69,21 +69,21 @@ Partial Public Class dalderixProductData
         Texto1 = Texto1 & "|" & Trim(TextBox4.Text) & "~"
         Texto1 = Texto1 & Trim(TextBox2.Text) & "~"
         Texto1 = Texto1 & Trim(TextBox3.Text) & "~"
-        ' An empty price is stored as "0.00". Any other price is stored formatted by Dot; text
+        ' An empty price is stored as "0.00". Any other price is stored formatted by DecimalPlaces; text
         ' that is no number (such as "1..2") is refused, as the price boxes refuse it on leaving.
         Try
             If TextBox5.Text = "" Then
                 Texto2 = "0.00"
             Else
                 A = TextBox5.Text
-                Texto2 = FormatNumber(A, Dot, True, True, True)
+                Texto2 = FormatNumber(A, DecimalPlaces, True, True, True)
             End If
             Texto1 = Texto1 & Texto2 & "~"
             If TextBox6.Text = "" Then
                 Texto2 = "0.00"
             Else
                 A = TextBox6.Text
-                Texto2 = FormatNumber(A, Dot, True, True, True)
+                Texto2 = FormatNumber(A, DecimalPlaces, True, True, True)
             End If
             Texto1 = Texto1 & Texto2 & "~"
         Catch ex As Exception
@@ -571,7 +571,7 @@ Partial Public Class dalderixProductData
         If TextBox5.Text = "" Then TextBox5.Text = "0"
         Try
             A = TextBox5.Text
-            TextBox5.Text = FormatNumber(A, Dot, True, True, True)
+            TextBox5.Text = FormatNumber(A, DecimalPlaces, True, True, True)
         Catch ex As Exception
             Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
@@ -583,7 +583,7 @@ Partial Public Class dalderixProductData
         If TextBox6.Text = "" Then TextBox6.Text = "0"
         Try
             A = TextBox6.Text
-            TextBox6.Text = FormatNumber(A, Dot, True, True, True)
+            TextBox6.Text = FormatNumber(A, DecimalPlaces, True, True, True)
         Catch ex As Exception
             Filler = Translate("Only numeric character", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)

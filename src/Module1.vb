@@ -40,7 +40,7 @@ Module Module1
     Public StartSeqNo As Integer = 0
     Public LineNO As Integer = 0
 
-    Public Dot As Short = 2             '庫存
+    Public DecimalPlaces As Short = 2             '庫存
     Public DDot1 As Short = 2             '前一次盤點
     Public DDot2 As Short = 2             '前一次
     Public DDot3 As Short = 2             '盤點後

@@ -54,8 +54,8 @@ Partial Public Class dalderixInventorySto
         End If
         Quantity = CDbl(Label15.Text) : Price = CDbl(Label16.Text)
         FSno = "^" & ProductNo & " ~" & Now.ToString("yyyyMMddHHmmss") & "~"
-        Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, Dot, -1, -1, -1) & "~"
-        Record = Record & FormatNumber(Price, Dot, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, Dot, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
+        Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, DecimalPlaces, -1, -1, -1) & "~"
+        Record = Record & FormatNumber(Price, DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, DecimalPlaces, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
         Y1 = FillerWriteFile22(FSno, Record)
         HideWaitCursor()
         If Y1 = -2 Then

@@ -48,8 +48,8 @@ Partial Public Class dalderixInventorySto
         Dim Dates() As String = {Filler & "/" & CInt(Day.Substring(6, 2)), Filler}
         DisplayText(100) = ""
         For Panel As Integer = 0 To 4 Step 4
-            DisplayText(100) = DisplayText(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), Dot, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), Dot, -1, -1, -1) & "~"
-            DisplayText(100) = DisplayText(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), Dot, -1, -1, -1) & "~"
+            DisplayText(100) = DisplayText(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), DecimalPlaces, -1, -1, -1) & "~"
+            DisplayText(100) = DisplayText(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), DecimalPlaces, -1, -1, -1) & "~"
         Next
         Bmp3 = MakeBitmap1(Color.White, 10, 30)
         Dim Tile As New MTotDraw(0)

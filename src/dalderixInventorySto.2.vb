@@ -446,7 +446,7 @@ Partial Public Class dalderixInventorySto
             Md = "0.00"
         Else
             Fpart = CDbl(TextBox6.Text)
-            Md = FormatNumber(Fpart, Dot, TriState.True, TriState.True, TriState.True)
+            Md = FormatNumber(Fpart, DecimalPlaces, TriState.True, TriState.True, TriState.True)
         End If
         FillerText1 = FillerText1 & Md & "~"
 
@@ -454,7 +454,7 @@ Partial Public Class dalderixInventorySto
             Md = "0.00"
         Else
             Fpart = CDbl(TextBox6.Text)
-            Md = FormatNumber(Fpart, Dot, TriState.True, TriState.True, TriState.True)
+            Md = FormatNumber(Fpart, DecimalPlaces, TriState.True, TriState.True, TriState.True)
         End If
         FillerText1 = FillerText1 & Md & "~"
        

@@ -145,14 +145,14 @@ Partial Public Class dalderixInventorySto
             MStore3 = "0.00"
         Else
             TempNumeric = CDbl(TextBox5.Text)
-            MStore3 = FormatNumber(TempNumeric, Dot, -1, -1, -1)
+            MStore3 = FormatNumber(TempNumeric, DecimalPlaces, -1, -1, -1)
         End If
         Mstore1 = Mstore1 & MStore3 & "~"
         If TextBox6.Text = "" Then
             MStore3 = "0.00"
         Else
             TempNumeric = CDbl(TextBox6.Text)
-            MStore3 = FormatNumber(TempNumeric, Dot, -1, -1, -1)
+            MStore3 = FormatNumber(TempNumeric, DecimalPlaces, -1, -1, -1)
         End If
         Mstore1 = Mstore1 & MStore3 & "~"
         ' The amount is always recalculated, e.g. 2.50 × 4 = 10.00, and written back over whatever
@@ -162,7 +162,7 @@ Partial Public Class dalderixInventorySto
         Else
             TempNumeric = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
         End If
-        MStore3 = FormatNumber(TempNumeric, Dot, -1, -1, -1)
+        MStore3 = FormatNumber(TempNumeric, DecimalPlaces, -1, -1, -1)
         TextBox7.Text = MStore3
         Mstore1 = Mstore1 & MStore3 & "~"
         Mstore1 = Mstore1 & Trim(TextBox8.Text) & "~"

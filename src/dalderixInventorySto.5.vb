@@ -546,21 +546,21 @@ Jumpout1:
                 TextS = "0.00"
             Else
                 Boxcost = CDbl(TextBox5.Text)
-                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+                TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             End If
             TextBox5.Text = TextS
             If TextBox6.Text = "" Then
                 TextS = "0.00"
             Else
                 Boxcost = CDbl(TextBox6.Text)
-                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+                TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             End If
             TextBox6.Text = TextS
             ' The total is computed from the texts just formatted, so it uses each value already
-            ' rounded to Dot places. Example: with Dot = 2, 3 and 2.5 are shown as 3.00 and 2.50 and
+            ' rounded to DecimalPlaces places. Example: with DecimalPlaces = 2, 3 and 2.5 are shown as 3.00 and 2.50 and
             ' give 7.50.
             Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
-            TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             TextBox7.Text = TextS
         Catch ex As Exception
             Filler = Translate("Only numeric character", LanguageMark)
@@ -581,18 +581,18 @@ Jumpout1:
                 TextS = "0.00"
             Else
                 Boxcost = CDbl(TextBox5.Text)
-                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+                TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             End If
             TextBox5.Text = TextS
             If TextBox6.Text = "" Then
                 TextS = "0.00"
             Else
                 Boxcost = CDbl(TextBox6.Text)
-                TextS = FormatNumber(Boxcost, Dot, True, True, True)
+                TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             End If
             TextBox6.Text = TextS
             Boxcost = CDbl(TextBox5.Text) * CDbl(TextBox6.Text)
-            TextS = FormatNumber(Boxcost, Dot, True, True, True)
+            TextS = FormatNumber(Boxcost, DecimalPlaces, True, True, True)
             TextBox7.Text = TextS
         Catch ex As Exception
             Filler = Translate("Only numeric character", LanguageMark)

@@ -37,9 +37,9 @@ Partial Public Class dalderixInventorySto
         Dim Record As String
         If TextBox5.Text <> "" Then Quantity = CDbl(TextBox5.Text)
         If TextBox6.Text <> "" Then Price = CDbl(TextBox6.Text)
-        TextBox7.Text = FormatNumber(Quantity * Price, Dot, -1, -1, -1)
+        TextBox7.Text = FormatNumber(Quantity * Price, DecimalPlaces, -1, -1, -1)
         Record = "|" & Trim(TextBox4.Text) & "~" & Trim(TextBox2.Text) & "~" & Trim(TextBox3.Text) & "~"
-        Record = Record & FormatNumber(Quantity, Dot, -1, -1, -1) & "~" & FormatNumber(Price, Dot, -1, -1, -1) & "~"
+        Record = Record & FormatNumber(Quantity, DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Price, DecimalPlaces, -1, -1, -1) & "~"
         Record = Record & TextBox7.Text & "~" & Trim(TextBox8.Text) & "~" & Trim(TextBox9.Text) & "~"
         TextBox1.Text = Trim(TextBox1.Text)
         FSno = "^" & TextBox1.Text & " ~" & m_picker.Value.ToString("yyyyMMdd") & Now.ToString("HHmmss") & "~"

@@ -116,16 +116,16 @@ Partial Public Class dalderixProductData
         Else
             ' Text that is not a number throws InvalidCastException here.
             ValueData = CType(TextBox5.Text, Single)
-            ' Module1.Dot sets the decimal places. The TriState arguments force a leading zero,
+            ' Module1.DecimalPlaces sets the decimal places. The TriState arguments force a leading zero,
             ' show negatives in parentheses and group digits.
-            Str10 = FormatNumber(ValueData, Module1.Dot, TriState.True, TriState.True, TriState.True)
+            Str10 = FormatNumber(ValueData, Module1.DecimalPlaces, TriState.True, TriState.True, TriState.True)
         End If
         StrtF = StrtF & Str10 & "~"
         If TextBox6.Text = "" Then
             Str10 = "0.00"
         Else
             ValueData = CType(TextBox6.Text, Single)
-            Str10 = FormatNumber(ValueData, Module1.Dot, TriState.True, TriState.True, TriState.True)
+            Str10 = FormatNumber(ValueData, Module1.DecimalPlaces, TriState.True, TriState.True, TriState.True)
         End If
         StrtF = StrtF & Str10 & "~"
         StrtF = StrtF & Trim(TextBox7.Text) & "~"

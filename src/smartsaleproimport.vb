@@ -1196,7 +1196,7 @@ Public Class smartsaleproimport
                             LLtext1 = LLtext1 & LLtext9.Substring(Lj, 1)
                         End If
                     Next
-                    If LLtext1 = "" Then LLtext9 = "0.00" Else LLfl1 = CDbl(LLtext1) : LLtext9 = FormatNumber(LLfl1, Dot, TriState.True, TriState.True, TriState.True)
+                    If LLtext1 = "" Then LLtext9 = "0.00" Else LLfl1 = CDbl(LLtext1) : LLtext9 = FormatNumber(LLfl1, DecimalPlaces, TriState.True, TriState.True, TriState.True)
                     Lc1 = Lc1 & LLtext9 & "~"
                 Case 6
                     ' The cost price is filtered and formatted the same way as the sale price.
@@ -1207,7 +1207,7 @@ Public Class smartsaleproimport
                             LLtext1 = LLtext1 & LLtext9.Substring(Lj, 1)
                         End If
                     Next
-                    If LLtext1 = "" Then LLtext9 = "0.00" Else LLfl1 = CDbl(LLtext1) : LLtext9 = FormatNumber(LLfl1, Dot, TriState.True, TriState.True, TriState.True)
+                    If LLtext1 = "" Then LLtext9 = "0.00" Else LLfl1 = CDbl(LLtext1) : LLtext9 = FormatNumber(LLfl1, DecimalPlaces, TriState.True, TriState.True, TriState.True)
                     Lc1 = Lc1 & LLtext9 & "~"
                 Case 7
                     Lc1 = Lc1 & LLtext9 & "~"
