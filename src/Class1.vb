@@ -10,7 +10,7 @@ Public Class DataDraw1
         b = Int(loc / 1)
         a = loc - (b * 1)
         b = b * SubWideNO
-        a = a * WideNO
+        a = a * TileWidth
 
         chords = New Point(a, b)
         Position = loc
@@ -32,7 +32,7 @@ Public Class DataDraw1
         f = New Font("Arial", 10, FontStyle.Regular)
         p2 = New SolidBrush(Color.Blue)
         p1 = New Pen(Color.Black)
-        G1.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, WideNO, SubWideNO)
+        G1.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, SubWideNO)
         '-------------------------
         For ii = 0 To 20
             L(ii) = ""
@@ -42,7 +42,7 @@ Public Class DataDraw1
         ' Draws five records, DisplayText(thisnumber) to DisplayText(thisnumber + 4), in 50-pixel
         ' rows. An empty entry leaves its row blank but still takes its space.
         For c = thisnumber To thisnumber + 4
-            G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), WideNO, CType(RowHeight * ii, Short))
+            G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), TileWidth, CType(RowHeight * ii, Short))
             p2 = New SolidBrush(Color.Black)
             If DisplayText(c) <> "" Then
                 sRow = DisplayText(c)
@@ -137,11 +137,11 @@ Public Class DataDraw1
             ii += 1
         Next
         '-------------------------------
-        G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), WideNO, CType(RowHeight * ii, Short))
+        G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), TileWidth, CType(RowHeight * ii, Short))
         '-------------------------------
         If DisplayText(6) = "successful" Then
             p2 = New SolidBrush(Color.Yellow)
-            G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) - 16, WideNO, 16)
+            G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) - 16, TileWidth, 16)
             p2 = New SolidBrush(Color.Red)
             ss = DisplayText(7)
             Dim sizef4 As SizeF = G1.MeasureString(ss, f)
@@ -178,7 +178,7 @@ Public Class DataDrawinventory1
         b = Int(loc / 1)
         a = loc - (b * 1)
         b = b * SubWideNO
-        a = a * WideNO
+        a = a * TileWidth
 
         chords = New Point(a, b)
         Position = loc
@@ -206,7 +206,7 @@ Public Class DataDrawinventory1
         Dim p3 As New Pen(Color.Red)
         s5 = "00000"
         p2 = New SolidBrush(Color.Black)
-        G1.FillRectangle(New SolidBrush(Color.White), 0, 0, WideNO, SubWideNO)
+        G1.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, SubWideNO)
         '-------------------------
         For ii = 0 To 20
             L(ii) = ""

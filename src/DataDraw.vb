@@ -17,7 +17,7 @@ Public Class DataDraw
         py = Int(loc / 1)
         px = loc - py * 1
         py = py * SubWideNO
-        px = px * WideNO
+        px = px * TileWidth
         chords = New Point(px, py)
         Me.Position = loc
     End Sub
@@ -54,11 +54,11 @@ Public Class DataDraw
         ' The mode in LineNOa1 picks both the background colour and which field layout is drawn
         ' below.
         If LineNOa1 = 3 Then
-            g.FillRectangle(New SolidBrush(Color.Yellow), 0, 0, WideNO, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.Yellow), 0, 0, TileWidth, SubWideNO)
         ElseIf LineNOa1 = 1 Then
-            g.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, WideNO, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, SubWideNO)
         Else
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, WideNO, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, SubWideNO)
         End If
 
         ' The field array is cleared here and again for each record below, so a record with fewer
@@ -74,14 +74,14 @@ Public Class DataDraw
             hpx = 20
             x = 1
             n5 = DisplayText(5)
-            ' Column width is truncated, e.g. WideNO 480 with 7 columns gives 68, leaving 4 pixels
+            ' Column width is truncated, e.g. TileWidth 480 with 7 columns gives 68, leaving 4 pixels
             ' unused on the right.
-            n6 = Fix(WideNO / n5)
+            n6 = Fix(TileWidth / n5)
         Else
             hpx = 50
             ' This green fill replaces the background chosen above for the whole bitmap.
             If DisplayText(5) = 223 Then
-                g.FillRectangle(New SolidBrush(Color.LightGreen), 0, 0, WideNO, SubWideNO)
+                g.FillRectangle(New SolidBrush(Color.LightGreen), 0, 0, TileWidth, SubWideNO)
             End If
         End If
 
@@ -107,7 +107,7 @@ Public Class DataDraw
 
         ' Row counter x advances for empty records too, so every page keeps five row slots.
         For da = thisnumber To thisnumber + 4
-            g.DrawLine(p, 0, hpx * x, WideNO, hpx * x)
+            g.DrawLine(p, 0, hpx * x, TileWidth, hpx * x)
             thisb = New SolidBrush(Color.Black)
             If DisplayText(da) <> "" Then
                 ds = DisplayText(da)
@@ -140,7 +140,7 @@ Public Class DataDraw
                     Else
                         thisb = New SolidBrush(Color.SkyBlue)
                     End If
-                    g.FillRectangle(thisb, 0, hpx * x + 1, WideNO, hpx - 1)
+                    g.FillRectangle(thisb, 0, hpx * x + 1, TileWidth, hpx - 1)
                 End If
                 If LineNOa1 = 1 Then
                     Im = ls(1)
@@ -285,11 +285,11 @@ Public Class DataDraw
             x = x + 1
         Next
         ' Closes the last row, at hpx * 6 in grid modes and hpx * 5 otherwise.
-        g.DrawLine(p, 0, hpx * x, WideNO, hpx * x)
+        g.DrawLine(p, 0, hpx * x, TileWidth, hpx * x)
 
         b = New SolidBrush(Color.Green)
         If LineNOa1 = 2 Or LineNOa1 = 3 Then
-            g.DrawLine(p, 0, 0, WideNO, 0)
+            g.DrawLine(p, 0, 0, TileWidth, 0)
             For x1 = 1 To n5
                 b = New SolidBrush(Color.Red)
                 ' Each column number starts at the column's midpoint, not centred on it.

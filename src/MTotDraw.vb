@@ -14,7 +14,7 @@ Public Class MTotDraw
 
         Dim x As Object = loc - (Y * 1)
         Y = Y * SubWideNO
-        x = x * WideNO
+        x = x * TileWidth
 
         chords = New System.Drawing.Point(CInt(x), CInt(Y))
         Position = loc

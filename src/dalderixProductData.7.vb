@@ -39,7 +39,7 @@ Partial Public Class dalderixProductData
         i = 0
         OverSeqGameNo = 1
         QuantityNO = 1
-        WideNO = 480
+        TileWidth = 480
         SubWideNO = 276
         GotNo1 = 1
         ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
@@ -279,7 +279,7 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching WideNO and SubWideNO.
+    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching TileWidth and SubWideNO.
     ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
     ''' 3.
     ''' </summary>
