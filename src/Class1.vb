@@ -6,10 +6,10 @@ Public Class DataDraw1
     Sub setLocation(ByVal loc As Integer)
         Dim a, b As Object
         ' Dividing by 1 leaves b = loc and a = 0, so the image goes at x 0 and y = loc *
-        ' SubWideNO. Location 2 starts two bitmap heights down.
+        ' TileHeight. Location 2 starts two bitmap heights down.
         b = Int(loc / 1)
         a = loc - (b * 1)
-        b = b * SubWideNO
+        b = b * TileHeight
         a = a * TileWidth
 
         chords = New Point(a, b)
@@ -32,7 +32,7 @@ Public Class DataDraw1
         f = New Font("Arial", 10, FontStyle.Regular)
         p2 = New SolidBrush(Color.Blue)
         p1 = New Pen(Color.Black)
-        G1.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, SubWideNO)
+        G1.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, TileHeight)
         '-------------------------
         For ii = 0 To 20
             L(ii) = ""
@@ -174,10 +174,10 @@ Public Class DataDrawinventory1
     Private chords As New Point
     Sub setLocation(ByVal loc As Integer)
         Dim a, b As Object
-        ' Same placement as DataDraw1.setLocation: x is always 0 and y is loc * SubWideNO.
+        ' Same placement as DataDraw1.setLocation: x is always 0 and y is loc * TileHeight.
         b = Int(loc / 1)
         a = loc - (b * 1)
-        b = b * SubWideNO
+        b = b * TileHeight
         a = a * TileWidth
 
         chords = New Point(a, b)
@@ -206,7 +206,7 @@ Public Class DataDrawinventory1
         Dim p3 As New Pen(Color.Red)
         s5 = "00000"
         p2 = New SolidBrush(Color.Black)
-        G1.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, SubWideNO)
+        G1.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, TileHeight)
         '-------------------------
         For ii = 0 To 20
             L(ii) = ""

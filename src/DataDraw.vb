@@ -13,10 +13,10 @@ Public Class DataDraw
         Dim px
         Dim py
         ' Dividing by 1 keeps py equal to loc, so px is always 0; loc 2 places the image at (0, 2
-        ' * SubWideNO).
+        ' * TileHeight).
         py = Int(loc / 1)
         px = loc - py * 1
-        py = py * SubWideNO
+        py = py * TileHeight
         px = px * TileWidth
         chords = New Point(px, py)
         Me.Position = loc
@@ -54,11 +54,11 @@ Public Class DataDraw
         ' The mode in LineNOa1 picks both the background colour and which field layout is drawn
         ' below.
         If LineNOa1 = 3 Then
-            g.FillRectangle(New SolidBrush(Color.Yellow), 0, 0, TileWidth, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.Yellow), 0, 0, TileWidth, TileHeight)
         ElseIf LineNOa1 = 1 Then
-            g.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, TileHeight)
         Else
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, SubWideNO)
+            g.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, TileHeight)
         End If
 
         ' The field array is cleared here and again for each record below, so a record with fewer
@@ -81,7 +81,7 @@ Public Class DataDraw
             hpx = 50
             ' This green fill replaces the background chosen above for the whole bitmap.
             If DisplayText(5) = 223 Then
-                g.FillRectangle(New SolidBrush(Color.LightGreen), 0, 0, TileWidth, SubWideNO)
+                g.FillRectangle(New SolidBrush(Color.LightGreen), 0, 0, TileWidth, TileHeight)
             End If
         End If
 

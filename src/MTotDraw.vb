@@ -8,12 +8,12 @@ Public Class MTotDraw
     Dim f As New Font("Impact", 14, FontStyle.Regular)
     Private chords As New System.Drawing.Point
     Public Sub setLocation(ByVal loc As Integer)
-        ' The divisor is 1, so Y equals loc and x is always 0. With SubWideNO at 33, loc 3 gives
+        ' The divisor is 1, so Y equals loc and x is always 0. With TileHeight at 33, loc 3 gives
         ' the point (0, 99).
         Dim Y As Object = Int(loc / 1)
 
         Dim x As Object = loc - (Y * 1)
-        Y = Y * SubWideNO
+        Y = Y * TileHeight
         x = x * TileWidth
 
         chords = New System.Drawing.Point(CInt(x), CInt(Y))

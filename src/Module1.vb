@@ -53,7 +53,7 @@ Module Module1
     Public CalculatorResult As Double
     Public DotTax As Short = 50        '調整小數點以後的數字
     Public Run3 As Short = 0           '補上所有調整小數點以後的數字開始 
-    Public SubWideNO As Short = 33
+    Public TileHeight As Short = 33
     Public TileWidth As Short = 35
     ''' <summary>
     ''' The upper bound 100 gives 101 slots. MTotDraw reads slot 100.

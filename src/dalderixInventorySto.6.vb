@@ -426,7 +426,7 @@ Partial Public Class dalderixInventorySto
         '''''''''''
         OverSeqGameNo = 1
         QuantityNO = 1
-        TileWidth = 480 : SubWideNO = 268
+        TileWidth = 480 : TileHeight = 268
         ' Called in when a row is selected. 
         '*****************
         GotNo1 = 1

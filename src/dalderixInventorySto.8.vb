@@ -340,7 +340,7 @@ Partial Public Class dalderixInventorySto
         DisplayText(5) = CStr(0)
         LineNOa1 = 0
         OverSeqGameNo = 1 : QuantityNO = 1
-        TileWidth = 480 : SubWideNO = 264
+        TileWidth = 480 : TileHeight = 264
         GotNo1 = 1
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
         VScrollBar1.Value = Countd1

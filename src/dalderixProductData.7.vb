@@ -40,7 +40,7 @@ Partial Public Class dalderixProductData
         OverSeqGameNo = 1
         QuantityNO = 1
         TileWidth = 480
-        SubWideNO = 276
+        TileHeight = 276
         GotNo1 = 1
         ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
@@ -279,7 +279,7 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching TileWidth and SubWideNO.
+    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching TileWidth and TileHeight.
     ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
     ''' 3.
     ''' </summary>

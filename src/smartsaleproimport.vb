@@ -263,7 +263,7 @@ Public Class smartsaleproimport
         LineNOa1 = 2 : iw1 = 0
         OverSeqGameNo = 1
         QuantityNO = 1
-        TileWidth = 720 : SubWideNO = 120
+        TileWidth = 720 : TileHeight = 120
 
         'Data number
         DisplayText(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
@@ -326,7 +326,7 @@ Public Class smartsaleproimport
         LineNOa1 = 3 : iw1 = 0
         OverSeqGameNo = 1
         QuantityNO = 1
-        TileWidth = 720 : SubWideNO = 120
+        TileWidth = 720 : TileHeight = 120
 
         'Data number
         DisplayText(5) = CStr(m_DataSet4.Tables(0).Columns.Count)
