@@ -185,8 +185,8 @@ Public Class DataDrawinventory1
     End Sub
 
     Public Sub New(ByVal thisnumber As Integer)
-        ' Bmp2 is likewise shared, so each new instance repaints what every draw call shows.
-        Dim G1 As Graphics = Graphics.FromImage(Bmp2)
+        ' ListBitmap is likewise shared, so each new instance repaints what every draw call shows.
+        Dim G1 As Graphics = Graphics.FromImage(ListBitmap)
         Dim obj1 As Object = New Bitmap(16, 16)
         Dim font0, font1, font2 As Font
         Dim p1 As Pen
@@ -480,7 +480,7 @@ Public Class DataDrawinventory1
     End Function
 
     Public Sub draw(ByVal g As Graphics)
-        g.DrawImage(Bmp2, chords.X, chords.Y)
+        g.DrawImage(ListBitmap, chords.X, chords.Y)
     End Sub
 
 End Class

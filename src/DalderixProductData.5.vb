@@ -475,8 +475,8 @@ Partial Public Class dalderixProductData
             InitDraw3()
         Else
             ' No records are left, so a blank image and a "0/0" title are shown.
-            Bmp2 = Nothing
-            Bmp2 = New Bitmap(480, 276)
+            ListBitmap = Nothing
+            ListBitmap = New Bitmap(480, 276)
             PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
             Me.Text = "0/0"
         End If

@@ -1,6 +1,6 @@
 Imports System.Drawing
 ''' <summary>
-''' Draws five records per page onto the shared bitmap Bmp2 in its constructor and later places Bmp2
+''' Draws five records per page onto the shared bitmap ListBitmap in its constructor and later places ListBitmap
 ''' on a target surface.
 ''' </summary>
 Public Class DataDraw
@@ -22,7 +22,7 @@ Public Class DataDraw
         Me.Position = loc
     End Sub
     ''' <summary>
-    ''' Renders records thisnumber to thisnumber + 4 into Bmp2, overwriting whatever an earlier
+    ''' Renders records thisnumber to thisnumber + 4 into ListBitmap, overwriting whatever an earlier
     ''' instance drew there.
     ''' </summary>
     Public Sub New(ByVal thisnumber As Integer)
@@ -43,7 +43,7 @@ Public Class DataDraw
 
         Dim ls(20) As String
         Dim g As Graphics
-        g = Graphics.FromImage(Bmp2)
+        g = Graphics.FromImage(ListBitmap)
         Dim f1 As New Font("Arial", 10, FontStyle.Regular)
         f.Dispose()
         f = New Font("Arial", 10, FontStyle.Regular)
@@ -307,7 +307,7 @@ Public Class DataDraw
         g.Dispose()
     End Sub
     Public Sub draw(ByVal g As Graphics)
-        ' Draws the current contents of the shared Bmp2, which may come from a later instance.
-        g.DrawImage(Bmp2, chords.X, chords.Y)
+        ' Draws the current contents of the shared ListBitmap, which may come from a later instance.
+        g.DrawImage(ListBitmap, chords.X, chords.Y)
     End Sub
 End Class

@@ -29,7 +29,7 @@ Module Module1
     Public Const EIM_NUMBERS As Integer = 2
 
     Public Bmp3 As Bitmap
-    Public Bmp2 As Bitmap
+    Public ListBitmap As Bitmap
     Public Bmp1 As Bitmap
     Public Bmp4 As Bitmap
     Public MrOn1 As Integer

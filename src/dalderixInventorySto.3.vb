@@ -627,8 +627,8 @@ Partial Public Class dalderixInventorySto
 
         Else
             ' The file is now empty: a blank picture is shown and the title becomes "0/0".
-            Bmp2 = Nothing
-            Bmp2 = New Bitmap(480, 264)
+            ListBitmap = Nothing
+            ListBitmap = New Bitmap(480, 264)
             PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
 
             Text = "0/0"

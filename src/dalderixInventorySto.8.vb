@@ -110,7 +110,7 @@ Partial Public Class dalderixInventorySto
         Panel2.Visible = False
         Panelp2.Location = Point1 : Panelp2.Visible = True
         PictureBox3.Location = Point1
-        Bmp2 = New Bitmap(480, 264)
+        ListBitmap = New Bitmap(480, 264)
         Menu = MainMenu1
         If ButtomRecord >= 0 Then
             InitDraw3()
@@ -367,9 +367,9 @@ Partial Public Class dalderixInventorySto
         Sr23.Close()
         Dim Draw1 As New DataDraw(0)
         Draw1.setLocation(0)
-        p = Graphics.FromImage(Bmp2)
+        p = Graphics.FromImage(ListBitmap)
         Draw1.draw(p)
-        PictureBox3.Image = Bmp2
+        PictureBox3.Image = ListBitmap
         p.Dispose()
     End Sub
 
@@ -518,7 +518,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
         Dim Point1 As New Point
-        Bmp2 = New Bitmap(480, 264)
+        ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
         If ButtomRecord > 0 Then
             EndPos()
@@ -571,7 +571,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem76_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem76.Click
         Dim Point1 As New Point
-        Bmp2 = New Bitmap(480, 264)
+        ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
         If Countd1 < 1 Then
             UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3

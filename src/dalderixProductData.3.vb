@@ -60,7 +60,7 @@ Partial Public Class dalderixProductData
             Panelp2.Location = tpoint1 : Panelp2.Visible = True
             tpoint1.X = 0 : tpoint1.Y = 0
             PictureBox3.Location = tpoint1
-            Bmp2 = Nothing : Bmp2 = New Bitmap(480, 276)
+            ListBitmap = Nothing : ListBitmap = New Bitmap(480, 276)
 
             MenuItem11.Text = Translate("New", LanguageMark)
             MenuItem2.Text = Translate("Menu", LanguageMark)

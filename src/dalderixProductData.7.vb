@@ -129,12 +129,12 @@ Partial Public Class dalderixProductData
 
         DataDrawNo(i).setLocation(0)
 
-        ' The page is drawn into Bmp2, which stays as the picture box image. Only the Graphics is
+        ' The page is drawn into ListBitmap, which stays as the picture box image. Only the Graphics is
         ' disposed.
-        p = Graphics.FromImage(Bmp2)
+        p = Graphics.FromImage(ListBitmap)
         DataDrawNo(i).draw(p)
 
-        PictureBox3.Image = Bmp2
+        PictureBox3.Image = ListBitmap
         p.Dispose()
 
     End Sub
@@ -279,13 +279,13 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Shows the list view again. Bmp2 is recreated at 480 by 276, matching TileWidth and TileHeight.
+    ''' Shows the list view again. ListBitmap is recreated at 480 by 276, matching TileWidth and TileHeight.
     ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
     ''' 3.
     ''' </summary>
     Private Sub MenuItem77_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem77.Click
-        Bmp2 = Nothing
-        Bmp2 = New Bitmap(480, 276)
+        ListBitmap = Nothing
+        ListBitmap = New Bitmap(480, 276)
 
         Count = 0
         Dim pa1 As Point
@@ -322,8 +322,8 @@ Partial Public Class dalderixProductData
     ''' Jumps to the last page. With no records, only the title is set.
     ''' </summary>
     Private Sub MenuItem16_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
-        Bmp2 = Nothing
-        Bmp2 = New Bitmap(480, 276)
+        ListBitmap = Nothing
+        ListBitmap = New Bitmap(480, 276)
 
         UpButtom = 0
         Count = 0

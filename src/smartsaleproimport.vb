@@ -235,7 +235,7 @@ Public Class smartsaleproimport
         ListView1.Columns.Item(0).Text = p2 & "(xml;txt;csv):" & ListView1.Items.Count
     End Sub
     ''' <summary>
-    ''' Draws a preview of up to five rows into Bmp2 through DataDrawNo(0). DisplayText(0..4) receive
+    ''' Draws a preview of up to five rows into ListBitmap through DataDrawNo(0). DisplayText(0..4) receive
     ''' the rows as "W~" followed by each cell and "~", for example "W~A01~Pen~". DisplayText(5)
     ''' receives the column count.
     ''' </summary>
@@ -257,8 +257,8 @@ Public Class smartsaleproimport
             DisplayText(iw1) = ""
         Next
 
-        Bmp2 = Nothing
-        Bmp2 = New System.Drawing.Bitmap(720, 120)
+        ListBitmap = Nothing
+        ListBitmap = New System.Drawing.Bitmap(720, 120)
 
         LineNOa1 = 2 : iw1 = 0
         OverSeqGameNo = 1
@@ -288,10 +288,10 @@ Public Class smartsaleproimport
         DataDrawNo(iw1) = New DataDraw(iw1)
         DataDrawNo(iw1).setLocation(iStartColum)
 
-        Graff = Graphics.FromImage(Bmp2)
+        Graff = Graphics.FromImage(ListBitmap)
         DataDrawNo(iw1).draw(Graff)
 
-        PictureBox1.Image = Bmp2
+        PictureBox1.Image = ListBitmap
         Graff.Dispose()
 
     End Sub
@@ -320,8 +320,8 @@ Public Class smartsaleproimport
             DisplayText(iw1) = ""
         Next
 
-        Bmp2 = Nothing
-        Bmp2 = New System.Drawing.Bitmap(720, 120)
+        ListBitmap = Nothing
+        ListBitmap = New System.Drawing.Bitmap(720, 120)
 
         LineNOa1 = 3 : iw1 = 0
         OverSeqGameNo = 1
@@ -350,10 +350,10 @@ Public Class smartsaleproimport
         DataDrawNo(iw1) = New DataDraw(iw1)
         DataDrawNo(iw1).setLocation(iStartColum)
 
-        Graff = Graphics.FromImage(Bmp2)
+        Graff = Graphics.FromImage(ListBitmap)
         DataDrawNo(iw1).draw(Graff)
 
-        PictureBox1.Image = Bmp2
+        PictureBox1.Image = ListBitmap
         Graff.Dispose()
 
     End Sub
