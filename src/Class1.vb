@@ -17,9 +17,9 @@ Public Class DataDraw1
     End Sub
 
     Public Sub New(ByVal thisnumber As Integer)
-        ' Bmp1 is not a member of this class, so each new DataDraw1 repaints the same bitmap that
+        ' ProductListBitmap is not a member of this class, so each new DataDraw1 repaints the same bitmap that
         ' draw copies.
-        Dim G1 As Graphics = Graphics.FromImage(Bmp1)
+        Dim G1 As Graphics = Graphics.FromImage(ProductListBitmap)
         Dim p1 As Pen
         Dim p2 As SolidBrush
         Dim font1 As Font
@@ -160,7 +160,7 @@ Public Class DataDraw1
         G1.Dispose()
     End Sub
     Public Sub draw(ByVal g As Graphics)
-        g.DrawImage(Bmp1, chords.X, chords.Y)
+        g.DrawImage(ProductListBitmap, chords.X, chords.Y)
     End Sub
 
 End Class

@@ -30,7 +30,7 @@ Module Module1
 
     Public Bmp3 As Bitmap
     Public ListBitmap As Bitmap
-    Public Bmp1 As Bitmap
+    Public ProductListBitmap As Bitmap
     Public Bmp4 As Bitmap
     Public MrOn1 As Integer
     Public MrOn2 As Integer

@@ -96,8 +96,8 @@ Partial Public Class dalderixInventorySto
             APoint1.X = 0
             APoint1.Y = 0
             PictureBox1.Location = APoint1
-            Bmp1 = Nothing
-            Bmp1 = New Bitmap(480, 268)
+            ProductListBitmap = Nothing
+            ProductListBitmap = New Bitmap(480, 268)
             Me.Menu = Me.MainMenu3
             Me.MenuItem18.Text = Translate("Return", LanguageMark)
             Me.MenuItem17.Text = Translate("Done", LanguageMark)
@@ -346,8 +346,8 @@ Partial Public Class dalderixInventorySto
                 APoint1.X = 0
                 APoint1.Y = 0
                 PictureBox1.Location = APoint1
-                Bmp1 = Nothing
-                Bmp1 = New Bitmap(480, 268)
+                ProductListBitmap = Nothing
+                ProductListBitmap = New Bitmap(480, 268)
                 DisplayText(6) = ""
                 DisplayText(7) = ""
                 Me.Menu = Me.MainMenu3 '255
@@ -486,9 +486,9 @@ Partial Public Class dalderixInventorySto
         R1 = 0
         DataDrawNo1(R1) = New DataDraw1(R1)
         DataDrawNo1(R1).setLocation(0)
-        G = Graphics.FromImage(Bmp1)
+        G = Graphics.FromImage(ProductListBitmap)
         DataDrawNo1(R1).draw(G)
-        PictureBox1.Image = Bmp1
+        PictureBox1.Image = ProductListBitmap
         G.Dispose()
     End Sub
     ''' <summary>

@@ -283,8 +283,8 @@ Partial Public Class dalderixInventorySto
         Point1.Y = 0
         Point1.X = 0
         PictureBox1.Location = Point1
-        Bmp1 = Nothing
-        Bmp1 = New Bitmap(480, 268)
+        ProductListBitmap = Nothing
+        ProductListBitmap = New Bitmap(480, 268)
 
         DisplayText(6) = ""
         DisplayText(7) = ""
@@ -681,8 +681,8 @@ Partial Public Class dalderixInventorySto
             End If
         End If
 
-        Bmp1 = Nothing
-        Bmp1 = New Bitmap(480, 268)
+        ProductListBitmap = Nothing
+        ProductListBitmap = New Bitmap(480, 268)
 
         DisplayText(6) = ""
         DisplayText(7) = ""
