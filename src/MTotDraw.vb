@@ -1,5 +1,5 @@
 ''' <summary>
-''' Paints a two-panel stock tile onto the shared Bmp3 when constructed: day figures in the left
+''' Paints a two-panel stock tile onto the shared TotalBitmap when constructed: day figures in the left
 ''' panel and month figures in the right. draw only copies that bitmap.
 ''' </summary>
 Public Class MTotDraw
@@ -26,7 +26,7 @@ Public Class MTotDraw
     ''' </summary>
     Public Sub New(ByVal thisnumber As Integer)
 
-        Dim Gr As System.Drawing.Graphics = Graphics.FromImage(Bmp3)
+        Dim Gr As System.Drawing.Graphics = Graphics.FromImage(TotalBitmap)
         Dim FontTitle8 As New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         f.Dispose()
         f = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
@@ -165,8 +165,8 @@ Public Class MTotDraw
 
     Public Sub draw(ByVal g As System.Drawing.Graphics)
 
-        ' Bmp3 is shared, so every instance shows the tile painted by the most recent constructor.
-        g.DrawImage(Bmp3, chords.X, chords.Y)
+        ' TotalBitmap is shared, so every instance shows the tile painted by the most recent constructor.
+        g.DrawImage(TotalBitmap, chords.X, chords.Y)
     End Sub
 
 End Class

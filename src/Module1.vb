@@ -28,7 +28,7 @@ Module Module1
     Public Const EIM_AMBIG As Integer = 1
     Public Const EIM_NUMBERS As Integer = 2
 
-    Public Bmp3 As Bitmap
+    Public TotalBitmap As Bitmap
     Public ListBitmap As Bitmap
     Public ProductListBitmap As Bitmap
     Public Bmp4 As Bitmap

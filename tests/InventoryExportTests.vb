@@ -135,7 +135,7 @@ Public Class InventoryExportTests
         Assert.Equal("2024/1/5~5.00~10.00~2~2.00~2024/1~10.00~20.00~3~7.00~", DisplayText(100))
         Assert.Equal(F.MainMenu315, F.Menu)
         Assert.True(F.Panel4.Visible)
-        Assert.Same(Bmp3, F.PictureBox2.Image)
+        Assert.Same(TotalBitmap, F.PictureBox2.Image)
         Click(F.MenuItem327)
         Assert.Equal(F.MainMenu1, F.Menu)
         Tap(F.PictureBox3, 10, 60)
