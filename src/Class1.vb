@@ -75,7 +75,7 @@ Public Class DataDraw1
                 ' L(1) and L(2) must hold at least one character, because the first character is
                 ' dropped before trimming and Substring(1) throws on an empty field.
                 ss = Trim(ss.Substring(1))
-                If LineNOa1 = 1 Then
+                If DrawMode = 1 Then
                     Dim s1 As String
                     Dim sizef2 As SizeF
                     ' The pink mark is drawn before the name so the name appears on top of it. It

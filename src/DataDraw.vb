@@ -51,11 +51,11 @@ Public Class DataDraw
         Dim p As New Pen(Color.Black)
 
 
-        ' The mode in LineNOa1 picks both the background colour and which field layout is drawn
+        ' The mode in DrawMode picks both the background colour and which field layout is drawn
         ' below.
-        If LineNOa1 = 3 Then
+        If DrawMode = 3 Then
             g.FillRectangle(New SolidBrush(Color.Yellow), 0, 0, TileWidth, TileHeight)
-        ElseIf LineNOa1 = 1 Then
+        ElseIf DrawMode = 1 Then
             g.FillRectangle(New SolidBrush(Color.LightBlue), 0, 0, TileWidth, TileHeight)
         Else
             g.FillRectangle(New SolidBrush(Color.White), 0, 0, TileWidth, TileHeight)
@@ -70,7 +70,7 @@ Public Class DataDraw
         Dim hpx As Short
         ' Grid modes use 20-pixel rows and start at row 1, leaving row 0 for the column numbers
         ' drawn after the loop.
-        If LineNOa1 = 2 Or LineNOa1 = 3 Then
+        If DrawMode = 2 Or DrawMode = 3 Then
             hpx = 20
             x = 1
             n5 = DisplayText(5)
@@ -135,14 +135,14 @@ Public Class DataDraw
                 ' Records whose first field is "B" get a tinted row background, drawn before the
                 ' text.
                 If ls(0) = "B" Then
-                    If LineNOa1 = 1 Then
+                    If DrawMode = 1 Then
                         thisb = New SolidBrush(Color.LemonChiffon)
                     Else
                         thisb = New SolidBrush(Color.SkyBlue)
                     End If
                     g.FillRectangle(thisb, 0, hpx * x + 1, TileWidth, hpx - 1)
                 End If
-                If LineNOa1 = 1 Then
+                If DrawMode = 1 Then
                     Im = ls(1)
                     ' Field 1 must have at least one character, since its first character is
                     ' dropped here and Substring(1) throws on an empty string.
@@ -191,7 +191,7 @@ Public Class DataDraw
                     b = New SolidBrush(Color.DarkGreen)
                     g.DrawString(ls(9), f, b, 226, hpx * x + 33)
 
-                ElseIf LineNOa1 = 2 Or LineNOa1 = 3 Then
+                ElseIf DrawMode = 2 Or DrawMode = 3 Then
                     ' DisplayText(5) must convert to an integer from 1 to 20, because column x1
                     ' reads ls(x1) from a 21-slot array.
                     For x1 = 1 To n5
@@ -288,7 +288,7 @@ Public Class DataDraw
         g.DrawLine(p, 0, hpx * x, TileWidth, hpx * x)
 
         b = New SolidBrush(Color.Green)
-        If LineNOa1 = 2 Or LineNOa1 = 3 Then
+        If DrawMode = 2 Or DrawMode = 3 Then
             g.DrawLine(p, 0, 0, TileWidth, 0)
             For x1 = 1 To n5
                 b = New SolidBrush(Color.Red)

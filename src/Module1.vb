@@ -47,7 +47,7 @@ Module Module1
     Public RowS1 As String               '盤點內容
     Public ColS1 As String               '盤點內容
     Public LineNOB1 As Short = 0
-    Public LineNOa1 As Short = 0
+    Public DrawMode As Short = 0
     Public LineNOC1 As Short = 0
     Public CalculatorTarget As Short = 0
     Public CalculatorResult As Double

@@ -421,7 +421,7 @@ Partial Public Class dalderixInventorySto
             DisplayText(R1) = ""
             R1 = R1 + 1
         Loop
-        LineNOa1 = 11
+        DrawMode = 11
         R1 = 0
         '''''''''''
         OverSeqGameNo = 1

@@ -325,7 +325,7 @@ Partial Public Class dalderixInventorySto
     End Function
     ''' <summary>
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
-    ''' layout (LineNOa1 0). FillerSeq holds the top record and Sr23 stands just past it; this reads
+    ''' layout (DrawMode 0). FillerSeq holds the top record and Sr23 stands just past it; this reads
     ''' the next four lines and closes Sr23. The selected row ("B~", the others "W~") is row UpButtom,
     ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
     ''' line to EditFillerText.
@@ -338,7 +338,7 @@ Partial Public Class dalderixInventorySto
             DisplayText(i) = ""
         Next
         DisplayText(5) = CStr(0)
-        LineNOa1 = 0
+        DrawMode = 0
         OverSeqGameNo = 1 : QuantityNO = 1
         TileWidth = 480 : TileHeight = 264
         GotNo1 = 1

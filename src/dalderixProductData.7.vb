@@ -35,7 +35,7 @@ Partial Public Class dalderixProductData
 
         Loop Until i > 5
         DisplayText(5) = CStr(0)
-        LineNOa1 = 1
+        DrawMode = 1
         i = 0
         OverSeqGameNo = 1
         QuantityNO = 1

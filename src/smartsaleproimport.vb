@@ -260,7 +260,7 @@ Public Class smartsaleproimport
         ListBitmap = Nothing
         ListBitmap = New System.Drawing.Bitmap(720, 120)
 
-        LineNOa1 = 2 : iw1 = 0
+        DrawMode = 2 : iw1 = 0
         OverSeqGameNo = 1
         QuantityNO = 1
         TileWidth = 720 : TileHeight = 120
@@ -301,7 +301,7 @@ Public Class smartsaleproimport
         Dispose()
     End Sub
     ''' <summary>
-    ''' Same as InitDraw3 except that LineNOa1 = 3.
+    ''' Same as InitDraw3 except that DrawMode = 3.
     ''' </summary>
     Private Sub InitDraw2()
         Dim mystyle, iw1 As Integer
@@ -323,7 +323,7 @@ Public Class smartsaleproimport
         ListBitmap = Nothing
         ListBitmap = New System.Drawing.Bitmap(720, 120)
 
-        LineNOa1 = 3 : iw1 = 0
+        DrawMode = 3 : iw1 = 0
         OverSeqGameNo = 1
         QuantityNO = 1
         TileWidth = 720 : TileHeight = 120
