@@ -1,7 +1,7 @@
 <Collection("Screens")>
 Public Class ModuleTests
     <Fact>
-    Public Sub FillerSeqNoAddGivesTheTextOrTheKey()
+    Public Sub TranslateGivesTheTextOrTheKey()
         Fresh()
         Dim Shipped = DataFile("Data\InvenTranslate.txt")
         Try
