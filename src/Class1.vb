@@ -2,7 +2,7 @@ Public Class DataDraw1
     Public Position As Integer = 0
     Public number As Integer
     Private f As New Font("Impact", 14, FontStyle.Regular)
-    Private chords As New Point
+    Private Origin As New Point
     Sub setLocation(ByVal loc As Integer)
         Dim a, b As Object
         ' Dividing by 1 leaves b = loc and a = 0, so the image goes at x 0 and y = loc *
@@ -12,7 +12,7 @@ Public Class DataDraw1
         b = b * TileHeight
         a = a * TileWidth
 
-        chords = New Point(a, b)
+        Origin = New Point(a, b)
         Position = loc
     End Sub
 
@@ -160,7 +160,7 @@ Public Class DataDraw1
         G1.Dispose()
     End Sub
     Public Sub draw(ByVal g As Graphics)
-        g.DrawImage(ProductListBitmap, chords.X, chords.Y)
+        g.DrawImage(ProductListBitmap, Origin.X, Origin.Y)
     End Sub
 
 End Class
@@ -171,7 +171,7 @@ Public Class DataDrawinventory1
     Public number As Integer
     Private f As New Font("Impact", 14, FontStyle.Regular)
     Private Pg155 As Short
-    Private chords As New Point
+    Private Origin As New Point
     Sub setLocation(ByVal loc As Integer)
         Dim a, b As Object
         ' Same placement as DataDraw1.setLocation: x is always 0 and y is loc * TileHeight.
@@ -180,7 +180,7 @@ Public Class DataDrawinventory1
         b = b * TileHeight
         a = a * TileWidth
 
-        chords = New Point(a, b)
+        Origin = New Point(a, b)
         Position = loc
     End Sub
 
@@ -480,7 +480,7 @@ Public Class DataDrawinventory1
     End Function
 
     Public Sub draw(ByVal g As Graphics)
-        g.DrawImage(ListBitmap, chords.X, chords.Y)
+        g.DrawImage(ListBitmap, Origin.X, Origin.Y)
     End Sub
 
 End Class

@@ -7,7 +7,7 @@ Public Class DataDraw
     Public Position As Integer = 0
 
     Dim f As New Font("Arial", 14, FontStyle.Regular)
-    Dim chords As New Point
+    Dim Origin As New Point
     Public number As Integer
     Public Sub setLocation(ByVal loc As Integer)
         Dim px
@@ -18,7 +18,7 @@ Public Class DataDraw
         px = loc - py * 1
         py = py * TileHeight
         px = px * TileWidth
-        chords = New Point(px, py)
+        Origin = New Point(px, py)
         Me.Position = loc
     End Sub
     ''' <summary>
@@ -308,6 +308,6 @@ Public Class DataDraw
     End Sub
     Public Sub draw(ByVal g As Graphics)
         ' Draws the current contents of the shared ListBitmap, which may come from a later instance.
-        g.DrawImage(ListBitmap, chords.X, chords.Y)
+        g.DrawImage(ListBitmap, Origin.X, Origin.Y)
     End Sub
 End Class

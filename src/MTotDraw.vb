@@ -6,7 +6,7 @@ Public Class MTotDraw
     Public Position As Integer = 0
     Public number As Integer
     Dim f As New Font("Impact", 14, FontStyle.Regular)
-    Private chords As New System.Drawing.Point
+    Private Origin As New System.Drawing.Point
     Public Sub setLocation(ByVal loc As Integer)
         ' The divisor is 1, so Y equals loc and x is always 0. With TileHeight at 33, loc 3 gives
         ' the point (0, 99).
@@ -16,7 +16,7 @@ Public Class MTotDraw
         Y = Y * TileHeight
         x = x * TileWidth
 
-        chords = New System.Drawing.Point(CInt(x), CInt(Y))
+        Origin = New System.Drawing.Point(CInt(x), CInt(Y))
         Position = loc
     End Sub
 
@@ -166,7 +166,7 @@ Public Class MTotDraw
     Public Sub draw(ByVal g As System.Drawing.Graphics)
 
         ' TotalBitmap is shared, so every instance shows the tile painted by the most recent constructor.
-        g.DrawImage(TotalBitmap, chords.X, chords.Y)
+        g.DrawImage(TotalBitmap, Origin.X, Origin.Y)
     End Sub
 
 End Class
