@@ -42,7 +42,7 @@ Public Class DataDraw1
         ' Draws five records, DisplayText(thisnumber) to DisplayText(thisnumber + 4), in 50-pixel
         ' rows. An empty entry leaves its row blank but still takes its space.
         For c = thisnumber To thisnumber + 4
-            G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), TileWidth, CType(RowHeight * ii, Short))
+            G1.DrawLine(p1, 0, RowHeight * ii, TileWidth, RowHeight * ii)
             p2 = New SolidBrush(Color.Black)
             If DisplayText(c) <> "" Then
                 sRow = DisplayText(c)
@@ -68,7 +68,7 @@ Public Class DataDraw1
                 Loop While N1 >= 0 And N3 <= 19
                 If L(0) = "B" Then
                     p2 = New SolidBrush(Color.LemonChiffon)
-                    G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) + 1, 480, RowHeight - 1)
+                    G1.FillRectangle(p2, 0, RowHeight * ii + 1, 480, RowHeight - 1)
                 End If
                 '------------
                 ss = L(1)
@@ -84,7 +84,7 @@ Public Class DataDraw1
                     sizef2 = G1.MeasureString(ss, f)
                     If System.IO.File.Exists(s1) = True Then
                         p2 = New SolidBrush(Color.Pink)
-                        G1.FillEllipse(p2, 0, CType(RowHeight * ii, Short) + 1, CInt(sizef2.Width), 12)
+                        G1.FillEllipse(p2, 0, RowHeight * ii + 1, CInt(sizef2.Width), 12)
                     End If
 
                 End If
@@ -92,24 +92,24 @@ Public Class DataDraw1
 
                 p2 = New SolidBrush(Color.Red)
                 'First Row
-                G1.DrawString(ss, f, p2, 0, CType(RowHeight * ii, Short) + 1)
+                G1.DrawString(ss, f, p2, 0, RowHeight * ii + 1)
                 '*************************************4item&value
                 p2 = New SolidBrush(Color.DarkGreen)
-                G1.DrawString(L(4), f, p2, 160, CType(RowHeight * ii, Short) + 1)
+                G1.DrawString(L(4), f, p2, 160, RowHeight * ii + 1)
                 'Second Row
                 p2 = New SolidBrush(Color.DarkBlue)
-                G1.DrawString(L(3), f, p2, 0, CType(RowHeight * ii, Short) + 16)  '***********************
+                G1.DrawString(L(3), f, p2, 0, RowHeight * ii + 16)  '***********************
                 p2 = New SolidBrush(Color.Red)
-                G1.DrawString(ss, f, p2, 226, CType(RowHeight * ii, Short) + 16)
+                G1.DrawString(ss, f, p2, 226, RowHeight * ii + 16)
 
                 p2 = New SolidBrush(Color.DarkRed)
                 ss = L(2)
                 ss = Trim(ss.Substring(1))
                 '3.Code
-                G1.DrawString(ss, f, p2, 0, CType(RowHeight * ii, Short) + 33)
+                G1.DrawString(ss, f, p2, 0, RowHeight * ii + 33)
                 '*************************************
                 p2 = New SolidBrush(Color.Green)
-                G1.DrawString(L(7), f, p2, 160, CType(RowHeight * ii, Short) + 33)
+                G1.DrawString(L(7), f, p2, 160, RowHeight * ii + 33)
 
                 '**************************************
                 p2 = New SolidBrush(Color.DarkGreen)
@@ -119,7 +119,7 @@ Public Class DataDraw1
                 ' Right-aligns L(5) to end at x 330, so a value 50 pixels wide starts at 280. L(6)
                 ' below ends at 448 the same way.
                 pix3 = CType(330 - sizef3.Width, Integer)
-                G1.DrawString(L(5), f, p2, pix3, CType(RowHeight * ii, Short) + 1)
+                G1.DrawString(L(5), f, p2, pix3, RowHeight * ii + 1)
 
                 p2 = New SolidBrush(Color.DarkGreen)
 
@@ -127,27 +127,27 @@ Public Class DataDraw1
                 Dim sizef4 As SizeF = G1.MeasureString(ss, f)
                 Dim pix4 As Integer
                 pix4 = CType(448 - sizef4.Width, Integer)
-                G1.DrawString(L(6), f, p2, pix4, CType(RowHeight * ii, Short) + 1)
+                G1.DrawString(L(6), f, p2, pix4, RowHeight * ii + 1)
                 '9.time
                 p2 = New SolidBrush(Color.DarkBlue)
-                G1.DrawString(L(8), f, p2, 340, CType(RowHeight * ii, Short) + 16)
+                G1.DrawString(L(8), f, p2, 340, RowHeight * ii + 16)
                 p2 = New SolidBrush(Color.DarkGreen)
-                G1.DrawString(L(9), f, p2, 226, CType(RowHeight * ii, Short) + 33)
+                G1.DrawString(L(9), f, p2, 226, RowHeight * ii + 33)
             End If
             ii += 1
         Next
         '-------------------------------
-        G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), TileWidth, CType(RowHeight * ii, Short))
+        G1.DrawLine(p1, 0, RowHeight * ii, TileWidth, RowHeight * ii)
         '-------------------------------
         If DisplayText(6) = "successful" Then
             p2 = New SolidBrush(Color.Yellow)
-            G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) - 16, TileWidth, 16)
+            G1.FillRectangle(p2, 0, RowHeight * ii - 16, TileWidth, 16)
             p2 = New SolidBrush(Color.Red)
             ss = DisplayText(7)
             Dim sizef4 As SizeF = G1.MeasureString(ss, f)
-            G1.DrawString(ss, f, p2, 0, CType(RowHeight * ii, Short) - 15)
+            G1.DrawString(ss, f, p2, 0, RowHeight * ii - 15)
             If sizef4.Width < 220 Then
-                G1.DrawString(ss, f, p2, 224, CType(RowHeight * ii, Short) - 15)
+                G1.DrawString(ss, f, p2, 224, RowHeight * ii - 15)
             End If
         End If
         number = thisnumber
@@ -215,7 +215,7 @@ Public Class DataDrawinventory1
         RowHeight = 52
         For c = thisnumber To thisnumber + 4
             AL = New ArrayList
-            G1.DrawLine(p1, 0, CType(RowHeight * ii, Short), 480, CType(RowHeight * ii, Short))
+            G1.DrawLine(p1, 0, RowHeight * ii, 480, RowHeight * ii)
             If DisplayText(c) <> "" Then
                 ss = DisplayText(c)
                 For N3 = 0 To 20
@@ -243,13 +243,13 @@ Public Class DataDrawinventory1
                             ' including those with prefix "0" that are not listed. Each must
                             ' therefore contain a "-" followed by an integer.
                             N4 = N4 + CType(s4, Integer)
-                            If CType(s3, String) <> "0" Then
+                            If s3 <> "0" Then
                                 ' Values above 100 become 0, which keeps the pad length at most
                                 ' three and sorts them lowest. Padding to three digits makes
                                 ' string order follow numeric order, so 7 becomes "007" and sorts
                                 ' before "012".
                                 If CType(s4, Integer) > 100 Then s4 = "0"
-                                s4 = s5.Substring(0, 3 - CType(s4, String).Length) + s4
+                                s4 = s5.Substring(0, 3 - s4.Length) + s4
                                 AL.Add(s4 + sx)
                             End If
 
@@ -266,7 +266,7 @@ Public Class DataDrawinventory1
 
                 If L(0) = "B" Then
                     p2 = New SolidBrush(Color.SkyBlue)
-                    G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) + 1, 480, RowHeight - 1)
+                    G1.FillRectangle(p2, 0, RowHeight * ii + 1, 480, RowHeight - 1)
                 End If
 
                 '------print the row title===================
@@ -276,10 +276,10 @@ Public Class DataDrawinventory1
                     ' A title with "/" after its first character is shown from after that "/". The
                     ' check-value parse below then needs sx to contain "/", "-" and two ":" in
                     ' that order.
-                    G1.DrawString(L(2).Substring(L(2).IndexOf("/") + 1), font1, p2, 2, CType(RowHeight * ii, Short) + 1)
+                    G1.DrawString(L(2).Substring(L(2).IndexOf("/") + 1), font1, p2, 2, RowHeight * ii + 1)
                     sx = L(2).Substring(L(2).IndexOf("/") + 1)
                 Else
-                    G1.DrawString(L(2), font1, p2, 2, CType(RowHeight * ii, Short) + 1)
+                    G1.DrawString(L(2), font1, p2, 2, RowHeight * ii + 1)
                     sx = L(2)
                 End If
 
@@ -324,7 +324,7 @@ Public Class DataDrawinventory1
                     sss = L(1)
                     If sss.ToLower <> "monitor" Then
                         p2 = New SolidBrush(Color.Pink)
-                        G1.FillRectangle(p2, 0, CType(RowHeight * ii, Short) + 17, 480, RowHeight - 18)
+                        G1.FillRectangle(p2, 0, RowHeight * ii + 17, 480, RowHeight - 18)
                     End If
 
                 End If
@@ -335,9 +335,9 @@ Public Class DataDrawinventory1
                 ' A time containing "-" shows only the part after its first "-", at x 120.
                 ' Otherwise the whole value starts at x 160.
                 If L(3).IndexOf("-") > 0 Then
-                    G1.DrawString(L(3).Substring(L(3).IndexOf("-") + 1), font1, p2, 120, CType(RowHeight * ii, Short) + 1)
+                    G1.DrawString(L(3).Substring(L(3).IndexOf("-") + 1), font1, p2, 120, RowHeight * ii + 1)
                 Else
-                    G1.DrawString(L(3), font1, p2, 160, CType(RowHeight * ii, Short) + 1)
+                    G1.DrawString(L(3), font1, p2, 160, RowHeight * ii + 1)
                 End If
 
 
@@ -352,11 +352,11 @@ Public Class DataDrawinventory1
                     sx = ReadPlace(sss) & sS6
                     p2 = New SolidBrush(Color.OrangeRed)
                     'L(1)= D7a
-                    G1.DrawString(sx, font1, p2, 234, CType(RowHeight * ii, Short) + 1)
+                    G1.DrawString(sx, font1, p2, 234, RowHeight * ii + 1)
                     If sss.IndexOf("(") > 0 Then
                         sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                     End If
-                    G1.DrawString(sss, font1, p2, 2, CType(RowHeight * ii, Short) + 17)
+                    G1.DrawString(sss, font1, p2, 2, RowHeight * ii + 17)
                     '*************************************
                     N6 = N6 - 1
                     If N6 >= 0 Then
@@ -365,11 +365,11 @@ Public Class DataDrawinventory1
                         p2 = New SolidBrush(Color.Black)
                         sS6 = sss.Substring(sss.IndexOf("-"))
                         sx = ReadPlace(sss) & sS6
-                        G1.DrawString(sx, font1, p2, 360, CType(RowHeight * ii, Short) + 1)
+                        G1.DrawString(sx, font1, p2, 360, RowHeight * ii + 1)
                         If sss.IndexOf("(") > 0 Then
                             sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                         End If
-                        G1.DrawString(sss, font1, p2, 100, CType(RowHeight * ii, Short) + 17)
+                        G1.DrawString(sss, font1, p2, 100, RowHeight * ii + 17)
 
                     End If
                     '**************************************
@@ -380,11 +380,11 @@ Public Class DataDrawinventory1
                         p2 = New SolidBrush(Color.SeaGreen)
                         sS6 = sss.Substring(sss.IndexOf("-"))
                         sx = ReadPlace(sss) & sS6
-                        G1.DrawString(sx, font1, p2, 234, CType(RowHeight * ii, Short) + 17)
+                        G1.DrawString(sx, font1, p2, 234, RowHeight * ii + 17)
                         If sss.IndexOf("(") > 0 Then
                             sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                         End If
-                        G1.DrawString(sss, font1, p2, 162, CType(RowHeight * ii, Short) + 17)
+                        G1.DrawString(sss, font1, p2, 162, RowHeight * ii + 17)
                     End If
                     '**************************************************************
                     N6 = N6 - 1
@@ -394,11 +394,11 @@ Public Class DataDrawinventory1
                         p2 = New SolidBrush(Color.Navy)
                         sS6 = sss.Substring(sss.IndexOf("-"))
                         sx = ReadPlace(sss) & sS6
-                        G1.DrawString(sx, font1, p2, 360, CType(RowHeight * ii, Short) + 17)
+                        G1.DrawString(sx, font1, p2, 360, RowHeight * ii + 17)
                         If sss.IndexOf("(") > 0 Then
                             sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                         End If
-                        G1.DrawString(sss, font1, p2, 2, CType(RowHeight * ii, Short) + 34)
+                        G1.DrawString(sss, font1, p2, 2, RowHeight * ii + 34)
                     End If
                     '
                     N6 = N6 - 1
@@ -408,11 +408,11 @@ Public Class DataDrawinventory1
                         p2 = New SolidBrush(Color.DarkBlue)
                         sS6 = sss.Substring(sss.IndexOf("-"))
                         sx = ReadPlace(sss) & sS6
-                        G1.DrawString(sx, font1, p2, 234, CType(RowHeight * ii, Short) + 34)
+                        G1.DrawString(sx, font1, p2, 234, RowHeight * ii + 34)
                         If sss.IndexOf("(") > 0 Then
                             sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                         End If
-                        G1.DrawString(sss, font1, p2, 100, CType(RowHeight * ii, Short) + 34)
+                        G1.DrawString(sss, font1, p2, 100, RowHeight * ii + 34)
 
                     End If
                     N6 = N6 - 1
@@ -422,11 +422,11 @@ Public Class DataDrawinventory1
                         p2 = New SolidBrush(Color.DarkRed)
                         sS6 = sss.Substring(sss.IndexOf("-"))
                         sx = ReadPlace(sss) & sS6
-                        G1.DrawString(sx, font1, p2, 360, CType(RowHeight * ii, Short) + 34)
+                        G1.DrawString(sx, font1, p2, 360, RowHeight * ii + 34)
                         If sss.IndexOf("(") > 0 Then
                             sss = sss.Substring(0, sss.IndexOf("(")) & sS6
                         End If
-                        G1.DrawString(sss, font1, p2, 162, CType(RowHeight * ii, Short) + 34)
+                        G1.DrawString(sss, font1, p2, 162, RowHeight * ii + 34)
 
                     End If
                 End If

@@ -142,7 +142,7 @@ Public Class MTotDraw
 
             gr.DrawString(Str7, FontTitle8, GrBrush, 240 - cSize1.Width, 42)
 
-            cSize1 = gr.MeasureString(CStr(Str5), FontTitle8)
+            cSize1 = gr.MeasureString(Str5, FontTitle8)
             ' Here negative values are highlighted, unlike the positive test on row 28.
             If Str5 <> "" AndAlso CDbl(Str5) < 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
