@@ -115,19 +115,15 @@ Public Class DataDraw1
                 p2 = New SolidBrush(Color.DarkGreen)
                 ss = L(5)
                 Dim sizef3 As SizeF = G1.MeasureString(ss, f)
-                Dim pix3 As Integer
                 ' Right-aligns L(5) to end at x 330, so a value 50 pixels wide starts at 280. L(6)
                 ' below ends at 448 the same way.
-                pix3 = CType(330 - sizef3.Width, Integer)
-                G1.DrawString(L(5), f, p2, pix3, RowHeight * ii + 1)
+                G1.DrawString(L(5), f, p2, CType(330 - sizef3.Width, Integer), RowHeight * ii + 1)
 
                 p2 = New SolidBrush(Color.DarkGreen)
 
                 ss = L(6)
                 Dim sizef4 As SizeF = G1.MeasureString(ss, f)
-                Dim pix4 As Integer
-                pix4 = CType(448 - sizef4.Width, Integer)
-                G1.DrawString(L(6), f, p2, pix4, RowHeight * ii + 1)
+                G1.DrawString(L(6), f, p2, CType(448 - sizef4.Width, Integer), RowHeight * ii + 1)
                 '9.time
                 p2 = New SolidBrush(Color.DarkBlue)
                 G1.DrawString(L(8), f, p2, 340, RowHeight * ii + 16)
