@@ -33,40 +33,40 @@ Public Class MTotDraw
         Dim GrBrush As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(Color.Blue)
         Dim LBrush As System.Drawing.SolidBrush = New SolidBrush(Color.Black)
         Dim GrPen As New System.Drawing.Pen(Color.Black)
-        Dim F1 As Short = 100
+        Dim TotalSlot As Short = 100
 
-        If DisplayText(F1) <> "" Then
+        If DisplayText(TotalSlot) <> "" Then
 
             Dim an0, an1, an2, an3, an4, an5, an6, an7, an8 As Integer
             Dim Str0, Str1, Str2, Str13, Str3, Str4, Str5, Str6, Str7, Str8, Str9 As String '紀錄名稱
 
             ' Each field ends at the next '~'. For "12~4~0~", an0 = 2, an1 = 4 and an2 = 6, so
             ' Str0 = "12", Str1 = "4" and Str2 = "0".
-            an0 = DisplayText(F1).IndexOf("~")
-            an1 = DisplayText(F1).IndexOf("~", an0 + 1)
-            an2 = DisplayText(F1).IndexOf("~", an1 + 1)
-            an3 = DisplayText(F1).IndexOf("~", an2 + 1)
-            an4 = DisplayText(F1).IndexOf("~", an3 + 1)
-            an5 = DisplayText(F1).IndexOf("~", an4 + 1)
-            an6 = DisplayText(F1).IndexOf("~", an5 + 1)
-            an7 = DisplayText(F1).IndexOf("~", an6 + 1)
-            an8 = DisplayText(F1).IndexOf("~", an7 + 1)
-            Dim an13 As Integer = DisplayText(F1).IndexOf("~", an8 + 1)
+            an0 = DisplayText(TotalSlot).IndexOf("~")
+            an1 = DisplayText(TotalSlot).IndexOf("~", an0 + 1)
+            an2 = DisplayText(TotalSlot).IndexOf("~", an1 + 1)
+            an3 = DisplayText(TotalSlot).IndexOf("~", an2 + 1)
+            an4 = DisplayText(TotalSlot).IndexOf("~", an3 + 1)
+            an5 = DisplayText(TotalSlot).IndexOf("~", an4 + 1)
+            an6 = DisplayText(TotalSlot).IndexOf("~", an5 + 1)
+            an7 = DisplayText(TotalSlot).IndexOf("~", an6 + 1)
+            an8 = DisplayText(TotalSlot).IndexOf("~", an7 + 1)
+            Dim an13 As Integer = DisplayText(TotalSlot).IndexOf("~", an8 + 1)
 
             ' The text needs at least one '~'. Otherwise an0 is -1 and Substring throws.
-            Str0 = DisplayText(F1).Substring(0, an0)
+            Str0 = DisplayText(TotalSlot).Substring(0, an0)
 
-            If (an1 - an0 - 1) > 0 Then Str1 = DisplayText(F1).Substring(an0 + 1, an1 - an0 - 1) Else Str1 = ""
-            If (an2 - an1 - 1) > 0 Then Str2 = DisplayText(F1).Substring(an1 + 1, an2 - an1 - 1) Else Str2 = ""
+            If (an1 - an0 - 1) > 0 Then Str1 = DisplayText(TotalSlot).Substring(an0 + 1, an1 - an0 - 1) Else Str1 = ""
+            If (an2 - an1 - 1) > 0 Then Str2 = DisplayText(TotalSlot).Substring(an1 + 1, an2 - an1 - 1) Else Str2 = ""
             ' Fields after the second are not stored in order: the 3rd goes to Str8, then Str3,
             ' Str4, Str13, Str6, Str7, and the 9th goes to Str5.
-            If (an3 - an2 - 1) > 0 Then Str8 = DisplayText(F1).Substring(an2 + 1, an3 - an2 - 1) Else Str8 = ""
-            If (an4 - an3 - 1) > 0 Then Str3 = DisplayText(F1).Substring(an3 + 1, an4 - an3 - 1) Else Str3 = ""
-            If (an5 - an4 - 1) > 0 Then Str4 = DisplayText(F1).Substring(an4 + 1, an5 - an4 - 1) Else Str4 = ""
-            If (an6 - an5 - 1) > 0 Then Str13 = DisplayText(F1).Substring(an5 + 1, an6 - an5 - 1) Else Str13 = ""
-            If (an7 - an6 - 1) > 0 Then Str6 = DisplayText(F1).Substring(an6 + 1, an7 - an6 - 1) Else Str6 = ""
-            If (an8 - an7 - 1) > 0 Then Str7 = DisplayText(F1).Substring(an7 + 1, an8 - an7 - 1) Else Str7 = ""
-            If (an13 - an8 - 1) > 0 Then Str5 = DisplayText(F1).Substring(an8 + 1, an13 - an8 - 1) Else Str5 = ""
+            If (an3 - an2 - 1) > 0 Then Str8 = DisplayText(TotalSlot).Substring(an2 + 1, an3 - an2 - 1) Else Str8 = ""
+            If (an4 - an3 - 1) > 0 Then Str3 = DisplayText(TotalSlot).Substring(an3 + 1, an4 - an3 - 1) Else Str3 = ""
+            If (an5 - an4 - 1) > 0 Then Str4 = DisplayText(TotalSlot).Substring(an4 + 1, an5 - an4 - 1) Else Str4 = ""
+            If (an6 - an5 - 1) > 0 Then Str13 = DisplayText(TotalSlot).Substring(an5 + 1, an6 - an5 - 1) Else Str13 = ""
+            If (an7 - an6 - 1) > 0 Then Str6 = DisplayText(TotalSlot).Substring(an6 + 1, an7 - an6 - 1) Else Str6 = ""
+            If (an8 - an7 - 1) > 0 Then Str7 = DisplayText(TotalSlot).Substring(an7 + 1, an8 - an7 - 1) Else Str7 = ""
+            If (an13 - an8 - 1) > 0 Then Str5 = DisplayText(TotalSlot).Substring(an8 + 1, an13 - an8 - 1) Else Str5 = ""
 
 
             GrBrush = New System.Drawing.SolidBrush(Color.Yellow)
