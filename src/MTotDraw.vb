@@ -27,7 +27,7 @@ Public Class MTotDraw
     Public Sub New(ByVal thisnumber As Integer)
 
         Dim Gr As System.Drawing.Graphics = Graphics.FromImage(TotalBitmap)
-        Dim FontTitle8 As New System.Drawing.Font("Arial", 10, FontStyle.Regular)
+        Dim ValueFont As New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         f.Dispose()
         f = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         Dim GrBrush As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(Color.Blue)
@@ -85,12 +85,12 @@ Public Class MTotDraw
             GrBrush = New System.Drawing.SolidBrush(Color.Green)
             ' Values are right-aligned by subtracting the measured width from the panel edge. Rows
             ' sit 14 pixels apart: 0, 14, 28, 42, 56.
-            Dim cSize As SizeF = gr.MeasureString(Str0, FontTitle8)
-            gr.DrawString(Str0, FontTitle8, GrBrush, 118 - cSize.Width, 0)
+            Dim cSize As SizeF = gr.MeasureString(Str0, ValueFont)
+            gr.DrawString(Str0, ValueFont, GrBrush, 118 - cSize.Width, 0)
             GrBrush = New System.Drawing.SolidBrush(Color.Blue)
-            Dim cSize1 As SizeF = gr.MeasureString(Str1, FontTitle8)
-            gr.DrawString(Str1, FontTitle8, GrBrush, 118 - cSize1.Width, 14)
-            cSize1 = gr.MeasureString(Str2, FontTitle8)
+            Dim cSize1 As SizeF = gr.MeasureString(Str1, ValueFont)
+            gr.DrawString(Str1, ValueFont, GrBrush, 118 - cSize1.Width, 14)
+            cSize1 = gr.MeasureString(Str2, ValueFont)
             ' Str2 must be numeric text or empty; an empty field is drawn blank in the colour of
             ' zero. Positive values show red.
             If Str2 <> "" AndAlso CDbl(Str2) > 0 Then
@@ -101,19 +101,19 @@ Public Class MTotDraw
             ' This is the translated "Records" label for the LanguageMark column, appended to the rows
             ' at y 42. The key itself comes back when no translation exists.
             Str9 = Translate("Records", LanguageMark)
-            gr.DrawString(Str2, FontTitle8, GrBrush, 118 - cSize1.Width, 28)
+            gr.DrawString(Str2, ValueFont, GrBrush, 118 - cSize1.Width, 28)
 
             GrBrush = New System.Drawing.SolidBrush(Color.Black)
             Str8 = Str8 + Str9
-            cSize1 = gr.MeasureString(Str8, FontTitle8)
-            gr.DrawString(Str8, FontTitle8, GrBrush, 118 - cSize1.Width, 42)
+            cSize1 = gr.MeasureString(Str8, ValueFont)
+            gr.DrawString(Str8, ValueFont, GrBrush, 118 - cSize1.Width, 42)
             If Str3 = "" OrElse CDbl(Str3) >= 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.Black)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkRed)
             End If
-            cSize1 = gr.MeasureString(Str3, FontTitle8)
-            gr.DrawString(Str3, FontTitle8, GrBrush, 118 - cSize1.Width, 56)
+            cSize1 = gr.MeasureString(Str3, ValueFont)
+            gr.DrawString(Str3, ValueFont, GrBrush, 118 - cSize1.Width, 56)
 
 
             gr.DrawString("M", f, LBrush, 120, 0)
@@ -123,39 +123,39 @@ Public Class MTotDraw
             gr.DrawString("h", f, LBrush, 123, 48)
 
             GrBrush = New System.Drawing.SolidBrush(Color.DarkGreen)
-            cSize = gr.MeasureString(Str4, FontTitle8)
-            gr.DrawString(Str4, FontTitle8, GrBrush, 240 - cSize.Width, 0)
+            cSize = gr.MeasureString(Str4, ValueFont)
+            gr.DrawString(Str4, ValueFont, GrBrush, 240 - cSize.Width, 0)
             GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
-            Dim cSize12 As SizeF = gr.MeasureString(Str13, FontTitle8)
-            gr.DrawString(Str13, FontTitle8, GrBrush, 240 - cSize12.Width, 14)
-            cSize1 = gr.MeasureString(Str6, FontTitle8)
+            Dim cSize12 As SizeF = gr.MeasureString(Str13, ValueFont)
+            gr.DrawString(Str13, ValueFont, GrBrush, 240 - cSize12.Width, 14)
+            cSize1 = gr.MeasureString(Str6, ValueFont)
             If Str6 <> "" AndAlso CDbl(Str6) > 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
             End If
-            gr.DrawString(Str6, FontTitle8, GrBrush, 240 - cSize1.Width, 28)
+            gr.DrawString(Str6, ValueFont, GrBrush, 240 - cSize1.Width, 28)
             GrBrush = New System.Drawing.SolidBrush(Color.DarkGreen)
 
             Str7 = Str7 + Str9
-            cSize1 = gr.MeasureString(Str7, FontTitle8)
+            cSize1 = gr.MeasureString(Str7, ValueFont)
 
-            gr.DrawString(Str7, FontTitle8, GrBrush, 240 - cSize1.Width, 42)
+            gr.DrawString(Str7, ValueFont, GrBrush, 240 - cSize1.Width, 42)
 
-            cSize1 = gr.MeasureString(Str5, FontTitle8)
+            cSize1 = gr.MeasureString(Str5, ValueFont)
             ' Here negative values are highlighted, unlike the positive test on row 28.
             If Str5 <> "" AndAlso CDbl(Str5) < 0 Then
                 GrBrush = New System.Drawing.SolidBrush(Color.OrangeRed)
             Else
                 GrBrush = New System.Drawing.SolidBrush(Color.DarkBlue)
             End If
-            gr.DrawString(Str5, FontTitle8, GrBrush, 240 - cSize1.Width, 56)
+            gr.DrawString(Str5, ValueFont, GrBrush, 240 - cSize1.Width, 56)
         End If
         Me.number = thisnumber
 
         ' f is disposed once painting ends. draw never uses it.
         f.Dispose()
-        FontTitle8.Dispose()
+        ValueFont.Dispose()
         GrBrush.Dispose()
         LBrush.Dispose()
         GrPen.Dispose()
