@@ -71,18 +71,18 @@ Public Class smartsaleproimport
 
         For Each file As System.IO.FileInfo In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
         For Each file As System.IO.FileInfo In dir.GetFiles("*.csv")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
         For Each file As System.IO.FileInfo In dir.GetFiles("*.xml")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
@@ -107,13 +107,13 @@ Public Class smartsaleproimport
         TreeView1.Nodes.Add("My Documents")
         Dim Nok As Integer = 0
         For Each d In dirs
-            TreeView1.Nodes(0).Nodes.Add(d.Name.ToString())
+            TreeView1.Nodes(0).Nodes.Add(d.Name)
         Next
         FillerDir2 = "\My Documents"
 
         dirs3 = New DirectoryInfo(FillerDir2).GetDirectories("*")
         For Each Dirnode In dirs3
-            TreeView1.Nodes(1).Nodes.Add(Dirnode.Name.ToString())
+            TreeView1.Nodes(1).Nodes.Add(Dirnode.Name)
         Next
         FillerDir2 = ""
         FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))  'no last name for root
@@ -200,7 +200,7 @@ Public Class smartsaleproimport
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
 
         Lview2 = e.Node.Index
-        FullDir = e.Node.FullPath.ToString()
+        FullDir = e.Node.FullPath
         ' A node's FullPath starts with its root's text. Adding the data folder's parent
         ' (FillerDir0 after Load) rebuilds the path, for example "\Storage" & "\" & "Data\Sub".
         ' Under My Documents, FillerDir2 is "", giving "\My Documents\Sub".
@@ -215,18 +215,18 @@ Public Class smartsaleproimport
 
         For Each p1 In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
         For Each p1 In dir.GetFiles("*.csv")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
         For Each p1 In dir.GetFiles("*.xml")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
@@ -388,7 +388,7 @@ Public Class smartsaleproimport
         Dim ih As Integer = 0
         Dim Lab1 As String
         Do While sr2.Peek() <> -1
-            Lab1 = sr2.ReadLine().ToString()
+            Lab1 = sr2.ReadLine()
             Select Case ih
                 Case 0
                     TextBox1.Text = Lab1
@@ -576,7 +576,7 @@ Public Class smartsaleproimport
             For Lj = 0 To 50
                 Ss2(Lj) = ""
             Next
-            S20 = m_StreamReader.ReadLine().ToString()
+            S20 = m_StreamReader.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
@@ -803,7 +803,7 @@ Public Class smartsaleproimport
             For Lj = 0 To 50
                 Ss2(Lj) = ""
             Next
-            strLongString = m_StreamReader.ReadLine().ToString()
+            strLongString = m_StreamReader.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
@@ -864,7 +864,7 @@ Public Class smartsaleproimport
         Dim m_StreamReader As StreamReader
         m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.[Default])
         Do While m_StreamReader.Peek() <> -1 And L9 < 3
-            strLongString = m_StreamReader.ReadLine().ToString()
+            strLongString = m_StreamReader.ReadLine()
             If L9 = 2 Then
                 If strLongString.IndexOf("~") > 0 Then
                     L0 = 0
@@ -956,7 +956,7 @@ Public Class smartsaleproimport
                 Ss1p(Lj) = ""
             Next
 
-            S20 = m_StreamReader1.ReadLine().ToString()
+            S20 = m_StreamReader1.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
@@ -1049,7 +1049,7 @@ Public Class smartsaleproimport
             For Lj = 0 To 50
                 Ss1p(Lj) = ""
             Next
-            strLongString = m_StreamReader1.ReadLine().ToString()
+            strLongString = m_StreamReader1.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
