@@ -810,7 +810,7 @@ Public Class smartsaleproimport
 
             L2 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = Si10 Else S10Ma = ChrW(9)
+            If GotNo1 = 0 Then S10Ma = Si10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S0 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
@@ -1056,7 +1056,7 @@ Public Class smartsaleproimport
 
             L1 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = S10 Else S10Ma = ChrW(9)
+            If GotNo1 = 0 Then S10Ma = S10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S13 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
