@@ -1986,7 +1986,7 @@ Public Class smartsaleproimport
         Catch ex As Exception
             ' Rows written before the exception remain in the data file.
             HideWaitCursor()
-            MsgBox(ex.ToString, 0 + 0, MessageTitle)
+            MsgBox(ex.ToString, MsgBoxStyle.OKOnly, MessageTitle)
         End Try
 
 
