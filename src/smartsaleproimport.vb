@@ -207,8 +207,7 @@ Public Class smartsaleproimport
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = FillerDir2 & "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
         Dim p1 As FileInfo
         Dim dir As New DirectoryInfo(FillerDir)
-        Dim font1 As New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
-        ListView1.Font = font1
+        ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
         ListView1.Items.Clear()
         Lview1 = -1
@@ -230,9 +229,7 @@ Public Class smartsaleproimport
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
-        Dim p2 As String
-        p2 = Translate("File", LanguageMark)
-        ListView1.Columns.Item(0).Text = p2 & "(xml;txt;csv):" & ListView1.Items.Count
+        ListView1.Columns.Item(0).Text = Translate("File", LanguageMark) & "(xml;txt;csv):" & ListView1.Items.Count
     End Sub
     ''' <summary>
     ''' Draws a preview of up to five rows into ListBitmap through DataDrawNo(0). DisplayText(0..4) receive
