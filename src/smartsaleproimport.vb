@@ -15,7 +15,7 @@ Public Class smartsaleproimport
     Dim FillerMeText As String
     Dim OpenTextDir1 As String
     Dim OpenTextDir2, OpenTextDir2b As String
-    Dim Lview1 As Integer
+    Dim SelectedFile As Integer
     Dim Lview2, GotNo1, GotNo2 As Integer
     Dim DirS2 As String
     Dim DirS0 As String
@@ -165,14 +165,14 @@ Public Class smartsaleproimport
         Iselct = ListView1.SelectedIndices.Count
         If Iselct <= 0 Then Exit Sub
         If Iselct > 0 Then
-            ' Lview1 picks the file for the import menu items. It stays 0 until a selection is
+            ' SelectedFile picks the file for the import menu items. It stays 0 until a selection is
             ' made, so they open the first file; after a folder change it is -1 until a file is
             ' picked, and an empty list or -1 throws into their Catch.
-            Lview1 = ListView1.FocusedItem.Index
+            SelectedFile = ListView1.FocusedItem.Index
             p1 = Translate("File", LanguageMark)
-            ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (Lview1 + 1) & "/" & ListView1.Items.Count
+            ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (SelectedFile + 1) & "/" & ListView1.Items.Count
 
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             Dim Dirlabeltime() As String = New String(4) {}
             Dirlabeltime(0) = File.GetLastWriteTime(OpenTextDir1).Date.Year.ToString
             Dirlabeltime(1) = "/"
@@ -210,7 +210,7 @@ Public Class smartsaleproimport
         ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
         ListView1.Items.Clear()
-        Lview1 = -1
+        SelectedFile = -1
 
         For Each p1 In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
@@ -429,7 +429,7 @@ Public Class smartsaleproimport
         Dim pp As Point
 
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -495,7 +495,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -666,7 +666,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -722,7 +722,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(OpenTextDir1) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
