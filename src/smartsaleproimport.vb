@@ -16,7 +16,7 @@ Public Class smartsaleproimport
     Dim OpenTextDir1 As String
     Dim OpenTextDir2, OpenTextDir2b As String
     Dim SelectedFile As Integer
-    Dim Lview2, GotNo1, GotNo2 As Integer
+    Dim Lview2, SplitOnTab, GotNo2 As Integer
     Dim DirS2 As String
     Dim DirS0 As String
     Dim LGrid1Up As Integer = 0
@@ -679,7 +679,7 @@ Public Class smartsaleproimport
             Dim mm1 As Integer = 0
             If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
-                GotNo1 = 0
+                SplitOnTab = 0
                 ReadCsv1()
             End If
 
@@ -716,7 +716,7 @@ Public Class smartsaleproimport
         End Try
     End Sub
     ''' <summary>
-    ''' Import for .txt split on tab. GotNo1 = 1 selects tab in ReadCsv1 and ReadCsv1Write.
+    ''' Import for .txt split on tab. SplitOnTab = 1 selects tab in ReadCsv1 and ReadCsv1Write.
     ''' </summary>
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
         Dim p1 As String
@@ -734,7 +734,7 @@ Public Class smartsaleproimport
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
             If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
-                GotNo1 = 1
+                SplitOnTab = 1
                 mm1 = mm1 + 1
                 ReadCsv1()
             End If
@@ -773,7 +773,7 @@ Public Class smartsaleproimport
     End Sub
     ''' <summary>
     ''' Preview parser for plain .txt. It reads at most five lines and splits them on the ReadSep
-    ''' separator when GotNo1 = 0, or on tab when GotNo1 = 1. Quotes are kept as ordinary text.
+    ''' separator when SplitOnTab = 0, or on tab when SplitOnTab = 1. Quotes are kept as ordinary text.
     ''' </summary>
     Public Function ReadCsv1()
         Dim Lj As Int16
@@ -807,7 +807,7 @@ Public Class smartsaleproimport
 
             L2 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = Si10 Else S10Ma = vbTab
+            If SplitOnTab = 0 Then S10Ma = Si10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S0 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
@@ -1020,7 +1020,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Writer for plain .txt. It splits like ReadCsv1, on the ReadSep separator or on tab when
-    ''' GotNo1 = 1. S10 holds the separator here. A checked CheckBox1 skips the first line.
+    ''' SplitOnTab = 1. S10 holds the separator here. A checked CheckBox1 skips the first line.
     ''' </summary>
     Public Function ReadCsv1Write()
         Dim L1 As Integer
@@ -1053,7 +1053,7 @@ Public Class smartsaleproimport
 
             L1 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = S10 Else S10Ma = vbTab
+            If SplitOnTab = 0 Then S10Ma = S10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S13 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
