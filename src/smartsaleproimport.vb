@@ -16,7 +16,7 @@ Public Class smartsaleproimport
     Dim OpenTextDir1 As String
     Dim OpenTextDir2, OpenTextDir2b As String
     Dim SelectedFile As Integer
-    Dim Lview2, SplitOnTab, GotNo2 As Integer
+    Dim Lview2, SplitOnTab, ImportKind As Integer
     Dim DirS2 As String
     Dim DirS0 As String
     Dim LGrid1Up As Integer = 0
@@ -421,7 +421,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Import for .csv or .xml. It reads the file into m_DataSet4 for the preview and records in
-    ''' GotNo2 which writer Start will use. Any failure, including a name with neither extension,
+    ''' ImportKind which writer Start will use. Any failure, including a name with neither extension,
     ''' shows "File cannot open".
     ''' </summary>
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
@@ -447,13 +447,13 @@ Public Class smartsaleproimport
             If OpenTextDir1.ToLower.IndexOf(".csv") > 0 Then
                 mm1 = mm1 + 1
                 ReadCsv()
-                GotNo2 = 1
+                ImportKind = 1
             End If
             If OpenTextDir1.ToLower.IndexOf(".xml") > 0 Then
                 mm1 = mm1 + 1
                 m_DataSet4.Clear()
                 m_DataSet4.ReadXml(OpenTextDir1)
-                GotNo2 = 0
+                ImportKind = 0
             End If
 
             If mm1 = 0 Then
@@ -529,7 +529,7 @@ Public Class smartsaleproimport
             MenuItem19.Text = Translate("Start", LanguageMark)
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
             InitDraw3()
-            GotNo2 = 2
+            ImportKind = 2
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -703,7 +703,7 @@ Public Class smartsaleproimport
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
-            GotNo2 = 3
+            ImportKind = 3
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -759,7 +759,7 @@ Public Class smartsaleproimport
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
-            GotNo2 = 4
+            ImportKind = 4
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -1962,9 +1962,9 @@ Public Class smartsaleproimport
             sw.Close()
             Dim DispWS As String = ""
             ShowWaitCursor()
-            ' GotNo2 was set by the menu item that opened the file: 0 is XML, 1 is CSV, 2 is
+            ' ImportKind was set by the menu item that opened the file: 0 is XML, 1 is CSV, 2 is
             ' quoted text, 3 is comma text, and 4 is tab text.
-            Select Case GotNo2
+            Select Case ImportKind
                 Case 0
                     ReadCsvWrite0()
                 Case 1
