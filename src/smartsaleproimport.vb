@@ -12,7 +12,7 @@ Public Class smartsaleproimport
     Dim FillerDirName As String
     Dim FullDir As String
     Dim FillerDir2 As String
-    Dim FillerMeText As String
+    Dim SavedTitle As String
     Dim OpenTextDir1 As String
     Dim OpenTextDir2, OpenTextDir2b As String
     Dim SelectedFile As Integer
@@ -439,7 +439,7 @@ Public Class smartsaleproimport
             ReadLabel()
             ' The title is saved before ReadCsv overwrites it with progress, so Done on the
             ' mapping screen can restore it.
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
             ' Searches the lower-cased full path. The extension is never at index 0 because the
@@ -458,7 +458,7 @@ Public Class smartsaleproimport
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -504,7 +504,7 @@ Public Class smartsaleproimport
             ShowWaitCursor()
             ReadLabel()
             m_DataSet4 = New DataSet
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             Dim mm1 As Integer = 0
             If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
@@ -513,7 +513,7 @@ Public Class smartsaleproimport
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -652,7 +652,7 @@ Public Class smartsaleproimport
             Next
             m_DataSet4.Tables(0).Rows.Add(workrow)
             ' Shows records read over total lines. The caller restores the title from
-            ' FillerMeText.
+            ' SavedTitle.
             Me.Text = L5 & "/" & P7
             L5 = L5 + 1
         Loop
@@ -674,7 +674,7 @@ Public Class smartsaleproimport
             End If
             ShowWaitCursor()
             ReadLabel()
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
             If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
@@ -685,7 +685,7 @@ Public Class smartsaleproimport
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -730,7 +730,7 @@ Public Class smartsaleproimport
             End If
             ShowWaitCursor()
             ReadLabel()
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
             If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
@@ -741,7 +741,7 @@ Public Class smartsaleproimport
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -896,7 +896,7 @@ Public Class smartsaleproimport
         TreeView1.Visible = True
         ListView1.Visible = True
         ListView1.Focus()
-        Me.Text = FillerMeText
+        Me.Text = SavedTitle
     End Sub
     ''' <summary>
     ''' Writer for XML. Each row of the first table becomes one product, and the table's column
