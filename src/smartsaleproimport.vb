@@ -13,7 +13,7 @@ Public Class smartsaleproimport
     Dim FullDir As String
     Dim FillerDir2 As String
     Dim SavedTitle As String
-    Dim OpenTextDir1 As String
+    Dim ImportFile As String
     Dim OpenTextDir2, OpenTextDir2b As String
     Dim SelectedFile As Integer
     Dim Lview2, SplitOnTab, ImportKind As Integer
@@ -172,16 +172,16 @@ Public Class smartsaleproimport
             p1 = Translate("File", LanguageMark)
             ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (SelectedFile + 1) & "/" & ListView1.Items.Count
 
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             Dim Dirlabeltime() As String = New String(4) {}
-            Dirlabeltime(0) = File.GetLastWriteTime(OpenTextDir1).Date.Year.ToString
+            Dirlabeltime(0) = File.GetLastWriteTime(ImportFile).Date.Year.ToString
             Dirlabeltime(1) = "/"
-            Dirlabeltime(2) = File.GetLastWriteTime(OpenTextDir1).Date.Month.ToString
+            Dirlabeltime(2) = File.GetLastWriteTime(ImportFile).Date.Month.ToString
             Dirlabeltime(3) = "/"
-            Dirlabeltime(4) = File.GetLastWriteTime(OpenTextDir1).Date.Day.ToString
+            Dirlabeltime(4) = File.GetLastWriteTime(ImportFile).Date.Day.ToString
             p1 = Dirlabeltime(0) & Dirlabeltime(1) & Dirlabeltime(2) & Dirlabeltime(3) & Dirlabeltime(4)
             Dim m_StreamReader As StreamReader
-            m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+            m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
             Dim bytesize As Int32 = m_StreamReader.BaseStream.Length
             m_StreamReader.Close()
             Dim D1 As Integer = bytesize Mod 1024
@@ -429,8 +429,8 @@ Public Class smartsaleproimport
         Dim pp As Point
 
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -444,15 +444,15 @@ Public Class smartsaleproimport
             Dim mm1 As Integer = 0
             ' Searches the lower-cased full path. The extension is never at index 0 because the
             ' path starts with the folder.
-            If OpenTextDir1.ToLower.IndexOf(".csv") > 0 Then
+            If ImportFile.ToLower.IndexOf(".csv") > 0 Then
                 mm1 = mm1 + 1
                 ReadCsv()
                 ImportKind = 1
             End If
-            If OpenTextDir1.ToLower.IndexOf(".xml") > 0 Then
+            If ImportFile.ToLower.IndexOf(".xml") > 0 Then
                 mm1 = mm1 + 1
                 m_DataSet4.Clear()
-                m_DataSet4.ReadXml(OpenTextDir1)
+                m_DataSet4.ReadXml(ImportFile)
                 ImportKind = 0
             End If
 
@@ -495,8 +495,8 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -506,7 +506,7 @@ Public Class smartsaleproimport
             m_DataSet4 = New DataSet
             SavedTitle = Me.Text
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
                 ReadCsv()
             End If
@@ -552,7 +552,7 @@ Public Class smartsaleproimport
         Dim P9, P7, P1, P6, L1, L3, L5 As Integer
         Dim S9, S20, S10, S0, Si10 As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim Ss2(50) As String
         L3 = 0
         L5 = 1
@@ -567,7 +567,7 @@ Public Class smartsaleproimport
         Si10 = ","
         Si10 = ReadSep(Si10)
 
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             ' Ss2 has 51 slots, so a record may have at most 51 fields.
             For Lj = 0 To 50
@@ -666,8 +666,8 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -677,7 +677,7 @@ Public Class smartsaleproimport
             SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
                 SplitOnTab = 0
                 ReadCsv1()
@@ -722,8 +722,8 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -733,7 +733,7 @@ Public Class smartsaleproimport
             SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
                 SplitOnTab = 1
                 mm1 = mm1 + 1
                 ReadCsv1()
@@ -780,7 +780,7 @@ Public Class smartsaleproimport
         Dim P9, P1, P6, L1, L2, P7, L5 As Integer
         Dim S9, S0, Si10, S10Ma As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim Ss2(50) As String
         L1 = 0
         L5 = 1
@@ -795,7 +795,7 @@ Public Class smartsaleproimport
         Si10 = ReadSep(Si10)
 
 
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             For Lj = 0 To 50
                 Ss2(Lj) = ""
@@ -859,7 +859,7 @@ Public Class smartsaleproimport
         ST2 = ","
         L5 = 0
         Dim m_StreamReader As StreamReader
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.[Default])
+        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.[Default])
         Do While m_StreamReader.Peek() <> -1 And L9 < 3
             strLongString = m_StreamReader.ReadLine()
             If L9 = 2 Then
@@ -935,7 +935,7 @@ Public Class smartsaleproimport
         Dim S9, S20, S10, S13, Si10 As String
         Dim m_StreamReader As StreamReader
         Dim m_StreamReader1 As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
 
         L4 = 0
         L5 = 1
@@ -947,7 +947,7 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         Si10 = ","
         Si10 = ReadSep(Si10)
-        m_StreamReader1 = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader((ImportFile), System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
             For Lj = 0 To 50
                 Ss1p(Lj) = ""
@@ -1028,7 +1028,7 @@ Public Class smartsaleproimport
         Dim P9, P1, P6, L4, L5, P7 As Integer
         Dim S9, S20, S10, S13, S10Ma As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim m_StreamReader1 As StreamReader
         L4 = 0
         L5 = 1
@@ -1040,7 +1040,7 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         S10 = ","
         S10 = ReadSep(S10)
-        m_StreamReader1 = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader((ImportFile), System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
 
             For Lj = 0 To 50
