@@ -14,7 +14,7 @@ Public Class smartsaleproimport
     Dim FillerDir2 As String
     Dim SavedTitle As String
     Dim ImportFile As String
-    Dim OpenTextDir2, OpenTextDir2b As String
+    Dim ProductFile, OpenTextDir2b As String
     Dim SelectedFile As Integer
     Dim Lview2, SplitOnTab, ImportKind As Integer
     Dim DirS2 As String
@@ -1239,15 +1239,15 @@ Public Class smartsaleproimport
             FillerWriteFile3(Lview3)
             ' The temp file replaces the data file after every row, so rows imported before a
             ' failure stay saved.
-            File.Delete(OpenTextDir2)
-            File.Move(OpenTextDir2b, OpenTextDir2)
+            File.Delete(ProductFile)
+            File.Move(OpenTextDir2b, ProductFile)
             Exit Function
         End If
         ' For a new number, LGotMMov is the byte offset of the first record that sorts after it,
         ' or -1 to append at the end.
         FillerWriteFile1(LGotMMov)
-        File.Delete(OpenTextDir2)
-        File.Move(OpenTextDir2b, OpenTextDir2)
+        File.Delete(ProductFile)
+        File.Move(OpenTextDir2b, ProductFile)
         ButtomRecord = ButtomRecord + 1
         Datalong = Datalong + 1
         ButtomRecord6 = Datalong + 1
@@ -1281,7 +1281,7 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
@@ -1293,7 +1293,7 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
@@ -1303,7 +1303,7 @@ Public Class smartsaleproimport
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
@@ -1315,7 +1315,7 @@ Public Class smartsaleproimport
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
@@ -1330,7 +1330,7 @@ Public Class smartsaleproimport
             file.Write(te, 0, tb3)
             file.Close()
 
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             strBitLength3 = Sr23.BaseStream.Length
             Sr23.Close()
 
@@ -1338,7 +1338,7 @@ Public Class smartsaleproimport
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
@@ -1350,7 +1350,7 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
@@ -1360,7 +1360,7 @@ Public Class smartsaleproimport
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
@@ -1371,7 +1371,7 @@ Public Class smartsaleproimport
                     End If
                 Loop Until tb1 > strBitLength3
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
@@ -1386,8 +1386,8 @@ Public Class smartsaleproimport
         Else
             ' Append case: pg3 becomes the current file length. When Datalong is 0 or the file is
             ' missing, the record becomes the whole file.
-            If Datalong > 0 And File.Exists(OpenTextDir2) Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            If Datalong > 0 And File.Exists(ProductFile) Then
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 pg3 = Sr23.BaseStream.Length
                 Sr23.Close()
             Else
@@ -1401,7 +1401,7 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
@@ -1413,7 +1413,7 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
@@ -1423,7 +1423,7 @@ Public Class smartsaleproimport
                         file1.Write(pagelength110, 0, tb2)
                         file1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
@@ -1434,7 +1434,7 @@ Public Class smartsaleproimport
                     End If
                 Loop Until tb1 > pg3
             ElseIf pg3 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
@@ -1481,8 +1481,8 @@ Public Class smartsaleproimport
         tb1 = 0
         LL4 = -1
         ShowWaitCursor()
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir2) Then
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        If ButtomRecord >= 0 And File.Exists(ProductFile) Then
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             tb1 = Sr23.BaseStream.Length
             Sr23.Close()
             ' Scanning starts at byte 3, past the UTF-8 byte-order mark that StreamWriter writes
@@ -1490,7 +1490,7 @@ Public Class smartsaleproimport
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
                 Sr23.BaseStream.Read(pagelength2, 0, 100000)
                 Sr23.Close()
@@ -1509,13 +1509,13 @@ Public Class smartsaleproimport
             End If
             ' Not found: a second pass finds where the new key sorts, using the same overlapping
             ' windows.
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             tb1 = Sr23.BaseStream.Length
             Sr23.Close()
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
                 Sr23.BaseStream.Read(pagelength2, 0, 100000)
                 Sr23.Close()
@@ -1540,13 +1540,13 @@ Public Class smartsaleproimport
         Dim pagelength110() As Byte
         Dim t5 As Byte() = New Byte(1) {}
 
-        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
         tb1 = Sr23.BaseStream.Length
         Sr23.Close()
         t5 = System.Text.Encoding.UTF8.GetBytes("^")
         pg3 = pg3 + 1
         Do
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
             pagelength110 = New Byte(1) {}
             Sr23.BaseStream.Read(pagelength110, 0, 1)
@@ -1586,7 +1586,7 @@ Public Class smartsaleproimport
             ' [100000,200000), then the 50000 remaining bytes.
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
@@ -1598,7 +1598,7 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
@@ -1608,7 +1608,7 @@ Public Class smartsaleproimport
                         file.Close()
                         Sr23.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
@@ -1620,7 +1620,7 @@ Public Class smartsaleproimport
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
@@ -1637,7 +1637,7 @@ Public Class smartsaleproimport
                 file.Close()
             End If
 
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             strBitLength3 = Sr23.BaseStream.Length
             Sr23.Close()
 
@@ -1646,7 +1646,7 @@ Public Class smartsaleproimport
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
@@ -1658,7 +1658,7 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
@@ -1668,7 +1668,7 @@ Public Class smartsaleproimport
                         file.Close()
                         Sr23.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
@@ -1679,7 +1679,7 @@ Public Class smartsaleproimport
                     End If
                 Loop Until tb1 > strBitLength3
             ElseIf tb2 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
@@ -1704,13 +1704,13 @@ Public Class smartsaleproimport
         Dim mmC1 As Integer = 0
         Dim pagelength2(100000) As Byte
         Datalong = 0
-        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
         strBitLength3 = Sr23.BaseStream.Length
         Sr23.Close()
         LGrid1 = strBitLength3
         tb1 = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             Sr23.BaseStream.Seek(tb1, SeekOrigin.Begin)
             tb2 = 100000
             ' The last chunk is read into a fresh array sized to the bytes left, so no data from
@@ -1880,13 +1880,13 @@ Public Class smartsaleproimport
     ''' scratch copy swapped in after each row.
     ''' </summary>
     Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
-        OpenTextDir2 = OpenDataDirData & "\DalderixProductData.txt"
+        ProductFile = OpenDataDirData & "\DalderixProductData.txt"
         OpenTextDir2b = OpenDataDirData & "\TempProductData.txt"
         Dim LLtext As String
         Dim Lj, LLen As Integer
 
-        If File.Exists(OpenTextDir2) Then
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        If File.Exists(ProductFile) Then
+            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
             LLen = Sr23.BaseStream.Length
             Sr23.Close()
             ' A file of 3 bytes or fewer holds at most the byte-order mark, so it is deleted and
@@ -1894,7 +1894,7 @@ Public Class smartsaleproimport
             If LLen > 3 Then
                 ComputeLength()
             Else
-                File.Delete(OpenTextDir2)
+                File.Delete(ProductFile)
             End If
         End If
         Dim L0, L1 As Integer
