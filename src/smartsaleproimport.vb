@@ -14,7 +14,7 @@ Public Class smartsaleproimport
     Dim FillerDir2 As String
     Dim SavedTitle As String
     Dim ImportFile As String
-    Dim ProductFile, OpenTextDir2b As String
+    Dim ProductFile, TempFile As String
     Dim SelectedFile As Integer
     Dim Lview2, SplitOnTab, ImportKind As Integer
     Dim DirS2 As String
@@ -1240,14 +1240,14 @@ Public Class smartsaleproimport
             ' The temp file replaces the data file after every row, so rows imported before a
             ' failure stay saved.
             File.Delete(ProductFile)
-            File.Move(OpenTextDir2b, ProductFile)
+            File.Move(TempFile, ProductFile)
             Exit Function
         End If
         ' For a new number, LGotMMov is the byte offset of the first record that sorts after it,
         ' or -1 to append at the end.
         FillerWriteFile1(LGotMMov)
         File.Delete(ProductFile)
-        File.Move(OpenTextDir2b, ProductFile)
+        File.Move(TempFile, ProductFile)
         ButtomRecord = ButtomRecord + 1
         Datalong = Datalong + 1
         ButtomRecord6 = Datalong + 1
@@ -1268,8 +1268,8 @@ Public Class smartsaleproimport
 
         ' A temp file left by an earlier failed row is removed first, because FileMode.CreateNew
         ' below throws if the file exists.
-        If File.Exists(OpenTextDir2b) Then
-            File.Delete(OpenTextDir2b)
+        If File.Exists(TempFile) Then
+            File.Delete(TempFile)
         End If
 
         If pg3 >= 0 Then
@@ -1286,7 +1286,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = 100000
@@ -1299,7 +1299,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(tb2) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, tb2)
                         Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
@@ -1308,7 +1308,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
                         Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                     End If
@@ -1320,13 +1320,13 @@ Public Class smartsaleproimport
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
 
             End If
 
-            file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+            file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
             file.Write(te, 0, tb3)
             file.Close()
 
@@ -1343,7 +1343,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = pg3 + 100000
@@ -1356,7 +1356,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(tb2) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, tb2)
                         Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
@@ -1365,7 +1365,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
                         Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                     End If
@@ -1376,7 +1376,7 @@ Public Class smartsaleproimport
 
                 Dim pagelength110(tb2) As Byte
                 Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
                 Sr23.Close()
@@ -1406,7 +1406,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
                 Sr23.Close()
-                file1 = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, 100000)
                 file1.Close()
                 tb1 = 100000
@@ -1419,7 +1419,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(tb2) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, tb2)
                         Sr23.Close()
-                        file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, tb2)
                         file1.Close()
                     Else
@@ -1428,7 +1428,7 @@ Public Class smartsaleproimport
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
                         Sr23.Close()
-                        file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, 100000)
                         file1.Close()
                     End If
@@ -1439,7 +1439,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
                 Sr23.Close()
-                file1 = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, pg3)
                 file1.Close()
             End If
@@ -1447,12 +1447,12 @@ Public Class smartsaleproimport
             If pg3 = 0 Then
                 ' StreamWriter with Encoding.UTF8 writes a byte-order mark, which gives the new
                 ' file the 3-byte prefix that every search here skips.
-                Dim sw As New StreamWriter(OpenTextDir2b, False, System.Text.Encoding.UTF8)
+                Dim sw As New StreamWriter(TempFile, False, System.Text.Encoding.UTF8)
                 sw.NewLine = vbCrLf
                 sw.WriteLine(DirS0)
                 sw.Close()
             Else
-                file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file1.Write(te, 0, tb3)
                 file1.Close()
             End If
@@ -1571,8 +1571,8 @@ Public Class smartsaleproimport
 
         ' A temp file left by an earlier failed row is removed first, because FileMode.CreateNew
         ' below throws if the file exists.
-        If File.Exists(OpenTextDir2b) Then
-            File.Delete(OpenTextDir2b)
+        If File.Exists(TempFile) Then
+            File.Delete(TempFile)
         End If
 
         If pg3 >= 0 Then
@@ -1591,7 +1591,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = 100000
@@ -1603,7 +1603,7 @@ Public Class smartsaleproimport
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                         Sr23.Close()
@@ -1612,7 +1612,7 @@ Public Class smartsaleproimport
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                         Sr23.Close()
@@ -1625,14 +1625,14 @@ Public Class smartsaleproimport
                 Dim pagelength1(pg3) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, pg3)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
 
             End If
 
             If Lview2 = 1 Then
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(te, 0, tb3)
                 file.Close()
             End If
@@ -1651,7 +1651,7 @@ Public Class smartsaleproimport
                 Dim pagelength1(100000) As Byte
                 Sr23.BaseStream.Read(pagelength1, 0, 100000)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = pg3 + 100000
@@ -1663,7 +1663,7 @@ Public Class smartsaleproimport
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                         Sr23.Close()
@@ -1672,7 +1672,7 @@ Public Class smartsaleproimport
                         Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
                         Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                         Sr23.Close()
@@ -1685,7 +1685,7 @@ Public Class smartsaleproimport
                 Dim pagelength110(tb2) As Byte
                 Sr23.BaseStream.Read(pagelength110, 0, tb2)
                 Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
 
@@ -1881,7 +1881,7 @@ Public Class smartsaleproimport
     ''' </summary>
     Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
         ProductFile = OpenDataDirData & "\DalderixProductData.txt"
-        OpenTextDir2b = OpenDataDirData & "\TempProductData.txt"
+        TempFile = OpenDataDirData & "\TempProductData.txt"
         Dim LLtext As String
         Dim Lj, LLen As Integer
 
