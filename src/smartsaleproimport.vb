@@ -26,7 +26,7 @@ Public Class smartsaleproimport
     Dim Crecord As Integer = 0
     Dim Datalong, ButtomRecord, ButtomRecord6 As Integer
     Dim strLongString As String
-    Dim Sr23 As StreamReader
+    Dim ProductReader As StreamReader
     Dim m_DataSet4 As DataSet
     Dim Ss1p(50) As String
     Public DataDrawNo(6) As DataDraw
@@ -1281,11 +1281,11 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
@@ -1293,21 +1293,21 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
@@ -1315,11 +1315,11 @@ Public Class smartsaleproimport
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
@@ -1330,19 +1330,19 @@ Public Class smartsaleproimport
             file.Write(te, 0, tb3)
             file.Close()
 
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            strBitLength3 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            strBitLength3 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             ' Copies the tail from pg3 to the end, in the same 100000-byte steps as the head.
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
@@ -1350,36 +1350,36 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                     End If
                 Loop Until tb1 > strBitLength3
             Else
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
-                Sr23.BaseStream.Read(pagelength110, 0, tb2)
+                ProductReader.BaseStream.Read(pagelength110, 0, tb2)
                 file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
-                Sr23.Close()
+                ProductReader.Close()
 
             End If
 
@@ -1387,9 +1387,9 @@ Public Class smartsaleproimport
             ' Append case: pg3 becomes the current file length. When Datalong is 0 or the file is
             ' missing, the record becomes the whole file.
             If Datalong > 0 And File.Exists(ProductFile) Then
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                pg3 = Sr23.BaseStream.Length
-                Sr23.Close()
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                pg3 = ProductReader.BaseStream.Length
+                ProductReader.Close()
             Else
                 pg3 = 0
             End If
@@ -1401,11 +1401,11 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
                 file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, 100000)
                 file1.Close()
@@ -1413,32 +1413,32 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
                         file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, tb2)
                         file1.Close()
                     Else
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
                         file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, 100000)
                         file1.Close()
                     End If
                 Loop Until tb1 > pg3
             ElseIf pg3 > 0 Then
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
                 file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, pg3)
                 file1.Close()
@@ -1482,18 +1482,18 @@ Public Class smartsaleproimport
         LL4 = -1
         ShowWaitCursor()
         If ButtomRecord >= 0 And File.Exists(ProductFile) Then
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            tb1 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            tb1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
             ' Scanning starts at byte 3, past the UTF-8 byte-order mark that StreamWriter writes
             ' with Encoding.UTF8.
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(pagelength2, 0, 100000)
-                Sr23.Close()
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(LL1, SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(pagelength2, 0, 100000)
+                ProductReader.Close()
                 LL4 = FindSequence(pagelength2, FirstSer)
                 ' Windows are 100000 bytes but advance by only 99950, so each overlaps the
                 ' previous one by 50 bytes. A key of up to 50 bytes split across a boundary is
@@ -1509,16 +1509,16 @@ Public Class smartsaleproimport
             End If
             ' Not found: a second pass finds where the new key sorts, using the same overlapping
             ' windows.
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            tb1 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            tb1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(pagelength2, 0, 100000)
-                Sr23.Close()
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(LL1, SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(pagelength2, 0, 100000)
+                ProductReader.Close()
                 LL4 = FindSequence1(pagelength2, FirstSer)
                 LL1 = LL1 + 99950
             Loop Until LL4 >= 0 Or LL1 >= tb1
@@ -1540,17 +1540,17 @@ Public Class smartsaleproimport
         Dim pagelength110() As Byte
         Dim t5 As Byte() = New Byte(1) {}
 
-        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-        tb1 = Sr23.BaseStream.Length
-        Sr23.Close()
+        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+        tb1 = ProductReader.BaseStream.Length
+        ProductReader.Close()
         t5 = System.Text.Encoding.UTF8.GetBytes("^")
         pg3 = pg3 + 1
         Do
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
             pagelength110 = New Byte(1) {}
-            Sr23.BaseStream.Read(pagelength110, 0, 1)
-            Sr23.Close()
+            ProductReader.BaseStream.Read(pagelength110, 0, 1)
+            ProductReader.Close()
             pg3 = pg3 + 1
         Loop Until pg3 > tb1 Or t5(0) = pagelength110(0)
         pg3 = pg3 - 1
@@ -1586,11 +1586,11 @@ Public Class smartsaleproimport
             ' [100000,200000), then the 50000 remaining bytes.
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
@@ -1598,33 +1598,33 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     Else
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     End If
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
@@ -1637,20 +1637,20 @@ Public Class smartsaleproimport
                 file.Close()
             End If
 
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            strBitLength3 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            strBitLength3 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             ' The tail starts at the end of the replaced record, not at pg3.
             pg3 = Lview4
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
@@ -1658,33 +1658,33 @@ Public Class smartsaleproimport
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     Else
-                        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
                         file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     End If
                 Loop Until tb1 > strBitLength3
             ElseIf tb2 > 0 Then
-                Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
-                Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                Sr23.Close()
+                ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                ProductReader.Close()
                 file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
@@ -1704,14 +1704,14 @@ Public Class smartsaleproimport
         Dim mmC1 As Integer = 0
         Dim pagelength2(100000) As Byte
         Datalong = 0
-        Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-        strBitLength3 = Sr23.BaseStream.Length
-        Sr23.Close()
+        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+        strBitLength3 = ProductReader.BaseStream.Length
+        ProductReader.Close()
         LGrid1 = strBitLength3
         tb1 = 3
         Do
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(tb1, SeekOrigin.Begin)
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(tb1, SeekOrigin.Begin)
             tb2 = 100000
             ' The last chunk is read into a fresh array sized to the bytes left, so no data from
             ' the previous chunk is counted again.
@@ -1719,8 +1719,8 @@ Public Class smartsaleproimport
                 tb2 = strBitLength3 - tb1
                 ReDim pagelength2(tb2)
             End If
-            Sr23.BaseStream.Read(pagelength2, 0, tb2)
-            Sr23.Close()
+            ProductReader.BaseStream.Read(pagelength2, 0, tb2)
+            ProductReader.Close()
             tb2 = FindLength(pagelength2)
             tb1 = tb1 + 100000
         Loop Until tb1 >= strBitLength3
@@ -1886,9 +1886,9 @@ Public Class smartsaleproimport
         Dim Lj, LLen As Integer
 
         If File.Exists(ProductFile) Then
-            Sr23 = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
-            LLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            LLen = ProductReader.BaseStream.Length
+            ProductReader.Close()
             ' A file of 3 bytes or fewer holds at most the byte-order mark, so it is deleted and
             ' the first row creates it afresh.
             If LLen > 3 Then
