@@ -28,7 +28,7 @@ Public Class smartsaleproimport
     Dim strLongString As String
     Dim ProductReader As StreamReader
     Dim m_DataSet4 As DataSet
-    Dim Ss1p(50) As String
+    Dim RowFields(50) As String
     Public DataDrawNo(6) As DataDraw
 
     ''' <summary>
@@ -900,7 +900,7 @@ Public Class smartsaleproimport
     End Sub
     ''' <summary>
     ''' Writer for XML. Each row of the first table becomes one product, and the table's column
-    ''' order defines the 1-based numbers in the mapping boxes. At most 51 columns fit in Ss1p.
+    ''' order defines the 1-based numbers in the mapping boxes. At most 51 columns fit in RowFields.
     ''' </summary>
     Public Function ReadCsvWrite0()
         Dim L1, L0 As Integer
@@ -910,12 +910,12 @@ Public Class smartsaleproimport
         Dim P7 As Integer = 0
         For L0 = 0 To m_DataSet4.Tables(0).Rows.Count - 1
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
             For L1 = 0 To m_DataSet4.Tables(0).Columns.Count - 1
 
 
-                Ss1p(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1).ToString()
+                RowFields(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1).ToString()
 
             Next
             WriteProduct()
@@ -950,7 +950,7 @@ Public Class smartsaleproimport
         m_StreamReader1 = New StreamReader((ImportFile), System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
 
             S20 = m_StreamReader1.ReadLine()
@@ -969,14 +969,14 @@ Public Class smartsaleproimport
                     P1 = P1 + 1
                     L4 = 0
                     If S10 = Si10 And L3 = 0 Then
-                        Ss1p(P6) = S9
+                        RowFields(P6) = S9
                         P6 = P6 + 1
                         P1 = 0
                         L4 = 1
                         S9 = ""
                     End If
                     If S10 = Si10 And L3 = 1 And S13 = """" Then
-                        Ss1p(P6) = S9.Substring(1, S9.Length - 2)
+                        RowFields(P6) = S9.Substring(1, S9.Length - 2)
                         P6 = P6 + 1
                         P1 = 0
                         L4 = 1
@@ -1001,12 +1001,12 @@ Public Class smartsaleproimport
                 End If
             Loop Until P9 = 1
             If L3 = 0 Then
-                Ss1p(P6) = S9
+                RowFields(P6) = S9
                 P6 = P6 + 1
                 P1 = 0
             End If
             If L3 = 1 And S13 = """" Then
-                Ss1p(P6) = S9.Substring(1, S9.Length - 2)
+                RowFields(P6) = S9.Substring(1, S9.Length - 2)
                 P6 = P6 + 1
                 P1 = 0
             End If
@@ -1044,7 +1044,7 @@ Public Class smartsaleproimport
         Do While m_StreamReader1.Peek() <> -1
 
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
             strLongString = m_StreamReader1.ReadLine()
             P9 = 0
@@ -1059,7 +1059,7 @@ Public Class smartsaleproimport
                 P1 = P1 + 1
                 L4 = 0
                 If S13 = S10Ma Then
-                    Ss1p(P6) = S9
+                    RowFields(P6) = S9
                     P6 = P6 + 1
                     P1 = 0
                     L4 = 1
@@ -1068,7 +1068,7 @@ Public Class smartsaleproimport
                 If L4 = 0 Then S9 = S9 & S13
             Next
             If L4 = 0 Then
-                Ss1p(P6) = S9
+                RowFields(P6) = S9
                 P6 = P6 + 1
                 P1 = 0
             End If
@@ -1088,7 +1088,7 @@ Public Class smartsaleproimport
         Dim Lc1 As String = ""
         Dim LLtext8, LLtext9 As String
         Dim LLfl1 As Double
-        ' Builds one product record from the current row in Ss1p. L0 walks the fields in record
+        ' Builds one product record from the current row in RowFields. L0 walks the fields in record
         ' order, not screen order: number, barcode, name, unit, sale price, cost price, class,
         ' location, description. Each field is read from the mapping box beside its label.
         For L0 = 1 To 9
@@ -1115,7 +1115,7 @@ Public Class smartsaleproimport
             End Select
 
             ' A mapping box holds 1-based column numbers. Digits build a number, and any other
-            ' character closes it, emitting the pending literal text followed by Ss1p(number - 1).
+            ' character closes it, emitting the pending literal text followed by RowFields(number - 1).
             ' Example: "1 2" gives column 1, a space, then column 2. Literal text after the last
             ' number is not emitted, and an empty box yields an empty field.
             LLtext1 = ""
@@ -1125,10 +1125,10 @@ Public Class smartsaleproimport
                     LLtext1 = LLtext1 & LLm3.Substring(Lj, 1)
                 Else
                     If LLtext1 <> "" Then
-                        ' Column numbers must be 1 to 51, the bounds of Ss1p. Otherwise this
+                        ' Column numbers must be 1 to 51, the bounds of RowFields. Otherwise this
                         ' throws and ends the whole import in the caller's Catch.
                         Lf = CInt(LLtext1)
-                        LLtext9 = LLtext9 & LLtext8 & Ss1p(Lf - 1)
+                        LLtext9 = LLtext9 & LLtext8 & RowFields(Lf - 1)
                         LLtext8 = ""
                     End If
                     LLtext8 = LLtext8 & LLm3.Substring(Lj, 1)
@@ -1139,7 +1139,7 @@ Public Class smartsaleproimport
             ' Emits the last number when the box ends on a digit, which is the usual case.
             If LLtext1 <> "" Then
                 Lf = CInt(LLtext1)
-                LLtext9 = LLtext9 & LLtext8 & Ss1p(Lf - 1)
+                LLtext9 = LLtext9 & LLtext8 & RowFields(Lf - 1)
                 LLtext8 = ""
             End If
 
