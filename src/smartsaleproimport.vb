@@ -18,7 +18,7 @@ Public Class smartsaleproimport
     Dim SelectedFile As Integer
     Dim Lview2, SplitOnTab, ImportKind As Integer
     Dim DirS2 As String
-    Dim DirS0 As String
+    Dim NewRecord As String
     Dim LGrid1Up As Integer = 0
     Dim Lview3 As Integer = 0
     Dim Lview4 As Integer = 0
@@ -101,7 +101,7 @@ Public Class smartsaleproimport
 
         TreeView1.Nodes.Clear()
         Me.DirS2 = "My Documents"
-        DirS0 = FillerDirName
+        NewRecord = FillerDirName
         TreeView1.Nodes.Add(New TreeNode(FillerDirName))
 
         TreeView1.Nodes.Add("My Documents")
@@ -1222,7 +1222,7 @@ Public Class smartsaleproimport
             LLtext9 = ""
         Next
         Dim LGotMMov As Integer
-        ' FillerWriteFile2 also stores the whole record in DirS0, which FillerWriteFile1 and
+        ' FillerWriteFile2 also stores the whole record in NewRecord, which FillerWriteFile1 and
         ' FillerWriteFile3 write out, so it must run before them.
         LGotMMov = FillerWriteFile2(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
@@ -1253,13 +1253,13 @@ Public Class smartsaleproimport
         ButtomRecord6 = Datalong + 1
     End Function
     ''' <summary>
-    ''' Builds the temp file with the record in DirS0 inserted at byte offset pg3: bytes [0, pg3),
+    ''' Builds the temp file with the record in NewRecord inserted at byte offset pg3: bytes [0, pg3),
     ''' the record plus CRLF, then bytes [pg3, end). A negative pg3 appends the record at the end
     ''' instead.
     ''' </summary>
     Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
-        Dim strWriteFile3 As String = DirS0
+        Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
         Dim tb1 As Integer
         Dim tb2 As Integer
@@ -1449,7 +1449,7 @@ Public Class smartsaleproimport
                 ' file the 3-byte prefix that every search here skips.
                 Dim sw As New StreamWriter(TempFile, False, System.Text.Encoding.UTF8)
                 sw.NewLine = vbCrLf
-                sw.WriteLine(DirS0)
+                sw.WriteLine(NewRecord)
                 sw.Close()
             Else
                 file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
@@ -1472,7 +1472,7 @@ Public Class smartsaleproimport
         Dim lnbf(1) As Byte  'linefeed
         lnbf = System.Text.Encoding.UTF8.GetBytes(vbLf)
         Dim RtNext(1) As Byte
-        DirS0 = S6
+        NewRecord = S6
         LL3 = Encoding.UTF8.GetBytes(FSno).Length
         Dim FirstSer(LL3) As Byte
         FirstSer = System.Text.Encoding.UTF8.GetBytes(FSno)
@@ -1557,12 +1557,12 @@ Public Class smartsaleproimport
         Lview4 = pg3
     End Function
     ''' <summary>
-    ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in DirS0 plus
+    ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in NewRecord plus
     ''' CRLF when Lview2 = 1, then bytes [Lview4, end).
     ''' </summary>
     Public Function FillerWriteFile3(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
-        Dim strWriteFile3 As String = DirS0
+        Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
         Dim tb1 As Integer
         Dim tb2 As Integer
@@ -1745,7 +1745,7 @@ Public Class smartsaleproimport
     End Function
 
     ''' <summary>
-    ''' Returns the index in list of the first occurrence of value, or -1. If the record in DirS0
+    ''' Returns the index in list of the first occurrence of value, or -1. If the record in NewRecord
     ''' has any character from 65 to 255, each byte may also match the byte at the same index of the
     ''' upper-cased record. So a stored "^A01 ~" is found when importing "^a01 ~".
     ''' </summary>
@@ -1757,14 +1757,14 @@ Public Class smartsaleproimport
         Dim S7 As String
         Dim byteArr1(length) As Byte
         Dim LLSb1 As Integer = 0
-        For i = 0 To DirS0.Length - 1
-            If AscW(DirS0.Substring(i, 1)) > 64 And AscW(DirS0.Substring(i, 1)) < 256 Then
+        For i = 0 To NewRecord.Length - 1
+            If AscW(NewRecord.Substring(i, 1)) > 64 And AscW(NewRecord.Substring(i, 1)) < 256 Then
                 LLSb1 = 1
                 Exit For
             End If
         Next
         If LLSb1 = 1 Then
-            S7 = DirS0.ToUpper  'find uppercase
+            S7 = NewRecord.ToUpper  'find uppercase
             byteArr1 = System.Text.Encoding.UTF8.GetBytes(S7)
             For i = 0 To list.Length - 1
                 If list(i) = value(0) Or list(i) = byteArr1(0) Then
