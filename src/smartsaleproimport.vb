@@ -20,7 +20,7 @@ Public Class smartsaleproimport
     Dim DirS2 As String
     Dim NewRecord As String
     Dim LGrid1Up As Integer = 0
-    Dim Lview3 As Integer = 0
+    Dim FoundOffset As Integer = 0
     Dim Lview4 As Integer = 0
     Dim LGrid1 As Integer
     Dim Crecord As Integer = 0
@@ -1230,13 +1230,13 @@ Public Class smartsaleproimport
         If LGotMMov = -2 And MenuItem3.Checked = False Then Exit Function
         If LGotMMov = -2 Then
             ' For overwrite, FillerWriteFile4 finds where the old record ends (Lview4).
-            ' FillerWriteFile3 then copies everything before Lview3, the new record, and
+            ' FillerWriteFile3 then copies everything before FoundOffset, the new record, and
             ' everything from Lview4 on into the temp file.
-            FillerWriteFile4(Lview3)
+            FillerWriteFile4(FoundOffset)
             ' FillerWriteFile3 writes the new record only when Lview2 = 1. TreeView1_AfterSelect
             ' also assigns Lview2, so it must be set here, right before the call.
             Lview2 = 1
-            FillerWriteFile3(Lview3)
+            FillerWriteFile3(FoundOffset)
             ' The temp file replaces the data file after every row, so rows imported before a
             ' failure stay saved.
             File.Delete(ProductFile)
@@ -1459,7 +1459,7 @@ Public Class smartsaleproimport
         End If
     End Function
     ''' <summary>
-    ''' Looks up FSno ("^number ~") in the data file. On a match it returns -2 and sets Lview3 to
+    ''' Looks up FSno ("^number ~") in the data file. On a match it returns -2 and sets FoundOffset to
     ''' the byte offset of the matching record. Otherwise it returns the insertion offset from
     ''' FindSequence1, or -1 when no later record exists or the file is absent.
     ''' </summary>
@@ -1503,7 +1503,7 @@ Public Class smartsaleproimport
             If LL4 >= 0 Then
                 ' LL1 has already advanced, so the window start is LL1 - 99950. Example: a hit at
                 ' index 500 of the first window gives 3 + 500 = 503.
-                Lview3 = LL1 - 99950 + LL4
+                FoundOffset = LL1 - 99950 + LL4
                 Return -2
 
             End If
