@@ -21,7 +21,7 @@ Public Class smartsaleproimport
     Dim NewRecord As String
     Dim LGrid1Up As Integer = 0
     Dim FoundOffset As Integer = 0
-    Dim Lview4 As Integer = 0
+    Dim NextRecordOffset As Integer = 0
     Dim LGrid1 As Integer
     Dim Crecord As Integer = 0
     Dim Datalong, ButtomRecord, ButtomRecord6 As Integer
@@ -1229,9 +1229,9 @@ Public Class smartsaleproimport
         ' file is left unchanged.
         If LGotMMov = -2 And MenuItem3.Checked = False Then Exit Function
         If LGotMMov = -2 Then
-            ' For overwrite, FillerWriteFile4 finds where the old record ends (Lview4).
+            ' For overwrite, FillerWriteFile4 finds where the old record ends (NextRecordOffset).
             ' FillerWriteFile3 then copies everything before FoundOffset, the new record, and
-            ' everything from Lview4 on into the temp file.
+            ' everything from NextRecordOffset on into the temp file.
             FillerWriteFile4(FoundOffset)
             ' FillerWriteFile3 writes the new record only when Lview2 = 1. TreeView1_AfterSelect
             ' also assigns Lview2, so it must be set here, right before the call.
@@ -1531,9 +1531,9 @@ Public Class smartsaleproimport
         Return LL4
     End Function
     ''' <summary>
-    ''' Sets Lview4 to the offset of the first '^' after pg3, which is the start of the next record,
+    ''' Sets NextRecordOffset to the offset of the first '^' after pg3, which is the start of the next record,
     ''' or to the file length when none follows. Example: an old record at 503 with the next one at
-    ''' 560 gives Lview4 = 560, so the old record and its CRLF are both replaced.
+    ''' 560 gives NextRecordOffset = 560, so the old record and its CRLF are both replaced.
     ''' </summary>
     Public Function FillerWriteFile4(ByVal pg3 As Integer) As String
         Dim tb1 As Integer
@@ -1554,11 +1554,11 @@ Public Class smartsaleproimport
             pg3 = pg3 + 1
         Loop Until pg3 > tb1 Or t5(0) = pagelength110(0)
         pg3 = pg3 - 1
-        Lview4 = pg3
+        NextRecordOffset = pg3
     End Function
     ''' <summary>
     ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in NewRecord plus
-    ''' CRLF when Lview2 = 1, then bytes [Lview4, end).
+    ''' CRLF when Lview2 = 1, then bytes [NextRecordOffset, end).
     ''' </summary>
     Public Function FillerWriteFile3(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
@@ -1642,7 +1642,7 @@ Public Class smartsaleproimport
             ProductReader.Close()
 
             ' The tail starts at the end of the replaced record, not at pg3.
-            pg3 = Lview4
+            pg3 = NextRecordOffset
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
