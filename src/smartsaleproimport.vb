@@ -24,7 +24,7 @@ Public Class smartsaleproimport
     Dim NextRecordOffset As Integer = 0
     Dim LGrid1 As Integer
     Dim Crecord As Integer = 0
-    Dim Datalong, ButtomRecord, ButtomRecord6 As Integer
+    Dim RecordCount, ButtomRecord, ButtomRecord6 As Integer
     Dim strLongString As String
     Dim ProductReader As StreamReader
     Dim m_DataSet4 As DataSet
@@ -1249,8 +1249,8 @@ Public Class smartsaleproimport
         File.Delete(ProductFile)
         File.Move(TempFile, ProductFile)
         ButtomRecord = ButtomRecord + 1
-        Datalong = Datalong + 1
-        ButtomRecord6 = Datalong + 1
+        RecordCount = RecordCount + 1
+        ButtomRecord6 = RecordCount + 1
     End Function
     ''' <summary>
     ''' Builds the temp file with the record in NewRecord inserted at byte offset pg3: bytes [0, pg3),
@@ -1384,9 +1384,9 @@ Public Class smartsaleproimport
             End If
 
         Else
-            ' Append case: pg3 becomes the current file length. When Datalong is 0 or the file is
+            ' Append case: pg3 becomes the current file length. When RecordCount is 0 or the file is
             ' missing, the record becomes the whole file.
-            If Datalong > 0 And File.Exists(ProductFile) Then
+            If RecordCount > 0 And File.Exists(ProductFile) Then
                 ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
                 pg3 = ProductReader.BaseStream.Length
                 ProductReader.Close()
@@ -1694,7 +1694,7 @@ Public Class smartsaleproimport
         End If
     End Function
     ''' <summary>
-    ''' Counts CR bytes from byte 3 onward into Datalong, the number of records, in 100000-byte
+    ''' Counts CR bytes from byte 3 onward into RecordCount, the number of records, in 100000-byte
     ''' chunks. LGrid1 keeps the file length.
     ''' </summary>
     Public Function ComputeLength()
@@ -1703,7 +1703,7 @@ Public Class smartsaleproimport
         Dim tb2 As Integer
         Dim mmC1 As Integer = 0
         Dim pagelength2(100000) As Byte
-        Datalong = 0
+        RecordCount = 0
         ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
         strBitLength3 = ProductReader.BaseStream.Length
         ProductReader.Close()
@@ -1724,12 +1724,12 @@ Public Class smartsaleproimport
             tb2 = FindLength(pagelength2)
             tb1 = tb1 + 100000
         Loop Until tb1 >= strBitLength3
-        ButtomRecord = Datalong
-        ButtomRecord6 = Datalong + 1
+        ButtomRecord = RecordCount
+        ButtomRecord6 = RecordCount + 1
 
     End Function
     ''' <summary>
-    ''' Adds to Datalong rather than starting a fresh count, so ComputeLength resets it to 0 first.
+    ''' Adds to RecordCount rather than starting a fresh count, so ComputeLength resets it to 0 first.
     ''' A CR byte never occurs inside a multibyte UTF-8 character, so each one counted ends a line.
     ''' </summary>
     Public Function FindLength(ByVal list() As Byte) As Integer
@@ -1738,10 +1738,10 @@ Public Class smartsaleproimport
         Dim i As Integer
         For i = 0 To list.Length - 1
             If list(i) = find(0) Then
-                Datalong = Datalong + 1
+                RecordCount = RecordCount + 1
             End If
         Next
-        Return Datalong
+        Return RecordCount
     End Function
 
     ''' <summary>
