@@ -902,7 +902,7 @@ Public Class smartsaleproimport
     ''' Writer for XML. Each row of the first table becomes one product, and the table's column
     ''' order defines the 1-based numbers in the mapping boxes. At most 51 columns fit in RowFields.
     ''' </summary>
-    Public Function ReadCsvWrite0()
+    Public Function ReadXmlWrite()
         Dim L1, L0 As Integer
         Dim Lj As Int16
         Dim P6 As Integer = 0
@@ -1966,7 +1966,7 @@ Public Class smartsaleproimport
             ' quoted text, 3 is comma text, and 4 is tab text.
             Select Case ImportKind
                 Case 0
-                    ReadCsvWrite0()
+                    ReadXmlWrite()
                 Case 1
                     ReadCsvWrite()
                 Case 2
