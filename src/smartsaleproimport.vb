@@ -8,7 +8,7 @@ Public Class smartsaleproimport
     Dim _listen As Socket
     Dim _socket As Socket
     Dim FillerDir0 As String
-    Dim FillerDir As String
+    Dim CurrentFolder As String
     Dim FillerDirName As String
     Dim FullDir As String
     Dim FillerDir2 As String
@@ -59,7 +59,7 @@ Public Class smartsaleproimport
         FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
         Dim dir As New DirectoryInfo(FillerDir0)
-        FillerDir = FillerDir0
+        CurrentFolder = FillerDir0
 
         Dim font1 As New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         TreeView1.Font = font1
@@ -97,7 +97,7 @@ Public Class smartsaleproimport
         Dim dirs3 As DirectoryInfo()
         Dim Dirnode As DirectoryInfo
 
-        dirs = New DirectoryInfo(FillerDir).GetDirectories("*")
+        dirs = New DirectoryInfo(CurrentFolder).GetDirectories("*")
 
         TreeView1.Nodes.Clear()
         Me.DirS2 = "My Documents"
@@ -172,7 +172,7 @@ Public Class smartsaleproimport
             p1 = Translate("File", LanguageMark)
             ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (SelectedFile + 1) & "/" & ListView1.Items.Count
 
-            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             Dim Dirlabeltime() As String = New String(4) {}
             Dirlabeltime(0) = File.GetLastWriteTime(ImportFile).Date.Year.ToString
             Dirlabeltime(1) = "/"
@@ -204,9 +204,9 @@ Public Class smartsaleproimport
         ' A node's FullPath starts with its root's text. Adding the data folder's parent
         ' (FillerDir0 after Load) rebuilds the path, for example "\Storage" & "\" & "Data\Sub".
         ' Under My Documents, FillerDir2 is "", giving "\My Documents\Sub".
-        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = FillerDir2 & "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
+        If FullDir.IndexOf("My Documents") >= 0 Then CurrentFolder = FillerDir2 & "\" & FullDir Else CurrentFolder = FillerDir0 & "\" & FullDir
         Dim p1 As FileInfo
-        Dim dir As New DirectoryInfo(FillerDir)
+        Dim dir As New DirectoryInfo(CurrentFolder)
         ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
         ListView1.Items.Clear()
@@ -429,7 +429,7 @@ Public Class smartsaleproimport
         Dim pp As Point
 
         Try
-            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -495,7 +495,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -666,7 +666,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
@@ -722,7 +722,7 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            ImportFile = FillerDir & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
