@@ -9,7 +9,7 @@ Public Class smartsaleproimport
     Dim _socket As Socket
     Dim FillerDir0 As String
     Dim CurrentFolder As String
-    Dim FillerDirName As String
+    Dim DataFolderName As String
     Dim FullDir As String
     Dim FillerDir2 As String
     Dim SavedTitle As String
@@ -55,9 +55,9 @@ Public Class smartsaleproimport
         Dim p1 As String
 
         ' OpenDataDir must end with "\", which is cut off here. Example: "\Storage\Data\" gives
-        ' FillerDir0 "\Storage\Data" and FillerDirName "Data".
+        ' FillerDir0 "\Storage\Data" and DataFolderName "Data".
         FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
+        DataFolderName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
         Dim dir As New DirectoryInfo(FillerDir0)
         CurrentFolder = FillerDir0
 
@@ -101,8 +101,8 @@ Public Class smartsaleproimport
 
         TreeView1.Nodes.Clear()
         Me.DirS2 = "My Documents"
-        NewRecord = FillerDirName
-        TreeView1.Nodes.Add(New TreeNode(FillerDirName))
+        NewRecord = DataFolderName
+        TreeView1.Nodes.Add(New TreeNode(DataFolderName))
 
         TreeView1.Nodes.Add("My Documents")
         Dim Nok As Integer = 0
