@@ -1221,14 +1221,14 @@ Public Class smartsaleproimport
 
             LLtext9 = ""
         Next
-        Dim LGotMMov As Integer
+        Dim InsertOffset As Integer
         ' FillerWriteFile2 also stores the whole record in NewRecord, which FillerWriteFile1 and
         ' FillerWriteFile3 write out, so it must run before them.
-        LGotMMov = FillerWriteFile2(strContent1, Lc1)
+        InsertOffset = FillerWriteFile2(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
         ' file is left unchanged.
-        If LGotMMov = -2 And MenuItem3.Checked = False Then Exit Function
-        If LGotMMov = -2 Then
+        If InsertOffset = -2 And MenuItem3.Checked = False Then Exit Function
+        If InsertOffset = -2 Then
             ' For overwrite, FillerWriteFile4 finds where the old record ends (NextRecordOffset).
             ' FillerWriteFile3 then copies everything before FoundOffset, the new record, and
             ' everything from NextRecordOffset on into the temp file.
@@ -1243,9 +1243,9 @@ Public Class smartsaleproimport
             File.Move(TempFile, ProductFile)
             Exit Function
         End If
-        ' For a new number, LGotMMov is the byte offset of the first record that sorts after it,
+        ' For a new number, InsertOffset is the byte offset of the first record that sorts after it,
         ' or -1 to append at the end.
-        FillerWriteFile1(LGotMMov)
+        FillerWriteFile1(InsertOffset)
         File.Delete(ProductFile)
         File.Move(TempFile, ProductFile)
         ButtomRecord = ButtomRecord + 1
