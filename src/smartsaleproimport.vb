@@ -362,12 +362,12 @@ Public Class smartsaleproimport
     ''' ignored.
     ''' </summary>
     Public Function Distext()
-        Dim file5 As String
-        file5 = OpenDataDirTemp & "\smaryoimporttxt.txt"
+        Dim MappingFile As String
+        MappingFile = OpenDataDirTemp & "\smaryoimporttxt.txt"
 
-        If File.Exists(file5) = False Then
+        If File.Exists(MappingFile) = False Then
             Dim m_StreamWriter As StreamWriter
-            m_StreamWriter = New StreamWriter(file5, False, System.Text.Encoding.Default)
+            m_StreamWriter = New StreamWriter(MappingFile, False, System.Text.Encoding.Default)
             m_StreamWriter.WriteLine("1")
             m_StreamWriter.WriteLine("2")
             m_StreamWriter.WriteLine("3")
@@ -381,7 +381,7 @@ Public Class smartsaleproimport
             m_StreamWriter.WriteLine("0")
             m_StreamWriter.Close()
         End If
-        Dim sr2 As New StreamReader(file5, System.Text.Encoding.[Default])
+        Dim sr2 As New StreamReader(MappingFile, System.Text.Encoding.[Default])
         Dim ih As Integer = 0
         Dim Lab1 As String
         Do While sr2.Peek() <> -1
@@ -1938,12 +1938,12 @@ Public Class smartsaleproimport
             End If
 
             ShowWaitCursor()
-            Dim file5 As String
-            file5 = OpenDataDirTemp & "\smaryoimporttxt.txt"
+            Dim MappingFile As String
+            MappingFile = OpenDataDirTemp & "\smaryoimporttxt.txt"
 
             ' Saves the mapping in the order Distext reads it back: TextBox1 to TextBox9, then
             ' TextBox11, then "1" or "0" for CheckBox1.
-            Dim sw As New StreamWriter(file5, False, System.Text.Encoding.[Default])
+            Dim sw As New StreamWriter(MappingFile, False, System.Text.Encoding.[Default])
             sw.WriteLine(TextBox1.Text)
             sw.WriteLine(TextBox2.Text)
             sw.WriteLine(TextBox3.Text)
