@@ -181,7 +181,7 @@ Public Class smartsaleproimport
             Dirlabeltime(4) = File.GetLastWriteTime(ImportFile).Date.Day.ToString
             p1 = Dirlabeltime(0) & Dirlabeltime(1) & Dirlabeltime(2) & Dirlabeltime(3) & Dirlabeltime(4)
             Dim m_StreamReader As StreamReader
-            m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
+            m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
             Dim bytesize As Int32 = m_StreamReader.BaseStream.Length
             m_StreamReader.Close()
             Dim D1 As Integer = bytesize Mod 1024
@@ -567,7 +567,7 @@ Public Class smartsaleproimport
         Si10 = ","
         Si10 = ReadSep(Si10)
 
-        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             ' Ss2 has 51 slots, so a record may have at most 51 fields.
             For Lj = 0 To 50
@@ -795,7 +795,7 @@ Public Class smartsaleproimport
         Si10 = ReadSep(Si10)
 
 
-        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             For Lj = 0 To 50
                 Ss2(Lj) = ""
@@ -859,7 +859,7 @@ Public Class smartsaleproimport
         ST2 = ","
         L5 = 0
         Dim m_StreamReader As StreamReader
-        m_StreamReader = New StreamReader((ImportFile), System.Text.Encoding.[Default])
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.[Default])
         Do While m_StreamReader.Peek() <> -1 And L9 < 3
             strLongString = m_StreamReader.ReadLine()
             If L9 = 2 Then
@@ -947,7 +947,7 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         Si10 = ","
         Si10 = ReadSep(Si10)
-        m_StreamReader1 = New StreamReader((ImportFile), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
             For Lj = 0 To 50
                 RowFields(Lj) = ""
@@ -1040,7 +1040,7 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         S10 = ","
         S10 = ReadSep(S10)
-        m_StreamReader1 = New StreamReader((ImportFile), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
 
             For Lj = 0 To 50
