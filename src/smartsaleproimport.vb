@@ -8,27 +8,27 @@ Public Class smartsaleproimport
     Dim _listen As Socket
     Dim _socket As Socket
     Dim FillerDir0 As String
-    Dim FillerDir As String
-    Dim FillerDirName As String
+    Dim CurrentFolder As String
+    Dim DataFolderName As String
     Dim FullDir As String
     Dim FillerDir2 As String
-    Dim FillerMeText As String
-    Dim OpenTextDir1 As String
-    Dim OpenTextDir2, OpenTextDir2b As String
-    Dim Lview1 As Integer
-    Dim Lview2, GotNo1, GotNo2 As Integer
+    Dim SavedTitle As String
+    Dim ImportFile As String
+    Dim ProductFile, TempFile As String
+    Dim SelectedFile As Integer
+    Dim Lview2, SplitOnTab, ImportKind As Integer
     Dim DirS2 As String
-    Dim DirS0 As String
+    Dim NewRecord As String
     Dim LGrid1Up As Integer = 0
-    Dim Lview3 As Integer = 0
-    Dim Lview4 As Integer = 0
+    Dim FoundOffset As Integer = 0
+    Dim NextRecordOffset As Integer = 0
     Dim LGrid1 As Integer
     Dim Crecord As Integer = 0
-    Dim Datalong, ButtomRecord, ButtomRecord6 As Integer
+    Dim RecordCount, ButtomRecord, ButtomRecord6 As Integer
     Dim strLongString As String
-    Dim Sr23 As StreamReader
+    Dim ProductReader As StreamReader
     Dim m_DataSet4 As DataSet
-    Dim Ss1p(50) As String
+    Dim RowFields(50) As String
     Public DataDrawNo(6) As DataDraw
 
     ''' <summary>
@@ -55,11 +55,11 @@ Public Class smartsaleproimport
         Dim p1 As String
 
         ' OpenDataDir must end with "\", which is cut off here. Example: "\Storage\Data\" gives
-        ' FillerDir0 "\Storage\Data" and FillerDirName "Data".
+        ' FillerDir0 "\Storage\Data" and DataFolderName "Data".
         FillerDir0 = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
-        FillerDirName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
+        DataFolderName = FillerDir0.Substring(FillerDir0.LastIndexOf("\") + 1)
         Dim dir As New DirectoryInfo(FillerDir0)
-        FillerDir = FillerDir0
+        CurrentFolder = FillerDir0
 
         Dim font1 As New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         TreeView1.Font = font1
@@ -71,18 +71,18 @@ Public Class smartsaleproimport
 
         For Each file As System.IO.FileInfo In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
         For Each file As System.IO.FileInfo In dir.GetFiles("*.csv")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
         For Each file As System.IO.FileInfo In dir.GetFiles("*.xml")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = file.Name.ToString()
+            Lditem(0) = file.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
@@ -97,23 +97,23 @@ Public Class smartsaleproimport
         Dim dirs3 As DirectoryInfo()
         Dim Dirnode As DirectoryInfo
 
-        dirs = New DirectoryInfo(FillerDir).GetDirectories("*")
+        dirs = New DirectoryInfo(CurrentFolder).GetDirectories("*")
 
         TreeView1.Nodes.Clear()
         Me.DirS2 = "My Documents"
-        DirS0 = FillerDirName
-        TreeView1.Nodes.Add(New TreeNode(FillerDirName))
+        NewRecord = DataFolderName
+        TreeView1.Nodes.Add(New TreeNode(DataFolderName))
 
         TreeView1.Nodes.Add("My Documents")
         Dim Nok As Integer = 0
         For Each d In dirs
-            TreeView1.Nodes(0).Nodes.Add(d.Name.ToString())
+            TreeView1.Nodes(0).Nodes.Add(d.Name)
         Next
         FillerDir2 = "\My Documents"
 
         dirs3 = New DirectoryInfo(FillerDir2).GetDirectories("*")
         For Each Dirnode In dirs3
-            TreeView1.Nodes(1).Nodes.Add(Dirnode.Name.ToString())
+            TreeView1.Nodes(1).Nodes.Add(Dirnode.Name)
         Next
         FillerDir2 = ""
         FillerDir0 = FillerDir0.Substring(0, FillerDir0.LastIndexOf("\"))  'no last name for root
@@ -165,23 +165,23 @@ Public Class smartsaleproimport
         Iselct = ListView1.SelectedIndices.Count
         If Iselct <= 0 Then Exit Sub
         If Iselct > 0 Then
-            ' Lview1 picks the file for the import menu items. It stays 0 until a selection is
+            ' SelectedFile picks the file for the import menu items. It stays 0 until a selection is
             ' made, so they open the first file; after a folder change it is -1 until a file is
             ' picked, and an empty list or -1 throws into their Catch.
-            Lview1 = ListView1.FocusedItem.Index
+            SelectedFile = ListView1.FocusedItem.Index
             p1 = Translate("File", LanguageMark)
-            ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (Lview1 + 1) & "/" & ListView1.Items.Count
+            ListView1.Columns.Item(0).Text = p1 & "(xml;txt;csv):" & (SelectedFile + 1) & "/" & ListView1.Items.Count
 
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
             Dim Dirlabeltime() As String = New String(4) {}
-            Dirlabeltime(0) = File.GetLastWriteTime(OpenTextDir1).Date.Year.ToString
+            Dirlabeltime(0) = File.GetLastWriteTime(ImportFile).Date.Year.ToString
             Dirlabeltime(1) = "/"
-            Dirlabeltime(2) = File.GetLastWriteTime(OpenTextDir1).Date.Month.ToString
+            Dirlabeltime(2) = File.GetLastWriteTime(ImportFile).Date.Month.ToString
             Dirlabeltime(3) = "/"
-            Dirlabeltime(4) = File.GetLastWriteTime(OpenTextDir1).Date.Day.ToString
+            Dirlabeltime(4) = File.GetLastWriteTime(ImportFile).Date.Day.ToString
             p1 = Dirlabeltime(0) & Dirlabeltime(1) & Dirlabeltime(2) & Dirlabeltime(3) & Dirlabeltime(4)
             Dim m_StreamReader As StreamReader
-            m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+            m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
             Dim bytesize As Int32 = m_StreamReader.BaseStream.Length
             m_StreamReader.Close()
             Dim D1 As Integer = bytesize Mod 1024
@@ -200,39 +200,36 @@ Public Class smartsaleproimport
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
 
         Lview2 = e.Node.Index
-        FullDir = e.Node.FullPath.ToString()
+        FullDir = e.Node.FullPath
         ' A node's FullPath starts with its root's text. Adding the data folder's parent
         ' (FillerDir0 after Load) rebuilds the path, for example "\Storage" & "\" & "Data\Sub".
         ' Under My Documents, FillerDir2 is "", giving "\My Documents\Sub".
-        If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = FillerDir2 & "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
+        If FullDir.IndexOf("My Documents") >= 0 Then CurrentFolder = FillerDir2 & "\" & FullDir Else CurrentFolder = FillerDir0 & "\" & FullDir
         Dim p1 As FileInfo
-        Dim dir As New DirectoryInfo(FillerDir)
-        Dim font1 As New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
-        ListView1.Font = font1
+        Dim dir As New DirectoryInfo(CurrentFolder)
+        ListView1.Font = New System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Regular)
         ListView1.FullRowSelect = True
         ListView1.Items.Clear()
-        Lview1 = -1
+        SelectedFile = -1
 
         For Each p1 In dir.GetFiles("*.txt")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
         For Each p1 In dir.GetFiles("*.csv")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
         For Each p1 In dir.GetFiles("*.xml")
             Dim Lditem As String() = New String(0) {}
-            Lditem(0) = p1.Name.ToString()
+            Lditem(0) = p1.Name
             ListView1.Items.Add(New ListViewItem(Lditem))
         Next
 
-        Dim p2 As String
-        p2 = Translate("File", LanguageMark)
-        ListView1.Columns.Item(0).Text = p2 & "(xml;txt;csv):" & ListView1.Items.Count
+        ListView1.Columns.Item(0).Text = Translate("File", LanguageMark) & "(xml;txt;csv):" & ListView1.Items.Count
     End Sub
     ''' <summary>
     ''' Draws a preview of up to five rows into ListBitmap through DataDrawNo(0). DisplayText(0..4) receive
@@ -365,12 +362,12 @@ Public Class smartsaleproimport
     ''' ignored.
     ''' </summary>
     Public Function Distext()
-        Dim file5 As String
-        file5 = OpenDataDirTemp & "\smaryoimporttxt.txt"
+        Dim MappingFile As String
+        MappingFile = OpenDataDirTemp & "\smaryoimporttxt.txt"
 
-        If File.Exists(file5) = False Then
+        If File.Exists(MappingFile) = False Then
             Dim m_StreamWriter As StreamWriter
-            m_StreamWriter = New StreamWriter(file5, False, System.Text.Encoding.Default)
+            m_StreamWriter = New StreamWriter(MappingFile, False, System.Text.Encoding.Default)
             m_StreamWriter.WriteLine("1")
             m_StreamWriter.WriteLine("2")
             m_StreamWriter.WriteLine("3")
@@ -384,11 +381,11 @@ Public Class smartsaleproimport
             m_StreamWriter.WriteLine("0")
             m_StreamWriter.Close()
         End If
-        Dim sr2 As New StreamReader(file5, System.Text.Encoding.[Default])
+        Dim sr2 As New StreamReader(MappingFile, System.Text.Encoding.[Default])
         Dim ih As Integer = 0
         Dim Lab1 As String
         Do While sr2.Peek() <> -1
-            Lab1 = sr2.ReadLine().ToString()
+            Lab1 = sr2.ReadLine()
             Select Case ih
                 Case 0
                     TextBox1.Text = Lab1
@@ -424,7 +421,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Import for .csv or .xml. It reads the file into m_DataSet4 for the preview and records in
-    ''' GotNo2 which writer Start will use. Any failure, including a name with neither extension,
+    ''' ImportKind which writer Start will use. Any failure, including a name with neither extension,
     ''' shows "File cannot open".
     ''' </summary>
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
@@ -432,8 +429,8 @@ Public Class smartsaleproimport
         Dim pp As Point
 
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -442,26 +439,26 @@ Public Class smartsaleproimport
             ReadLabel()
             ' The title is saved before ReadCsv overwrites it with progress, so Done on the
             ' mapping screen can restore it.
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
             ' Searches the lower-cased full path. The extension is never at index 0 because the
             ' path starts with the folder.
-            If OpenTextDir1.ToLower.IndexOf(".csv") > 0 Then
+            If ImportFile.ToLower.IndexOf(".csv") > 0 Then
                 mm1 = mm1 + 1
                 ReadCsv()
-                GotNo2 = 1
+                ImportKind = 1
             End If
-            If OpenTextDir1.ToLower.IndexOf(".xml") > 0 Then
+            If ImportFile.ToLower.IndexOf(".xml") > 0 Then
                 mm1 = mm1 + 1
                 m_DataSet4.Clear()
-                m_DataSet4.ReadXml(OpenTextDir1)
-                GotNo2 = 0
+                m_DataSet4.ReadXml(ImportFile)
+                ImportKind = 0
             End If
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -498,8 +495,8 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -507,16 +504,16 @@ Public Class smartsaleproimport
             ShowWaitCursor()
             ReadLabel()
             m_DataSet4 = New DataSet
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
                 ReadCsv()
             End If
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -532,7 +529,7 @@ Public Class smartsaleproimport
             MenuItem19.Text = Translate("Start", LanguageMark)
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
             InitDraw3()
-            GotNo2 = 2
+            ImportKind = 2
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -555,7 +552,7 @@ Public Class smartsaleproimport
         Dim P9, P7, P1, P6, L1, L3, L5 As Integer
         Dim S9, S20, S10, S0, Si10 As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim Ss2(50) As String
         L3 = 0
         L5 = 1
@@ -570,13 +567,13 @@ Public Class smartsaleproimport
         Si10 = ","
         Si10 = ReadSep(Si10)
 
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             ' Ss2 has 51 slots, so a record may have at most 51 fields.
             For Lj = 0 To 50
                 Ss2(Lj) = ""
             Next
-            S20 = m_StreamReader.ReadLine().ToString()
+            S20 = m_StreamReader.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
@@ -655,7 +652,7 @@ Public Class smartsaleproimport
             Next
             m_DataSet4.Tables(0).Rows.Add(workrow)
             ' Shows records read over total lines. The caller restores the title from
-            ' FillerMeText.
+            ' SavedTitle.
             Me.Text = L5 & "/" & P7
             L5 = L5 + 1
         Loop
@@ -669,26 +666,26 @@ Public Class smartsaleproimport
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
             ReadLabel()
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
                 mm1 = mm1 + 1
-                GotNo1 = 0
+                SplitOnTab = 0
                 ReadCsv1()
             End If
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -706,7 +703,7 @@ Public Class smartsaleproimport
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
-            GotNo2 = 3
+            ImportKind = 3
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -719,32 +716,32 @@ Public Class smartsaleproimport
         End Try
     End Sub
     ''' <summary>
-    ''' Import for .txt split on tab. GotNo1 = 1 selects tab in ReadCsv1 and ReadCsv1Write.
+    ''' Import for .txt split on tab. SplitOnTab = 1 selects tab in ReadCsv1 and ReadCsv1Write.
     ''' </summary>
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
         Dim p1 As String
         Dim pp As Point
         Try
-            OpenTextDir1 = FillerDir & "\" & ListView1.Items.Item(Lview1).SubItems.Item(0).Text
-            If File.Exists(OpenTextDir1) = False Then
+            ImportFile = CurrentFolder & "\" & ListView1.Items.Item(SelectedFile).SubItems.Item(0).Text
+            If File.Exists(ImportFile) = False Then
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
             End If
             ShowWaitCursor()
             ReadLabel()
-            FillerMeText = Me.Text
+            SavedTitle = Me.Text
             m_DataSet4 = New DataSet
             Dim mm1 As Integer = 0
-            If OpenTextDir1.ToLower.IndexOf(".txt") > 0 Then
-                GotNo1 = 1
+            If ImportFile.ToLower.IndexOf(".txt") > 0 Then
+                SplitOnTab = 1
                 mm1 = mm1 + 1
                 ReadCsv1()
             End If
 
             If mm1 = 0 Then
                 HideWaitCursor()
-                Me.Text = FillerMeText
+                Me.Text = SavedTitle
                 p1 = Translate("File cannot open", LanguageMark)
                 MsgBox(p1, MsgBoxStyle.OKOnly, MessageTitle)
                 Exit Sub
@@ -762,7 +759,7 @@ Public Class smartsaleproimport
             MenuItem3.Text = Translate("No repeat overwrite(Checked)", LanguageMark)
 
             InitDraw3()
-            GotNo2 = 4
+            ImportKind = 4
             Distext()
             TextBox1.Focus()
             HideWaitCursor()
@@ -776,14 +773,14 @@ Public Class smartsaleproimport
     End Sub
     ''' <summary>
     ''' Preview parser for plain .txt. It reads at most five lines and splits them on the ReadSep
-    ''' separator when GotNo1 = 0, or on tab when GotNo1 = 1. Quotes are kept as ordinary text.
+    ''' separator when SplitOnTab = 0, or on tab when SplitOnTab = 1. Quotes are kept as ordinary text.
     ''' </summary>
     Public Function ReadCsv1()
         Dim Lj As Int16
         Dim P9, P1, P6, L1, L2, P7, L5 As Integer
         Dim S9, S0, Si10, S10Ma As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim Ss2(50) As String
         L1 = 0
         L5 = 1
@@ -798,19 +795,19 @@ Public Class smartsaleproimport
         Si10 = ReadSep(Si10)
 
 
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader.Peek() <> -1 And L5 < 6
             For Lj = 0 To 50
                 Ss2(Lj) = ""
             Next
-            strLongString = m_StreamReader.ReadLine().ToString()
+            strLongString = m_StreamReader.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
 
             L2 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = Si10 Else S10Ma = ChrW(9)
+            If SplitOnTab = 0 Then S10Ma = Si10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S0 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
@@ -862,9 +859,9 @@ Public Class smartsaleproimport
         ST2 = ","
         L5 = 0
         Dim m_StreamReader As StreamReader
-        m_StreamReader = New StreamReader((OpenTextDir1), System.Text.Encoding.[Default])
+        m_StreamReader = New StreamReader(ImportFile, System.Text.Encoding.[Default])
         Do While m_StreamReader.Peek() <> -1 And L9 < 3
-            strLongString = m_StreamReader.ReadLine().ToString()
+            strLongString = m_StreamReader.ReadLine()
             If L9 = 2 Then
                 If strLongString.IndexOf("~") > 0 Then
                     L0 = 0
@@ -899,13 +896,13 @@ Public Class smartsaleproimport
         TreeView1.Visible = True
         ListView1.Visible = True
         ListView1.Focus()
-        Me.Text = FillerMeText
+        Me.Text = SavedTitle
     End Sub
     ''' <summary>
     ''' Writer for XML. Each row of the first table becomes one product, and the table's column
-    ''' order defines the 1-based numbers in the mapping boxes. At most 51 columns fit in Ss1p.
+    ''' order defines the 1-based numbers in the mapping boxes. At most 51 columns fit in RowFields.
     ''' </summary>
-    Public Function ReadCsvWrite0()
+    Public Function ReadXmlWrite()
         Dim L1, L0 As Integer
         Dim Lj As Int16
         Dim P6 As Integer = 0
@@ -913,12 +910,12 @@ Public Class smartsaleproimport
         Dim P7 As Integer = 0
         For L0 = 0 To m_DataSet4.Tables(0).Rows.Count - 1
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
             For L1 = 0 To m_DataSet4.Tables(0).Columns.Count - 1
 
 
-                Ss1p(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1).ToString()
+                RowFields(L1) = m_DataSet4.Tables(0).Rows(L0).Item(L1).ToString()
 
             Next
             WriteProduct()
@@ -938,7 +935,7 @@ Public Class smartsaleproimport
         Dim S9, S20, S10, S13, Si10 As String
         Dim m_StreamReader As StreamReader
         Dim m_StreamReader1 As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
 
         L4 = 0
         L5 = 1
@@ -950,13 +947,13 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         Si10 = ","
         Si10 = ReadSep(Si10)
-        m_StreamReader1 = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
 
-            S20 = m_StreamReader1.ReadLine().ToString()
+            S20 = m_StreamReader1.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
@@ -972,14 +969,14 @@ Public Class smartsaleproimport
                     P1 = P1 + 1
                     L4 = 0
                     If S10 = Si10 And L3 = 0 Then
-                        Ss1p(P6) = S9
+                        RowFields(P6) = S9
                         P6 = P6 + 1
                         P1 = 0
                         L4 = 1
                         S9 = ""
                     End If
                     If S10 = Si10 And L3 = 1 And S13 = """" Then
-                        Ss1p(P6) = S9.Substring(1, S9.Length - 2)
+                        RowFields(P6) = S9.Substring(1, S9.Length - 2)
                         P6 = P6 + 1
                         P1 = 0
                         L4 = 1
@@ -1004,12 +1001,12 @@ Public Class smartsaleproimport
                 End If
             Loop Until P9 = 1
             If L3 = 0 Then
-                Ss1p(P6) = S9
+                RowFields(P6) = S9
                 P6 = P6 + 1
                 P1 = 0
             End If
             If L3 = 1 And S13 = """" Then
-                Ss1p(P6) = S9.Substring(1, S9.Length - 2)
+                RowFields(P6) = S9.Substring(1, S9.Length - 2)
                 P6 = P6 + 1
                 P1 = 0
             End If
@@ -1023,7 +1020,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Writer for plain .txt. It splits like ReadCsv1, on the ReadSep separator or on tab when
-    ''' GotNo1 = 1. S10 holds the separator here. A checked CheckBox1 skips the first line.
+    ''' SplitOnTab = 1. S10 holds the separator here. A checked CheckBox1 skips the first line.
     ''' </summary>
     Public Function ReadCsv1Write()
         Dim L1 As Integer
@@ -1031,7 +1028,7 @@ Public Class smartsaleproimport
         Dim P9, P1, P6, L4, L5, P7 As Integer
         Dim S9, S20, S10, S13, S10Ma As String
         Dim m_StreamReader As StreamReader
-        m_StreamReader = File.OpenText(OpenTextDir1)
+        m_StreamReader = File.OpenText(ImportFile)
         Dim m_StreamReader1 As StreamReader
         L4 = 0
         L5 = 1
@@ -1043,26 +1040,26 @@ Public Class smartsaleproimport
         m_StreamReader.Close()
         S10 = ","
         S10 = ReadSep(S10)
-        m_StreamReader1 = New StreamReader((OpenTextDir1), System.Text.Encoding.Default)
+        m_StreamReader1 = New StreamReader(ImportFile, System.Text.Encoding.Default)
         Do While m_StreamReader1.Peek() <> -1
 
             For Lj = 0 To 50
-                Ss1p(Lj) = ""
+                RowFields(Lj) = ""
             Next
-            strLongString = m_StreamReader1.ReadLine().ToString()
+            strLongString = m_StreamReader1.ReadLine()
             P9 = 0
             P1 = 0
             P6 = 0
 
             L1 = 0
             S9 = ""
-            If GotNo1 = 0 Then S10Ma = S10 Else S10Ma = ChrW(9)
+            If SplitOnTab = 0 Then S10Ma = S10 Else S10Ma = vbTab
             For Lj = 0 To strLongString.Length - 1
                 S13 = strLongString.Substring(Lj, 1)
                 P1 = P1 + 1
                 L4 = 0
                 If S13 = S10Ma Then
-                    Ss1p(P6) = S9
+                    RowFields(P6) = S9
                     P6 = P6 + 1
                     P1 = 0
                     L4 = 1
@@ -1071,7 +1068,7 @@ Public Class smartsaleproimport
                 If L4 = 0 Then S9 = S9 & S13
             Next
             If L4 = 0 Then
-                Ss1p(P6) = S9
+                RowFields(P6) = S9
                 P6 = P6 + 1
                 P1 = 0
             End If
@@ -1091,7 +1088,7 @@ Public Class smartsaleproimport
         Dim Lc1 As String = ""
         Dim LLtext8, LLtext9 As String
         Dim LLfl1 As Double
-        ' Builds one product record from the current row in Ss1p. L0 walks the fields in record
+        ' Builds one product record from the current row in RowFields. L0 walks the fields in record
         ' order, not screen order: number, barcode, name, unit, sale price, cost price, class,
         ' location, description. Each field is read from the mapping box beside its label.
         For L0 = 1 To 9
@@ -1118,7 +1115,7 @@ Public Class smartsaleproimport
             End Select
 
             ' A mapping box holds 1-based column numbers. Digits build a number, and any other
-            ' character closes it, emitting the pending literal text followed by Ss1p(number - 1).
+            ' character closes it, emitting the pending literal text followed by RowFields(number - 1).
             ' Example: "1 2" gives column 1, a space, then column 2. Literal text after the last
             ' number is not emitted, and an empty box yields an empty field.
             LLtext1 = ""
@@ -1128,10 +1125,10 @@ Public Class smartsaleproimport
                     LLtext1 = LLtext1 & LLm3.Substring(Lj, 1)
                 Else
                     If LLtext1 <> "" Then
-                        ' Column numbers must be 1 to 51, the bounds of Ss1p. Otherwise this
+                        ' Column numbers must be 1 to 51, the bounds of RowFields. Otherwise this
                         ' throws and ends the whole import in the caller's Catch.
                         Lf = CInt(LLtext1)
-                        LLtext9 = LLtext9 & LLtext8 & Ss1p(Lf - 1)
+                        LLtext9 = LLtext9 & LLtext8 & RowFields(Lf - 1)
                         LLtext8 = ""
                     End If
                     LLtext8 = LLtext8 & LLm3.Substring(Lj, 1)
@@ -1142,7 +1139,7 @@ Public Class smartsaleproimport
             ' Emits the last number when the box ends on a digit, which is the usual case.
             If LLtext1 <> "" Then
                 Lf = CInt(LLtext1)
-                LLtext9 = LLtext9 & LLtext8 & Ss1p(Lf - 1)
+                LLtext9 = LLtext9 & LLtext8 & RowFields(Lf - 1)
                 LLtext8 = ""
             End If
 
@@ -1224,45 +1221,45 @@ Public Class smartsaleproimport
 
             LLtext9 = ""
         Next
-        Dim LGotMMov As Integer
-        ' FillerWriteFile2 also stores the whole record in DirS0, which FillerWriteFile1 and
+        Dim InsertOffset As Integer
+        ' FillerWriteFile2 also stores the whole record in NewRecord, which FillerWriteFile1 and
         ' FillerWriteFile3 write out, so it must run before them.
-        LGotMMov = FillerWriteFile2(strContent1, Lc1)
+        InsertOffset = FillerWriteFile2(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
         ' file is left unchanged.
-        If LGotMMov = -2 And MenuItem3.Checked = False Then Exit Function
-        If LGotMMov = -2 Then
-            ' For overwrite, FillerWriteFile4 finds where the old record ends (Lview4).
-            ' FillerWriteFile3 then copies everything before Lview3, the new record, and
-            ' everything from Lview4 on into the temp file.
-            FillerWriteFile4(Lview3)
+        If InsertOffset = -2 And MenuItem3.Checked = False Then Exit Function
+        If InsertOffset = -2 Then
+            ' For overwrite, FillerWriteFile4 finds where the old record ends (NextRecordOffset).
+            ' FillerWriteFile3 then copies everything before FoundOffset, the new record, and
+            ' everything from NextRecordOffset on into the temp file.
+            FillerWriteFile4(FoundOffset)
             ' FillerWriteFile3 writes the new record only when Lview2 = 1. TreeView1_AfterSelect
             ' also assigns Lview2, so it must be set here, right before the call.
             Lview2 = 1
-            FillerWriteFile3(Lview3)
+            FillerWriteFile3(FoundOffset)
             ' The temp file replaces the data file after every row, so rows imported before a
             ' failure stay saved.
-            File.Delete(OpenTextDir2)
-            File.Move(OpenTextDir2b, OpenTextDir2)
+            File.Delete(ProductFile)
+            File.Move(TempFile, ProductFile)
             Exit Function
         End If
-        ' For a new number, LGotMMov is the byte offset of the first record that sorts after it,
+        ' For a new number, InsertOffset is the byte offset of the first record that sorts after it,
         ' or -1 to append at the end.
-        FillerWriteFile1(LGotMMov)
-        File.Delete(OpenTextDir2)
-        File.Move(OpenTextDir2b, OpenTextDir2)
+        FillerWriteFile1(InsertOffset)
+        File.Delete(ProductFile)
+        File.Move(TempFile, ProductFile)
         ButtomRecord = ButtomRecord + 1
-        Datalong = Datalong + 1
-        ButtomRecord6 = Datalong + 1
+        RecordCount = RecordCount + 1
+        ButtomRecord6 = RecordCount + 1
     End Function
     ''' <summary>
-    ''' Builds the temp file with the record in DirS0 inserted at byte offset pg3: bytes [0, pg3),
+    ''' Builds the temp file with the record in NewRecord inserted at byte offset pg3: bytes [0, pg3),
     ''' the record plus CRLF, then bytes [pg3, end). A negative pg3 appends the record at the end
     ''' instead.
     ''' </summary>
     Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
-        Dim strWriteFile3 As String = DirS0
+        Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
         Dim tb1 As Integer
         Dim tb2 As Integer
@@ -1271,8 +1268,8 @@ Public Class smartsaleproimport
 
         ' A temp file left by an earlier failed row is removed first, because FileMode.CreateNew
         ' below throws if the file exists.
-        If File.Exists(OpenTextDir2b) Then
-            File.Delete(OpenTextDir2b)
+        If File.Exists(TempFile) Then
+            File.Delete(TempFile)
         End If
 
         If pg3 >= 0 Then
@@ -1284,115 +1281,115 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = 100000
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                     End If
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
 
             End If
 
-            file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+            file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
             file.Write(te, 0, tb3)
             file.Close()
 
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            strBitLength3 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            strBitLength3 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             ' Copies the tail from pg3 to the end, in the same 100000-byte steps as the head.
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = pg3 + 100000
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
                     End If
                 Loop Until tb1 > strBitLength3
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
-                Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
-                Sr23.Close()
+                ProductReader.Close()
 
             End If
 
         Else
-            ' Append case: pg3 becomes the current file length. When Datalong is 0 or the file is
+            ' Append case: pg3 becomes the current file length. When RecordCount is 0 or the file is
             ' missing, the record becomes the whole file.
-            If Datalong > 0 And File.Exists(OpenTextDir2) Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                pg3 = Sr23.BaseStream.Length
-                Sr23.Close()
+            If RecordCount > 0 And File.Exists(ProductFile) Then
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                pg3 = ProductReader.BaseStream.Length
+                ProductReader.Close()
             Else
                 pg3 = 0
             End If
@@ -1404,45 +1401,45 @@ Public Class smartsaleproimport
 
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
-                file1 = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
+                file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, 100000)
                 file1.Close()
                 tb1 = 100000
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        Sr23.Close()
-                        file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        ProductReader.Close()
+                        file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, tb2)
                         file1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        Sr23.Close()
-                        file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        ProductReader.Close()
+                        file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file1.Write(pagelength110, 0, 100000)
                         file1.Close()
                     End If
                 Loop Until tb1 > pg3
             ElseIf pg3 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
-                file1 = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
+                file1 = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file1.Write(pagelength1, 0, pg3)
                 file1.Close()
             End If
@@ -1450,19 +1447,19 @@ Public Class smartsaleproimport
             If pg3 = 0 Then
                 ' StreamWriter with Encoding.UTF8 writes a byte-order mark, which gives the new
                 ' file the 3-byte prefix that every search here skips.
-                Dim sw As New StreamWriter(OpenTextDir2b, False, System.Text.Encoding.UTF8)
+                Dim sw As New StreamWriter(TempFile, False, System.Text.Encoding.UTF8)
                 sw.NewLine = vbCrLf
-                sw.WriteLine(DirS0)
+                sw.WriteLine(NewRecord)
                 sw.Close()
             Else
-                file1 = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file1 = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file1.Write(te, 0, tb3)
                 file1.Close()
             End If
         End If
     End Function
     ''' <summary>
-    ''' Looks up FSno ("^number ~") in the data file. On a match it returns -2 and sets Lview3 to
+    ''' Looks up FSno ("^number ~") in the data file. On a match it returns -2 and sets FoundOffset to
     ''' the byte offset of the matching record. Otherwise it returns the insertion offset from
     ''' FindSequence1, or -1 when no later record exists or the file is absent.
     ''' </summary>
@@ -1475,7 +1472,7 @@ Public Class smartsaleproimport
         Dim lnbf(1) As Byte  'linefeed
         lnbf = System.Text.Encoding.UTF8.GetBytes(vbLf)
         Dim RtNext(1) As Byte
-        DirS0 = S6
+        NewRecord = S6
         LL3 = Encoding.UTF8.GetBytes(FSno).Length
         Dim FirstSer(LL3) As Byte
         FirstSer = System.Text.Encoding.UTF8.GetBytes(FSno)
@@ -1484,19 +1481,19 @@ Public Class smartsaleproimport
         tb1 = 0
         LL4 = -1
         ShowWaitCursor()
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir2) Then
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tb1 = Sr23.BaseStream.Length
-            Sr23.Close()
+        If ButtomRecord >= 0 And File.Exists(ProductFile) Then
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            tb1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
             ' Scanning starts at byte 3, past the UTF-8 byte-order mark that StreamWriter writes
             ' with Encoding.UTF8.
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(pagelength2, 0, 100000)
-                Sr23.Close()
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(LL1, SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(pagelength2, 0, 100000)
+                ProductReader.Close()
                 LL4 = FindSequence(pagelength2, FirstSer)
                 ' Windows are 100000 bytes but advance by only 99950, so each overlaps the
                 ' previous one by 50 bytes. A key of up to 50 bytes split across a boundary is
@@ -1506,22 +1503,22 @@ Public Class smartsaleproimport
             If LL4 >= 0 Then
                 ' LL1 has already advanced, so the window start is LL1 - 99950. Example: a hit at
                 ' index 500 of the first window gives 3 + 500 = 503.
-                Lview3 = LL1 - 99950 + LL4
+                FoundOffset = LL1 - 99950 + LL4
                 Return -2
 
             End If
             ' Not found: a second pass finds where the new key sorts, using the same overlapping
             ' windows.
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tb1 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            tb1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
             LL1 = 3
             LL4 = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(LL1, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(pagelength2, 0, 100000)
-                Sr23.Close()
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(LL1, SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(pagelength2, 0, 100000)
+                ProductReader.Close()
                 LL4 = FindSequence1(pagelength2, FirstSer)
                 LL1 = LL1 + 99950
             Loop Until LL4 >= 0 Or LL1 >= tb1
@@ -1534,38 +1531,38 @@ Public Class smartsaleproimport
         Return LL4
     End Function
     ''' <summary>
-    ''' Sets Lview4 to the offset of the first '^' after pg3, which is the start of the next record,
+    ''' Sets NextRecordOffset to the offset of the first '^' after pg3, which is the start of the next record,
     ''' or to the file length when none follows. Example: an old record at 503 with the next one at
-    ''' 560 gives Lview4 = 560, so the old record and its CRLF are both replaced.
+    ''' 560 gives NextRecordOffset = 560, so the old record and its CRLF are both replaced.
     ''' </summary>
     Public Function FillerWriteFile4(ByVal pg3 As Integer) As String
         Dim tb1 As Integer
         Dim pagelength110() As Byte
         Dim t5 As Byte() = New Byte(1) {}
 
-        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-        tb1 = Sr23.BaseStream.Length
-        Sr23.Close()
+        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+        tb1 = ProductReader.BaseStream.Length
+        ProductReader.Close()
         t5 = System.Text.Encoding.UTF8.GetBytes("^")
         pg3 = pg3 + 1
         Do
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
             pagelength110 = New Byte(1) {}
-            Sr23.BaseStream.Read(pagelength110, 0, 1)
-            Sr23.Close()
+            ProductReader.BaseStream.Read(pagelength110, 0, 1)
+            ProductReader.Close()
             pg3 = pg3 + 1
         Loop Until pg3 > tb1 Or t5(0) = pagelength110(0)
         pg3 = pg3 - 1
-        Lview4 = pg3
+        NextRecordOffset = pg3
     End Function
     ''' <summary>
-    ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in DirS0 plus
-    ''' CRLF when Lview2 = 1, then bytes [Lview4, end).
+    ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in NewRecord plus
+    ''' CRLF when Lview2 = 1, then bytes [NextRecordOffset, end).
     ''' </summary>
     Public Function FillerWriteFile3(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
-        Dim strWriteFile3 As String = DirS0
+        Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
         Dim tb1 As Integer
         Dim tb2 As Integer
@@ -1574,8 +1571,8 @@ Public Class smartsaleproimport
 
         ' A temp file left by an earlier failed row is removed first, because FileMode.CreateNew
         ' below throws if the file exists.
-        If File.Exists(OpenTextDir2b) Then
-            File.Delete(OpenTextDir2b)
+        If File.Exists(TempFile) Then
+            File.Delete(TempFile)
         End If
 
         If pg3 >= 0 Then
@@ -1589,106 +1586,106 @@ Public Class smartsaleproimport
             ' [100000,200000), then the 50000 remaining bytes.
             If pg3 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = 100000
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = pg3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     End If
                 Loop Until tb1 > pg3
 
             Else
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim pagelength1(pg3) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, pg3)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.CreateNew, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, pg3)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.CreateNew, FileAccess.Write)
                 file.Write(pagelength1, 0, pg3)
                 file.Close()
 
             End If
 
             If Lview2 = 1 Then
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(te, 0, tb3)
                 file.Close()
             End If
 
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            strBitLength3 = Sr23.BaseStream.Length
-            Sr23.Close()
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            strBitLength3 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             ' The tail starts at the end of the replaced record, not at pg3.
-            pg3 = Lview4
+            pg3 = NextRecordOffset
             tb2 = strBitLength3 - pg3
             If tb2 > 100000 Then
                 Lj = 0
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim pagelength1(100000) As Byte
-                Sr23.BaseStream.Read(pagelength1, 0, 100000)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength1, 0, 100000)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength1, 0, 100000)
                 file.Close()
                 tb1 = pg3 + 100000
                 Do
                     tb1 = tb1 + 100000
                     If tb1 > strBitLength3 Then
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         tb2 = strBitLength3 - tb1 + 100000
                         Dim pagelength110(tb2) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, tb2)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
+                        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(tb1 - 100000, SeekOrigin.Begin)
                         Dim pagelength110(100000) As Byte
-                        Sr23.BaseStream.Read(pagelength110, 0, 100000)
-                        file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                        ProductReader.BaseStream.Read(pagelength110, 0, 100000)
+                        file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                         file.Write(pagelength110, 0, 100000)
                         file.Close()
-                        Sr23.Close()
+                        ProductReader.Close()
                     End If
                 Loop Until tb1 > strBitLength3
             ElseIf tb2 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
 
                 Dim pagelength110(tb2) As Byte
-                Sr23.BaseStream.Read(pagelength110, 0, tb2)
-                Sr23.Close()
-                file = New FileStream(OpenTextDir2b, FileMode.Append, FileAccess.Write)
+                ProductReader.BaseStream.Read(pagelength110, 0, tb2)
+                ProductReader.Close()
+                file = New FileStream(TempFile, FileMode.Append, FileAccess.Write)
                 file.Write(pagelength110, 0, tb2)
                 file.Close()
 
@@ -1697,7 +1694,7 @@ Public Class smartsaleproimport
         End If
     End Function
     ''' <summary>
-    ''' Counts CR bytes from byte 3 onward into Datalong, the number of records, in 100000-byte
+    ''' Counts CR bytes from byte 3 onward into RecordCount, the number of records, in 100000-byte
     ''' chunks. LGrid1 keeps the file length.
     ''' </summary>
     Public Function ComputeLength()
@@ -1706,15 +1703,15 @@ Public Class smartsaleproimport
         Dim tb2 As Integer
         Dim mmC1 As Integer = 0
         Dim pagelength2(100000) As Byte
-        Datalong = 0
-        Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-        strBitLength3 = Sr23.BaseStream.Length
-        Sr23.Close()
+        RecordCount = 0
+        ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+        strBitLength3 = ProductReader.BaseStream.Length
+        ProductReader.Close()
         LGrid1 = strBitLength3
         tb1 = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(tb1, SeekOrigin.Begin)
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(tb1, SeekOrigin.Begin)
             tb2 = 100000
             ' The last chunk is read into a fresh array sized to the bytes left, so no data from
             ' the previous chunk is counted again.
@@ -1722,17 +1719,17 @@ Public Class smartsaleproimport
                 tb2 = strBitLength3 - tb1
                 ReDim pagelength2(tb2)
             End If
-            Sr23.BaseStream.Read(pagelength2, 0, tb2)
-            Sr23.Close()
+            ProductReader.BaseStream.Read(pagelength2, 0, tb2)
+            ProductReader.Close()
             tb2 = FindLength(pagelength2)
             tb1 = tb1 + 100000
         Loop Until tb1 >= strBitLength3
-        ButtomRecord = Datalong
-        ButtomRecord6 = Datalong + 1
+        ButtomRecord = RecordCount
+        ButtomRecord6 = RecordCount + 1
 
     End Function
     ''' <summary>
-    ''' Adds to Datalong rather than starting a fresh count, so ComputeLength resets it to 0 first.
+    ''' Adds to RecordCount rather than starting a fresh count, so ComputeLength resets it to 0 first.
     ''' A CR byte never occurs inside a multibyte UTF-8 character, so each one counted ends a line.
     ''' </summary>
     Public Function FindLength(ByVal list() As Byte) As Integer
@@ -1741,14 +1738,14 @@ Public Class smartsaleproimport
         Dim i As Integer
         For i = 0 To list.Length - 1
             If list(i) = find(0) Then
-                Datalong = Datalong + 1
+                RecordCount = RecordCount + 1
             End If
         Next
-        Return Datalong
+        Return RecordCount
     End Function
 
     ''' <summary>
-    ''' Returns the index in list of the first occurrence of value, or -1. If the record in DirS0
+    ''' Returns the index in list of the first occurrence of value, or -1. If the record in NewRecord
     ''' has any character from 65 to 255, each byte may also match the byte at the same index of the
     ''' upper-cased record. So a stored "^A01 ~" is found when importing "^a01 ~".
     ''' </summary>
@@ -1760,14 +1757,14 @@ Public Class smartsaleproimport
         Dim S7 As String
         Dim byteArr1(length) As Byte
         Dim LLSb1 As Integer = 0
-        For i = 0 To DirS0.Length - 1
-            If AscW(DirS0.Substring(i, 1)) > 64 And AscW(DirS0.Substring(i, 1)) < 256 Then
+        For i = 0 To NewRecord.Length - 1
+            If AscW(NewRecord.Substring(i, 1)) > 64 And AscW(NewRecord.Substring(i, 1)) < 256 Then
                 LLSb1 = 1
                 Exit For
             End If
         Next
         If LLSb1 = 1 Then
-            S7 = DirS0.ToUpper  'find uppercase
+            S7 = NewRecord.ToUpper  'find uppercase
             byteArr1 = System.Text.Encoding.UTF8.GetBytes(S7)
             For i = 0 To list.Length - 1
                 If list(i) = value(0) Or list(i) = byteArr1(0) Then
@@ -1883,21 +1880,21 @@ Public Class smartsaleproimport
     ''' scratch copy swapped in after each row.
     ''' </summary>
     Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
-        OpenTextDir2 = OpenDataDirData & "\DalderixProductData.txt"
-        OpenTextDir2b = OpenDataDirData & "\TempProductData.txt"
+        ProductFile = OpenDataDirData & "\DalderixProductData.txt"
+        TempFile = OpenDataDirData & "\TempProductData.txt"
         Dim LLtext As String
         Dim Lj, LLen As Integer
 
-        If File.Exists(OpenTextDir2) Then
-            Sr23 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            LLen = Sr23.BaseStream.Length
-            Sr23.Close()
+        If File.Exists(ProductFile) Then
+            ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
+            LLen = ProductReader.BaseStream.Length
+            ProductReader.Close()
             ' A file of 3 bytes or fewer holds at most the byte-order mark, so it is deleted and
             ' the first row creates it afresh.
             If LLen > 3 Then
                 ComputeLength()
             Else
-                File.Delete(OpenTextDir2)
+                File.Delete(ProductFile)
             End If
         End If
         Dim L0, L1 As Integer
@@ -1941,12 +1938,12 @@ Public Class smartsaleproimport
             End If
 
             ShowWaitCursor()
-            Dim file5 As String
-            file5 = OpenDataDirTemp & "\smaryoimporttxt.txt"
+            Dim MappingFile As String
+            MappingFile = OpenDataDirTemp & "\smaryoimporttxt.txt"
 
             ' Saves the mapping in the order Distext reads it back: TextBox1 to TextBox9, then
             ' TextBox11, then "1" or "0" for CheckBox1.
-            Dim sw As New StreamWriter(file5, False, System.Text.Encoding.[Default])
+            Dim sw As New StreamWriter(MappingFile, False, System.Text.Encoding.[Default])
             sw.WriteLine(TextBox1.Text)
             sw.WriteLine(TextBox2.Text)
             sw.WriteLine(TextBox3.Text)
@@ -1965,11 +1962,11 @@ Public Class smartsaleproimport
             sw.Close()
             Dim DispWS As String = ""
             ShowWaitCursor()
-            ' GotNo2 was set by the menu item that opened the file: 0 is XML, 1 is CSV, 2 is
+            ' ImportKind was set by the menu item that opened the file: 0 is XML, 1 is CSV, 2 is
             ' quoted text, 3 is comma text, and 4 is tab text.
-            Select Case GotNo2
+            Select Case ImportKind
                 Case 0
-                    ReadCsvWrite0()
+                    ReadXmlWrite()
                 Case 1
                     ReadCsvWrite()
                 Case 2
@@ -1986,7 +1983,7 @@ Public Class smartsaleproimport
         Catch ex As Exception
             ' Rows written before the exception remain in the data file.
             HideWaitCursor()
-            MsgBox(ex.ToString, 0 + 0, MessageTitle)
+            MsgBox(ex.ToString, MsgBoxStyle.OKOnly, MessageTitle)
         End Try
 
 
