@@ -558,10 +558,10 @@ Partial Public Class dalderixProductData
             F1.WriteLine(Str2)
             F1.Close()
         Else
-            Dim Sr23 As StreamReader
-            Sr23 = New StreamReader(Strt1, System.Text.Encoding.Default)
-            Filler = Sr23.ReadLine.ToString
-            Sr23.Close()
+            Dim ListReader As StreamReader
+            ListReader = New StreamReader(Strt1, System.Text.Encoding.Default)
+            Filler = ListReader.ReadLine.ToString
+            ListReader.Close()
             If Filler.IndexOf(Str2) < 0 Then
                 Filler = "," & Strt2 & Filler
                 ' Over 300 characters, exactly one entry is dropped from the end. LastIndexOf
