@@ -181,7 +181,7 @@ Partial Public Class dalderixProductData
         ' runs past the array and ends in the Save Error message.
         Dim StockTakingInfo(10) As String
         ' The export writer and the data reader, closed on the error path too.
-        Dim sw96, sw97 As StreamWriter, Sr23 As StreamReader
+        Dim sw96, sw97 As StreamWriter, RecordReader As StreamReader
 
         Filler = Translate("Do you want to save file?", LanguageMark)
         Filler = Filler & "(" & Translate("Folder", LanguageMark)
@@ -246,19 +246,19 @@ Partial Public Class dalderixProductData
                     Filler = ""
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         ' A data file of 3 bytes or fewer holds nothing past the byte order mark,
                         ' so the export file is created empty.
                         If Find1 > 3 Then
 
                             ' Skips the 3-byte UTF-8 byte order mark. Position must be set before
                             ' the first ReadLine, because the reader buffers ahead.
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             ' Reads exactly DataLong lines. If the file holds fewer, ReadLine
                             ' returns Nothing and the export ends with Save Error.
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -316,7 +316,7 @@ Partial Public Class dalderixProductData
                                 sw96.WriteLine(ReadLine)
                             Next i
 
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     sw96.Close()
@@ -343,12 +343,12 @@ Partial Public Class dalderixProductData
 
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -399,7 +399,7 @@ Partial Public Class dalderixProductData
                                 Next j
                                 sw97.WriteLine(ReadLine)
                             Next i
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     sw97.Close()
@@ -432,12 +432,12 @@ Partial Public Class dalderixProductData
 
                     ShowWaitCursor()
                     If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -517,7 +517,7 @@ Partial Public Class dalderixProductData
                                 XProductData.AppendChild(XProduct)
                             Next i
 
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     ' With no records read, this still writes the XML declaration and an empty
@@ -531,7 +531,7 @@ Partial Public Class dalderixProductData
             ' Set only after a completed export. MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
-            If Not Sr23 Is Nothing Then Sr23.Close()
+            If Not RecordReader Is Nothing Then RecordReader.Close()
             If Not sw96 Is Nothing Then sw96.Close()
             If Not sw97 Is Nothing Then sw97.Close()
             HideWaitCursor()
@@ -706,10 +706,10 @@ Partial Public Class dalderixProductData
             ' The count preset below takes the record that ends first in the chunk to start before
             ' it. When the byte before the chunk is a CR or LF, that record starts in the chunk,
             ' so one less record lies before it.
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
-            V = Sr23.BaseStream.ReadByte()
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
+            V = RecordReader.BaseStream.ReadByte()
+            RecordReader.Close()
             If V = 10 Or V = 13 Then LastSeekPos = LastSeekPos - 1
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' ComputeLengthBe, which starts counting at -1.
@@ -725,9 +725,9 @@ Partial Public Class dalderixProductData
         ' first byte after it.
         If DgId1 < 3 Then DgId1 = 3
         ' The line read starts at the matched '^' byte.
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine().ToString()
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Position = DgId1
+        FillerSeq = RecordReader.ReadLine().ToString()
 
         InitDraw3()
 

@@ -8,8 +8,8 @@ Partial Public Class dalderixProductData
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Fills DisplayText with one page of up to five records and draws it. The caller must already
-    ''' have opened Sr23 at the top record's offset and read that record into FillerSeq. This reads
-    ''' the next four lines and then closes Sr23. Each entry is prefixed "B~" for the selected row
+    ''' have opened RecordReader at the top record's offset and read that record into FillerSeq. This reads
+    ''' the next four lines and then closes RecordReader. Each entry is prefixed "B~" for the selected row
     ''' and "W~" for the others.
     ''' </summary>
     Private Sub InitDraw3()
@@ -86,7 +86,7 @@ Partial Public Class dalderixProductData
                 bb1 = ""
                 cc1 = ""
                 DisplayText(i) = ""
-                aa1 = Sr23.ReadLine().ToString()
+                aa1 = RecordReader.ReadLine().ToString()
 
                 m = aa1.IndexOf("~")
                 FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
@@ -121,7 +121,7 @@ Partial Public Class dalderixProductData
         Next i
         ' Upbot only affects the redraw just done.
         Upbot = 0
-        Sr23.Close()
+        RecordReader.Close()
         Cp1 = 0
         i = 0
         ' Define a new instance of the DataDraw class.
@@ -174,9 +174,9 @@ Partial Public Class dalderixProductData
                 UpButtom = j3
                 ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
                 ' reads the page from there and closes the reader.
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = DgId1
-                FillerSeq = Sr23.ReadLine().ToString()
+                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = DgId1
+                FillerSeq = RecordReader.ReadLine().ToString()
                 InitDraw3()
                 If qq1 = 1 And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then
                     EditMode()
@@ -218,12 +218,12 @@ Partial Public Class dalderixProductData
 
             ReDim bufsnd2(n2)
 
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(n, SeekOrigin.Begin)
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(n, SeekOrigin.Begin)
 
-            Sr23.BaseStream.Read(bufsnd2, 0, n2)
+            RecordReader.BaseStream.Read(bufsnd2, 0, n2)
 
-            Sr23.Close()
+            RecordReader.Close()
 
             s1 = System.Text.Encoding.UTF8.GetString(bufsnd2, 0, n2)
 
@@ -249,8 +249,8 @@ Partial Public Class dalderixProductData
             If CountP < 6 Then
                 B = 3
                 Countd1 = 0
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
                 DgId1 = 3
             Else
                 ' Re-encoding the text after that break gives its byte length, so B + 1 = LGrid1 -
@@ -259,19 +259,19 @@ Partial Public Class dalderixProductData
                 n2 = System.Text.Encoding.UTF8.GetBytes(ss2).Length
 
                 B = B - n2 - 1
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
-                Sr23.BaseStream.Position = B + 1
+                RecordReader.BaseStream.Position = B + 1
                 DgId1 = B + 1
 
             End If
-            FillerSeq = Sr23.ReadLine().ToString()
+            FillerSeq = RecordReader.ReadLine().ToString()
         Else
             Countd1 = 0
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = 3
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = 3
             DgId1 = 3
-            FillerSeq = Sr23.ReadLine().ToString()
+            FillerSeq = RecordReader.ReadLine().ToString()
         End If
         InitDraw3()
 
@@ -295,18 +295,18 @@ Partial Public Class dalderixProductData
         Panelp2.Visible = True
 
         If Countd1 >= 1 Then
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = DgId1
-            FillerSeq = Sr23.ReadLine().ToString()
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = DgId1
+            FillerSeq = RecordReader.ReadLine().ToString()
         Else
             UpButtom = 0
             UpButtom = 0
             Countd1 = 0
             DataSeqNo = 0
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = 3
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = 3
             DgId1 = 3
-            FillerSeq = Sr23.ReadLine().ToString()
+            FillerSeq = RecordReader.ReadLine().ToString()
         End If
 
         InitDraw3()
@@ -654,9 +654,9 @@ Partial Public Class dalderixProductData
 
         ShowWaitCursor()
 
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        i = Sr23.BaseStream.Length
-        Sr23.Close()
+        RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        i = RecordReader.BaseStream.Length
+        RecordReader.Close()
         ss1 = DirS0.ToUpper
         u3 = System.Text.Encoding.UTF8.GetBytes(ss1).Length
         Dim Bufsnd4 As Byte() = New Byte(u3) {}
@@ -676,16 +676,16 @@ Partial Public Class dalderixProductData
         Next
         u2 = 0
         u = 0
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
         swProductDataTemp.NewLine = vbCrLf
-        Sr23.Close()
+        RecordReader.Close()
         ' A matched record is found by byte scanning, not by reading lines. Once An4 is 1, each
         ' byte may equal either the lowercase or the uppercase form at the same position. This
         ' gives case-insensitive matching only where both forms have the same byte length.
         If An4 = 1 Then
 
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
             ss1 = DirS0.ToUpper
             Bufsnd4 = System.Text.Encoding.UTF8.GetBytes(ss1)
@@ -701,10 +701,10 @@ Partial Public Class dalderixProductData
 
                 ' Offsets start at 3 to skip the UTF-8 byte order mark that a StreamWriter with
                 ' Encoding.UTF8 writes.
-                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(u3, SeekOrigin.Begin)
                 ' Cleared first, so a short last read leaves no bytes of the window before it.
                 ReDim Bufsnd2(100001)
-                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                RecordReader.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
                 Do
@@ -786,10 +786,10 @@ Partial Public Class dalderixProductData
                 Loop
                 u3 = u3 + u4
             Loop Until u3 >= i
-            Sr23.Close()
+            RecordReader.Close()
 
         Else
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
             u3 = 3
             u = 0
@@ -798,10 +798,10 @@ Partial Public Class dalderixProductData
             i2 = 0
             Do
 
-                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(u3, SeekOrigin.Begin)
                 ' Cleared first, so a short last read leaves no bytes of the window before it.
                 ReDim Bufsnd2(100001)
-                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                RecordReader.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
                 Do
@@ -871,7 +871,7 @@ Partial Public Class dalderixProductData
                 Loop
                 u3 = u3 + u4
             Loop Until u3 >= i
-            Sr23.Close()
+            RecordReader.Close()
         End If
         swProductDataTemp.Close()
         Strh = Nothing
@@ -894,9 +894,9 @@ Partial Public Class dalderixProductData
             OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
 
             If System.IO.File.Exists(OpenTextDir1) = True Then
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                i = Sr23.BaseStream.Length
-                Sr23.Close()
+                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                i = RecordReader.BaseStream.Length
+                RecordReader.Close()
                 LGrid1 = i
                 DgId1 = 3
                 UpButtom = 0
@@ -908,9 +908,9 @@ Partial Public Class dalderixProductData
                 ' record.
                 If i > 3 Then
                     ComputeLength()
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = 3
-                    FillerSeq = Trim(Sr23.ReadLine().ToString())
+                    RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = 3
+                    FillerSeq = Trim(RecordReader.ReadLine().ToString())
                 End If
             End If
             If ButtomRecord >= 0 Then
@@ -1058,10 +1058,10 @@ Partial Public Class dalderixProductData
         ' The key is searched in 100000-byte windows that move on by 99950, as in MenuItem68.
         S0 = 3
         Do
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
-            Sr23.BaseStream.Read(targetB, 0, 100000)
-            Sr23.Close()
+            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(targetB, 0, 100000)
+            RecordReader.Close()
             I = FindSequence(targetB, S)
             S0 = S0 + 99950
         Loop Until I >= 0 Or S0 >= LGrid1
@@ -1077,18 +1077,18 @@ Partial Public Class dalderixProductData
                     CountF = 1
                     EndPos()
                 Else
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = K
-                    FillerSeq = Sr23.ReadLine().ToString()
+                    RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = K
+                    FillerSeq = RecordReader.ReadLine().ToString()
                     DgId1 = K
                 End If
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = Sr23.ReadLine().ToString()
+                FillerSeq = RecordReader.ReadLine().ToString()
             End If
         End If
         If System.IO.File.Exists(OpenDataDirData & "\DalderixProductDataTemp.txt") = True Then

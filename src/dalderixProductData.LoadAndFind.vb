@@ -39,16 +39,16 @@ Partial Public Class dalderixProductData
             OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
             If File.Exists(OpenTextDir1) = True Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Dim tlen As Integer = Sr23.BaseStream.Length : Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Dim tlen As Integer = RecordReader.BaseStream.Length : RecordReader.Close()
                 ' A file of 3 bytes or fewer holds at most the byte order mark and no record, so
                 ' it is deleted and the screen starts empty.
                 If tlen > 3 Then
                     ComputeLength()
-                    Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                    RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
                     ' Position 3 skips the byte order mark, and FillerSeq gets the first record
                     ' line, trimmed.
-                    Sr23.BaseStream.Position = 3 : FillerSeq = Trim(Sr23.ReadLine().ToString())
+                    RecordReader.BaseStream.Position = 3 : FillerSeq = Trim(RecordReader.ReadLine().ToString())
                 Else
                     File.Delete(OpenTextDir1)
                 End If
@@ -121,8 +121,8 @@ Partial Public Class dalderixProductData
         ' and stays zero, which is not a CR, so it never adds to the count.
         Dim FindArea() As Byte : ReDim FindArea(100000)
         tempseq = "000000000" : DataLong = 0
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        FileLength = Sr23.BaseStream.Length : Sr23.Close()
+        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         LGrid1 = FileLength : StartFindRec = 3
         ' Above 1,000,000 bytes, FillerPos also gets the running record count at the end of each
         ' chunk as 7 zero-padded digits. For example, totals 850 and 1700 give "00008500001700".
@@ -130,13 +130,13 @@ Partial Public Class dalderixProductData
         If FileLength > 1000000 Then
             FillerPos = ""
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
-                Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
+                RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
                 FindCount = FindLength(FindArea)
                 FillerPos = FillerPos & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
                 StartFindRec = StartFindRec + 100000
@@ -145,13 +145,13 @@ Partial Public Class dalderixProductData
         Else
             FillerPos = ""
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
-                Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
+                RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
                 FindCount = FindLength(FindArea)
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
@@ -352,13 +352,13 @@ Partial Public Class dalderixProductData
         Dim FileData(100000) As Byte, FindCount As Integer = 0
         Dim FileLength As Integer = 0, Index As Integer, FindPos As Integer
         ShowWaitCursor()
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        FileLength = Sr23.BaseStream.Length : Sr23.Close()
+        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         Dim FoundPos As Integer = 3, FoundPos1 As Integer = -1
         Do
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Seek(FoundPos, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(FileData, 0, 100000) : Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            RecordReader.BaseStream.Seek(FoundPos, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(FileData, 0, 100000) : RecordReader.Close()
             FoundPos1 = FindSequence(FileData, ToFind)
             ' Each pass reads 100000 bytes but moves on only 99950, so chunks overlap by 50 bytes.
             ' A key of up to 50 bytes that straddles a boundary is still found whole in the next
@@ -374,11 +374,11 @@ Partial Public Class dalderixProductData
         ' hit at 120 in the chunk read from 99953 gives 99953 + 120 = 100073.
         FoundPos1 = FoundPos - 99950 + FoundPos1
         If FoundPos1 >= 0 Then
-            Sr23.Close() : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            RecordReader.Close() : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
             ' DgId1 keeps the byte offset where the matching key starts, and ReadLine returns the
             ' text from there to the line end.
-            Sr23.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
-            FillerSeq = Sr23.ReadLine().ToString() : Sr23.Close()
+            RecordReader.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
+            FillerSeq = RecordReader.ReadLine().ToString() : RecordReader.Close()
         End If
         Call ReadData(FillerSeq)
         HideWaitCursor() : Panelp2.Visible = False
@@ -416,87 +416,87 @@ Partial Public Class dalderixProductData
             ' The head is copied in 100000-byte steps. For pg3 = 250000 that means bytes 0-99999,
             ' then 100000-199999, then the last 50000 bytes, 200000-249999.
             If pg3 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
                 ' Copying starts at offset 0, so the existing byte order mark is carried into the
                 ' new file.
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
-                        ReDim FileOut(FileLength) : Sr23.BaseStream.Read(FileOut, 0, FileLength) : Sr23.Close()
+                        ReDim FileOut(FileLength) : RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
             Else
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
-                Sr23.BaseStream.Read(Aa, 0, pg3) : Sr23.Close()
+                RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If
             Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
             fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            FileLength = Sr23.BaseStream.Length : Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
             FileLength1 = FileLength - pg3
             ' The tail is copied the same way. For example, 150000 bytes after pg3 go as one
             ' 100000-byte block and one 50000-byte block.
             If FileLength1 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close()
                 StartFindRec = pg3 + 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > FileLength Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength1 = FileLength - StartFindRec + 100000
                         ReDim FileOut(FileLength1)
-                        Sr23.BaseStream.Read(FileOut, 0, FileLength1) : Sr23.Close()
+                        RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength1) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > FileLength
             Else
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(FileLength1) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, FileLength1) : Sr23.Close()
+                RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, FileLength1) : fs.Close()
             End If
         Else
             ' With no counted records or no file, the record becomes the first line of a new file.
             If DataLong > 0 And File.Exists(OpenTextDir1) = True Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                pg3 = Sr23.BaseStream.Length : Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                pg3 = RecordReader.BaseStream.Length : RecordReader.Close()
             Else
                 pg3 = 0
             End If
@@ -504,36 +504,36 @@ Partial Public Class dalderixProductData
             FileLength1 = Encoding.UTF8.GetBytes(FillerData).Length
             ReDim NewData1(FileLength1) : NewData1 = Encoding.UTF8.GetBytes(FillerData)
             If pg3 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength)
-                        Sr23.BaseStream.Read(FileOut, 0, FileLength) : Sr23.Close()
+                        RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
             ElseIf pg3 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
-                Sr23.BaseStream.Read(Aa, 0, pg3) : Sr23.Close()
+                RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
                 Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If

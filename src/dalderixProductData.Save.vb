@@ -39,9 +39,9 @@ Partial Public Class dalderixProductData
         ' When ButtomRecord is negative or the file is missing, the result is -1 and nothing is
         ' searched.
         If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             ' The first record starts at byte 3 (see DgId1 = 3 below), so the bytes ahead of it
             ' are never searched.
             FindPosData = 3
@@ -50,10 +50,10 @@ Partial Public Class dalderixProductData
             ' by 50 bytes and a key of up to 50 bytes that straddles a window edge is still found
             ' whole in one window.
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -67,16 +67,16 @@ Partial Public Class dalderixProductData
             Else
                 ' The second pass runs only when no duplicate was found. Its hit becomes the
                 ' return value.
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                FileLen = Sr23.BaseStream.Length
-                Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                FileLen = RecordReader.BaseStream.Length
+                RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                    Sr23.BaseStream.Read(B5, 0, 100000)
-                    Sr23.Close()
+                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    RecordReader.BaseStream.Read(B5, 0, 100000)
+                    RecordReader.Close()
                     ComExamNo = FindSequence1(B5, A120)
                     FindPosData = FindPosData + 99950
                 Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -153,16 +153,16 @@ Partial Public Class dalderixProductData
         FileLen = 0
         ComExamNo = -1
         If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             FindPosData = 3
             ComExamNo = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -171,16 +171,16 @@ Partial Public Class dalderixProductData
                 FillerWriteFile2 = -2
                 Exit Function
             Else
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                FileLen = Sr23.BaseStream.Length
-                Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                FileLen = RecordReader.BaseStream.Length
+                RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                    Sr23.BaseStream.Read(B5, 0, 100000)
-                    Sr23.Close()
+                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    RecordReader.BaseStream.Read(B5, 0, 100000)
+                    RecordReader.Close()
                     ComExamNo = FindSequence1(B5, A120)
                     FindPosData = FindPosData + 99950
                 Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -197,10 +197,10 @@ Partial Public Class dalderixProductData
     Function FillerWriteFile4(ByVal pg3 As Integer) As String
         Dim ArrayX As String
         Dim A31(1) As Byte
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         Dim FileLen As Integer
-        FileLen = Sr23.BaseStream.Length
-        Sr23.Close()
+        FileLen = RecordReader.BaseStream.Length
+        RecordReader.Close()
         A31 = System.Text.Encoding.UTF8.GetBytes("^")
         Dim B3(100000) As Byte
         ' Starting one byte past pg3 skips the "^" of the record at pg3 itself.
@@ -208,13 +208,13 @@ Partial Public Class dalderixProductData
         Dim FindPos As Integer
         FindPos = pg3
         Dim CountA As Integer
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
         CountA = FileLen - FindPos
         If CountA > 100000 Then CountA = 100000
         Dim B4(CountA) As Byte
-        Sr23.BaseStream.Read(B4, 0, CountA)
-        Sr23.Close()
+        RecordReader.BaseStream.Read(B4, 0, CountA)
+        RecordReader.Close()
         Dim kn As Integer
         kn = 0
         Dim I1 As Integer
@@ -258,11 +258,11 @@ Partial Public Class dalderixProductData
 
             If pg3 > 100000 Then
                 I = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, 100000)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, 100000)
+                RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), 100000)
@@ -272,35 +272,35 @@ Partial Public Class dalderixProductData
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ' This covers the last partial chunk up to pg3. With pg3 = 250000, the
                         ' chunks are 0-100000, 100000-200000, then lr = 250000 - 300000 + 100000 =
                         ' 50000 bytes from 200000.
                         lr = pg3 - lr1 + 100000
                         ReDim B1(lr)
-                        Sr23.BaseStream.Read(B1, 0, lr)
+                        RecordReader.BaseStream.Read(B1, 0, lr)
                         Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
-                        Sr23.BaseStream.Read(B1, 0, 100000)
+                        RecordReader.BaseStream.Read(B1, 0, 100000)
                         Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     End If
                 Loop Until lr1 > pg3
             Else
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Dim B1(pg3) As Byte
-                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, pg3)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, pg3)
+                RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), pg3)
@@ -315,20 +315,20 @@ Partial Public Class dalderixProductData
                 Fs.Close()
             End If
 
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             Dim FileLen As Integer
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             ' pg3 is reused here as the resume point after the replaced span.
             pg3 = LView4
             CountA = FileLen - pg3
             If CountA > 100000 Then
                 I = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, 100000)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, 100000)
+                RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), 100000)
@@ -338,32 +338,32 @@ Partial Public Class dalderixProductData
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > FileLen Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         lr = FileLen - lr1 + 100000
                         ReDim B1(lr)
-                        Sr23.BaseStream.Read(B1, 0, lr)
+                        RecordReader.BaseStream.Read(B1, 0, lr)
                         Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
-                        Sr23.BaseStream.Read(B1, 0, 100000)
+                        RecordReader.BaseStream.Read(B1, 0, 100000)
                         Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     End If
                 Loop Until lr1 > FileLen
             ElseIf CountA > 0 Then
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Dim B1(CountA) As Byte
-                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, CountA)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, CountA)
+                RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), CountA)
@@ -466,17 +466,17 @@ Partial Public Class dalderixProductData
             ComExamNo = -1
             ' The key is searched for again in the new file to find the saved record's byte
             ' offset.
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             LGrid1 = FileLen
             FindPosData = 3
             ComExamNo = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -493,20 +493,20 @@ Partial Public Class dalderixProductData
                         EditFillerText = FillerSeqNotext
                         EndPos()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         ' The position is set before the first ReadLine, so reading starts at this
                         ' byte.
-                        Sr23.BaseStream.Position = ZSt
-                        FillerSeq = Sr23.ReadLine.ToString
+                        RecordReader.BaseStream.Position = ZSt
+                        FillerSeq = RecordReader.ReadLine.ToString
                         DgId1 = ZSt
                     End If
                 Else
                     Countd1 = 0
                     DataSeqNo = 0
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = 3
+                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = 3
                     DgId1 = 3 'Save first record seek position 
-                    FillerSeq = Sr23.ReadLine.ToString
+                    FillerSeq = RecordReader.ReadLine.ToString
                 End If
             End If
             ' Only non-empty values are added to the recent lists.

@@ -217,9 +217,9 @@ Partial Public Class dalderixProductData
         SearchLocation = 0
         PO2 = 0
         PO1 = -1
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        PO2 = Sr23.BaseStream.Length
-        Sr23.Close()
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        PO2 = RecordReader.BaseStream.Length
+        RecordReader.Close()
         LGrid1 = PO2
         BufferSearchLen = 3
         PO1 = -1
@@ -228,10 +228,10 @@ Partial Public Class dalderixProductData
         ' whole inside one window. For example, the window at 3 covers bytes 3 to 100002, and the
         ' next one starts at 99953.
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(BufferSearch, 0, 100000)
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(BufferSearch, 0, 100000)
+            RecordReader.Close()
             PO1 = FindSequence(BufferSearch, Byte1)
             BufferSearchLen = BufferSearchLen + 99950
         Loop Until (PO1 >= 0 Or (BufferSearchLen >= PO2))
@@ -251,18 +251,18 @@ Partial Public Class dalderixProductData
                     EditFillerText = Texto3
                     EndPos()
                 Else
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = SearchLocation
-                    FillerSeq = Sr23.ReadLine.ToString
+                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = SearchLocation
+                    FillerSeq = RecordReader.ReadLine.ToString
                     DgId1 = SearchLocation
                 End If
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = Sr23.ReadLine.ToString
+                FillerSeq = RecordReader.ReadLine.ToString
             End If
         End If
 
@@ -313,8 +313,8 @@ Partial Public Class dalderixProductData
         PP1 = 0
         KK1 = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(KK1, SeekOrigin.Begin)
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(KK1, SeekOrigin.Begin)
             By1 = 100000
             If (KK1 + 100000) > Pg1 Then
                 By1 = Pg1 - KK1
@@ -322,8 +322,8 @@ Partial Public Class dalderixProductData
                 ' counted as a "^".
                 ReDim Byte1(By1)
             End If
-            Sr23.BaseStream.Read(Byte1, 0, By1)
-            Sr23.Close()
+            RecordReader.BaseStream.Read(Byte1, 0, By1)
+            RecordReader.Close()
             By1 = FindLength1a(Byte1)
             PP1 = PP1 + By1
             KK1 = KK1 + 100000
@@ -396,9 +396,9 @@ Partial Public Class dalderixProductData
 
         File.Delete(OpenTextDir1)
         File.Move(OpenTextDir1b, OpenTextDir1)
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        KK2 = Sr23.BaseStream.Length
-        Sr23.Close()
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        KK2 = RecordReader.BaseStream.Length
+        RecordReader.Close()
         ' At 3 bytes or fewer no records remain. The empty file is deleted and all position
         ' counters are reset.
         If KK2 > 3 Then
@@ -437,10 +437,10 @@ Partial Public Class dalderixProductData
                 M4 = 0
             End If
             ReDim Byt1(ByteX)
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(M4, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(Byt1, 0, ByteX)
-            Sr23.Close()
+            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(M4, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(Byt1, 0, ByteX)
+            RecordReader.Close()
             TextX = System.Text.Encoding.UTF8.GetString(Byt1, 0, ByteX)
             M4 = TextX.Length - 1
             PO3 = 0
@@ -456,8 +456,8 @@ Partial Public Class dalderixProductData
             Loop While PO3 < 2 And ByteX > 0
             If PO3 < 2 Then
                 M1 = 3
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
                 DgId1 = 3
                 Countd1 = 0
             Else
@@ -466,12 +466,12 @@ Partial Public Class dalderixProductData
                 ' This moves back by the byte length of the previous record plus its CRLF. For
                 ' example, with DgId1 = 500 and a 40-byte record, DgId1 becomes 460.
                 M1 = M1 - ByteX - 1
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = M1 + 1
+                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = M1 + 1
                 DgId1 = M1 + 1
                 Countd1 = Countd1 - 1
             End If
-            FillerSeq = Sr23.ReadLine.ToString
+            FillerSeq = RecordReader.ReadLine.ToString
             InitDraw3()
         Else
             ' No records are left, so a blank image and a "0/0" title are shown.
@@ -785,9 +785,9 @@ Partial Public Class dalderixProductData
             File.Delete(Text2)
         Catch ex As Exception
         End Try
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine().ToString()
+        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Position = DgId1
+        FillerSeq = RecordReader.ReadLine().ToString()
         InitDraw3()
     End Sub
 End Class

@@ -280,7 +280,7 @@ Partial Public Class dalderixProductData
     ''' This reader lives in a field, so its file stays open between calls until the reader is
     ''' closed or disposed.
     ''' </summary>
-    Dim Sr23 As StreamReader
+    Dim RecordReader As StreamReader
 
     Public DataDrawNo(6) As DataDraw
 
