@@ -667,7 +667,7 @@ Partial Public Class dalderixProductData
 
 #Region "VScrollBar1_ValueChanged"
     ''' <summary>
-    ''' Loads the record at the scroll position into FillerSeq and redraws. While GotNo1 is non-zero
+    ''' Loads the record at the scroll position into RecordLine and redraws. While GotNo1 is non-zero
     ''' this handler does nothing.
     ''' </summary>
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
@@ -727,7 +727,7 @@ Partial Public Class dalderixProductData
         ' The line read starts at the matched '^' byte.
         RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         RecordReader.BaseStream.Position = DgId1
-        FillerSeq = RecordReader.ReadLine().ToString()
+        RecordLine = RecordReader.ReadLine().ToString()
 
         InitDraw3()
 

@@ -8,7 +8,7 @@ Partial Public Class dalderixProductData
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Fills DisplayText with one page of up to five records and draws it. The caller must already
-    ''' have opened RecordReader at the top record's offset and read that record into FillerSeq. This reads
+    ''' have opened RecordReader at the top record's offset and read that record into RecordLine. This reads
     ''' the next four lines and then closes RecordReader. Each entry is prefixed "B~" for the selected row
     ''' and "W~" for the others.
     ''' </summary>
@@ -47,7 +47,7 @@ Partial Public Class dalderixProductData
         VScrollBar1.Value = Countd1
         GotNo1 = 0
         VScrollBar1.BringToFront()
-        aa1 = FillerSeq
+        aa1 = RecordLine
 
         Filler = aa1
         ' With Upbot = 0 the selection is row UpButtom. Otherwise it follows the row whose key,
@@ -176,7 +176,7 @@ Partial Public Class dalderixProductData
                 ' reads the page from there and closes the reader.
                 RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = DgId1
-                FillerSeq = RecordReader.ReadLine().ToString()
+                RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
                 If qq1 = 1 And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then
                     EditMode()
@@ -265,13 +265,13 @@ Partial Public Class dalderixProductData
                 DgId1 = B + 1
 
             End If
-            FillerSeq = RecordReader.ReadLine().ToString()
+            RecordLine = RecordReader.ReadLine().ToString()
         Else
             Countd1 = 0
             RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
             DgId1 = 3
-            FillerSeq = RecordReader.ReadLine().ToString()
+            RecordLine = RecordReader.ReadLine().ToString()
         End If
         InitDraw3()
 
@@ -297,7 +297,7 @@ Partial Public Class dalderixProductData
         If Countd1 >= 1 Then
             RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = DgId1
-            FillerSeq = RecordReader.ReadLine().ToString()
+            RecordLine = RecordReader.ReadLine().ToString()
         Else
             UpButtom = 0
             UpButtom = 0
@@ -306,7 +306,7 @@ Partial Public Class dalderixProductData
             RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
             DgId1 = 3
-            FillerSeq = RecordReader.ReadLine().ToString()
+            RecordLine = RecordReader.ReadLine().ToString()
         End If
 
         InitDraw3()
@@ -741,9 +741,9 @@ Partial Public Class dalderixProductData
                         If i2 < i Then
                             SR1 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                             SR1.BaseStream.Position = i2
-                            FillerSeq = SR1.ReadLine().ToString()
+                            RecordLine = SR1.ReadLine().ToString()
                             SR1.Close()
-                            swProductDataTemp.WriteLine(FillerSeq)
+                            swProductDataTemp.WriteLine(RecordLine)
 
                             u2 = u2 + 1
                         End If
@@ -832,9 +832,9 @@ Partial Public Class dalderixProductData
                         If i2 < i Then
                             SR2 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                             SR2.BaseStream.Position = i2
-                            FillerSeq = SR2.ReadLine().ToString()
+                            RecordLine = SR2.ReadLine().ToString()
                             SR2.Close()
-                            swProductDataTemp.WriteLine(FillerSeq)
+                            swProductDataTemp.WriteLine(RecordLine)
 
                             u2 = u2 + 1
                         End If
@@ -910,7 +910,7 @@ Partial Public Class dalderixProductData
                     ComputeLength()
                     RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
-                    FillerSeq = Trim(RecordReader.ReadLine().ToString())
+                    RecordLine = Trim(RecordReader.ReadLine().ToString())
                 End If
             End If
             If ButtomRecord >= 0 Then
@@ -1079,7 +1079,7 @@ Partial Public Class dalderixProductData
                 Else
                     RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = K
-                    FillerSeq = RecordReader.ReadLine().ToString()
+                    RecordLine = RecordReader.ReadLine().ToString()
                     DgId1 = K
                 End If
             Else
@@ -1088,7 +1088,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = RecordReader.ReadLine().ToString()
+                RecordLine = RecordReader.ReadLine().ToString()
             End If
         End If
         If System.IO.File.Exists(OpenDataDirData & "\DalderixProductDataTemp.txt") = True Then

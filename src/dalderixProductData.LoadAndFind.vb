@@ -30,7 +30,7 @@ Partial Public Class dalderixProductData
 
     Private Sub smartpcountin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ShowWaitCursor() : Tab8 = 0 : Tab9 = 0 : Tab21 = 0
-        FillerSeq = "" : FillerSeqNotext = "" : FillerSeqNoJpg = ""
+        RecordLine = "" : FillerSeqNotext = "" : FillerSeqNoJpg = ""
         EditFillerText = ""
         Try
             UpButtom = 0 : Countd1 = 0
@@ -46,9 +46,9 @@ Partial Public Class dalderixProductData
                 If tlen > 3 Then
                     ComputeLength()
                     RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                    ' Position 3 skips the byte order mark, and FillerSeq gets the first record
+                    ' Position 3 skips the byte order mark, and RecordLine gets the first record
                     ' line, trimmed.
-                    RecordReader.BaseStream.Position = 3 : FillerSeq = Trim(RecordReader.ReadLine().ToString())
+                    RecordReader.BaseStream.Position = 3 : RecordLine = Trim(RecordReader.ReadLine().ToString())
                 Else
                     File.Delete(OpenTextDir1)
                 End If
@@ -378,9 +378,9 @@ Partial Public Class dalderixProductData
             ' DgId1 keeps the byte offset where the matching key starts, and ReadLine returns the
             ' text from there to the line end.
             RecordReader.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
-            FillerSeq = RecordReader.ReadLine().ToString() : RecordReader.Close()
+            RecordLine = RecordReader.ReadLine().ToString() : RecordReader.Close()
         End If
-        Call ReadData(FillerSeq)
+        Call ReadData(RecordLine)
         HideWaitCursor() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0

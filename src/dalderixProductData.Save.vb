@@ -497,7 +497,7 @@ Partial Public Class dalderixProductData
                         ' The position is set before the first ReadLine, so reading starts at this
                         ' byte.
                         RecordReader.BaseStream.Position = ZSt
-                        FillerSeq = RecordReader.ReadLine.ToString
+                        RecordLine = RecordReader.ReadLine.ToString
                         DgId1 = ZSt
                     End If
                 Else
@@ -506,7 +506,7 @@ Partial Public Class dalderixProductData
                     RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
                     DgId1 = 3 'Save first record seek position 
-                    FillerSeq = RecordReader.ReadLine.ToString
+                    RecordLine = RecordReader.ReadLine.ToString
                 End If
             End If
             ' Only non-empty values are added to the recent lists.

@@ -253,7 +253,7 @@ Partial Public Class dalderixProductData
                 Else
                     RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = SearchLocation
-                    FillerSeq = RecordReader.ReadLine.ToString
+                    RecordLine = RecordReader.ReadLine.ToString
                     DgId1 = SearchLocation
                 End If
             Else
@@ -262,7 +262,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = RecordReader.ReadLine.ToString
+                RecordLine = RecordReader.ReadLine.ToString
             End If
         End If
 
@@ -471,7 +471,7 @@ Partial Public Class dalderixProductData
                 DgId1 = M1 + 1
                 Countd1 = Countd1 - 1
             End If
-            FillerSeq = RecordReader.ReadLine.ToString
+            RecordLine = RecordReader.ReadLine.ToString
             InitDraw3()
         Else
             ' No records are left, so a blank image and a "0/0" title are shown.
@@ -787,7 +787,7 @@ Partial Public Class dalderixProductData
         End Try
         RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         RecordReader.BaseStream.Position = DgId1
-        FillerSeq = RecordReader.ReadLine().ToString()
+        RecordLine = RecordReader.ReadLine().ToString()
         InitDraw3()
     End Sub
 End Class

@@ -171,7 +171,7 @@ Partial Public Class dalderixProductData
     Dim FillerNew As String
     Dim FillerMeText As String
     Dim TimeOutFile As String
-    Dim FillerSeq As String
+    Dim RecordLine As String
     Dim FillerS3 As String
 
     Dim FillerSort As String
