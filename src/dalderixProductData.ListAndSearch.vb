@@ -58,7 +58,7 @@ Partial Public Class dalderixProductData
                 DisplayText(i) = "B~" & Filler & "~"
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
                 ' throws.
-                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
@@ -70,7 +70,7 @@ Partial Public Class dalderixProductData
             If dd1 = EditFillerText Then
                 UpButtom = 0
                 DisplayText(i) = "B~" & Filler & "~"
-                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
@@ -95,7 +95,7 @@ Partial Public Class dalderixProductData
                 If Upbot = 0 Then
                     If i = UpButtom Then
                         DisplayText(i) = "B~" & Filler & "~"
-                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
                         ' The title shows the 1-based position of the selected record. With
                         ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
@@ -109,7 +109,7 @@ Partial Public Class dalderixProductData
                     If dd1 = EditFillerText Then
                         UpButtom = i
                         DisplayText(i) = "B~" & Filler & "~"
-                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
                         Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
@@ -152,7 +152,7 @@ Partial Public Class dalderixProductData
         ' selects the product that tap selected (the key saved after it). EditMode then opens only
         ' outside search mode.
         If TimeT3 + 2 >= mo1 Then
-            If FillerSeqSearch = FillerSeqNotext Then
+            If FillerSeqSearch = SelectedKey Then
                 qq1 = 1
             Else
                 qq1 = 0
@@ -178,10 +178,10 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Position = DgId1
                 RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
-                If qq1 = 1 And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then
+                If qq1 = 1 And FillerSeqSearch = SelectedKey And Tab9 = 0 Then
                     EditMode()
                 End If
-                FillerSeqSearch = FillerSeqNotext
+                FillerSeqSearch = SelectedKey
             End If
         End If
     End Sub
@@ -497,8 +497,8 @@ Partial Public Class dalderixProductData
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         Dim i3 As String
-        ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
-        If FillerSeqNotext = "" Then
+        ' SelectedKey holds the selected record's key. An empty key leaves nothing to print.
+        If SelectedKey = "" Then
             i3 = Translate("Data not found.", LanguageMark)
             MsgBox(i3, , MessageTitle)
         Else
@@ -514,7 +514,7 @@ Partial Public Class dalderixProductData
         Dim sw As System.IO.StreamWriter
         Dim sr As System.IO.StreamReader
 
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, , MessageTitle)
         Else
@@ -1044,13 +1044,13 @@ Partial Public Class dalderixProductData
         Dim K As Integer
         Dim S0 As Integer
         Dim CountF As Integer
-        Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+        Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
         Dim targetB(100000) As Byte
         ShowWaitCursor()
         OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
         Panelp2.Visible = True
         UpButtom = 0
-        DirS0 = FillerSeqNotext
+        DirS0 = SelectedKey
         DataLong = Dc1
         ButtomRecord = PAllcount
         ButtomRecord6 = Pcount
@@ -1067,7 +1067,7 @@ Partial Public Class dalderixProductData
         Loop Until I >= 0 Or S0 >= LGrid1
         CountF = 0
         Upbot = 1
-        EditFillerText = FillerSeqNotext
+        EditFillerText = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I
             Countd1 = ComputeLength1a(K)

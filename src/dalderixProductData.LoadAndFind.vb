@@ -30,7 +30,7 @@ Partial Public Class dalderixProductData
 
     Private Sub smartpcountin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ShowWaitCursor() : Tab8 = 0 : Tab9 = 0 : Tab21 = 0
-        RecordLine = "" : FillerSeqNotext = "" : FillerSeqNoJpg = ""
+        RecordLine = "" : SelectedKey = "" : FillerSeqNoJpg = ""
         EditFillerText = ""
         Try
             UpButtom = 0 : Countd1 = 0
@@ -298,7 +298,7 @@ Partial Public Class dalderixProductData
     End Sub
 
     Public Function EditMode()
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
@@ -320,7 +320,7 @@ Partial Public Class dalderixProductData
         ' Drops the first character and the last two of the key to form the photo file name. For
         ' example, a 10-character key yields characters 2 to 8. Keys shorter than 3 characters
         ' throw here; an empty key is rejected above.
-        Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Filler = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
         ' The view and delete image items are enabled only when that .jpg exists in
         ' OpenDataDirPhoto.
@@ -338,7 +338,7 @@ Partial Public Class dalderixProductData
     ''' the line found there is loaded.
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
@@ -346,9 +346,9 @@ Partial Public Class dalderixProductData
         Dim NewData2(1) As Byte : NewData2 = Encoding.UTF8.GetBytes(vbLf)
         ' DirS0 must hold the key as well, since FindSequence decides case matching from DirS0,
         ' not from the bytes passed in.
-        Dim NewData3(1) As Byte : DirS0 = FillerSeqNotext
-        Dim ToFindLength As Integer = Encoding.UTF8.GetBytes(FillerSeqNotext).Length
-        Dim ToFind(ToFindLength) As Byte : ToFind = Encoding.UTF8.GetBytes(FillerSeqNotext)
+        Dim NewData3(1) As Byte : DirS0 = SelectedKey
+        Dim ToFindLength As Integer = Encoding.UTF8.GetBytes(SelectedKey).Length
+        Dim ToFind(ToFindLength) As Byte : ToFind = Encoding.UTF8.GetBytes(SelectedKey)
         Dim FileData(100000) As Byte, FindCount As Integer = 0
         Dim FileLength As Integer = 0, Index As Integer, FindPos As Integer
         ShowWaitCursor()

@@ -9,7 +9,7 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Searches for the key in FillerSeqNotext and keeps EditFillerText as the record. The FSno
+    ''' Searches for the key in SelectedKey and keeps EditFillerText as the record. The FSno
     ''' argument is overwritten, and the return values match FillerWriteFile2.
     ''' </summary>
     Function FillerWriteFile21(ByVal FSno As String) As Integer
@@ -18,7 +18,7 @@ Partial Public Class dalderixProductData
         Dim A32(1) As Byte
         A32 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
         Dim A121(1) As Byte
-        FSno = FillerSeqNotext
+        FSno = SelectedKey
         Dim SNDt As String
         SNDt = EditFillerText
         DirS0 = SNDt
@@ -90,7 +90,7 @@ Partial Public Class dalderixProductData
         FillerWriteFile21 = ComExamNo
     End Function
     ''' <summary>
-    ''' Builds the record into DirS0 and its key into FillerSeqNotext, then searches the data file
+    ''' Builds the record into DirS0 and its key into SelectedKey, then searches the data file
     ''' by raw byte offset. It returns -2 for a duplicate key (LView3 gets its offset), the offset
     ''' found by FindSequence1, or -1 when nothing is found or the file is missing.
     ''' </summary>
@@ -134,7 +134,7 @@ Partial Public Class dalderixProductData
         ' The key is "^", the number, then " ~". The trailing " ~" stops "^A1 ~" from matching
         ' inside "^A12 ~", and the "^" ties the match to a record start.
         FSno = "^" & TextBox1.Text & " ~"
-        FillerSeqNotext = FSno
+        SelectedKey = FSno
         Dim SNDt As String
         SNDt = FSno & StrtF & StrtC & "~"
         DirS0 = SNDt
@@ -448,11 +448,11 @@ Partial Public Class dalderixProductData
             Me.Panelp2.Visible = True
             Me.UpButtom = 0
 
-            DirS0 = FillerSeqNotext
+            DirS0 = SelectedKey
             Dim LSno As Object
-            LSno = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext).Length
+            LSno = System.Text.Encoding.UTF8.GetBytes(SelectedKey).Length
             Dim A120((LSno)) As Byte
-            A120 = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+            A120 = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
             Dim B5(100000) As Byte
             Dim I1 As Integer
             Dim FileLen As Integer
@@ -490,7 +490,7 @@ Partial Public Class dalderixProductData
                         DgId1 = ZSt
                         ComExamNo2 = 1
                         Upbot = 1
-                        EditFillerText = FillerSeqNotext
+                        EditFillerText = SelectedKey
                         EndPos()
                     Else
                         RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
@@ -523,7 +523,7 @@ Partial Public Class dalderixProductData
             ' found.
             If ComExamNo2 = 0 Then
                 Upbot = 1
-                EditFillerText = FillerSeqNotext
+                EditFillerText = SelectedKey
                 InitDraw3()
             End If
             Me.Panel1.Visible = False

@@ -99,7 +99,7 @@ Partial Public Class dalderixProductData
         ShowWaitCursor()
         ' The number is unchanged from the current record, so this is an update in place.
         ' Otherwise the record is saved under a new number.
-        If Texto3 = FillerSeqNotext Then
+        If Texto3 = SelectedKey Then
             Texto5 = ""
             PO3 = FillerWriteFile2(Texto5)
             FillerWriteFile4(LView3)
@@ -119,7 +119,7 @@ Partial Public Class dalderixProductData
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then Exit Sub
         Else
-            Texto5 = FillerSeqNotext
+            Texto5 = SelectedKey
             ' Any earlier TempProductData1.txt is removed before this pass writes it.
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -358,7 +358,7 @@ Partial Public Class dalderixProductData
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
-        ElseIf FillerSeqNotext = "" Then
+        ElseIf SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
@@ -384,7 +384,7 @@ Partial Public Class dalderixProductData
         KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
         ShowWaitCursor()
-        DirS0 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        DirS0 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         DirS0 = OpenDataDirPhoto & "\" & Trim(DirS0) & ".jpg"
         ' The photo of the deleted record is removed as well, and any failure to do so is ignored.
         If File.Exists(DirS0) Then
@@ -404,7 +404,7 @@ Partial Public Class dalderixProductData
         If KK2 > 3 Then
             ComputeLength()
         Else
-            FillerSeqNotext = ""
+            SelectedKey = ""
             File.Delete(OpenTextDir1)
             UpButtom = 0
             Countd1 = 0
@@ -497,7 +497,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem23_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
         Dim J As Integer
         Dim Text2 As String
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
 
         If Not File.Exists(Text2) Then
@@ -508,7 +508,7 @@ Partial Public Class dalderixProductData
         Filler = Translate("Do you want to delete?", LanguageMark)
         J = MsgBox(Filler, 4, MessageTitle)
         If J = 7 Then Exit Sub
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
             Try
@@ -526,7 +526,7 @@ Partial Public Class dalderixProductData
         MenuItem14.Text = Translate("Import image file", LanguageMark)
         MenuItem22.Text = Translate("View image", LanguageMark)
         MenuItem23.Text = Translate("Delete image", LanguageMark)
-        Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Filler = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
         ' The image items are enabled only if the photo still exists, because a failed delete
         ' above raises no message.
@@ -624,7 +624,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Public Function ViewImage()
         Dim Text2 As String
-        Text2 = Trim(FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)) & ".jpg"
+        Text2 = Trim(SelectedKey.Substring(1, SelectedKey.Length - 3)) & ".jpg"
         If Not File.Exists(OpenDataDirPhoto & "\" & Text2) Then
             Filler = Translate("Image file not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
@@ -647,7 +647,7 @@ Partial Public Class dalderixProductData
     End Function
 
     Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
@@ -741,7 +741,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
             Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
@@ -767,12 +767,12 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
         Dim Text2 As String
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If Not File.Exists(Text2) Then
             Filler = Translate("Image file not found.", LanguageMark)

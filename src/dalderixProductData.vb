@@ -160,7 +160,7 @@ Partial Public Class dalderixProductData
     Dim VisibleRect As Rectangle
     Dim BoundsRect As Rectangle
     Dim TabOriginalHeight As Integer
-    Dim FillerSeqNotext As String
+    Dim SelectedKey As String
     Dim FillerSeqNoJpg As String
     Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
     Dim Tdate As Date
