@@ -30,7 +30,7 @@ Partial Public Class dalderixProductData
 
     Private Sub smartpcountin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ShowWaitCursor() : Tab8 = 0 : Tab9 = 0 : Tab21 = 0
-        RecordLine = "" : SelectedKey = "" : FillerSeqNoJpg = ""
+        RecordLine = "" : SelectedKey = "" : ImportPhotoPath = ""
         EditFillerText = ""
         Try
             UpButtom = 0 : Countd1 = 0

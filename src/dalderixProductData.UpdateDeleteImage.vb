@@ -686,7 +686,7 @@ Partial Public Class dalderixProductData
         ListView2.Items.Clear()
         ListView2.FullRowSelect = True
         ListView2.Columns.Add(New smartsaleproimport.ColHeader(Translate("File", LanguageMark) & "(jpg)", 238, HorizontalAlignment.Left, True))
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label12.Text = ""
         MenuItem19.Text = Translate("Done", LanguageMark)
         MenuItem20.Text = Translate("Accept", LanguageMark)
@@ -702,7 +702,7 @@ Partial Public Class dalderixProductData
         FullDir = e.Node.FullPath.ToString
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = FillerDir2 & "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView2.Items.Clear()
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label12.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
             Dim Lditem() As String = {p1.Name.ToString()}
@@ -712,15 +712,15 @@ Partial Public Class dalderixProductData
     End Sub
 
     ''' <summary>
-    ''' Keeps the chosen picture in FillerSeqNoJpg and shows its date and size in Label12, as the
+    ''' Keeps the chosen picture in ImportPhotoPath and shows its date and size in Label12, as the
     ''' import screen does: 2560 bytes show "2KB  512Bytes".
     ''' </summary>
     Private Sub ListView2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
         Dim Size_file As Integer
         If ListView2.SelectedIndices.Count > 0 Then
-            FillerSeqNoJpg = FillerDir1 & "\" & ListView2.FocusedItem.SubItems(0).Text
-            Filler = File.GetLastWriteTime(FillerSeqNoJpg).Date.Year.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Month.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Day.ToString
-            Size_file = New FileInfo(FillerSeqNoJpg).Length
+            ImportPhotoPath = FillerDir1 & "\" & ListView2.FocusedItem.SubItems(0).Text
+            Filler = File.GetLastWriteTime(ImportPhotoPath).Date.Year.ToString & "/" & File.GetLastWriteTime(ImportPhotoPath).Date.Month.ToString & "/" & File.GetLastWriteTime(ImportPhotoPath).Date.Day.ToString
+            Size_file = New FileInfo(ImportPhotoPath).Length
             If Fix(Size_file / 1024) > 0 Then
                 Filler = Filler & "   " & Fix(Size_file / 1024) & "KB  " & (Size_file Mod 1024) & "Bytes"
             Else
@@ -736,7 +736,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         Dim Text2 As String
-        If FillerSeqNoJpg = "" Then
+        If ImportPhotoPath = "" Then
             Filler = Translate("File not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
@@ -747,7 +747,7 @@ Partial Public Class dalderixProductData
             Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
             If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         End If
-        File.Copy(FillerSeqNoJpg, Text2, True)
+        File.Copy(ImportPhotoPath, Text2, True)
         MenuItem22.Enabled = True
         MenuItem23.Enabled = True
         MenuItem19_Click(sender, e)

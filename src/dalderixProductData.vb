@@ -161,7 +161,7 @@ Partial Public Class dalderixProductData
     Dim BoundsRect As Rectangle
     Dim TabOriginalHeight As Integer
     Dim SelectedKey As String
-    Dim FillerSeqNoJpg As String
+    Dim ImportPhotoPath As String
     Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
     Dim Tdate As Date
     Dim Tdate1 As Date
