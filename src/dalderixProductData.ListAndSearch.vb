@@ -24,7 +24,7 @@ Partial Public Class dalderixProductData
         Dim Filler As String
         ' This local shadows the form field of the same name, so assignments below never reach the
         ' field that PictureBox3_MouseDown compares.
-        Dim FillerSeqSearch As String
+        Dim LastTapKey As String
         Dim rn As New System.Random
 
         i = 0
@@ -61,7 +61,7 @@ Partial Public Class dalderixProductData
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
             End If
@@ -73,7 +73,7 @@ Partial Public Class dalderixProductData
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
                 Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
             End If
@@ -89,7 +89,7 @@ Partial Public Class dalderixProductData
                 aa1 = RecordReader.ReadLine().ToString()
 
                 m = aa1.IndexOf("~")
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 Filler = aa1
                 If Upbot = 0 Then
@@ -100,7 +100,7 @@ Partial Public Class dalderixProductData
                         ' The title shows the 1-based position of the selected record. With
                         ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
                         Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
-                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                        LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
                     End If
@@ -112,7 +112,7 @@ Partial Public Class dalderixProductData
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
                         Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
-                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                        LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
                     End If
@@ -152,7 +152,7 @@ Partial Public Class dalderixProductData
         ' selects the product that tap selected (the key saved after it). EditMode then opens only
         ' outside search mode.
         If TimeT3 + 2 >= mo1 Then
-            If FillerSeqSearch = SelectedKey Then
+            If LastTapKey = SelectedKey Then
                 qq1 = 1
             Else
                 qq1 = 0
@@ -178,10 +178,10 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Position = DgId1
                 RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
-                If qq1 = 1 And FillerSeqSearch = SelectedKey And Tab9 = 0 Then
+                If qq1 = 1 And LastTapKey = SelectedKey And Tab9 = 0 Then
                     EditMode()
                 End If
-                FillerSeqSearch = SelectedKey
+                LastTapKey = SelectedKey
             End If
         End If
     End Sub

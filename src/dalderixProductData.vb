@@ -177,7 +177,7 @@ Partial Public Class dalderixProductData
     Dim FillerSort As String
     Dim FillerSort1 As String
     Dim FillerSort2 As String
-    Dim FillerSeqSearch As String
+    Dim LastTapKey As String
     Dim Tab2 As Integer
     Dim Tab21 As Integer
     ''' <summary>
