@@ -60,7 +60,7 @@ Partial Public Class dalderixProductData
                 ' throws.
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
@@ -72,7 +72,7 @@ Partial Public Class dalderixProductData
                 DisplayText(i) = "B~" & Filler & "~"
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
@@ -99,7 +99,7 @@ Partial Public Class dalderixProductData
                         EditFillerText = aa1
                         ' The title shows the 1-based position of the selected record. With
                         ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
-                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
@@ -111,7 +111,7 @@ Partial Public Class dalderixProductData
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         EditFillerText = aa1
-                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"

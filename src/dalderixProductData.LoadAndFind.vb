@@ -85,7 +85,7 @@ Partial Public Class dalderixProductData
             Label8.Text = Translate("Class", LanguageMark)
             Label6.Text = Translate("Location", LanguageMark)
             Me.Text = Translate("Product Data", LanguageMark)
-            FillerS3 = Translate("Product", LanguageMark)
+            TitlePrefix = Translate("Product", LanguageMark)
             Menu = MainMenu1
             ' ButtomRecord stays at -1 unless ComputeLength counted a non-empty file, so nothing
             ' is drawn without data.

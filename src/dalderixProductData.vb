@@ -172,7 +172,7 @@ Partial Public Class dalderixProductData
     Dim FillerMeText As String
     Dim TimeOutFile As String
     Dim RecordLine As String
-    Dim FillerS3 As String
+    Dim TitlePrefix As String
 
     Dim FillerSort As String
     Dim FillerSort1 As String
