@@ -960,7 +960,7 @@ Partial Public Class dalderixProductData
         Panel312.Visible = False
         If Tab5 = 6 Then
             Menu = MainMenu6
-            Me.Text = FillerNew
+            Me.Text = NewTitle
         ElseIf Tab5 = 7 Then
             Menu = MainMenu7
         End If

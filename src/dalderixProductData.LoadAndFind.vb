@@ -279,8 +279,8 @@ Partial Public Class dalderixProductData
         ' Tab5 = 6 is the same value the protected-new path sets; edit mode sets 7.
         Tab5 = 6 : MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark) : ScrCls()
-        FillerNew = Translate("New", LanguageMark)
-        Me.Text = FillerNew : Menu = MainMenu6
+        NewTitle = Translate("New", LanguageMark)
+        Me.Text = NewTitle : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
 
@@ -388,7 +388,7 @@ Partial Public Class dalderixProductData
         Panel4.Visible = True
         MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark) : Menu = MainMenu6
-        FillerNew = Translate("New", LanguageMark) : Me.Text = FillerNew
+        NewTitle = Translate("New", LanguageMark) : Me.Text = NewTitle
         Tab5 = 6 : ScrCls() : TextBox1.Focus()
     End Sub
 

@@ -168,7 +168,7 @@ Partial Public Class dalderixProductData
     Dim Filler As String
     Dim FillerNow As String
     Dim FillerMeText1 As String
-    Dim FillerNew As String
+    Dim NewTitle As String
     Dim FillerMeText As String
     Dim TimeOutFile As String
     Dim RecordLine As String
