@@ -51,7 +51,7 @@ Partial Public Class dalderixProductData
 
         Filler = aa1
         ' With Upbot = 0 the selection is row UpButtom. Otherwise it follows the row whose key,
-        ' the text up to and including the first "~", equals EditFillerText, and UpButtom moves to
+        ' the text up to and including the first "~", equals SelectedRecord, and UpButtom moves to
         ' that row.
         If Upbot = 0 Then
             If UpButtom = 0 Then
@@ -59,7 +59,7 @@ Partial Public Class dalderixProductData
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
                 ' throws.
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                EditFillerText = aa1
+                SelectedRecord = aa1
                 Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
@@ -67,11 +67,11 @@ Partial Public Class dalderixProductData
             End If
         Else
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-            If dd1 = EditFillerText Then
+            If dd1 = SelectedRecord Then
                 UpButtom = 0
                 DisplayText(i) = "B~" & Filler & "~"
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                EditFillerText = aa1
+                SelectedRecord = aa1
                 Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
@@ -96,7 +96,7 @@ Partial Public Class dalderixProductData
                     If i = UpButtom Then
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                        EditFillerText = aa1
+                        SelectedRecord = aa1
                         ' The title shows the 1-based position of the selected record. With
                         ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
                         Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
@@ -106,11 +106,11 @@ Partial Public Class dalderixProductData
                     End If
                 Else
                     dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                    If dd1 = EditFillerText Then
+                    If dd1 = SelectedRecord Then
                         UpButtom = i
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                        EditFillerText = aa1
+                        SelectedRecord = aa1
                         Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
@@ -1067,7 +1067,7 @@ Partial Public Class dalderixProductData
         Loop Until I >= 0 Or S0 >= LGrid1
         CountF = 0
         Upbot = 1
-        EditFillerText = SelectedKey
+        SelectedRecord = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I
             Countd1 = ComputeLength1a(K)

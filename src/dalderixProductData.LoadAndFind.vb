@@ -31,7 +31,7 @@ Partial Public Class dalderixProductData
     Private Sub smartpcountin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ShowWaitCursor() : Tab8 = 0 : Tab9 = 0 : Tab21 = 0
         RecordLine = "" : SelectedKey = "" : ImportPhotoPath = ""
-        EditFillerText = ""
+        SelectedRecord = ""
         Try
             UpButtom = 0 : Countd1 = 0
             DataSeqNo = 0 : ButtomRecord = -1
@@ -303,7 +303,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
-        Call ReadData(EditFillerText) : HideWaitCursor()
+        Call ReadData(SelectedRecord) : HideWaitCursor()
         TextBox1.Focus() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0

@@ -9,7 +9,7 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Searches for the key in SelectedKey and keeps EditFillerText as the record. The FSno
+    ''' Searches for the key in SelectedKey and keeps SelectedRecord as the record. The FSno
     ''' argument is overwritten, and the return values match FillerWriteFile2.
     ''' </summary>
     Function FillerWriteFile21(ByVal FSno As String) As Integer
@@ -20,7 +20,7 @@ Partial Public Class dalderixProductData
         Dim A121(1) As Byte
         FSno = SelectedKey
         Dim SNDt As String
-        SNDt = EditFillerText
+        SNDt = SelectedRecord
         DirS0 = SNDt
         Dim LSno As Object
         LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
@@ -490,7 +490,7 @@ Partial Public Class dalderixProductData
                         DgId1 = ZSt
                         ComExamNo2 = 1
                         Upbot = 1
-                        EditFillerText = SelectedKey
+                        SelectedRecord = SelectedKey
                         EndPos()
                     Else
                         RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
@@ -523,7 +523,7 @@ Partial Public Class dalderixProductData
             ' found.
             If ComExamNo2 = 0 Then
                 Upbot = 1
-                EditFillerText = SelectedKey
+                SelectedRecord = SelectedKey
                 InitDraw3()
             End If
             Me.Panel1.Visible = False

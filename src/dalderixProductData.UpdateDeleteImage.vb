@@ -248,7 +248,7 @@ Partial Public Class dalderixProductData
                     DgId1 = SearchLocation
                     SeleIndex = 1
                     Upbot = 1
-                    EditFillerText = Texto3
+                    SelectedRecord = Texto3
                     EndPos()
                 Else
                     RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
@@ -280,7 +280,7 @@ Partial Public Class dalderixProductData
         ' case.
         If SeleIndex = 0 Then
             Upbot = 1
-            EditFillerText = Texto3
+            SelectedRecord = Texto3
             InitDraw3()
         End If
         Panel1.Visible = False
@@ -364,7 +364,7 @@ Partial Public Class dalderixProductData
             Exit Sub
         End If
         ShowWaitCursor()
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         I = FillerWriteFile2(DirS0)
         FillerWriteFile4(LView3)
         LView2 = 2

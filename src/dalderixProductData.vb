@@ -246,7 +246,7 @@ Partial Public Class dalderixProductData
 
     Dim DirS2 As String
     Dim DirS0 As String
-    Dim EditFillerText As String
+    Dim SelectedRecord As String
     Dim FullDir As String
 
     Dim FillerSt3 As String
