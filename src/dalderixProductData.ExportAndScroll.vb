@@ -13,7 +13,7 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Returns a new white bitmap sized to PictureBox3. The caller owns it and must dispose it.
     ''' </summary>
-    Public Function MakeBitmap1(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
+    Public Function MakeWhiteBitmap(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
 
         Dim pixels As Bitmap
         Dim g As Graphics

@@ -477,7 +477,7 @@ Partial Public Class dalderixProductData
             ' No records are left, so a blank image and a "0/0" title are shown.
             ListBitmap = Nothing
             ListBitmap = New Bitmap(480, 276)
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
             Me.Text = "0/0"
         End If
         Panel1.Visible = False
