@@ -169,7 +169,7 @@ Partial Public Class dalderixProductData
     End Sub
 #Region "MenuItem108_Click"
     ''' <summary>
-    ''' Exports all DataLong records of OpenTextDir1 to FillerDir\&lt;TextBox18&gt;.txt, .csv or
+    ''' Exports all DataLong records of RecordFile to FillerDir\&lt;TextBox18&gt;.txt, .csv or
     ''' .xml. CheckBox8 picks XML and CheckBox7 picks CSV; otherwise the export is text. CheckBox1
     ''' exports fields 1 to 9, CheckBox2 fields 1, 3 and 5, CheckBox3 fields 1, 2, 3 and 5, and none
     ''' only field 1.
@@ -245,8 +245,8 @@ Partial Public Class dalderixProductData
                     sw96 = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
                     Filler = ""
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         Find1 = RecordReader.BaseStream.Length
                         ' A data file of 3 bytes or fewer holds nothing past the byte order mark,
                         ' so the export file is created empty.
@@ -342,8 +342,8 @@ Partial Public Class dalderixProductData
                     Filler = ""
 
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
                             RecordReader.BaseStream.Position = 3
@@ -431,8 +431,8 @@ Partial Public Class dalderixProductData
                     End If
 
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
                             RecordReader.BaseStream.Position = 3
@@ -677,7 +677,7 @@ Partial Public Class dalderixProductData
         ' starts at a 100000-byte boundary taken from FillerPos.
         If FillerPos = "" Then
             Countd1 = VScrollBar1.Value
-            DgId1 = ComputeLengthBe(OpenTextDir1, Countd1)
+            DgId1 = ComputeLengthBe(RecordFile, Countd1)
         Else
             Dim V As Integer
             Countd1 = VScrollBar1.Value
@@ -706,7 +706,7 @@ Partial Public Class dalderixProductData
             ' The count preset below takes the record that ends first in the chunk to start before
             ' it. When the byte before the chunk is a CR or LF, that record starts in the chunk,
             ' so one less record lies before it.
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
             V = RecordReader.BaseStream.ReadByte()
             RecordReader.Close()
@@ -714,9 +714,9 @@ Partial Public Class dalderixProductData
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' ComputeLengthBe, which starts counting at -1.
             If ComePos = 0 Then
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = ComputeLengthBe1(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = ComputeLengthBe1(RecordFile, Countd1, ComeBefore, LastSeekPos)
 
             End If
         End If
@@ -725,7 +725,7 @@ Partial Public Class dalderixProductData
         ' first byte after it.
         If DgId1 < 3 Then DgId1 = 3
         ' The line read starts at the matched '^' byte.
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         RecordReader.BaseStream.Position = DgId1
         RecordLine = RecordReader.ReadLine().ToString()
 

@@ -174,7 +174,7 @@ Partial Public Class dalderixProductData
                 UpButtom = j3
                 ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
                 ' reads the page from there and closes the reader.
-                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = DgId1
                 RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
@@ -218,7 +218,7 @@ Partial Public Class dalderixProductData
 
             ReDim bufsnd2(n2)
 
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(n, SeekOrigin.Begin)
 
             RecordReader.BaseStream.Read(bufsnd2, 0, n2)
@@ -249,7 +249,7 @@ Partial Public Class dalderixProductData
             If CountP < 6 Then
                 B = 3
                 Countd1 = 0
-                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
             Else
@@ -259,7 +259,7 @@ Partial Public Class dalderixProductData
                 n2 = System.Text.Encoding.UTF8.GetBytes(ss2).Length
 
                 B = B - n2 - 1
-                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
                 RecordReader.BaseStream.Position = B + 1
                 DgId1 = B + 1
@@ -268,7 +268,7 @@ Partial Public Class dalderixProductData
             RecordLine = RecordReader.ReadLine().ToString()
         Else
             Countd1 = 0
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
             DgId1 = 3
             RecordLine = RecordReader.ReadLine().ToString()
@@ -295,7 +295,7 @@ Partial Public Class dalderixProductData
         Panelp2.Visible = True
 
         If Countd1 >= 1 Then
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = DgId1
             RecordLine = RecordReader.ReadLine().ToString()
         Else
@@ -303,7 +303,7 @@ Partial Public Class dalderixProductData
             UpButtom = 0
             Countd1 = 0
             DataSeqNo = 0
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
             DgId1 = 3
             RecordLine = RecordReader.ReadLine().ToString()
@@ -634,7 +634,7 @@ Partial Public Class dalderixProductData
 
         swProductDataSearch.Close()
 
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
 
         DirS0 = TextBox312.Text.ToLower
         If DirS0 = "" Then
@@ -654,7 +654,7 @@ Partial Public Class dalderixProductData
 
         ShowWaitCursor()
 
-        RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
         i = RecordReader.BaseStream.Length
         RecordReader.Close()
         ss1 = DirS0.ToUpper
@@ -676,7 +676,7 @@ Partial Public Class dalderixProductData
         Next
         u2 = 0
         u = 0
-        RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
         swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
         swProductDataTemp.NewLine = vbCrLf
         RecordReader.Close()
@@ -685,7 +685,7 @@ Partial Public Class dalderixProductData
         ' gives case-insensitive matching only where both forms have the same byte length.
         If An4 = 1 Then
 
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             ss1 = DirS0.ToUpper
             Bufsnd4 = System.Text.Encoding.UTF8.GetBytes(ss1)
@@ -739,7 +739,7 @@ Partial Public Class dalderixProductData
                     ' appear inside one, or a partial line is written.
                     If n = Bufsnd3.Length Then
                         If i2 < i Then
-                            SR1 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR1 = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             SR1.BaseStream.Position = i2
                             RecordLine = SR1.ReadLine().ToString()
                             SR1.Close()
@@ -789,7 +789,7 @@ Partial Public Class dalderixProductData
             RecordReader.Close()
 
         Else
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             u3 = 3
             u = 0
@@ -830,7 +830,7 @@ Partial Public Class dalderixProductData
                     Next n2
                     If n = Bufsnd3.Length Then
                         If i2 < i Then
-                            SR2 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR2 = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             SR2.BaseStream.Position = i2
                             RecordLine = SR2.ReadLine().ToString()
                             SR2.Close()
@@ -877,7 +877,7 @@ Partial Public Class dalderixProductData
         Strh = Nothing
         Bufsnd2 = Nothing
         HideWaitCursor()
-        ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
+        ' The temp file has been rewritten even when nothing matched. RecordFile was set to the
         ' main data file above and stays there on this path.
         If u2 = 0 Then
             Filler = Translate("Search text", LanguageMark)
@@ -891,10 +891,10 @@ Partial Public Class dalderixProductData
 
             ' From here the browse screen pages through the match file. LGrid1 becomes its byte
             ' length and the view restarts at offset 3.
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
+            RecordFile = OpenDataDirData & "\DalderixProductDataTemp.txt"
 
-            If System.IO.File.Exists(OpenTextDir1) = True Then
-                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            If System.IO.File.Exists(RecordFile) = True Then
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 i = RecordReader.BaseStream.Length
                 RecordReader.Close()
                 LGrid1 = i
@@ -908,7 +908,7 @@ Partial Public Class dalderixProductData
                 ' record.
                 If i > 3 Then
                     ComputeLength()
-                    RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
                     RecordLine = Trim(RecordReader.ReadLine().ToString())
                 End If
@@ -1047,7 +1047,7 @@ Partial Public Class dalderixProductData
         Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
         Dim targetB(100000) As Byte
         ShowWaitCursor()
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
         Panelp2.Visible = True
         UpButtom = 0
         DirS0 = SelectedKey
@@ -1058,7 +1058,7 @@ Partial Public Class dalderixProductData
         ' The key is searched in 100000-byte windows that move on by 99950, as in MenuItem68.
         S0 = 3
         Do
-            RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
             RecordReader.BaseStream.Read(targetB, 0, 100000)
             RecordReader.Close()
@@ -1077,7 +1077,7 @@ Partial Public Class dalderixProductData
                     CountF = 1
                     EndPos()
                 Else
-                    RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = K
                     RecordLine = RecordReader.ReadLine().ToString()
                     DgId1 = K
@@ -1085,7 +1085,7 @@ Partial Public Class dalderixProductData
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                RecordReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
                 RecordLine = RecordReader.ReadLine().ToString()

@@ -36,21 +36,21 @@ Partial Public Class dalderixProductData
             UpButtom = 0 : Countd1 = 0
             DataSeqNo = 0 : ButtomRecord = -1
             HideWaitCursor()
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+            RecordFile = OpenDataDirData & "\DalderixProductData.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
-            If File.Exists(OpenTextDir1) = True Then
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            If File.Exists(RecordFile) = True Then
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 Dim tlen As Integer = RecordReader.BaseStream.Length : RecordReader.Close()
                 ' A file of 3 bytes or fewer holds at most the byte order mark and no record, so
                 ' it is deleted and the screen starts empty.
                 If tlen > 3 Then
                     ComputeLength()
-                    RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                    RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                     ' Position 3 skips the byte order mark, and RecordLine gets the first record
                     ' line, trimmed.
                     RecordReader.BaseStream.Position = 3 : RecordLine = Trim(RecordReader.ReadLine().ToString())
                 Else
-                    File.Delete(OpenTextDir1)
+                    File.Delete(RecordFile)
                 End If
             End If
             Dim tpoint1 As New Point : DgId1 = 3
@@ -121,7 +121,7 @@ Partial Public Class dalderixProductData
         ' and stays zero, which is not a CR, so it never adds to the count.
         Dim FindArea() As Byte : ReDim FindArea(100000)
         tempseq = "000000000" : DataLong = 0
-        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         LGrid1 = FileLength : StartFindRec = 3
         ' Above 1,000,000 bytes, FillerPos also gets the running record count at the end of each
@@ -130,7 +130,7 @@ Partial Public Class dalderixProductData
         If FileLength > 1000000 Then
             FillerPos = ""
             Do
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
@@ -145,7 +145,7 @@ Partial Public Class dalderixProductData
         Else
             FillerPos = ""
             Do
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
@@ -352,11 +352,11 @@ Partial Public Class dalderixProductData
         Dim FileData(100000) As Byte, FindCount As Integer = 0
         Dim FileLength As Integer = 0, Index As Integer, FindPos As Integer
         ShowWaitCursor()
-        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         Dim FoundPos As Integer = 3, FoundPos1 As Integer = -1
         Do
-            RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
             RecordReader.BaseStream.Seek(FoundPos, SeekOrigin.Begin)
             RecordReader.BaseStream.Read(FileData, 0, 100000) : RecordReader.Close()
             FoundPos1 = FindSequence(FileData, ToFind)
@@ -374,7 +374,7 @@ Partial Public Class dalderixProductData
         ' hit at 120 in the chunk read from 99953 gives 99953 + 120 = 100073.
         FoundPos1 = FoundPos - 99950 + FoundPos1
         If FoundPos1 >= 0 Then
-            RecordReader.Close() : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            RecordReader.Close() : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
             ' DgId1 keeps the byte offset where the matching key starts, and ReadLine returns the
             ' text from there to the line end.
             RecordReader.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
@@ -416,7 +416,7 @@ Partial Public Class dalderixProductData
             ' The head is copied in 100000-byte steps. For pg3 = 250000 that means bytes 0-99999,
             ' then 100000-199999, then the last 50000 bytes, 200000-249999.
             If pg3 > 100000 Then
-                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 ' Copying starts at offset 0, so the existing byte order mark is carried into the
                 ' new file.
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
@@ -427,14 +427,14 @@ Partial Public Class dalderixProductData
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength) : RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
@@ -443,7 +443,7 @@ Partial Public Class dalderixProductData
                     End If
                 Loop Until StartFindRec > pg3
             Else
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
                 RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
@@ -452,13 +452,13 @@ Partial Public Class dalderixProductData
             End If
             Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
             fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
-            RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
             FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
             FileLength1 = FileLength - pg3
             ' The tail is copied the same way. For example, 150000 bytes after pg3 go as one
             ' 100000-byte block and one 50000-byte block.
             If FileLength1 > 100000 Then
-                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
@@ -468,7 +468,7 @@ Partial Public Class dalderixProductData
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > FileLength Then
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength1 = FileLength - StartFindRec + 100000
                         ReDim FileOut(FileLength1)
@@ -476,7 +476,7 @@ Partial Public Class dalderixProductData
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength1) : fs1.Close()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
@@ -485,7 +485,7 @@ Partial Public Class dalderixProductData
                     End If
                 Loop Until StartFindRec > FileLength
             Else
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(FileLength1) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
@@ -494,8 +494,8 @@ Partial Public Class dalderixProductData
             End If
         Else
             ' With no counted records or no file, the record becomes the first line of a new file.
-            If DataLong > 0 And File.Exists(OpenTextDir1) = True Then
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            If DataLong > 0 And File.Exists(RecordFile) = True Then
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 pg3 = RecordReader.BaseStream.Length : RecordReader.Close()
             Else
                 pg3 = 0
@@ -504,7 +504,7 @@ Partial Public Class dalderixProductData
             FileLength1 = Encoding.UTF8.GetBytes(FillerData).Length
             ReDim NewData1(FileLength1) : NewData1 = Encoding.UTF8.GetBytes(FillerData)
             If pg3 > 100000 Then
-                FindCount = 0 : RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
@@ -513,7 +513,7 @@ Partial Public Class dalderixProductData
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength)
@@ -521,7 +521,7 @@ Partial Public Class dalderixProductData
                         Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
@@ -530,7 +530,7 @@ Partial Public Class dalderixProductData
                     End If
                 Loop Until StartFindRec > pg3
             ElseIf pg3 > 0 Then
-                RecordReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
                 RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()

@@ -38,8 +38,8 @@ Partial Public Class dalderixProductData
         ComExamNo = -1
         ' When ButtomRecord is negative or the file is missing, the result is -1 and nothing is
         ' searched.
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
             ' The first record starts at byte 3 (see DgId1 = 3 below), so the bytes ahead of it
@@ -50,7 +50,7 @@ Partial Public Class dalderixProductData
             ' by 50 bytes and a key of up to 50 bytes that straddles a window edge is still found
             ' whole in one window.
             Do
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B5, 0, 100000)
                 RecordReader.Close()
@@ -67,13 +67,13 @@ Partial Public Class dalderixProductData
             Else
                 ' The second pass runs only when no duplicate was found. Its hit becomes the
                 ' return value.
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 FileLen = RecordReader.BaseStream.Length
                 RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
                     RecordReader.BaseStream.Read(B5, 0, 100000)
                     RecordReader.Close()
@@ -152,14 +152,14 @@ Partial Public Class dalderixProductData
         ZSt = 0
         FileLen = 0
         ComExamNo = -1
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
             FindPosData = 3
             ComExamNo = -1
             Do
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B5, 0, 100000)
                 RecordReader.Close()
@@ -171,13 +171,13 @@ Partial Public Class dalderixProductData
                 FillerWriteFile2 = -2
                 Exit Function
             Else
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 FileLen = RecordReader.BaseStream.Length
                 RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
                     RecordReader.BaseStream.Read(B5, 0, 100000)
                     RecordReader.Close()
@@ -197,7 +197,7 @@ Partial Public Class dalderixProductData
     Function FillerWriteFile4(ByVal pg3 As Integer) As String
         Dim ArrayX As String
         Dim A31(1) As Byte
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         Dim FileLen As Integer
         FileLen = RecordReader.BaseStream.Length
         RecordReader.Close()
@@ -208,7 +208,7 @@ Partial Public Class dalderixProductData
         Dim FindPos As Integer
         FindPos = pg3
         Dim CountA As Integer
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         RecordReader.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
         CountA = FileLen - FindPos
         If CountA > 100000 Then CountA = 100000
@@ -258,7 +258,7 @@ Partial Public Class dalderixProductData
 
             If pg3 > 100000 Then
                 I = 0
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
                 RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, 100000)
@@ -272,7 +272,7 @@ Partial Public Class dalderixProductData
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > pg3 Then
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ' This covers the last partial chunk up to pg3. With pg3 = 250000, the
                         ' chunks are 0-100000, 100000-200000, then lr = 250000 - 300000 + 100000 =
@@ -285,7 +285,7 @@ Partial Public Class dalderixProductData
                         Fs.Close()
                         RecordReader.Close()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
@@ -296,7 +296,7 @@ Partial Public Class dalderixProductData
                     End If
                 Loop Until lr1 > pg3
             Else
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(pg3) As Byte
                 RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, pg3)
@@ -315,7 +315,7 @@ Partial Public Class dalderixProductData
                 Fs.Close()
             End If
 
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             Dim FileLen As Integer
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
@@ -324,7 +324,7 @@ Partial Public Class dalderixProductData
             CountA = FileLen - pg3
             If CountA > 100000 Then
                 I = 0
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
                 RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, 100000)
@@ -338,7 +338,7 @@ Partial Public Class dalderixProductData
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > FileLen Then
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         lr = FileLen - lr1 + 100000
                         ReDim B1(lr)
@@ -348,7 +348,7 @@ Partial Public Class dalderixProductData
                         Fs.Close()
                         RecordReader.Close()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
@@ -359,7 +359,7 @@ Partial Public Class dalderixProductData
                     End If
                 Loop Until lr1 > FileLen
             ElseIf CountA > 0 Then
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(CountA) As Byte
                 RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, CountA)
@@ -431,15 +431,15 @@ Partial Public Class dalderixProductData
                 FillerWriteFile1(HistFSNo2)
                 HideWaitCursor()
                 Filler = Translate("Do you want to save?", LanguageMark)
-                ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
+                ' Style 4 is Yes/No and 7 is No. RecordFile is replaced only after Yes.
                 ExamNo3 = MsgBox(Filler, 4, MessageTitle)
             End If
             If ExamNo3 = 7 Then Exit Sub
             ShowWaitCursor()
             ' File.Move throws if the target exists, so the old file is deleted first. Between
-            ' these two lines, no data file exists under OpenTextDir1.
-            File.Delete(OpenTextDir1)
-            File.Move(OpenTextDir1b, OpenTextDir1)
+            ' these two lines, no data file exists under RecordFile.
+            File.Delete(RecordFile)
+            File.Move(OpenTextDir1b, RecordFile)
 
             ComputeLength()
             PnlP.X = 0
@@ -466,14 +466,14 @@ Partial Public Class dalderixProductData
             ComExamNo = -1
             ' The key is searched for again in the new file to find the saved record's byte
             ' offset.
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
             LGrid1 = FileLen
             FindPosData = 3
             ComExamNo = -1
             Do
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B5, 0, 100000)
                 RecordReader.Close()
@@ -493,7 +493,7 @@ Partial Public Class dalderixProductData
                         SelectedRecord = SelectedKey
                         EndPos()
                     Else
-                        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         ' The position is set before the first ReadLine, so reading starts at this
                         ' byte.
                         RecordReader.BaseStream.Position = ZSt
@@ -503,7 +503,7 @@ Partial Public Class dalderixProductData
                 Else
                     Countd1 = 0
                     DataSeqNo = 0
-                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
                     DgId1 = 3 'Save first record seek position 
                     RecordLine = RecordReader.ReadLine.ToString

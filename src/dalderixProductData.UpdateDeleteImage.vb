@@ -124,7 +124,7 @@ Partial Public Class dalderixProductData
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
             End If
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+            RecordFile = OpenDataDirData & "\DalderixProductData.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
             PO3 = FillerWriteFile21(ProductX1)
             FillerWriteFile4(LView3)
@@ -132,9 +132,9 @@ Partial Public Class dalderixProductData
             If PO3 <> -2 Then
                 ReadData(Texto4)
                 HideWaitCursor()
-                ' OpenTextDir1 and OpenTextDir1b are shared with other code. Every early exit from
+                ' RecordFile and OpenTextDir1b are shared with other code. Every early exit from
                 ' this branch must first reset them to the main data file and TempProductData.txt.
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
@@ -146,7 +146,7 @@ Partial Public Class dalderixProductData
             SR1.Close()
             ' A file of 3 bytes or fewer holds no records, because records start at offset 3.
             If KK <= 3 Then File.Delete(OpenTextDir1b)
-            OpenTextDir1 = OpenDataDirData & "\TempProductData1.txt"
+            RecordFile = OpenDataDirData & "\TempProductData1.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
             ReadData(Texto4)
             PO3 = FillerWriteFile2(ProductX1)
@@ -154,7 +154,7 @@ Partial Public Class dalderixProductData
             ' save stops.
             If PO3 = -2 Then
                 HideWaitCursor()
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data repeat", LanguageMark)
                 I = MsgBox(Filler, 0, MessageTitle)
@@ -167,7 +167,7 @@ Partial Public Class dalderixProductData
             Filler = Translate("Do you want to update?", LanguageMark)
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
@@ -190,13 +190,13 @@ Partial Public Class dalderixProductData
                 File.Move(Texto5, Texto1)
             End If
         End If
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         ShowWaitCursor()
         ' File.Move does not overwrite, so the data file is deleted before the temp file takes its
         ' name.
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        File.Delete(RecordFile)
+        File.Move(OpenTextDir1b, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -217,7 +217,7 @@ Partial Public Class dalderixProductData
         SearchLocation = 0
         PO2 = 0
         PO1 = -1
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         PO2 = RecordReader.BaseStream.Length
         RecordReader.Close()
         LGrid1 = PO2
@@ -228,7 +228,7 @@ Partial Public Class dalderixProductData
         ' whole inside one window. For example, the window at 3 covers bytes 3 to 100002, and the
         ' next one starts at 99953.
         Do
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
             RecordReader.BaseStream.Read(BufferSearch, 0, 100000)
             RecordReader.Close()
@@ -251,7 +251,7 @@ Partial Public Class dalderixProductData
                     SelectedRecord = Texto3
                     EndPos()
                 Else
-                    RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = SearchLocation
                     RecordLine = RecordReader.ReadLine.ToString
                     DgId1 = SearchLocation
@@ -259,7 +259,7 @@ Partial Public Class dalderixProductData
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
                 RecordLine = RecordReader.ReadLine.ToString
@@ -313,7 +313,7 @@ Partial Public Class dalderixProductData
         PP1 = 0
         KK1 = 3
         Do
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(KK1, SeekOrigin.Begin)
             By1 = 100000
             If (KK1 + 100000) > Pg1 Then
@@ -394,9 +394,9 @@ Partial Public Class dalderixProductData
             End Try
         End If
 
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        File.Delete(RecordFile)
+        File.Move(OpenTextDir1b, RecordFile)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         KK2 = RecordReader.BaseStream.Length
         RecordReader.Close()
         ' At 3 bytes or fewer no records remain. The empty file is deleted and all position
@@ -405,7 +405,7 @@ Partial Public Class dalderixProductData
             ComputeLength()
         Else
             SelectedKey = ""
-            File.Delete(OpenTextDir1)
+            File.Delete(RecordFile)
             UpButtom = 0
             Countd1 = 0
             DataLong = 0
@@ -437,7 +437,7 @@ Partial Public Class dalderixProductData
                 M4 = 0
             End If
             ReDim Byt1(ByteX)
-            RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Seek(M4, SeekOrigin.Begin)
             RecordReader.BaseStream.Read(Byt1, 0, ByteX)
             RecordReader.Close()
@@ -456,7 +456,7 @@ Partial Public Class dalderixProductData
             Loop While PO3 < 2 And ByteX > 0
             If PO3 < 2 Then
                 M1 = 3
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
                 Countd1 = 0
@@ -466,7 +466,7 @@ Partial Public Class dalderixProductData
                 ' This moves back by the byte length of the previous record plus its CRLF. For
                 ' example, with DgId1 = 500 and a 40-byte record, DgId1 becomes 460.
                 M1 = M1 - ByteX - 1
-                RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = M1 + 1
                 DgId1 = M1 + 1
                 Countd1 = Countd1 - 1
@@ -785,7 +785,7 @@ Partial Public Class dalderixProductData
             File.Delete(Text2)
         Catch ex As Exception
         End Try
-        RecordReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         RecordReader.BaseStream.Position = DgId1
         RecordLine = RecordReader.ReadLine().ToString()
         InitDraw3()

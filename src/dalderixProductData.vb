@@ -251,7 +251,7 @@ Partial Public Class dalderixProductData
 
     Dim FillerSt3 As String
     Dim FillerSt4 As String
-    Dim OpenTextDir1 As String
+    Dim RecordFile As String
     Dim WriteSendText As String
     Dim WriteFileTextTrue As String
     Dim WriteFileText As String
