@@ -37,7 +37,7 @@ Partial Public Class dalderixProductData
             DataSeqNo = 0 : ButtomRecord = -1
             HideWaitCursor()
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
             If File.Exists(RecordFile) = True Then
                 RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 Dim tlen As Integer = RecordReader.BaseStream.Length : RecordReader.Close()
@@ -393,7 +393,7 @@ Partial Public Class dalderixProductData
     End Sub
 
     ''' <summary>
-    ''' Builds OpenTextDir1b as the first pg3 bytes of the product file, then DirS0 with CRLF, then
+    ''' Builds TempRecordFile as the first pg3 bytes of the product file, then DirS0 with CRLF, then
     ''' the rest of the file from pg3 on. A negative pg3 appends the record at the end instead. The
     ''' product file itself is only read here. pg3 must be a line start at or after offset 3, so
     ''' that neither a record nor the byte order mark is split.
@@ -406,8 +406,8 @@ Partial Public Class dalderixProductData
         FillerData = DirS0
         ' The CreateNew writes below throw if the temp file already exists, so any leftover copy
         ' is removed first.
-        If File.Exists(OpenTextDir1b) = True Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) = True Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             FillerData = FillerData & vbNewLine
@@ -422,7 +422,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
@@ -431,14 +431,14 @@ Partial Public Class dalderixProductData
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength) : RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
                         RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
@@ -447,10 +447,10 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
                 RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If
-            Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+            Dim fs3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
             fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
             RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
             FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
@@ -462,7 +462,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close()
                 StartFindRec = pg3 + 100000
                 Do
@@ -473,14 +473,14 @@ Partial Public Class dalderixProductData
                         FileLength1 = FileLength - StartFindRec + 100000
                         ReDim FileOut(FileLength1)
                         RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength1) : fs1.Close()
                     Else
                         RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > FileLength
@@ -489,7 +489,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(FileLength1) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, FileLength1) : fs.Close()
             End If
         Else
@@ -508,7 +508,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
                 RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
@@ -518,14 +518,14 @@ Partial Public Class dalderixProductData
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength)
                         RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
                         RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                         RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
                         RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
@@ -534,17 +534,17 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
                 RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If
             If pg3 = 0 Then
                 ' StreamWriter with Encoding.UTF8 writes the byte order mark first, which keeps
                 ' records at offset 3 where the readers start.
-                Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+                Dim Sw2 As New StreamWriter(TempRecordFile, False, Encoding.UTF8)
                 Sw2.NewLine = vbCrLf
                 Sw2.WriteLine(DirS0) : Sw2.Close()
             Else
-                Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim fs3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
             End If
         End If

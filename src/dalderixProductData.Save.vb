@@ -234,7 +234,7 @@ Partial Public Class dalderixProductData
         LView4 = FindPos
     End Function
     ''' <summary>
-    ''' Rebuilds the file into OpenTextDir1b in file order: bytes [0, pg3) of the original, then the
+    ''' Rebuilds the file into TempRecordFile in file order: bytes [0, pg3) of the original, then the
     ''' new record if LView2 is 1, then bytes from LView4 to the end. LView4 must already be set.
     ''' When pg3 is negative, only the old copy is deleted and nothing is written.
     ''' </summary>
@@ -246,8 +246,8 @@ Partial Public Class dalderixProductData
         Dim SNT As String
         SNT = DirS0
         ' FileMode.CreateNew throws if the file exists, so any earlier copy must go first.
-        If File.Exists(OpenTextDir1b) Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             SNT = SNT & Chr(13) & Chr(10)
@@ -264,7 +264,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Read(B1, 0, 100000)
                 RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), 100000)
                 Fs.Close()
                 Dim lr1 As Integer
@@ -280,7 +280,7 @@ Partial Public Class dalderixProductData
                         lr = pg3 - lr1 + 100000
                         ReDim B1(lr)
                         RecordReader.BaseStream.Read(B1, 0, lr)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
                         RecordReader.Close()
@@ -289,7 +289,7 @@ Partial Public Class dalderixProductData
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
                         RecordReader.Close()
@@ -302,7 +302,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Read(B1, 0, pg3)
                 RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), pg3)
                 Fs.Close()
             End If
@@ -310,7 +310,7 @@ Partial Public Class dalderixProductData
             ' With any other LView2 value, the bytes from pg3 to LView4 are simply left out.
             If Me.LView2 = 1 Then
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 Fs.Write(A2, CType(0, System.Int64), LSno)
                 Fs.Close()
             End If
@@ -330,7 +330,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Read(B1, 0, 100000)
                 RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), 100000)
                 Fs.Close()
                 Dim lr1 As Integer
@@ -343,7 +343,7 @@ Partial Public Class dalderixProductData
                         lr = FileLen - lr1 + 100000
                         ReDim B1(lr)
                         RecordReader.BaseStream.Read(B1, 0, lr)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
                         RecordReader.Close()
@@ -352,7 +352,7 @@ Partial Public Class dalderixProductData
                         RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
                         RecordReader.Close()
@@ -365,7 +365,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Read(B1, 0, CountA)
                 RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 Fs.Write(B1, CType(0, System.Int64), CountA)
                 Fs.Close()
             End If
@@ -439,7 +439,7 @@ Partial Public Class dalderixProductData
             ' File.Move throws if the target exists, so the old file is deleted first. Between
             ' these two lines, no data file exists under RecordFile.
             File.Delete(RecordFile)
-            File.Move(OpenTextDir1b, RecordFile)
+            File.Move(TempRecordFile, RecordFile)
 
             ComputeLength()
             PnlP.X = 0

@@ -125,29 +125,29 @@ Partial Public Class dalderixProductData
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
             End If
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             PO3 = FillerWriteFile21(ProductX1)
             FillerWriteFile4(LView3)
             LView2 = 2
             If PO3 <> -2 Then
                 ReadData(Texto4)
                 HideWaitCursor()
-                ' RecordFile and OpenTextDir1b are shared with other code. Every early exit from
+                ' RecordFile and TempRecordFile are shared with other code. Every early exit from
                 ' this branch must first reset them to the main data file and TempProductData.txt.
                 RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
-            SR1 = New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
+            SR1 = New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             KK = SR1.BaseStream.Length
             SR1.Close()
             ' A file of 3 bytes or fewer holds no records, because records start at offset 3.
-            If KK <= 3 Then File.Delete(OpenTextDir1b)
+            If KK <= 3 Then File.Delete(TempRecordFile)
             RecordFile = OpenDataDirData & "\TempProductData1.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
             ReadData(Texto4)
             PO3 = FillerWriteFile2(ProductX1)
             ' On this second pass a result of -2 means the new number is already in use, so the
@@ -155,7 +155,7 @@ Partial Public Class dalderixProductData
             If PO3 = -2 Then
                 HideWaitCursor()
                 RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data repeat", LanguageMark)
                 I = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
@@ -168,7 +168,7 @@ Partial Public Class dalderixProductData
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
                 RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
             ' The key has the form "^" & number & " ~", so Substring(1, Length - 3) strips those
@@ -191,12 +191,12 @@ Partial Public Class dalderixProductData
             End If
         End If
         RecordFile = OpenDataDirData & "\DalderixProductData.txt"
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         ShowWaitCursor()
         ' File.Move does not overwrite, so the data file is deleted before the temp file takes its
         ' name.
         File.Delete(RecordFile)
-        File.Move(OpenTextDir1b, RecordFile)
+        File.Move(TempRecordFile, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -395,7 +395,7 @@ Partial Public Class dalderixProductData
         End If
 
         File.Delete(RecordFile)
-        File.Move(OpenTextDir1b, RecordFile)
+        File.Move(TempRecordFile, RecordFile)
         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         KK2 = RecordReader.BaseStream.Length
         RecordReader.Close()

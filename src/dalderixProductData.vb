@@ -226,7 +226,7 @@ Partial Public Class dalderixProductData
     Dim GotNo1 As Short
     Dim SendNo As Short
     Dim OpenTextDir1a As String
-    Dim OpenTextDir1b As String
+    Dim TempRecordFile As String
     Dim FillerWriteSeqNo As String
     Dim ErrorST As String
     Dim MessageBody As String
