@@ -135,17 +135,17 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Shows the export panel with MnuBar8: the folder tree (the program folder and \My Documents,
     ''' as the import screen builds it) and the file name, format and columns that MenuItem108 last
-    ''' saved in OpenTextDir1a. A saved column digit 0 checks All fields.
+    ''' saved in SettingsFile. A saved column digit 0 checks All fields.
     ''' </summary>
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         FillerDir0 = FolderTree(TreeView1)
 
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataExport.txt"
+        SettingsFile = OpenDataDirTemp & "\ProductDataExport.txt"
         TextBox18.Text = "ProductData"
-        If File.Exists(OpenTextDir1a) Then
-            Dim Sr95 As StreamReader = New StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        If File.Exists(SettingsFile) Then
+            Dim Sr95 As StreamReader = New StreamReader(SettingsFile, System.Text.Encoding.Default)
             TextBox18.Text = Sr95.ReadLine()
             Setting = Sr95.ReadLine() & "00"
             Sr95.Close()
@@ -196,9 +196,9 @@ Partial Public Class dalderixProductData
             Dim Filler As String
             ' The settings file is rewritten before the overwrite prompt below, so it records this
             ' choice even if the user then declines.
-            If File.Exists(OpenTextDir1a) = True Then File.Delete(OpenTextDir1a)
-            If (File.Exists(OpenTextDir1a) = False) Then
-                Dim sw95 As StreamWriter = New StreamWriter(OpenTextDir1a, False, System.Text.Encoding.Default)
+            If File.Exists(SettingsFile) = True Then File.Delete(SettingsFile)
+            If (File.Exists(SettingsFile) = False) Then
+                Dim sw95 As StreamWriter = New StreamWriter(SettingsFile, False, System.Text.Encoding.Default)
                 sw95.WriteLine(TextBox18.Text)
 
                 ReadLine = ""

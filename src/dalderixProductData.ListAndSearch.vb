@@ -532,17 +532,17 @@ Partial Public Class dalderixProductData
             MenuItem312.Text = Translate("Done", LanguageMark)
             MenuItem313.Text = Translate("Search", LanguageMark)
             Label312.Text = Translate("Search Text", LanguageMark)
-            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
             ' The history file keeps the last term on its first line and the comma-delimited list
             ' of recent terms on its second.
-            If System.IO.File.Exists(OpenTextDir1a) = False Then
-                sw = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+            If System.IO.File.Exists(SettingsFile) = False Then
+                sw = New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
                 sw.WriteLine("Search")
                 sw.WriteLine(",Search,text,")
                 sw.Close()
             End If
-            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-            sr = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            sr = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
             Filler = sr.ReadLine().ToString()
             ' The box is prefilled with the last term searched.
             TextBox312.Text = Filler
@@ -605,8 +605,8 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        SR = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        SR = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = SR.ReadLine().ToString()
         Filler = SR.ReadLine().ToString()
         If Filler = "" Then
@@ -627,8 +627,8 @@ Partial Public Class dalderixProductData
         End If
 
 
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        swProductDataSearch = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        swProductDataSearch = New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
         swProductDataSearch.WriteLine(TextBox312.Text)
         swProductDataSearch.WriteLine(Filler)
 
@@ -1001,8 +1001,8 @@ Partial Public Class dalderixProductData
         Dim filei As Integer
         Dim filet As Integer
         Dim Sroption As System.IO.StreamReader
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = Sroption.ReadLine().ToString()
         Filler = Sroption.ReadLine().ToString()
         If Filler = "" Then

@@ -225,7 +225,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Dim GotNo1 As Short
     Dim SendNo As Short
-    Dim OpenTextDir1a As String
+    Dim SettingsFile As String
     Dim TempRecordFile As String
     Dim FillerWriteSeqNo As String
     Dim ErrorST As String
