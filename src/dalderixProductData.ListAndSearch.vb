@@ -907,7 +907,7 @@ Partial Public Class dalderixProductData
                 ' A length of 3 or less means the file holds only the byte order mark and no
                 ' record.
                 If i > 3 Then
-                    ComputeLength()
+                    CountRecordLines()
                     RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
                     RecordLine = Trim(RecordReader.ReadLine().ToString())

@@ -44,7 +44,7 @@ Partial Public Class dalderixProductData
                 ' A file of 3 bytes or fewer holds at most the byte order mark and no record, so
                 ' it is deleted and the screen starts empty.
                 If tlen > 3 Then
-                    ComputeLength()
+                    CountRecordLines()
                     RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                     ' Position 3 skips the byte order mark, and RecordLine gets the first record
                     ' line, trimmed.
@@ -87,7 +87,7 @@ Partial Public Class dalderixProductData
             Me.Text = Translate("Product Data", LanguageMark)
             TitlePrefix = Translate("Product", LanguageMark)
             Menu = MainMenu1
-            ' ButtomRecord stays at -1 unless ComputeLength counted a non-empty file, so nothing
+            ' ButtomRecord stays at -1 unless CountRecordLines counted a non-empty file, so nothing
             ' is drawn without data.
             If ButtomRecord >= 0 Then
                 InitDraw3()
@@ -114,7 +114,7 @@ Partial Public Class dalderixProductData
     ''' 100000-byte chunks. DataLong is reset here and ends holding the count; ButtomRecord gets the
     ''' count and ButtomRecord6 one more.
     ''' </summary>
-    Public Function ComputeLength()
+    Public Function CountRecordLines()
         Dim FileLength As Integer, FindCount As Integer = 0, tcount As Integer
         Dim StartFindRec As Integer, tempseq As String
         ' The array is one element longer than the bytes read. Its last element is never written

@@ -441,7 +441,7 @@ Partial Public Class dalderixProductData
             File.Delete(RecordFile)
             File.Move(TempRecordFile, RecordFile)
 
-            ComputeLength()
+            CountRecordLines()
             PnlP.X = 0
             PnlP.Y = 0
             Panelp2.Location = PnlP

@@ -201,7 +201,7 @@ Partial Public Class dalderixProductData
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
         End If
-        ComputeLength()
+        CountRecordLines()
         E1.X = 0
         E1.Y = 0
         Panelp2.Location = E1
@@ -402,7 +402,7 @@ Partial Public Class dalderixProductData
         ' At 3 bytes or fewer no records remain. The empty file is deleted and all position
         ' counters are reset.
         If KK2 > 3 Then
-            ComputeLength()
+            CountRecordLines()
         Else
             SelectedKey = ""
             File.Delete(RecordFile)
