@@ -137,7 +137,7 @@ Partial Public Class dalderixProductData
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
                 RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
-                FindCount = FindLength(FindArea)
+                FindCount = CountLineEnds(FindArea)
                 FillerPos = FillerPos & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
@@ -152,7 +152,7 @@ Partial Public Class dalderixProductData
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
                 RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
-                FindCount = FindLength(FindArea)
+                FindCount = CountLineEnds(FindArea)
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
             ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
@@ -165,7 +165,7 @@ Partial Public Class dalderixProductData
     ''' byte 13 is a real line end. The result is the running total in DataLong, not the count for
     ''' this chunk.
     ''' </summary>
-    Function FindLength(ByVal list() As Byte) As Integer
+    Function CountLineEnds(ByVal list() As Byte) As Integer
         Dim ToFind2(0) As Byte, Index As Integer
         ToFind2 = Encoding.Default.GetBytes(vbCr)
         For Index = 0 To list.Length - 1
@@ -173,7 +173,7 @@ Partial Public Class dalderixProductData
                 DataLong = DataLong + 1
             End If
         Next
-        FindLength = DataLong
+        CountLineEnds = DataLong
     End Function
 
     Function FindSequence(ByVal list() As Byte, ByVal value() As Byte) As Integer
