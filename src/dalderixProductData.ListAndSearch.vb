@@ -1070,7 +1070,7 @@ Partial Public Class dalderixProductData
         SelectedRecord = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I
-            Countd1 = ComputeLength1a(K)
+            Countd1 = RecordIndexAt(K)
             If Countd1 >= 5 Then
                 If DataLong - 5 < Countd1 Then
                     DgId1 = K

@@ -483,7 +483,7 @@ Partial Public Class dalderixProductData
             ComExamNo2 = 0
             If ComExamNo >= 0 Then
                 ZSt = FindPosData - 99950 + ComExamNo
-                Countd1 = ComputeLength1a(ZSt)
+                Countd1 = RecordIndexAt(ZSt)
                 If Countd1 >= 5 Then
                     ' EndPos is used only when Countd1 falls within the last five of DataLong.
                     If DataLong - 5 < Countd1 Then

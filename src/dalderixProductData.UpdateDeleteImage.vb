@@ -240,7 +240,7 @@ Partial Public Class dalderixProductData
             ' The loop had already added the step after its last read, so that step is taken back
             ' here. The result is the absolute byte offset of the match.
             SearchLocation = BufferSearchLen - 99950 + PO1
-            Countd1 = ComputeLength1a(SearchLocation)
+            Countd1 = RecordIndexAt(SearchLocation)
             ' A match among the first five records restarts the view at the first record. A match
             ' in the last five goes through EndPos. Any other match is read at its own offset.
             If Countd1 >= 5 Then
@@ -302,7 +302,7 @@ Partial Public Class dalderixProductData
     ''' the index of the record found at Pg1. Each read is at most 100000 bytes, and the last one is
     ''' cut to Pg1 - KK1 bytes.
     ''' </summary>
-    Function ComputeLength1a(ByVal Pg1 As Integer) As Object
+    Function RecordIndexAt(ByVal Pg1 As Integer) As Object
         Dim KK1 As Integer
         Dim By1 As Integer
         Dim PP1 As Integer
