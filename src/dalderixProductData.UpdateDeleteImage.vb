@@ -324,7 +324,7 @@ Partial Public Class dalderixProductData
             End If
             RecordReader.BaseStream.Read(Byte1, 0, By1)
             RecordReader.Close()
-            By1 = FindLength1a(Byte1)
+            By1 = CountRecordMarks(Byte1)
             PP1 = PP1 + By1
             KK1 = KK1 + 100000
         Loop While KK1 < Pg1
@@ -334,7 +334,7 @@ Partial Public Class dalderixProductData
     ''' Counting a raw byte works because in UTF-8 this ASCII byte never appears inside a multi-byte
     ''' character.
     ''' </summary>
-    Function FindLength1a(ByVal list As Byte()) As Integer
+    Function CountRecordMarks(ByVal list As Byte()) As Integer
         Dim I As Integer
         Dim PP As Integer
         Dim StartupPath3 As Byte()
