@@ -1039,7 +1039,7 @@ Partial Public Class dalderixProductData
     ''' Done on the search results: the product file again with the counts MenuItem9 kept, at the
     ''' page of the product selected in the results, which stays selected (Upbot = 1).
     ''' </summary>
-    Public Function Com316616() As Object
+    Public Function CloseSearchResults() As Object
         Dim I As Integer
         Dim K As Integer
         Dim S0 As Integer
@@ -1104,7 +1104,7 @@ Partial Public Class dalderixProductData
     End Function
 
     Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
-        Com316616()
+        CloseSearchResults()
     End Sub
 
     ''' <summary>
