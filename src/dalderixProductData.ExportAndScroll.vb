@@ -677,7 +677,7 @@ Partial Public Class dalderixProductData
         ' starts at a 100000-byte boundary taken from FillerPos.
         If FillerPos = "" Then
             Countd1 = VScrollBar1.Value
-            DgId1 = ComputeLengthBe(RecordFile, Countd1)
+            DgId1 = RecordOffset(RecordFile, Countd1)
         Else
             Dim V As Integer
             Countd1 = VScrollBar1.Value
@@ -712,7 +712,7 @@ Partial Public Class dalderixProductData
             RecordReader.Close()
             If V = 10 Or V = 13 Then LastSeekPos = LastSeekPos - 1
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
-            ' ComputeLengthBe, which starts counting at -1.
+            ' RecordOffset, which starts counting at -1.
             If ComePos = 0 Then
                 DgId1 = ComputeLengthBe1(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
             Else
@@ -735,7 +735,7 @@ Partial Public Class dalderixProductData
 #End Region
 
     ''' <summary>
-    ''' Same scan as ComputeLengthBe, but it starts at byte offset ComePos with the '^' count preset
+    ''' Same scan as RecordOffset, but it starts at byte offset ComePos with the '^' count preset
     ''' to ComeBefore. Returns the file offset of the '^' that brings the count to Posin, or -1 if
     ''' the end of the file comes first.
     ''' </summary>
@@ -807,7 +807,7 @@ Partial Public Class dalderixProductData
     ''' Returns the byte offset of the (Posin + 1)-th '^' after the 3-byte byte order mark, or -1.
     ''' Posin 0 finds the first '^'.
     ''' </summary>
-    Public Function ComputeLengthBe(ByVal Sfn As String, ByVal Posin As Integer)
+    Public Function RecordOffset(ByVal Sfn As String, ByVal Posin As Integer)
 
         Dim Find1, ReadTot, linew, getchar As Integer
         getchar = 0
