@@ -714,9 +714,9 @@ Partial Public Class dalderixProductData
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' RecordOffset, which starts counting at -1.
             If ComePos = 0 Then
-                DgId1 = ComputeLengthBe1(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = ComputeLengthBe1(RecordFile, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, Countd1, ComeBefore, LastSeekPos)
 
             End If
         End If
@@ -739,7 +739,7 @@ Partial Public Class dalderixProductData
     ''' to ComeBefore. Returns the file offset of the '^' that brings the count to Posin, or -1 if
     ''' the end of the file comes first.
     ''' </summary>
-    Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
+    Public Function RecordOffsetFrom(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
         Dim Find1, ReadTot, linew, getchar As Integer
         getchar = 0
         Dim tempvar As Integer
