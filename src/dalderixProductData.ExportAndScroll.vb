@@ -745,7 +745,7 @@ Partial Public Class dalderixProductData
         Dim tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
-        ' DataLong is borrowed as the running '^' counter for FindLengthBe and is restored before
+        ' DataLong is borrowed as the running '^' counter for FindRecordMark and is restored before
         ' returning.
         DataLong = ComeBefore
         Dim read1 As StreamReader = New StreamReader(Sfn, System.Text.Encoding.UTF8)
@@ -766,7 +766,7 @@ Partial Public Class dalderixProductData
             End If
             finfo1.BaseStream.Read(list, 0, getchar)
             finfo1.Close()
-            Find1 = FindLengthBe(list, Posin)
+            Find1 = FindRecordMark(list, Posin)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
 
@@ -784,7 +784,7 @@ Partial Public Class dalderixProductData
     End Function
 
     ''' <summary>
-    ''' Same as FindLengthBe.
+    ''' Same as FindRecordMark.
     ''' </summary>
     Public Function FindLengthBe1(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
         Dim endp1 As Integer = -1
@@ -833,7 +833,7 @@ Partial Public Class dalderixProductData
             End If
             finfo1.BaseStream.Read(list, 0, getchar)
             finfo1.Close()
-            Find1 = FindLengthBe(list, Posin)
+            Find1 = FindRecordMark(list, Posin)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
 
@@ -851,7 +851,7 @@ Partial Public Class dalderixProductData
     ''' equals Posin1, or -1. Searching raw bytes is exact for UTF-8 data, because bytes inside
     ''' multi-byte characters are never below 0x80.
     ''' </summary>
-    Public Function FindLengthBe(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
+    Public Function FindRecordMark(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
         Dim endp1 As Integer = -1
         Dim lin23 As Integer
         Dim str1(0) As Byte
