@@ -398,7 +398,7 @@ Partial Public Class dalderixProductData
     ''' product file itself is only read here. pg3 must be a line start at or after offset 3, so
     ''' that neither a record nor the byte order mark is split.
     ''' </summary>
-    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
         Dim FileLength As Integer, FindCount As Integer
         Dim StartFindRec As Integer, FillerData As String = ""
         Dim FillerData1 As String, FileLength1 As Integer

@@ -428,7 +428,7 @@ Partial Public Class dalderixProductData
                 ExamNo3 = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
-                FillerWriteFile1(HistFSNo2)
+                InsertRecordInTemp(HistFSNo2)
                 HideWaitCursor()
                 Filler = Translate("Do you want to save?", LanguageMark)
                 ' Style 4 is Yes/No and 7 is No. RecordFile is replaced only after Yes.

@@ -160,7 +160,7 @@ Partial Public Class dalderixProductData
                 I = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
-                FillerWriteFile1(PO3)
+                InsertRecordInTemp(PO3)
             End If
 
             HideWaitCursor()
