@@ -10,7 +10,7 @@ Partial Public Class dalderixProductData
 
     ''' <summary>
     ''' Searches for the key in SelectedKey and keeps SelectedRecord as the record. The FSno
-    ''' argument is overwritten, and the return values match FillerWriteFile2.
+    ''' argument is overwritten, and the return values match BuildRecordAndFindPlace.
     ''' </summary>
     Function FillerWriteFile21(ByVal FSno As String) As Integer
         Dim A31(1) As Byte
@@ -94,7 +94,7 @@ Partial Public Class dalderixProductData
     ''' by raw byte offset. It returns -2 for a duplicate key (LView3 gets its offset), the offset
     ''' found by FindSequence1, or -1 when nothing is found or the file is missing.
     ''' </summary>
-    Function FillerWriteFile2(ByVal FSno As String) As Integer
+    Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
         Dim A31(1) As Byte
         A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
         Dim A32(1) As Byte
@@ -168,7 +168,7 @@ Partial Public Class dalderixProductData
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             If ComExamNo >= 0 Then
                 LView3 = FindPosData - 99950 + ComExamNo
-                FillerWriteFile2 = -2
+                BuildRecordAndFindPlace = -2
                 Exit Function
             Else
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -189,7 +189,7 @@ Partial Public Class dalderixProductData
                 End If
             End If
         End If
-        FillerWriteFile2 = ComExamNo
+        BuildRecordAndFindPlace = ComExamNo
     End Function
     ''' <summary>
     ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
@@ -378,7 +378,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        ' Line breaks are stripped before the price fields reach CType in FillerWriteFile2.
+        ' Line breaks are stripped before the price fields reach CType in BuildRecordAndFindPlace.
         TextBox5.Text = TextBox5.Text.Replace(Chr(13) & Chr(10), "")
         TextBox6.Text = TextBox6.Text.Replace(Chr(13) & Chr(10), "")
         Dim MstrCode1 As String
@@ -405,18 +405,18 @@ Partial Public Class dalderixProductData
         End If
         MstrCode1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
         MstrCode1 = MstrCode1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
-        ' "~" and "|" are the field separators written by FillerWriteFile2, and "^" opens each
+        ' "~" and "|" are the field separators written by BuildRecordAndFindPlace, and "^" opens each
         ' record, so no field may contain them.
         If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Or MstrCode1.IndexOf("^"c) >= 0 Then
             Filler = Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
         Else
             MstrCode1 = ""
-            ' FillerWriteFile2 overwrites its argument, so the empty string passed here is never
+            ' BuildRecordAndFindPlace overwrites its argument, so the empty string passed here is never
             ' used. A price that is no number (such as "1..2") fails its conversion there and is
             ' refused, as the price boxes refuse it on leaving.
             Try
-                HistFSNo2 = FillerWriteFile2(MstrCode1)
+                HistFSNo2 = BuildRecordAndFindPlace(MstrCode1)
             Catch ex As InvalidCastException
                 Filler = Translate("Only numeric character", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)

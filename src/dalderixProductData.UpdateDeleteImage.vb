@@ -101,7 +101,7 @@ Partial Public Class dalderixProductData
         ' Otherwise the record is saved under a new number.
         If Texto3 = SelectedKey Then
             Texto5 = ""
-            PO3 = FillerWriteFile2(Texto5)
+            PO3 = BuildRecordAndFindPlace(Texto5)
             FillerWriteFile4(LView3)
             LView2 = 1
             ' A result of -2 is read as the key being present. Any other value ends here with
@@ -149,7 +149,7 @@ Partial Public Class dalderixProductData
             RecordFile = OpenDataDirData & "\TempProductData1.txt"
             TempRecordFile = OpenDataDirData & "\TempProductData.txt"
             ReadData(Texto4)
-            PO3 = FillerWriteFile2(ProductX1)
+            PO3 = BuildRecordAndFindPlace(ProductX1)
             ' On this second pass a result of -2 means the new number is already in use, so the
             ' save stops.
             If PO3 = -2 Then
@@ -365,7 +365,7 @@ Partial Public Class dalderixProductData
         End If
         ShowWaitCursor()
         ReadData(SelectedRecord)
-        I = FillerWriteFile2(DirS0)
+        I = BuildRecordAndFindPlace(DirS0)
         FillerWriteFile4(LView3)
         LView2 = 2
         If I <> -2 Then
