@@ -12,7 +12,7 @@ Partial Public Class dalderixProductData
     ''' Searches for the key in SelectedKey and keeps SelectedRecord as the record. The FSno
     ''' argument is overwritten, and the return values match BuildRecordAndFindPlace.
     ''' </summary>
-    Function FillerWriteFile21(ByVal FSno As String) As Integer
+    Function FindSelectedRecord(ByVal FSno As String) As Integer
         Dim A31(1) As Byte
         A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
         Dim A32(1) As Byte
@@ -62,7 +62,7 @@ Partial Public Class dalderixProductData
                 ' back to get an absolute byte offset. For example, a match at 120 in the second
                 ' window gives 199903 - 99950 + 120 = 100073.
                 LView3 = FindPosData - 99950 + ComExamNo
-                FillerWriteFile21 = -2
+                FindSelectedRecord = -2
                 Exit Function
             Else
                 ' The second pass runs only when no duplicate was found. Its hit becomes the
@@ -82,12 +82,12 @@ Partial Public Class dalderixProductData
                 Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
                 If ComExamNo >= 0 Then
                     ComExamNo = FindPosData - 99950 + ComExamNo
-                    FillerWriteFile21 = ComExamNo
+                    FindSelectedRecord = ComExamNo
                     Exit Function
                 End If
             End If
         End If
-        FillerWriteFile21 = ComExamNo
+        FindSelectedRecord = ComExamNo
     End Function
     ''' <summary>
     ''' Builds the record into DirS0 and its key into SelectedKey, then searches the data file

@@ -126,7 +126,7 @@ Partial Public Class dalderixProductData
             End If
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"
             TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
-            PO3 = FillerWriteFile21(ProductX1)
+            PO3 = FindSelectedRecord(ProductX1)
             FillerWriteFile4(LView3)
             LView2 = 2
             If PO3 <> -2 Then
