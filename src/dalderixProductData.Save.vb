@@ -226,7 +226,7 @@ Partial Public Class dalderixProductData
             End If
         Next I1
         ' After a full For loop, I1 is one past the last index. When the rest of the file fit in
-        ' the window, this puts LView4 beyond the file end, so FillerWriteFile3 copies no tail.
+        ' the window, this puts LView4 beyond the file end, so ReplaceRecordInTemp copies no tail.
         If kn = 0 Then
             FindPos = FindPos + 1
             FindPos = FindPos + I1
@@ -238,7 +238,7 @@ Partial Public Class dalderixProductData
     ''' new record if LView2 is 1, then bytes from LView4 to the end. LView4 must already be set.
     ''' When pg3 is negative, only the old copy is deleted and nothing is written.
     ''' </summary>
-    Function FillerWriteFile3(ByVal pg3 As Integer) As String
+    Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
         Dim I As Integer
         Dim lr As Integer
         Dim CountA As Integer

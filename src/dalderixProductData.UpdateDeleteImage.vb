@@ -112,7 +112,7 @@ Partial Public Class dalderixProductData
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(LView3)
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
@@ -140,7 +140,7 @@ Partial Public Class dalderixProductData
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(LView3)
             SR1 = New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             KK = SR1.BaseStream.Length
             SR1.Close()
@@ -374,7 +374,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        FillerWriteFile3(LView3)
+        ReplaceRecordInTemp(LView3)
         HideWaitCursor()
         ' Deleting a record takes two separate confirmations.
         Filler = Translate("Do you want to delete?", LanguageMark)
