@@ -194,7 +194,7 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
-    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+    Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim ArrayX As String
         Dim A31(1) As Byte
         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)

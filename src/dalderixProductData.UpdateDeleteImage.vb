@@ -102,7 +102,7 @@ Partial Public Class dalderixProductData
         If Texto3 = SelectedKey Then
             Texto5 = ""
             PO3 = BuildRecordAndFindPlace(Texto5)
-            FillerWriteFile4(LView3)
+            FindNextRecordStart(LView3)
             LView2 = 1
             ' A result of -2 is read as the key being present. Any other value ends here with
             ' "Data not found".
@@ -127,7 +127,7 @@ Partial Public Class dalderixProductData
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"
             TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             PO3 = FindSelectedRecord(ProductX1)
-            FillerWriteFile4(LView3)
+            FindNextRecordStart(LView3)
             LView2 = 2
             If PO3 <> -2 Then
                 ReadData(Texto4)
@@ -366,7 +366,7 @@ Partial Public Class dalderixProductData
         ShowWaitCursor()
         ReadData(SelectedRecord)
         I = BuildRecordAndFindPlace(DirS0)
-        FillerWriteFile4(LView3)
+        FindNextRecordStart(LView3)
         LView2 = 2
         If I <> -2 Then
             HideWaitCursor()
