@@ -61,7 +61,7 @@ Partial Public Class dalderixProductData
                 ' FindPosData has already been advanced past this window, so 99950 is subtracted
                 ' back to get an absolute byte offset. For example, a match at 120 in the second
                 ' window gives 199903 - 99950 + 120 = 100073.
-                LView3 = FindPosData - 99950 + ComExamNo
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
                 FindSelectedRecord = -2
                 Exit Function
             Else
@@ -91,7 +91,7 @@ Partial Public Class dalderixProductData
     End Function
     ''' <summary>
     ''' Builds the record into DirS0 and its key into SelectedKey, then searches the data file
-    ''' by raw byte offset. It returns -2 for a duplicate key (LView3 gets its offset), the offset
+    ''' by raw byte offset. It returns -2 for a duplicate key (FoundKeyOffset gets its offset), the offset
     ''' found by FindSequence1, or -1 when nothing is found or the file is missing.
     ''' </summary>
     Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
@@ -167,7 +167,7 @@ Partial Public Class dalderixProductData
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             If ComExamNo >= 0 Then
-                LView3 = FindPosData - 99950 + ComExamNo
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
                 BuildRecordAndFindPlace = -2
                 Exit Function
             Else

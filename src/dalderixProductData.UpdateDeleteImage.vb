@@ -102,7 +102,7 @@ Partial Public Class dalderixProductData
         If Texto3 = SelectedKey Then
             Texto5 = ""
             PO3 = BuildRecordAndFindPlace(Texto5)
-            FindNextRecordStart(LView3)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 1
             ' A result of -2 is read as the key being present. Any other value ends here with
             ' "Data not found".
@@ -112,7 +112,7 @@ Partial Public Class dalderixProductData
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            ReplaceRecordInTemp(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
@@ -127,7 +127,7 @@ Partial Public Class dalderixProductData
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"
             TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             PO3 = FindSelectedRecord(ProductX1)
-            FindNextRecordStart(LView3)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 2
             If PO3 <> -2 Then
                 ReadData(Texto4)
@@ -140,7 +140,7 @@ Partial Public Class dalderixProductData
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            ReplaceRecordInTemp(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             SR1 = New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             KK = SR1.BaseStream.Length
             SR1.Close()
@@ -366,7 +366,7 @@ Partial Public Class dalderixProductData
         ShowWaitCursor()
         ReadData(SelectedRecord)
         I = BuildRecordAndFindPlace(DirS0)
-        FindNextRecordStart(LView3)
+        FindNextRecordStart(FoundKeyOffset)
         LView2 = 2
         If I <> -2 Then
             HideWaitCursor()
@@ -374,7 +374,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        ReplaceRecordInTemp(LView3)
+        ReplaceRecordInTemp(FoundKeyOffset)
         HideWaitCursor()
         ' Deleting a record takes two separate confirmations.
         Filler = Translate("Do you want to delete?", LanguageMark)

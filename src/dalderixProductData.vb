@@ -199,7 +199,7 @@ Partial Public Class dalderixProductData
     Dim DgId1 As Integer
     Dim LView1 As Integer
     Dim LView2 As Integer
-    Dim LView3 As Integer
+    Dim FoundKeyOffset As Integer
     Dim LView4 As Integer
     Dim LGrid1 As Integer
     Dim LGrid1Up As Integer
