@@ -192,7 +192,7 @@ Partial Public Class dalderixProductData
         BuildRecordAndFindPlace = ComExamNo
     End Function
     ''' <summary>
-    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' Sets NextRecordOffset to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
     Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim ArrayX As String
@@ -226,16 +226,16 @@ Partial Public Class dalderixProductData
             End If
         Next I1
         ' After a full For loop, I1 is one past the last index. When the rest of the file fit in
-        ' the window, this puts LView4 beyond the file end, so ReplaceRecordInTemp copies no tail.
+        ' the window, this puts NextRecordOffset beyond the file end, so ReplaceRecordInTemp copies no tail.
         If kn = 0 Then
             FindPos = FindPos + 1
             FindPos = FindPos + I1
         End If
-        LView4 = FindPos
+        NextRecordOffset = FindPos
     End Function
     ''' <summary>
     ''' Rebuilds the file into TempRecordFile in file order: bytes [0, pg3) of the original, then the
-    ''' new record if LView2 is 1, then bytes from LView4 to the end. LView4 must already be set.
+    ''' new record if LView2 is 1, then bytes from NextRecordOffset to the end. NextRecordOffset must already be set.
     ''' When pg3 is negative, only the old copy is deleted and nothing is written.
     ''' </summary>
     Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
@@ -307,7 +307,7 @@ Partial Public Class dalderixProductData
                 Fs.Close()
             End If
 
-            ' With any other LView2 value, the bytes from pg3 to LView4 are simply left out.
+            ' With any other LView2 value, the bytes from pg3 to NextRecordOffset are simply left out.
             If Me.LView2 = 1 Then
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
@@ -320,7 +320,7 @@ Partial Public Class dalderixProductData
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
             ' pg3 is reused here as the resume point after the replaced span.
-            pg3 = LView4
+            pg3 = NextRecordOffset
             CountA = FileLen - pg3
             If CountA > 100000 Then
                 I = 0

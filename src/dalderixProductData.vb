@@ -200,7 +200,7 @@ Partial Public Class dalderixProductData
     Dim LView1 As Integer
     Dim LView2 As Integer
     Dim FoundKeyOffset As Integer
-    Dim LView4 As Integer
+    Dim NextRecordOffset As Integer
     Dim LGrid1 As Integer
     Dim LGrid1Up As Integer
     Dim LPos1 As Integer
