@@ -50,11 +50,11 @@ Partial Public Class dalderixProductData
         aa1 = RecordLine
 
         Filler = aa1
-        ' With Upbot = 0 the selection is row UpButtom. Otherwise it follows the row whose key,
-        ' the text up to and including the first "~", equals SelectedRecord, and UpButtom moves to
+        ' With Upbot = 0 the selection is row SelectedRow. Otherwise it follows the row whose key,
+        ' the text up to and including the first "~", equals SelectedRecord, and SelectedRow moves to
         ' that row.
         If Upbot = 0 Then
-            If UpButtom = 0 Then
+            If SelectedRow = 0 Then
                 DisplayText(i) = "B~" & Filler & "~"
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
                 ' throws.
@@ -68,7 +68,7 @@ Partial Public Class dalderixProductData
         Else
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
             If dd1 = SelectedRecord Then
-                UpButtom = 0
+                SelectedRow = 0
                 DisplayText(i) = "B~" & Filler & "~"
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 SelectedRecord = aa1
@@ -93,13 +93,13 @@ Partial Public Class dalderixProductData
                 dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 Filler = aa1
                 If Upbot = 0 Then
-                    If i = UpButtom Then
+                    If i = SelectedRow Then
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         SelectedRecord = aa1
                         ' The title shows the 1-based position of the selected record. With
                         ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
-                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + SelectedRow) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
@@ -107,11 +107,11 @@ Partial Public Class dalderixProductData
                 Else
                     dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                     If dd1 = SelectedRecord Then
-                        UpButtom = i
+                        SelectedRow = i
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         SelectedRecord = aa1
-                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
+                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + SelectedRow) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
@@ -171,7 +171,7 @@ Partial Public Class dalderixProductData
             End If
             ' Taps on a row index at or past the record count are ignored.
             If j3 < ButtomRecord Then
-                UpButtom = j3
+                SelectedRow = j3
                 ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
                 ' reads the page from there and closes the reader.
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -201,10 +201,10 @@ Partial Public Class dalderixProductData
         Dim bufsnd2 As Byte()
 
         bufera2 = "                            "
-        UpButtom = 0
+        SelectedRow = 0
         If ButtomRecord > 4 Then
             Countd1 = ButtomRecord - 5
-            UpButtom = 4
+            SelectedRow = 4
             ' Reads at most the last 4096 bytes before LGrid1. A smaller file shrinks the window
             ' to B bytes from offset 0.
             B = LGrid1
@@ -299,8 +299,8 @@ Partial Public Class dalderixProductData
             RecordReader.BaseStream.Position = DgId1
             RecordLine = RecordReader.ReadLine().ToString()
         Else
-            UpButtom = 0
-            UpButtom = 0
+            SelectedRow = 0
+            SelectedRow = 0
             Countd1 = 0
             DataSeqNo = 0
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -325,7 +325,7 @@ Partial Public Class dalderixProductData
         ListBitmap = Nothing
         ListBitmap = New Bitmap(480, 276)
 
-        UpButtom = 0
+        SelectedRow = 0
         Count = 0
         Dim pa1 As Point
         pa1.X = 0
@@ -899,7 +899,7 @@ Partial Public Class dalderixProductData
                 RecordReader.Close()
                 LGrid1 = i
                 DgId1 = 3
-                UpButtom = 0
+                SelectedRow = 0
                 Countd1 = 0
                 DataSeqNo = 0
 
@@ -1049,7 +1049,7 @@ Partial Public Class dalderixProductData
         ShowWaitCursor()
         RecordFile = OpenDataDirData & "\DalderixProductData.txt"
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
         DirS0 = SelectedKey
         DataLong = Dc1
         ButtomRecord = PAllcount

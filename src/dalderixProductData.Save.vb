@@ -446,7 +446,7 @@ Partial Public Class dalderixProductData
             PnlP.Y = 0
             Panelp2.Location = PnlP
             Me.Panelp2.Visible = True
-            Me.UpButtom = 0
+            Me.SelectedRow = 0
 
             DirS0 = SelectedKey
             Dim LSno As Object

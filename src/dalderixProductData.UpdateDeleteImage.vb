@@ -206,7 +206,7 @@ Partial Public Class dalderixProductData
         E1.Y = 0
         Panelp2.Location = E1
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
         DirS0 = Texto3
         ' The search compares raw UTF-8 bytes, so the key is searched in its byte form, and all
         ' offsets are byte offsets.
@@ -406,7 +406,7 @@ Partial Public Class dalderixProductData
         Else
             SelectedKey = ""
             File.Delete(RecordFile)
-            UpButtom = 0
+            SelectedRow = 0
             Countd1 = 0
             DataLong = 0
             DataSeqNo = 0

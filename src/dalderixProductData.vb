@@ -36,7 +36,7 @@ Partial Public Class dalderixProductData
 
     Dim ButtomRecord As Integer
     Dim ButtomRecord6 As Integer
-    Dim UpButtom As Integer
+    Dim SelectedRow As Integer
 
     Dim Ndate1 As Date
     Dim Ndate2 As Date
