@@ -676,11 +676,11 @@ Partial Public Class dalderixProductData
         ' Without FillerPos the '^' count starts from the top of the file. With it, the scan
         ' starts at a 100000-byte boundary taken from FillerPos.
         If FillerPos = "" Then
-            Countd1 = VScrollBar1.Value
-            DgId1 = RecordOffset(RecordFile, Countd1)
+            TopIndex = VScrollBar1.Value
+            DgId1 = RecordOffset(RecordFile, TopIndex)
         Else
             Dim V As Integer
-            Countd1 = VScrollBar1.Value
+            TopIndex = VScrollBar1.Value
             ComePos = 0
             ComeBefore = 0
             Dim LastSeekPos As Integer = 0
@@ -696,7 +696,7 @@ Partial Public Class dalderixProductData
                 ' Each 7-character slice is converted to Integer, so FillerPos must hold only
                 ' digits and its length must be a multiple of 7.
                 Vtemp1 = FillerPos.Substring(V, 7)
-                If Vtemp1 >= Countd1 Then
+                If Vtemp1 >= TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
                 End If
@@ -714,9 +714,9 @@ Partial Public Class dalderixProductData
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' RecordOffset, which starts counting at -1.
             If ComePos = 0 Then
-                DgId1 = RecordOffsetFrom(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = RecordOffsetFrom(RecordFile, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
 
             End If
         End If

@@ -44,7 +44,7 @@ Partial Public Class dalderixProductData
         GotNo1 = 1
         ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
-        VScrollBar1.Value = Countd1
+        VScrollBar1.Value = TopIndex
         GotNo1 = 0
         VScrollBar1.BringToFront()
         aa1 = RecordLine
@@ -60,7 +60,7 @@ Partial Public Class dalderixProductData
                 ' throws.
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 SelectedRecord = aa1
-                Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                Me.Text = TitlePrefix & CStr(TopIndex + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
@@ -72,7 +72,7 @@ Partial Public Class dalderixProductData
                 DisplayText(i) = "B~" & Filler & "~"
                 SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                 SelectedRecord = aa1
-                Me.Text = TitlePrefix & CStr(Countd1 + 1) & "/" & CStr(DataLong)
+                Me.Text = TitlePrefix & CStr(TopIndex + 1) & "/" & CStr(DataLong)
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
@@ -81,7 +81,7 @@ Partial Public Class dalderixProductData
 
         For i = 1 To 4
             ' Rows past the last record stay empty, so the last page can show fewer than five.
-            If Countd1 + i < DataLong Then
+            If TopIndex + i < DataLong Then
                 aa1 = ""
                 bb1 = ""
                 cc1 = ""
@@ -98,8 +98,8 @@ Partial Public Class dalderixProductData
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         SelectedRecord = aa1
                         ' The title shows the 1-based position of the selected record. With
-                        ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
-                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + SelectedRow) & "/" & CStr(DataLong)
+                        ' TopIndex = 10 and row 2 selected it shows 13/DataLong.
+                        Me.Text = TitlePrefix & CStr(TopIndex + 1 + SelectedRow) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
@@ -111,7 +111,7 @@ Partial Public Class dalderixProductData
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
                         SelectedRecord = aa1
-                        Me.Text = TitlePrefix & CStr(Countd1 + 1 + SelectedRow) & "/" & CStr(DataLong)
+                        Me.Text = TitlePrefix & CStr(TopIndex + 1 + SelectedRow) & "/" & CStr(DataLong)
                         LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
@@ -203,7 +203,7 @@ Partial Public Class dalderixProductData
         bufera2 = "                            "
         SelectedRow = 0
         If ButtomRecord > 4 Then
-            Countd1 = ButtomRecord - 5
+            TopIndex = ButtomRecord - 5
             SelectedRow = 4
             ' Reads at most the last 4096 bytes before LGrid1. A smaller file shrinks the window
             ' to B bytes from offset 0.
@@ -248,7 +248,7 @@ Partial Public Class dalderixProductData
             ' file at offset 3.
             If CountP < 6 Then
                 B = 3
-                Countd1 = 0
+                TopIndex = 0
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
@@ -267,7 +267,7 @@ Partial Public Class dalderixProductData
             End If
             RecordLine = RecordReader.ReadLine().ToString()
         Else
-            Countd1 = 0
+            TopIndex = 0
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
             DgId1 = 3
@@ -294,14 +294,14 @@ Partial Public Class dalderixProductData
         Panelp2.Location = pa1
         Panelp2.Visible = True
 
-        If Countd1 >= 1 Then
+        If TopIndex >= 1 Then
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = DgId1
             RecordLine = RecordReader.ReadLine().ToString()
         Else
             SelectedRow = 0
             SelectedRow = 0
-            Countd1 = 0
+            TopIndex = 0
             DataSeqNo = 0
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
@@ -900,7 +900,7 @@ Partial Public Class dalderixProductData
                 LGrid1 = i
                 DgId1 = 3
                 SelectedRow = 0
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
 
 
@@ -1070,9 +1070,9 @@ Partial Public Class dalderixProductData
         SelectedRecord = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I
-            Countd1 = RecordIndexAt(K)
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
+            TopIndex = RecordIndexAt(K)
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
                     DgId1 = K
                     CountF = 1
                     EndPos()
@@ -1083,7 +1083,7 @@ Partial Public Class dalderixProductData
                     DgId1 = K
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3

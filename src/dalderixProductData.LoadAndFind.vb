@@ -33,7 +33,7 @@ Partial Public Class dalderixProductData
         RecordLine = "" : SelectedKey = "" : ImportPhotoPath = ""
         SelectedRecord = ""
         Try
-            SelectedRow = 0 : Countd1 = 0
+            SelectedRow = 0 : TopIndex = 0
             DataSeqNo = 0 : ButtomRecord = -1
             HideWaitCursor()
             RecordFile = OpenDataDirData & "\DalderixProductData.txt"

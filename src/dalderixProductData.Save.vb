@@ -483,10 +483,10 @@ Partial Public Class dalderixProductData
             ComExamNo2 = 0
             If ComExamNo >= 0 Then
                 ZSt = FindPosData - 99950 + ComExamNo
-                Countd1 = RecordIndexAt(ZSt)
-                If Countd1 >= 5 Then
-                    ' EndPos is used only when Countd1 falls within the last five of DataLong.
-                    If DataLong - 5 < Countd1 Then
+                TopIndex = RecordIndexAt(ZSt)
+                If TopIndex >= 5 Then
+                    ' EndPos is used only when TopIndex falls within the last five of DataLong.
+                    If DataLong - 5 < TopIndex Then
                         DgId1 = ZSt
                         ComExamNo2 = 1
                         Upbot = 1
@@ -501,7 +501,7 @@ Partial Public Class dalderixProductData
                         DgId1 = ZSt
                     End If
                 Else
-                    Countd1 = 0
+                    TopIndex = 0
                     DataSeqNo = 0
                     RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3

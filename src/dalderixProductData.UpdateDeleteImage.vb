@@ -240,11 +240,11 @@ Partial Public Class dalderixProductData
             ' The loop had already added the step after its last read, so that step is taken back
             ' here. The result is the absolute byte offset of the match.
             SearchLocation = BufferSearchLen - 99950 + PO1
-            Countd1 = RecordIndexAt(SearchLocation)
+            TopIndex = RecordIndexAt(SearchLocation)
             ' A match among the first five records restarts the view at the first record. A match
             ' in the last five goes through EndPos. Any other match is read at its own offset.
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
                     DgId1 = SearchLocation
                     SeleIndex = 1
                     Upbot = 1
@@ -257,7 +257,7 @@ Partial Public Class dalderixProductData
                     DgId1 = SearchLocation
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
@@ -407,7 +407,7 @@ Partial Public Class dalderixProductData
             SelectedKey = ""
             File.Delete(RecordFile)
             SelectedRow = 0
-            Countd1 = 0
+            TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
             DgId1 = 3
@@ -459,7 +459,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
                 DgId1 = 3
-                Countd1 = 0
+                TopIndex = 0
             Else
                 TextX1 = TextX.Substring(ByteX + 2)
                 ByteX = UTF8.GetBytes(TextX1).Length
@@ -469,7 +469,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = M1 + 1
                 DgId1 = M1 + 1
-                Countd1 = Countd1 - 1
+                TopIndex = TopIndex - 1
             End If
             RecordLine = RecordReader.ReadLine.ToString
             InitDraw3()

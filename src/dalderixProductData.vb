@@ -32,7 +32,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Friend WithEvents ListView2 As System.Windows.Forms.ListView
     Friend WithEvents MenuItem68 As System.Windows.Forms.MenuItem
-    Dim Countd1 As Integer
+    Dim TopIndex As Integer
 
     Dim ButtomRecord As Integer
     Dim ButtomRecord6 As Integer
