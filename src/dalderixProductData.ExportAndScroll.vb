@@ -677,7 +677,7 @@ Partial Public Class dalderixProductData
         ' starts at a 100000-byte boundary taken from FillerPos.
         If FillerPos = "" Then
             TopIndex = VScrollBar1.Value
-            DgId1 = RecordOffset(RecordFile, TopIndex)
+            TopOffset = RecordOffset(RecordFile, TopIndex)
         Else
             Dim V As Integer
             TopIndex = VScrollBar1.Value
@@ -714,19 +714,19 @@ Partial Public Class dalderixProductData
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
             ' RecordOffset, which starts counting at -1.
             If ComePos = 0 Then
-                DgId1 = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
 
             End If
         End If
 
         ' A result of -1 (not found), or a position inside the byte order mark, falls back to the
         ' first byte after it.
-        If DgId1 < 3 Then DgId1 = 3
+        If TopOffset < 3 Then TopOffset = 3
         ' The line read starts at the matched '^' byte.
         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-        RecordReader.BaseStream.Position = DgId1
+        RecordReader.BaseStream.Position = TopOffset
         RecordLine = RecordReader.ReadLine().ToString()
 
         InitDraw3()

@@ -172,10 +172,10 @@ Partial Public Class dalderixProductData
             ' Taps on a row index at or past the record count are ignored.
             If j3 < ButtomRecord Then
                 SelectedRow = j3
-                ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
+                ' The file is reopened at TopOffset, the top row's byte offset, because InitDraw3
                 ' reads the page from there and closes the reader.
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
-                RecordReader.BaseStream.Position = DgId1
+                RecordReader.BaseStream.Position = TopOffset
                 RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
                 If qq1 = 1 And LastTapKey = SelectedKey And Tab9 = 0 Then
@@ -186,7 +186,7 @@ Partial Public Class dalderixProductData
         End If
     End Sub
     ''' <summary>
-    ''' Moves to the last page and selects its last row. DgId1 must end at the byte offset of the
+    ''' Moves to the last page and selects its last row. TopOffset must end at the byte offset of the
     ''' page's first record.
     ''' </summary>
     Public Function EndPos() As Object
@@ -251,7 +251,7 @@ Partial Public Class dalderixProductData
                 TopIndex = 0
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
             Else
                 ' Re-encoding the text after that break gives its byte length, so B + 1 = LGrid1 -
                 ' length is the byte offset of the page's first record.
@@ -262,7 +262,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
                 RecordReader.BaseStream.Position = B + 1
-                DgId1 = B + 1
+                TopOffset = B + 1
 
             End If
             RecordLine = RecordReader.ReadLine().ToString()
@@ -270,7 +270,7 @@ Partial Public Class dalderixProductData
             TopIndex = 0
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
-            DgId1 = 3
+            TopOffset = 3
             RecordLine = RecordReader.ReadLine().ToString()
         End If
         InitDraw3()
@@ -280,7 +280,7 @@ Partial Public Class dalderixProductData
 
     ''' <summary>
     ''' Shows the list view again. ListBitmap is recreated at 480 by 276, matching TileWidth and TileHeight.
-    ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
+    ''' It resumes at TopOffset when the view is past the first record, and otherwise restarts at offset
     ''' 3.
     ''' </summary>
     Private Sub MenuItem77_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem77.Click
@@ -296,7 +296,7 @@ Partial Public Class dalderixProductData
 
         If TopIndex >= 1 Then
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
-            RecordReader.BaseStream.Position = DgId1
+            RecordReader.BaseStream.Position = TopOffset
             RecordLine = RecordReader.ReadLine().ToString()
         Else
             SelectedRow = 0
@@ -305,7 +305,7 @@ Partial Public Class dalderixProductData
             DataSeqNo = 0
             RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             RecordReader.BaseStream.Position = 3
-            DgId1 = 3
+            TopOffset = 3
             RecordLine = RecordReader.ReadLine().ToString()
         End If
 
@@ -898,7 +898,7 @@ Partial Public Class dalderixProductData
                 i = RecordReader.BaseStream.Length
                 RecordReader.Close()
                 LGrid1 = i
-                DgId1 = 3
+                TopOffset = 3
                 SelectedRow = 0
                 TopIndex = 0
                 DataSeqNo = 0
@@ -1073,21 +1073,21 @@ Partial Public Class dalderixProductData
             TopIndex = RecordIndexAt(K)
             If TopIndex >= 5 Then
                 If DataLong - 5 < TopIndex Then
-                    DgId1 = K
+                    TopOffset = K
                     CountF = 1
                     EndPos()
                 Else
                     RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = K
                     RecordLine = RecordReader.ReadLine().ToString()
-                    DgId1 = K
+                    TopOffset = K
                 End If
             Else
                 TopIndex = 0
                 DataSeqNo = 0
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
                 RecordLine = RecordReader.ReadLine().ToString()
             End If
         End If

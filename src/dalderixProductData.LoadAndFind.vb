@@ -53,7 +53,7 @@ Partial Public Class dalderixProductData
                     File.Delete(RecordFile)
                 End If
             End If
-            Dim tpoint1 As New Point : DgId1 = 3
+            Dim tpoint1 As New Point : TopOffset = 3
             tpoint1.X = 0 : tpoint1.Y = 0
             Panel1.Location = tpoint1 : Panel1.Visible = False
             Panel4.Visible = False
@@ -375,9 +375,9 @@ Partial Public Class dalderixProductData
         FoundPos1 = FoundPos - 99950 + FoundPos1
         If FoundPos1 >= 0 Then
             RecordReader.Close() : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
-            ' DgId1 keeps the byte offset where the matching key starts, and ReadLine returns the
+            ' TopOffset keeps the byte offset where the matching key starts, and ReadLine returns the
             ' text from there to the line end.
-            RecordReader.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
+            RecordReader.BaseStream.Position = FoundPos1 : TopOffset = FoundPos1
             RecordLine = RecordReader.ReadLine().ToString() : RecordReader.Close()
         End If
         Call ReadData(RecordLine)

@@ -42,7 +42,7 @@ Partial Public Class dalderixProductData
             RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
-            ' The first record starts at byte 3 (see DgId1 = 3 below), so the bytes ahead of it
+            ' The first record starts at byte 3 (see TopOffset = 3 below), so the bytes ahead of it
             ' are never searched.
             FindPosData = 3
             ComExamNo = -1
@@ -487,7 +487,7 @@ Partial Public Class dalderixProductData
                 If TopIndex >= 5 Then
                     ' EndPos is used only when TopIndex falls within the last five of DataLong.
                     If DataLong - 5 < TopIndex Then
-                        DgId1 = ZSt
+                        TopOffset = ZSt
                         ComExamNo2 = 1
                         Upbot = 1
                         SelectedRecord = SelectedKey
@@ -498,14 +498,14 @@ Partial Public Class dalderixProductData
                         ' byte.
                         RecordReader.BaseStream.Position = ZSt
                         RecordLine = RecordReader.ReadLine.ToString
-                        DgId1 = ZSt
+                        TopOffset = ZSt
                     End If
                 Else
                     TopIndex = 0
                     DataSeqNo = 0
                     RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = 3
-                    DgId1 = 3 'Save first record seek position 
+                    TopOffset = 3 'Save first record seek position 
                     RecordLine = RecordReader.ReadLine.ToString
                 End If
             End If

@@ -245,7 +245,7 @@ Partial Public Class dalderixProductData
             ' in the last five goes through EndPos. Any other match is read at its own offset.
             If TopIndex >= 5 Then
                 If DataLong - 5 < TopIndex Then
-                    DgId1 = SearchLocation
+                    TopOffset = SearchLocation
                     SeleIndex = 1
                     Upbot = 1
                     SelectedRecord = Texto3
@@ -254,14 +254,14 @@ Partial Public Class dalderixProductData
                     RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     RecordReader.BaseStream.Position = SearchLocation
                     RecordLine = RecordReader.ReadLine.ToString
-                    DgId1 = SearchLocation
+                    TopOffset = SearchLocation
                 End If
             Else
                 TopIndex = 0
                 DataSeqNo = 0
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
                 RecordLine = RecordReader.ReadLine.ToString
             End If
         End If
@@ -410,7 +410,7 @@ Partial Public Class dalderixProductData
             TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
-            DgId1 = 3
+            TopOffset = 3
             ButtomRecord = 0
         End If
         E1.X = 0
@@ -426,10 +426,10 @@ Partial Public Class dalderixProductData
             Dim TextX As String
             Dim Byt1() As Byte
             Dim PO3 As Integer
-            M1 = DgId1
+            M1 = TopOffset
             ' Reads up to 2048 bytes that end at the current record, to find where the previous
             ' record starts. Near the start of the file the window shrinks. For example, with
-            ' DgId1 = 300, M4 becomes -1748, so 300 bytes are read from offset 0.
+            ' TopOffset = 300, M4 becomes -1748, so 300 bytes are read from offset 0.
             M4 = M1 - 2048
             ByteX = 2048
             If M4 < 0 Then
@@ -458,17 +458,17 @@ Partial Public Class dalderixProductData
                 M1 = 3
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
                 TopIndex = 0
             Else
                 TextX1 = TextX.Substring(ByteX + 2)
                 ByteX = UTF8.GetBytes(TextX1).Length
                 ' This moves back by the byte length of the previous record plus its CRLF. For
-                ' example, with DgId1 = 500 and a 40-byte record, DgId1 becomes 460.
+                ' example, with TopOffset = 500 and a 40-byte record, TopOffset becomes 460.
                 M1 = M1 - ByteX - 1
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 RecordReader.BaseStream.Position = M1 + 1
-                DgId1 = M1 + 1
+                TopOffset = M1 + 1
                 TopIndex = TopIndex - 1
             End If
             RecordLine = RecordReader.ReadLine.ToString
@@ -786,7 +786,7 @@ Partial Public Class dalderixProductData
         Catch ex As Exception
         End Try
         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-        RecordReader.BaseStream.Position = DgId1
+        RecordReader.BaseStream.Position = TopOffset
         RecordLine = RecordReader.ReadLine().ToString()
         InitDraw3()
     End Sub

@@ -196,7 +196,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Dim PAllcount
     Dim Pcount
-    Dim DgId1 As Integer
+    Dim TopOffset As Integer
     Dim LView1 As Integer
     Dim LView2 As Integer
     Dim FoundKeyOffset As Integer
