@@ -205,9 +205,9 @@ Partial Public Class dalderixProductData
         If ButtomRecord > 4 Then
             TopIndex = ButtomRecord - 5
             SelectedRow = 4
-            ' Reads at most the last 4096 bytes before LGrid1. A smaller file shrinks the window
+            ' Reads at most the last 4096 bytes before RecordFileLength. A smaller file shrinks the window
             ' to B bytes from offset 0.
-            B = LGrid1
+            B = RecordFileLength
             n = B - 4096
             n2 = 4096
             If n < 0 Then
@@ -253,7 +253,7 @@ Partial Public Class dalderixProductData
                 RecordReader.BaseStream.Position = 3
                 TopOffset = 3
             Else
-                ' Re-encoding the text after that break gives its byte length, so B + 1 = LGrid1 -
+                ' Re-encoding the text after that break gives its byte length, so B + 1 = RecordFileLength -
                 ' length is the byte offset of the page's first record.
                 ss2 = s1.Substring(n2 + 2)
                 n2 = System.Text.Encoding.UTF8.GetBytes(ss2).Length
@@ -527,7 +527,7 @@ Partial Public Class dalderixProductData
             Dc1 = DataLong
             PAllcount = ButtomRecord
             Pcount = ButtomRecord6
-            LPos1 = LGrid1
+            LPos1 = RecordFileLength
 
             MenuItem312.Text = Translate("Done", LanguageMark)
             MenuItem313.Text = Translate("Search", LanguageMark)
@@ -889,7 +889,7 @@ Partial Public Class dalderixProductData
 
             DirS0 = ""
 
-            ' From here the browse screen pages through the match file. LGrid1 becomes its byte
+            ' From here the browse screen pages through the match file. RecordFileLength becomes its byte
             ' length and the view restarts at offset 3.
             RecordFile = OpenDataDirData & "\DalderixProductDataTemp.txt"
 
@@ -897,7 +897,7 @@ Partial Public Class dalderixProductData
                 RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 i = RecordReader.BaseStream.Length
                 RecordReader.Close()
-                LGrid1 = i
+                RecordFileLength = i
                 TopOffset = 3
                 SelectedRow = 0
                 TopIndex = 0
@@ -1054,7 +1054,7 @@ Partial Public Class dalderixProductData
         DataLong = Dc1
         ButtomRecord = PAllcount
         ButtomRecord6 = Pcount
-        LGrid1 = LPos1
+        RecordFileLength = LPos1
         ' The key is searched in 100000-byte windows that move on by 99950, as in MenuItem68.
         S0 = 3
         Do
@@ -1064,7 +1064,7 @@ Partial Public Class dalderixProductData
             RecordReader.Close()
             I = FindSequence(targetB, S)
             S0 = S0 + 99950
-        Loop Until I >= 0 Or S0 >= LGrid1
+        Loop Until I >= 0 Or S0 >= RecordFileLength
         CountF = 0
         Upbot = 1
         SelectedRecord = SelectedKey

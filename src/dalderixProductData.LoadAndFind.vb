@@ -123,7 +123,7 @@ Partial Public Class dalderixProductData
         tempseq = "000000000" : DataLong = 0
         RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
-        LGrid1 = FileLength : StartFindRec = 3
+        RecordFileLength = FileLength : StartFindRec = 3
         ' Above 1,000,000 bytes, FillerPos also gets the running record count at the end of each
         ' chunk as 7 zero-padded digits. For example, totals 850 and 1700 give "00008500001700".
         ' The count must fit in 7 digits for the padding to work.

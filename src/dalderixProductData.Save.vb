@@ -469,7 +469,7 @@ Partial Public Class dalderixProductData
             RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FileLen = RecordReader.BaseStream.Length
             RecordReader.Close()
-            LGrid1 = FileLen
+            RecordFileLength = FileLen
             FindPosData = 3
             ComExamNo = -1
             Do

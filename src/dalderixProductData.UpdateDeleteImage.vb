@@ -220,7 +220,7 @@ Partial Public Class dalderixProductData
         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         PO2 = RecordReader.BaseStream.Length
         RecordReader.Close()
-        LGrid1 = PO2
+        RecordFileLength = PO2
         BufferSearchLen = 3
         PO1 = -1
         ' The key is searched in 100000-byte windows that start at byte 3 and move on by 99950.

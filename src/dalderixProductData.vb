@@ -201,7 +201,7 @@ Partial Public Class dalderixProductData
     Dim LView2 As Integer
     Dim FoundKeyOffset As Integer
     Dim NextRecordOffset As Integer
-    Dim LGrid1 As Integer
+    Dim RecordFileLength As Integer
     Dim LGrid1Up As Integer
     Dim LPos1 As Integer
     Dim Sitem3 As Integer
