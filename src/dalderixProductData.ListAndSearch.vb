@@ -50,10 +50,10 @@ Partial Public Class dalderixProductData
         aa1 = RecordLine
 
         Filler = aa1
-        ' With Upbot = 0 the selection is row SelectedRow. Otherwise it follows the row whose key,
+        ' With SelectByKey = 0 the selection is row SelectedRow. Otherwise it follows the row whose key,
         ' the text up to and including the first "~", equals SelectedRecord, and SelectedRow moves to
         ' that row.
-        If Upbot = 0 Then
+        If SelectByKey = 0 Then
             If SelectedRow = 0 Then
                 DisplayText(i) = "B~" & Filler & "~"
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
@@ -92,7 +92,7 @@ Partial Public Class dalderixProductData
                 LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 Filler = aa1
-                If Upbot = 0 Then
+                If SelectByKey = 0 Then
                     If i = SelectedRow Then
                         DisplayText(i) = "B~" & Filler & "~"
                         SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
@@ -119,8 +119,8 @@ Partial Public Class dalderixProductData
                 End If
             End If
         Next i
-        ' Upbot only affects the redraw just done.
-        Upbot = 0
+        ' SelectByKey only affects the redraw just done.
+        SelectByKey = 0
         RecordReader.Close()
         Cp1 = 0
         i = 0
@@ -1037,7 +1037,7 @@ Partial Public Class dalderixProductData
 
     ''' <summary>
     ''' Done on the search results: the product file again with the counts MenuItem9 kept, at the
-    ''' page of the product selected in the results, which stays selected (Upbot = 1).
+    ''' page of the product selected in the results, which stays selected (SelectByKey = 1).
     ''' </summary>
     Public Function CloseSearchResults() As Object
         Dim I As Integer
@@ -1066,7 +1066,7 @@ Partial Public Class dalderixProductData
             S0 = S0 + 99950
         Loop Until I >= 0 Or S0 >= RecordFileLength
         CountF = 0
-        Upbot = 1
+        SelectByKey = 1
         SelectedRecord = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I

@@ -489,7 +489,7 @@ Partial Public Class dalderixProductData
                     If DataLong - 5 < TopIndex Then
                         TopOffset = ZSt
                         ComExamNo2 = 1
-                        Upbot = 1
+                        SelectByKey = 1
                         SelectedRecord = SelectedKey
                         EndPos()
                     Else
@@ -522,7 +522,7 @@ Partial Public Class dalderixProductData
             ' InitDraw3 runs unless the EndPos path was taken, including when the key was not
             ' found.
             If ComExamNo2 = 0 Then
-                Upbot = 1
+                SelectByKey = 1
                 SelectedRecord = SelectedKey
                 InitDraw3()
             End If

@@ -247,7 +247,7 @@ Partial Public Class dalderixProductData
                 If DataLong - 5 < TopIndex Then
                     TopOffset = SearchLocation
                     SeleIndex = 1
-                    Upbot = 1
+                    SelectByKey = 1
                     SelectedRecord = Texto3
                     EndPos()
                 Else
@@ -279,7 +279,7 @@ Partial Public Class dalderixProductData
         ' SeleIndex stays 0 unless EndPos already drew the view, so the view is drawn here in that
         ' case.
         If SeleIndex = 0 Then
-            Upbot = 1
+            SelectByKey = 1
             SelectedRecord = Texto3
             InitDraw3()
         End If

@@ -207,9 +207,9 @@ Partial Public Class dalderixProductData
     Dim Sitem3 As Integer
     Dim Buttonpress As Boolean
     ''' <summary>
-    ''' Upbot is a Short with the same -32768 to 32767 range.
+    ''' SelectByKey is a Short with the same -32768 to 32767 range.
     ''' </summary>
-    Dim Upbot As Short
+    Dim SelectByKey As Short
     Dim Loading As Boolean
 
     Dim XRate As Double
