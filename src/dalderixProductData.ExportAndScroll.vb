@@ -112,7 +112,7 @@ Partial Public Class dalderixProductData
 
     End Sub
     Private Sub MenuItem107_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem107.Click
-        ' Tab3 = 8 returns to MainMenu1. Any other value clears GotNo1, so scrolling reloads
+        ' Tab3 = 8 returns to MainMenu1. Any other value clears IgnoreScroll, so scrolling reloads
         ' records again, and switches to MainMenu314.
         If Tab3 = 8 Then
             Panel5.Visible = False
@@ -123,7 +123,7 @@ Partial Public Class dalderixProductData
             Panel5.Visible = False
             Panelp2.Visible = True
 
-            GotNo1 = 0
+            IgnoreScroll = 0
 
             Me.MenuItem316.Text = Translate("Done", LanguageMark)
             Me.MenuItem326.Text = Translate("Export", LanguageMark)
@@ -667,12 +667,12 @@ Partial Public Class dalderixProductData
 
 #Region "VScrollBar1_ValueChanged"
     ''' <summary>
-    ''' Loads the record at the scroll position into RecordLine and redraws. While GotNo1 is non-zero
+    ''' Loads the record at the scroll position into RecordLine and redraws. While IgnoreScroll is non-zero
     ''' this handler does nothing.
     ''' </summary>
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim ComePos, ComeBefore As Integer
-        If GotNo1 <> 0 Then Exit Sub
+        If IgnoreScroll <> 0 Then Exit Sub
         ' Without FillerPos the '^' count starts from the top of the file. With it, the scan
         ' starts at a 100000-byte boundary taken from FillerPos.
         If FillerPos = "" Then

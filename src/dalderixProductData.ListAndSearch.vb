@@ -41,11 +41,11 @@ Partial Public Class dalderixProductData
         QuantityNO = 1
         TileWidth = 480
         TileHeight = 276
-        GotNo1 = 1
+        IgnoreScroll = 1
         ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
         VScrollBar1.Value = TopIndex
-        GotNo1 = 0
+        IgnoreScroll = 0
         VScrollBar1.BringToFront()
         aa1 = RecordLine
 
@@ -922,7 +922,7 @@ Partial Public Class dalderixProductData
             Panelp2.Visible = True
             Label312.Visible = False
             Button6.Visible = False
-            GotNo1 = 0
+            IgnoreScroll = 0
             MenuItem316.Text = Translate("Done", LanguageMark)
             MenuItem326.Text = Translate("Export", LanguageMark)
             Menu = MainMenu314
@@ -1095,7 +1095,7 @@ Partial Public Class dalderixProductData
             System.IO.File.Delete(OpenDataDirData & "\DalderixProductDataTemp.txt")
         End If
         If CountF = 0 Then InitDraw3()
-        GotNo1 = 0
+        IgnoreScroll = 0
         Tab9 = 0
         Menu = MainMenu1
         Label22.Focus()

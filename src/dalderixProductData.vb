@@ -223,7 +223,7 @@ Partial Public Class dalderixProductData
     ''' Short holds -32768 to 32767. With overflow checking on, as it is by default, counting past
     ''' 32767 throws OverflowException rather than wrapping.
     ''' </summary>
-    Dim GotNo1 As Short
+    Dim IgnoreScroll As Short
     Dim SendNo As Short
     Dim SettingsFile As String
     Dim TempRecordFile As String
