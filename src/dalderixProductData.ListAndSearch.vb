@@ -151,7 +151,7 @@ Partial Public Class dalderixProductData
         ' A tap counts as a double tap when it comes within two seconds of the previous one and
         ' selects the product that tap selected (the key saved after it). EditMode then opens only
         ' outside search mode.
-        If TimeT3 + 2 >= mo1 Then
+        If LastTapTime + 2 >= mo1 Then
             If LastTapKey = SelectedKey Then
                 qq1 = 1
             Else
@@ -160,7 +160,7 @@ Partial Public Class dalderixProductData
         Else
             qq1 = 0
         End If
-        TimeT3 = mo1
+        LastTapTime = mo1
         ' Rows are about 48 pixels high. Y = 100 gives Int(106 / 51) = 2, the third row. Deeper
         ' taps are clamped to 4, the fifth and last drawn row.
         j3 = Int(e.Y * 1.06 / 51)

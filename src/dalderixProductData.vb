@@ -273,7 +273,7 @@ Partial Public Class dalderixProductData
     Dim m_DataSet11 As DataSet
 
     Dim FillerPos As String
-    Dim TimeT3 As Integer
+    Dim LastTapTime As Integer
     Dim Eclo11 As Short
 
     ''' <summary>
