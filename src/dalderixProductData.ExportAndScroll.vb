@@ -673,9 +673,9 @@ Partial Public Class dalderixProductData
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim ComePos, ComeBefore As Integer
         If IgnoreScroll <> 0 Then Exit Sub
-        ' Without FillerPos the '^' count starts from the top of the file. With it, the scan
-        ' starts at a 100000-byte boundary taken from FillerPos.
-        If FillerPos = "" Then
+        ' Without ChunkCounts the '^' count starts from the top of the file. With it, the scan
+        ' starts at a 100000-byte boundary taken from ChunkCounts.
+        If ChunkCounts = "" Then
             TopIndex = VScrollBar1.Value
             TopOffset = RecordOffset(RecordFile, TopIndex)
         Else
@@ -692,10 +692,10 @@ Partial Public Class dalderixProductData
             ' offset past the byte order mark. LastSeekPos keeps the last entry below the position.
             ' For example, entries 0000000, 0000412, 0000830 with position 500 give ComePos 2,
             ' ComeBefore 200003 and LastSeekPos 412.
-            For V = 0 To FillerPos.Length - 1 Step 7
-                ' Each 7-character slice is converted to Integer, so FillerPos must hold only
+            For V = 0 To ChunkCounts.Length - 1 Step 7
+                ' Each 7-character slice is converted to Integer, so ChunkCounts must hold only
                 ' digits and its length must be a multiple of 7.
-                Vtemp1 = FillerPos.Substring(V, 7)
+                Vtemp1 = ChunkCounts.Substring(V, 7)
                 If Vtemp1 >= TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For

@@ -124,11 +124,11 @@ Partial Public Class dalderixProductData
         RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         RecordFileLength = FileLength : StartFindRec = 3
-        ' Above 1,000,000 bytes, FillerPos also gets the running record count at the end of each
+        ' Above 1,000,000 bytes, ChunkCounts also gets the running record count at the end of each
         ' chunk as 7 zero-padded digits. For example, totals 850 and 1700 give "00008500001700".
         ' The count must fit in 7 digits for the padding to work.
         If FileLength > 1000000 Then
-            FillerPos = ""
+            ChunkCounts = ""
             Do
                 RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
@@ -138,12 +138,12 @@ Partial Public Class dalderixProductData
                 End If
                 RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
                 FindCount = CountLineEnds(FindArea)
-                FillerPos = FillerPos & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
+                ChunkCounts = ChunkCounts & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
             ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
         Else
-            FillerPos = ""
+            ChunkCounts = ""
             Do
                 RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)

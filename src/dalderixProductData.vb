@@ -272,7 +272,7 @@ Partial Public Class dalderixProductData
 
     Dim m_DataSet11 As DataSet
 
-    Dim FillerPos As String
+    Dim ChunkCounts As String
     Dim LastTapTime As Integer
     Dim Eclo11 As Short
 
