@@ -103,7 +103,7 @@ Partial Public Class dalderixProductData
     ''' FillerDir is the folder exports are written to.
     ''' </summary>
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then
             FillerDir = FillerDir2 & "\" & FullDir
         Else

@@ -260,12 +260,12 @@ Partial Public Class dalderixProductData
                 I = 0
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, 100000)
                 RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs.Write(B1, 0, 100000)
                 Fs.Close()
                 Dim lr1 As Integer
                 lr1 = 100000
@@ -273,7 +273,7 @@ Partial Public Class dalderixProductData
                     lr1 = lr1 + 100000
                     If lr1 > pg3 Then
                         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ' This covers the last partial chunk up to pg3. With pg3 = 250000, the
                         ' chunks are 0-100000, 100000-200000, then lr = 250000 - 300000 + 100000 =
                         ' 50000 bytes from 200000.
@@ -286,7 +286,7 @@ Partial Public Class dalderixProductData
                         RecordReader.Close()
                     Else
                         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
                         Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
@@ -298,12 +298,12 @@ Partial Public Class dalderixProductData
             Else
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(pg3) As Byte
-                RecordReader.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, pg3)
                 RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), pg3)
+                Fs.Write(B1, 0, pg3)
                 Fs.Close()
             End If
 
@@ -311,7 +311,7 @@ Partial Public Class dalderixProductData
             If Me.LView2 = 1 Then
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
-                Fs.Write(A2, CType(0, System.Int64), LSno)
+                Fs.Write(A2, 0, LSno)
                 Fs.Close()
             End If
 
@@ -326,12 +326,12 @@ Partial Public Class dalderixProductData
                 I = 0
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, 100000)
                 RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs.Write(B1, 0, 100000)
                 Fs.Close()
                 Dim lr1 As Integer
                 lr1 = pg3 + 100000
@@ -339,7 +339,7 @@ Partial Public Class dalderixProductData
                     lr1 = lr1 + 100000
                     If lr1 > FileLen Then
                         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         lr = FileLen - lr1 + 100000
                         ReDim B1(lr)
                         RecordReader.BaseStream.Read(B1, 0, lr)
@@ -349,7 +349,7 @@ Partial Public Class dalderixProductData
                         RecordReader.Close()
                     Else
                         RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
-                        RecordReader.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
                         RecordReader.BaseStream.Read(B1, 0, 100000)
                         Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
@@ -361,12 +361,12 @@ Partial Public Class dalderixProductData
             ElseIf CountA > 0 Then
                 RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(CountA) As Byte
-                RecordReader.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 RecordReader.BaseStream.Read(B1, 0, CountA)
                 RecordReader.Close()
                 Dim Fs As FileStream
                 Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), CountA)
+                Fs.Write(B1, 0, CountA)
                 Fs.Close()
             End If
         End If

@@ -343,7 +343,7 @@ Partial Public Class dalderixProductData
         ReDim StartupPath3(0)
         StartupPath3 = System.Text.Encoding.Default.GetBytes("^")
         For I = 0 To list.Length - 1
-            If list(I) = CInt(StartupPath3(0)) Then
+            If list(I) = StartupPath3(0) Then
                 PP = PP + 1
             End If
         Next
@@ -699,13 +699,13 @@ Partial Public Class dalderixProductData
 
     Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
         ' Rooted as in TreeView1_AfterSelect; FillerDir1 is the folder listed.
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = FillerDir2 & "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView2.Items.Clear()
         ImportPhotoPath = ""
         Label12.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
-            Dim Lditem() As String = {p1.Name.ToString()}
+            Dim Lditem() As String = {p1.Name}
             ListView2.Items.Add(New ListViewItem(Lditem))
         Next
         ListView2.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView2.Items.Count
