@@ -606,8 +606,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
         ' Nothing is mailed until an export has completed.
         If TimeOutFile = "" Then Exit Sub
-        Dim Os2 As String = OpenDataDirData & "\MailAddressPro.txt"
-        MailOutfile(TimeOutFile, Os2)
+        MailOutfile(TimeOutFile, OpenDataDirData & "\MailAddressPro.txt")
     End Sub
     ''' <summary>
     ''' CheckBox6, 7 and 8 act as one choice of format. Unchecking the chosen box leaves none

@@ -434,63 +434,39 @@ Partial Public Class dalderixProductData
     End Function
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 103
-        Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
-        Strt2 = "Unit"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductUnitData.txt", "Unit")
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 107
-        Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
-        Strt2 = "Class"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductClassData.txt", "Class")
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 108
-        Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
-        Strt2 = "Location"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductLocationData.txt", "Location")
     End Sub
 
     Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 103
-            Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
-            Strt2 = "Unit"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductUnitData.txt", "Unit")
         End If
 
     End Sub
 
     Private Sub TextBox7_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox7.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 107
-            Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
-            Strt2 = "Class"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductClassData.txt", "Class")
         End If
     End Sub
 
     Private Sub TextBox8_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 108
-            Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
-            Strt2 = "Location"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductLocationData.txt", "Location")
         End If
 
     End Sub

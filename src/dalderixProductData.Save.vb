@@ -19,9 +19,7 @@ Partial Public Class dalderixProductData
         A32 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
         Dim A121(1) As Byte
         FSno = SelectedKey
-        Dim SNDt As String
-        SNDt = SelectedRecord
-        DirS0 = SNDt
+        DirS0 = SelectedRecord
         Dim LSno As Object
         LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
         Dim A120((LSno)) As Byte
@@ -135,9 +133,7 @@ Partial Public Class dalderixProductData
         ' inside "^A12 ~", and the "^" ties the match to a record start.
         FSno = "^" & TextBox1.Text & " ~"
         SelectedKey = FSno
-        Dim SNDt As String
-        SNDt = FSno & StrtF & StrtC & "~"
-        DirS0 = SNDt
+        DirS0 = FSno & StrtF & StrtC & "~"
         Dim LSno As Object
         LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
         Dim A120((LSno)) As Byte
