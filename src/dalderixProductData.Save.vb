@@ -540,7 +540,7 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Keeps a single line ",a,b,c," with the most recent entry first.
     ''' </summary>
-    Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Function WriteUnitData(ByVal ListFile As String, ByVal ListEntry As String)
         Dim X0 As String
         Dim F1 As StreamWriter
 
@@ -548,18 +548,18 @@ Partial Public Class dalderixProductData
         Dim I5 As Integer
         ' Wrapping the value in commas makes IndexOf match whole entries only, so ",box," never
         ' matches inside ",boxes,".
-        Str2 = "," & Strt2 & ","
-        If Not File.Exists(Strt1) Then
-            F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        Str2 = "," & ListEntry & ","
+        If Not File.Exists(ListFile) Then
+            F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
             F1.WriteLine(Str2)
             F1.Close()
         Else
             Dim ListReader As StreamReader
-            ListReader = New StreamReader(Strt1, System.Text.Encoding.Default)
+            ListReader = New StreamReader(ListFile, System.Text.Encoding.Default)
             Filler = ListReader.ReadLine.ToString
             ListReader.Close()
             If Filler.IndexOf(Str2) < 0 Then
-                Filler = "," & Strt2 & Filler
+                Filler = "," & ListEntry & Filler
                 ' Over 300 characters, exactly one entry is dropped from the end. LastIndexOf
                 ' starts before the final comma, so the cut lands after the comma that precedes
                 ' the last entry.
@@ -567,13 +567,13 @@ Partial Public Class dalderixProductData
                     I5 = Filler.LastIndexOf(",", Filler.Length - 2)
                     Filler = Filler.Substring(0, I5 + 1)
                 End If
-                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 F1.WriteLine(Filler)
                 F1.Close()
             ElseIf Filler.IndexOf(Str2) > 0 Then
                 Filler = Filler.Replace(Str2, ",")
-                Filler = "," & Strt2 & Filler
-                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                Filler = "," & ListEntry & Filler
+                F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 F1.WriteLine(Filler)
                 F1.Close()
             End If
