@@ -350,7 +350,7 @@ Partial Public Class dalderixProductData
     ''' entries with a leading and a trailing comma. Tab6 picks the defaults written when the file
     ''' is missing: 103 for units, 107 for classes, 108 for locations.
     ''' </summary>
-    Function ReadTimeData(ByVal Strt1 As String, ByVal Strt2 As String) As Object
+    Function ReadTimeData(ByVal ListFile As String, ByVal ListCaption As String) As Object
         Dim B1 As System.Drawing.Font
         Dim pa1 As Point
         Dim u As Integer
@@ -360,8 +360,8 @@ Partial Public Class dalderixProductData
         Dim Sw As System.IO.StreamWriter
         Dim SR As System.IO.StreamReader
 
-        If System.IO.File.Exists(Strt1) = False Then
-            Sw = New System.IO.StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        If System.IO.File.Exists(ListFile) = False Then
+            Sw = New System.IO.StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
 
             Select Case Tab6
                 Case 103
@@ -377,7 +377,7 @@ Partial Public Class dalderixProductData
 
         ' Encoding.Default is passed, but this StreamReader overload still detects a UTF-8 byte
         ' order mark, so the file written above reads back as UTF-8.
-        SR = New System.IO.StreamReader(Strt1, System.Text.Encoding.Default)
+        SR = New System.IO.StreamReader(ListFile, System.Text.Encoding.Default)
 
         Me.Filler = SR.ReadLine().ToString()
         SR.Close()
@@ -391,7 +391,7 @@ Partial Public Class dalderixProductData
         ListView1.Font = B1
         ListView1.FullRowSelect = True
 
-        Filler = Translate(Strt2, LanguageMark)
+        Filler = Translate(ListCaption, LanguageMark)
 
         ListView1.Columns.Add(New smartsaleproimport.ColHeader(Filler, 238, HorizontalAlignment.Left, True))
         Filler = ","
@@ -420,7 +420,7 @@ Partial Public Class dalderixProductData
         Panel312.Visible = True
         MenuItem314.Text = Translate("Done", LanguageMark)
         MenuItem315.Text = Translate("Return", LanguageMark)
-        Me.Filler = Translate(Strt2, LanguageMark)
+        Me.Filler = Translate(ListCaption, LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
         ListView1.Columns(0).Text = Me.Filler & CStr(ListView1.Items.Count)
