@@ -541,20 +541,20 @@ Partial Public Class dalderixProductData
     End Sub
 #End Region
     ''' <summary>
-    ''' Starts tmail.exe to mail Os1 as an attachment. Os2 holds the address, subject and body on
+    ''' Starts tmail.exe to mail AttachFile as an attachment. AddressFile holds the address, subject and body on
     ''' its first three lines and is created with default values when missing. Further lines are
     ''' ignored.
     ''' </summary>
-    Public Function MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
+    Public Function MailOutfile(ByVal AttachFile As String, ByVal AddressFile As String)
 
-        If File.Exists(Os1) = False Then
+        If File.Exists(AttachFile) = False Then
             Filler = Translate("File not found.", LanguageMark)
             Dim ansx = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Function
         End If
 
-        If (File.Exists(Os2) = False) Then
-            Dim sw4 As StreamWriter = New StreamWriter(Os2, False, System.Text.Encoding.UTF8)
+        If (File.Exists(AddressFile) = False) Then
+            Dim sw4 As StreamWriter = New StreamWriter(AddressFile, False, System.Text.Encoding.UTF8)
             sw4.WriteLine("12345@mail.com")
             sw4.WriteLine("Invoice File")
             sw4.WriteLine("Attachmen file")
@@ -566,7 +566,7 @@ Partial Public Class dalderixProductData
         Myprinter = ""
         Myprinter1 = ""
         Myprinter2 = ""
-        Dim SR95 As StreamReader = New StreamReader(Os2, System.Text.Encoding.UTF8)
+        Dim SR95 As StreamReader = New StreamReader(AddressFile, System.Text.Encoding.UTF8)
         While SR95.Peek <> -1
             Select Case Find1
                 Case 0
@@ -597,7 +597,7 @@ Partial Public Class dalderixProductData
         " -to " & Chr(34) & Myprinter & Chr(34) & _
         " -subject " & Chr(34) & Myprinter1 & Chr(34) & _
         " -body " & Chr(34) & Myprinter2 & Chr(34) & _
-        " -attach " & Chr(34) & Os1 & Chr(34)
+        " -attach " & Chr(34) & AttachFile & Chr(34)
 
         OpenNETCF.Diagnostics.Process.Start("tmail.exe", SmailTemp1)
 
