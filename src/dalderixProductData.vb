@@ -32,11 +32,11 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Friend WithEvents ListView2 As System.Windows.Forms.ListView
     Friend WithEvents MenuItem68 As System.Windows.Forms.MenuItem
-    Dim Countd1 As Integer
+    Dim TopIndex As Integer
 
     Dim ButtomRecord As Integer
     Dim ButtomRecord6 As Integer
-    Dim UpButtom As Integer
+    Dim SelectedRow As Integer
 
     Dim Ndate1 As Date
     Dim Ndate2 As Date
@@ -160,24 +160,24 @@ Partial Public Class dalderixProductData
     Dim VisibleRect As Rectangle
     Dim BoundsRect As Rectangle
     Dim TabOriginalHeight As Integer
-    Dim FillerSeqNotext As String
-    Dim FillerSeqNoJpg As String
+    Dim SelectedKey As String
+    Dim ImportPhotoPath As String
     Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
     Dim Tdate As Date
     Dim Tdate1 As Date
     Dim Filler As String
     Dim FillerNow As String
     Dim FillerMeText1 As String
-    Dim FillerNew As String
+    Dim NewTitle As String
     Dim FillerMeText As String
     Dim TimeOutFile As String
-    Dim FillerSeq As String
-    Dim FillerS3 As String
+    Dim RecordLine As String
+    Dim TitlePrefix As String
 
     Dim FillerSort As String
     Dim FillerSort1 As String
     Dim FillerSort2 As String
-    Dim FillerSeqSearch As String
+    Dim LastTapKey As String
     Dim Tab2 As Integer
     Dim Tab21 As Integer
     ''' <summary>
@@ -196,20 +196,20 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Dim PAllcount
     Dim Pcount
-    Dim DgId1 As Integer
+    Dim TopOffset As Integer
     Dim LView1 As Integer
     Dim LView2 As Integer
-    Dim LView3 As Integer
-    Dim LView4 As Integer
-    Dim LGrid1 As Integer
+    Dim FoundKeyOffset As Integer
+    Dim NextRecordOffset As Integer
+    Dim RecordFileLength As Integer
     Dim LGrid1Up As Integer
     Dim LPos1 As Integer
     Dim Sitem3 As Integer
     Dim Buttonpress As Boolean
     ''' <summary>
-    ''' Upbot is a Short with the same -32768 to 32767 range.
+    ''' SelectByKey is a Short with the same -32768 to 32767 range.
     ''' </summary>
-    Dim Upbot As Short
+    Dim SelectByKey As Short
     Dim Loading As Boolean
 
     Dim XRate As Double
@@ -223,10 +223,10 @@ Partial Public Class dalderixProductData
     ''' Short holds -32768 to 32767. With overflow checking on, as it is by default, counting past
     ''' 32767 throws OverflowException rather than wrapping.
     ''' </summary>
-    Dim GotNo1 As Short
+    Dim IgnoreScroll As Short
     Dim SendNo As Short
-    Dim OpenTextDir1a As String
-    Dim OpenTextDir1b As String
+    Dim SettingsFile As String
+    Dim TempRecordFile As String
     Dim FillerWriteSeqNo As String
     Dim ErrorST As String
     Dim MessageBody As String
@@ -246,12 +246,12 @@ Partial Public Class dalderixProductData
 
     Dim DirS2 As String
     Dim DirS0 As String
-    Dim EditFillerText As String
+    Dim SelectedRecord As String
     Dim FullDir As String
 
     Dim FillerSt3 As String
     Dim FillerSt4 As String
-    Dim OpenTextDir1 As String
+    Dim RecordFile As String
     Dim WriteSendText As String
     Dim WriteFileTextTrue As String
     Dim WriteFileText As String
@@ -272,15 +272,15 @@ Partial Public Class dalderixProductData
 
     Dim m_DataSet11 As DataSet
 
-    Dim FillerPos As String
-    Dim TimeT3 As Integer
+    Dim ChunkCounts As String
+    Dim LastTapTime As Integer
     Dim Eclo11 As Short
 
     ''' <summary>
     ''' This reader lives in a field, so its file stays open between calls until the reader is
     ''' closed or disposed.
     ''' </summary>
-    Dim Sr23 As StreamReader
+    Dim RecordReader As StreamReader
 
     Public DataDrawNo(6) As DataDraw
 

@@ -30,30 +30,30 @@ Partial Public Class dalderixProductData
 
     Private Sub smartpcountin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ShowWaitCursor() : Tab8 = 0 : Tab9 = 0 : Tab21 = 0
-        FillerSeq = "" : FillerSeqNotext = "" : FillerSeqNoJpg = ""
-        EditFillerText = ""
+        RecordLine = "" : SelectedKey = "" : ImportPhotoPath = ""
+        SelectedRecord = ""
         Try
-            UpButtom = 0 : Countd1 = 0
+            SelectedRow = 0 : TopIndex = 0
             DataSeqNo = 0 : ButtomRecord = -1
             HideWaitCursor()
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
-            If File.Exists(OpenTextDir1) = True Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Dim tlen As Integer = Sr23.BaseStream.Length : Sr23.Close()
+            RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
+            If File.Exists(RecordFile) = True Then
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                Dim tlen As Integer = RecordReader.BaseStream.Length : RecordReader.Close()
                 ' A file of 3 bytes or fewer holds at most the byte order mark and no record, so
                 ' it is deleted and the screen starts empty.
                 If tlen > 3 Then
-                    ComputeLength()
-                    Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                    ' Position 3 skips the byte order mark, and FillerSeq gets the first record
+                    CountRecordLines()
+                    RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                    ' Position 3 skips the byte order mark, and RecordLine gets the first record
                     ' line, trimmed.
-                    Sr23.BaseStream.Position = 3 : FillerSeq = Trim(Sr23.ReadLine().ToString())
+                    RecordReader.BaseStream.Position = 3 : RecordLine = Trim(RecordReader.ReadLine().ToString())
                 Else
-                    File.Delete(OpenTextDir1)
+                    File.Delete(RecordFile)
                 End If
             End If
-            Dim tpoint1 As New Point : DgId1 = 3
+            Dim tpoint1 As New Point : TopOffset = 3
             tpoint1.X = 0 : tpoint1.Y = 0
             Panel1.Location = tpoint1 : Panel1.Visible = False
             Panel4.Visible = False
@@ -85,9 +85,9 @@ Partial Public Class dalderixProductData
             Label8.Text = Translate("Class", LanguageMark)
             Label6.Text = Translate("Location", LanguageMark)
             Me.Text = Translate("Product Data", LanguageMark)
-            FillerS3 = Translate("Product", LanguageMark)
+            TitlePrefix = Translate("Product", LanguageMark)
             Menu = MainMenu1
-            ' ButtomRecord stays at -1 unless ComputeLength counted a non-empty file, so nothing
+            ' ButtomRecord stays at -1 unless CountRecordLines counted a non-empty file, so nothing
             ' is drawn without data.
             If ButtomRecord >= 0 Then
                 InitDraw3()
@@ -114,45 +114,45 @@ Partial Public Class dalderixProductData
     ''' 100000-byte chunks. DataLong is reset here and ends holding the count; ButtomRecord gets the
     ''' count and ButtomRecord6 one more.
     ''' </summary>
-    Public Function ComputeLength()
+    Public Function CountRecordLines()
         Dim FileLength As Integer, FindCount As Integer = 0, tcount As Integer
         Dim StartFindRec As Integer, tempseq As String
         ' The array is one element longer than the bytes read. Its last element is never written
         ' and stays zero, which is not a CR, so it never adds to the count.
         Dim FindArea() As Byte : ReDim FindArea(100000)
         tempseq = "000000000" : DataLong = 0
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        FileLength = Sr23.BaseStream.Length : Sr23.Close()
-        LGrid1 = FileLength : StartFindRec = 3
-        ' Above 1,000,000 bytes, FillerPos also gets the running record count at the end of each
+        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+        FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
+        RecordFileLength = FileLength : StartFindRec = 3
+        ' Above 1,000,000 bytes, ChunkCounts also gets the running record count at the end of each
         ' chunk as 7 zero-padded digits. For example, totals 850 and 1700 give "00008500001700".
         ' The count must fit in 7 digits for the padding to work.
         If FileLength > 1000000 Then
-            FillerPos = ""
+            ChunkCounts = ""
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
-                Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
-                FindCount = FindLength(FindArea)
-                FillerPos = FillerPos & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
+                RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
+                FindCount = CountLineEnds(FindArea)
+                ChunkCounts = ChunkCounts & tempseq.Substring(0, 7 - DataLong.ToString.Length) & DataLong.ToString
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
             ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
         Else
-            FillerPos = ""
+            ChunkCounts = ""
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
                 tcount = 100000
                 If StartFindRec + 100000 > FileLength Then
                     tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
                 End If
-                Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
-                FindCount = FindLength(FindArea)
+                RecordReader.BaseStream.Read(FindArea, 0, tcount) : RecordReader.Close()
+                FindCount = CountLineEnds(FindArea)
                 StartFindRec = StartFindRec + 100000
             Loop Until StartFindRec >= FileLength
             ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
@@ -165,7 +165,7 @@ Partial Public Class dalderixProductData
     ''' byte 13 is a real line end. The result is the running total in DataLong, not the count for
     ''' this chunk.
     ''' </summary>
-    Function FindLength(ByVal list() As Byte) As Integer
+    Function CountLineEnds(ByVal list() As Byte) As Integer
         Dim ToFind2(0) As Byte, Index As Integer
         ToFind2 = Encoding.Default.GetBytes(vbCr)
         For Index = 0 To list.Length - 1
@@ -173,7 +173,7 @@ Partial Public Class dalderixProductData
                 DataLong = DataLong + 1
             End If
         Next
-        FindLength = DataLong
+        CountLineEnds = DataLong
     End Function
 
     Function FindSequence(ByVal list() As Byte, ByVal value() As Byte) As Integer
@@ -279,8 +279,8 @@ Partial Public Class dalderixProductData
         ' Tab5 = 6 is the same value the protected-new path sets; edit mode sets 7.
         Tab5 = 6 : MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark) : ScrCls()
-        FillerNew = Translate("New", LanguageMark)
-        Me.Text = FillerNew : Menu = MainMenu6
+        NewTitle = Translate("New", LanguageMark)
+        Me.Text = NewTitle : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
 
@@ -298,12 +298,12 @@ Partial Public Class dalderixProductData
     End Sub
 
     Public Function EditMode()
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
-        Call ReadData(EditFillerText) : HideWaitCursor()
+        Call ReadData(SelectedRecord) : HideWaitCursor()
         TextBox1.Focus() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0
@@ -320,7 +320,7 @@ Partial Public Class dalderixProductData
         ' Drops the first character and the last two of the key to form the photo file name. For
         ' example, a 10-character key yields characters 2 to 8. Keys shorter than 3 characters
         ' throw here; an empty key is rejected above.
-        Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Filler = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
         ' The view and delete image items are enabled only when that .jpg exists in
         ' OpenDataDirPhoto.
@@ -338,7 +338,7 @@ Partial Public Class dalderixProductData
     ''' the line found there is loaded.
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
@@ -346,19 +346,19 @@ Partial Public Class dalderixProductData
         Dim NewData2(1) As Byte : NewData2 = Encoding.UTF8.GetBytes(vbLf)
         ' DirS0 must hold the key as well, since FindSequence decides case matching from DirS0,
         ' not from the bytes passed in.
-        Dim NewData3(1) As Byte : DirS0 = FillerSeqNotext
-        Dim ToFindLength As Integer = Encoding.UTF8.GetBytes(FillerSeqNotext).Length
-        Dim ToFind(ToFindLength) As Byte : ToFind = Encoding.UTF8.GetBytes(FillerSeqNotext)
+        Dim NewData3(1) As Byte : DirS0 = SelectedKey
+        Dim ToFindLength As Integer = Encoding.UTF8.GetBytes(SelectedKey).Length
+        Dim ToFind(ToFindLength) As Byte : ToFind = Encoding.UTF8.GetBytes(SelectedKey)
         Dim FileData(100000) As Byte, FindCount As Integer = 0
         Dim FileLength As Integer = 0, Index As Integer, FindPos As Integer
         ShowWaitCursor()
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        FileLength = Sr23.BaseStream.Length : Sr23.Close()
+        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+        FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
         Dim FoundPos As Integer = 3, FoundPos1 As Integer = -1
         Do
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Seek(FoundPos, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(FileData, 0, 100000) : Sr23.Close()
+            RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+            RecordReader.BaseStream.Seek(FoundPos, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(FileData, 0, 100000) : RecordReader.Close()
             FoundPos1 = FindSequence(FileData, ToFind)
             ' Each pass reads 100000 bytes but moves on only 99950, so chunks overlap by 50 bytes.
             ' A key of up to 50 bytes that straddles a boundary is still found whole in the next
@@ -374,13 +374,13 @@ Partial Public Class dalderixProductData
         ' hit at 120 in the chunk read from 99953 gives 99953 + 120 = 100073.
         FoundPos1 = FoundPos - 99950 + FoundPos1
         If FoundPos1 >= 0 Then
-            Sr23.Close() : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            ' DgId1 keeps the byte offset where the matching key starts, and ReadLine returns the
+            RecordReader.Close() : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+            ' TopOffset keeps the byte offset where the matching key starts, and ReadLine returns the
             ' text from there to the line end.
-            Sr23.BaseStream.Position = FoundPos1 : DgId1 = FoundPos1
-            FillerSeq = Sr23.ReadLine().ToString() : Sr23.Close()
+            RecordReader.BaseStream.Position = FoundPos1 : TopOffset = FoundPos1
+            RecordLine = RecordReader.ReadLine().ToString() : RecordReader.Close()
         End If
-        Call ReadData(FillerSeq)
+        Call ReadData(RecordLine)
         HideWaitCursor() : Panelp2.Visible = False
         Dim tpoint1 As New Point
         tpoint1.X = 0 : tpoint1.Y = 0
@@ -388,17 +388,17 @@ Partial Public Class dalderixProductData
         Panel4.Visible = True
         MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark) : Menu = MainMenu6
-        FillerNew = Translate("New", LanguageMark) : Me.Text = FillerNew
+        NewTitle = Translate("New", LanguageMark) : Me.Text = NewTitle
         Tab5 = 6 : ScrCls() : TextBox1.Focus()
     End Sub
 
     ''' <summary>
-    ''' Builds OpenTextDir1b as the first pg3 bytes of the product file, then DirS0 with CRLF, then
+    ''' Builds TempRecordFile as the first pg3 bytes of the product file, then DirS0 with CRLF, then
     ''' the rest of the file from pg3 on. A negative pg3 appends the record at the end instead. The
     ''' product file itself is only read here. pg3 must be a line start at or after offset 3, so
     ''' that neither a record nor the byte order mark is split.
     ''' </summary>
-    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
         Dim FileLength As Integer, FindCount As Integer
         Dim StartFindRec As Integer, FillerData As String = ""
         Dim FillerData1 As String, FileLength1 As Integer
@@ -406,8 +406,8 @@ Partial Public Class dalderixProductData
         FillerData = DirS0
         ' The CreateNew writes below throw if the temp file already exists, so any leftover copy
         ' is removed first.
-        If File.Exists(OpenTextDir1b) = True Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) = True Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             FillerData = FillerData & vbNewLine
@@ -416,87 +416,87 @@ Partial Public Class dalderixProductData
             ' The head is copied in 100000-byte steps. For pg3 = 250000 that means bytes 0-99999,
             ' then 100000-199999, then the last 50000 bytes, 200000-249999.
             If pg3 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
                 ' Copying starts at offset 0, so the existing byte order mark is carried into the
                 ' new file.
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
-                        ReDim FileOut(FileLength) : Sr23.BaseStream.Read(FileOut, 0, FileLength) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        ReDim FileOut(FileLength) : RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
             Else
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
-                Sr23.BaseStream.Read(Aa, 0, pg3) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If
-            Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+            Dim fs3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
             fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            FileLength = Sr23.BaseStream.Length : Sr23.Close()
+            RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+            FileLength = RecordReader.BaseStream.Length : RecordReader.Close()
             FileLength1 = FileLength - pg3
             ' The tail is copied the same way. For example, 150000 bytes after pg3 go as one
             ' 100000-byte block and one 50000-byte block.
             If FileLength1 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close()
                 StartFindRec = pg3 + 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > FileLength Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength1 = FileLength - StartFindRec + 100000
                         ReDim FileOut(FileLength1)
-                        Sr23.BaseStream.Read(FileOut, 0, FileLength1) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength1) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > FileLength
             Else
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
                 Dim FileOut(FileLength1) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, FileLength1) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                RecordReader.BaseStream.Read(FileOut, 0, FileLength1) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs.Write(FileOut, 0, FileLength1) : fs.Close()
             End If
         Else
             ' With no counted records or no file, the record becomes the first line of a new file.
-            If DataLong > 0 And File.Exists(OpenTextDir1) = True Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                pg3 = Sr23.BaseStream.Length : Sr23.Close()
+            If DataLong > 0 And File.Exists(RecordFile) = True Then
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                pg3 = RecordReader.BaseStream.Length : RecordReader.Close()
             Else
                 pg3 = 0
             End If
@@ -504,47 +504,47 @@ Partial Public Class dalderixProductData
             FileLength1 = Encoding.UTF8.GetBytes(FillerData).Length
             ReDim NewData1(FileLength1) : NewData1 = Encoding.UTF8.GetBytes(FillerData)
             If pg3 > 100000 Then
-                FindCount = 0 : Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                FindCount = 0 : RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim FileOut(100000) As Byte
-                Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(FileOut, 0, 100000) : fs.Close() : StartFindRec = 100000
                 Do
                     StartFindRec = StartFindRec + 100000
                     If StartFindRec > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         FileLength = pg3 - StartFindRec + 100000
                         ReDim FileOut(FileLength)
-                        Sr23.BaseStream.Read(FileOut, 0, FileLength) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(FileOut, 0, FileLength) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, FileLength) : fs1.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                        Sr23.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(StartFindRec - 100000, SeekOrigin.Begin)
                         ReDim FileOut(100000)
-                        Sr23.BaseStream.Read(FileOut, 0, 100000) : Sr23.Close()
-                        Dim fs1 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(FileOut, 0, 100000) : RecordReader.Close()
+                        Dim fs1 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         fs1.Write(FileOut, 0, 100000) : fs1.Close()
                     End If
                 Loop Until StartFindRec > pg3
             ElseIf pg3 > 0 Then
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, SeekOrigin.Begin)
+                RecordReader = New StreamReader(RecordFile, Encoding.UTF8)
+                RecordReader.BaseStream.Seek(0, SeekOrigin.Begin)
                 Dim Aa(pg3) As Byte
-                Sr23.BaseStream.Read(Aa, 0, pg3) : Sr23.Close()
-                Dim fs As New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
+                RecordReader.BaseStream.Read(Aa, 0, pg3) : RecordReader.Close()
+                Dim fs As New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
                 fs.Write(Aa, 0, pg3) : fs.Close()
             End If
             If pg3 = 0 Then
                 ' StreamWriter with Encoding.UTF8 writes the byte order mark first, which keeps
                 ' records at offset 3 where the readers start.
-                Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+                Dim Sw2 As New StreamWriter(TempRecordFile, False, Encoding.UTF8)
                 Sw2.NewLine = vbCrLf
                 Sw2.WriteLine(DirS0) : Sw2.Close()
             Else
-                Dim fs3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim fs3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 fs3.Write(NewData1, 0, FileLength1) : fs3.Close()
             End If
         End If

@@ -13,7 +13,7 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Returns a new white bitmap sized to PictureBox3. The caller owns it and must dispose it.
     ''' </summary>
-    Public Function MakeBitmap1(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
+    Public Function MakeWhiteBitmap(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
 
         Dim pixels As Bitmap
         Dim g As Graphics
@@ -103,7 +103,7 @@ Partial Public Class dalderixProductData
     ''' FillerDir is the folder exports are written to.
     ''' </summary>
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then
             FillerDir = FillerDir2 & "\" & FullDir
         Else
@@ -112,7 +112,7 @@ Partial Public Class dalderixProductData
 
     End Sub
     Private Sub MenuItem107_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem107.Click
-        ' Tab3 = 8 returns to MainMenu1. Any other value clears GotNo1, so scrolling reloads
+        ' Tab3 = 8 returns to MainMenu1. Any other value clears IgnoreScroll, so scrolling reloads
         ' records again, and switches to MainMenu314.
         If Tab3 = 8 Then
             Panel5.Visible = False
@@ -123,7 +123,7 @@ Partial Public Class dalderixProductData
             Panel5.Visible = False
             Panelp2.Visible = True
 
-            GotNo1 = 0
+            IgnoreScroll = 0
 
             Me.MenuItem316.Text = Translate("Done", LanguageMark)
             Me.MenuItem326.Text = Translate("Export", LanguageMark)
@@ -135,17 +135,17 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Shows the export panel with MnuBar8: the folder tree (the program folder and \My Documents,
     ''' as the import screen builds it) and the file name, format and columns that MenuItem108 last
-    ''' saved in OpenTextDir1a. A saved column digit 0 checks All fields.
+    ''' saved in SettingsFile. A saved column digit 0 checks All fields.
     ''' </summary>
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         FillerDir0 = FolderTree(TreeView1)
 
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataExport.txt"
+        SettingsFile = OpenDataDirTemp & "\ProductDataExport.txt"
         TextBox18.Text = "ProductData"
-        If File.Exists(OpenTextDir1a) Then
-            Dim Sr95 As StreamReader = New StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        If File.Exists(SettingsFile) Then
+            Dim Sr95 As StreamReader = New StreamReader(SettingsFile, System.Text.Encoding.Default)
             TextBox18.Text = Sr95.ReadLine()
             Setting = Sr95.ReadLine() & "00"
             Sr95.Close()
@@ -169,7 +169,7 @@ Partial Public Class dalderixProductData
     End Sub
 #Region "MenuItem108_Click"
     ''' <summary>
-    ''' Exports all DataLong records of OpenTextDir1 to FillerDir\&lt;TextBox18&gt;.txt, .csv or
+    ''' Exports all DataLong records of RecordFile to FillerDir\&lt;TextBox18&gt;.txt, .csv or
     ''' .xml. CheckBox8 picks XML and CheckBox7 picks CSV; otherwise the export is text. CheckBox1
     ''' exports fields 1 to 9, CheckBox2 fields 1, 3 and 5, CheckBox3 fields 1, 2, 3 and 5, and none
     ''' only field 1.
@@ -181,7 +181,7 @@ Partial Public Class dalderixProductData
         ' runs past the array and ends in the Save Error message.
         Dim StockTakingInfo(10) As String
         ' The export writer and the data reader, closed on the error path too.
-        Dim sw96, sw97 As StreamWriter, Sr23 As StreamReader
+        Dim sw96, sw97 As StreamWriter, RecordReader As StreamReader
 
         Filler = Translate("Do you want to save file?", LanguageMark)
         Filler = Filler & "(" & Translate("Folder", LanguageMark)
@@ -196,9 +196,9 @@ Partial Public Class dalderixProductData
             Dim Filler As String
             ' The settings file is rewritten before the overwrite prompt below, so it records this
             ' choice even if the user then declines.
-            If File.Exists(OpenTextDir1a) = True Then File.Delete(OpenTextDir1a)
-            If (File.Exists(OpenTextDir1a) = False) Then
-                Dim sw95 As StreamWriter = New StreamWriter(OpenTextDir1a, False, System.Text.Encoding.Default)
+            If File.Exists(SettingsFile) = True Then File.Delete(SettingsFile)
+            If (File.Exists(SettingsFile) = False) Then
+                Dim sw95 As StreamWriter = New StreamWriter(SettingsFile, False, System.Text.Encoding.Default)
                 sw95.WriteLine(TextBox18.Text)
 
                 ReadLine = ""
@@ -245,20 +245,20 @@ Partial Public Class dalderixProductData
                     sw96 = New StreamWriter(Datef, False, System.Text.Encoding.UTF8)
                     Filler = ""
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         ' A data file of 3 bytes or fewer holds nothing past the byte order mark,
                         ' so the export file is created empty.
                         If Find1 > 3 Then
 
                             ' Skips the 3-byte UTF-8 byte order mark. Position must be set before
                             ' the first ReadLine, because the reader buffers ahead.
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             ' Reads exactly DataLong lines. If the file holds fewer, ReadLine
                             ' returns Nothing and the export ends with Save Error.
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -316,7 +316,7 @@ Partial Public Class dalderixProductData
                                 sw96.WriteLine(ReadLine)
                             Next i
 
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     sw96.Close()
@@ -342,13 +342,13 @@ Partial Public Class dalderixProductData
                     Filler = ""
 
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -399,7 +399,7 @@ Partial Public Class dalderixProductData
                                 Next j
                                 sw97.WriteLine(ReadLine)
                             Next i
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     sw97.Close()
@@ -431,13 +431,13 @@ Partial Public Class dalderixProductData
                     End If
 
                     ShowWaitCursor()
-                    If File.Exists(OpenTextDir1) = True Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Find1 = Sr23.BaseStream.Length
+                    If File.Exists(RecordFile) = True Then
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        Find1 = RecordReader.BaseStream.Length
                         If Find1 > 3 Then
-                            Sr23.BaseStream.Position = 3
+                            RecordReader.BaseStream.Position = 3
                             For i As Integer = 0 To DataLong - 1
-                                ReadLine = Trim(Sr23.ReadLine().ToString())
+                                ReadLine = Trim(RecordReader.ReadLine().ToString())
                                 TempData = ReadLine
                                 Nc1 = 0
                                 TabsPos = 0
@@ -517,7 +517,7 @@ Partial Public Class dalderixProductData
                                 XProductData.AppendChild(XProduct)
                             Next i
 
-                            Sr23.Close()
+                            RecordReader.Close()
                         End If
                     End If
                     ' With no records read, this still writes the XML declaration and an empty
@@ -531,7 +531,7 @@ Partial Public Class dalderixProductData
             ' Set only after a completed export. MenuItem53 mails this path.
             TimeOutFile = Datef
         Catch ex As Exception
-            If Not Sr23 Is Nothing Then Sr23.Close()
+            If Not RecordReader Is Nothing Then RecordReader.Close()
             If Not sw96 Is Nothing Then sw96.Close()
             If Not sw97 Is Nothing Then sw97.Close()
             HideWaitCursor()
@@ -541,20 +541,20 @@ Partial Public Class dalderixProductData
     End Sub
 #End Region
     ''' <summary>
-    ''' Starts tmail.exe to mail Os1 as an attachment. Os2 holds the address, subject and body on
+    ''' Starts tmail.exe to mail AttachFile as an attachment. AddressFile holds the address, subject and body on
     ''' its first three lines and is created with default values when missing. Further lines are
     ''' ignored.
     ''' </summary>
-    Public Function MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
+    Public Function MailOutfile(ByVal AttachFile As String, ByVal AddressFile As String)
 
-        If File.Exists(Os1) = False Then
+        If File.Exists(AttachFile) = False Then
             Filler = Translate("File not found.", LanguageMark)
             Dim ansx = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Function
         End If
 
-        If (File.Exists(Os2) = False) Then
-            Dim sw4 As StreamWriter = New StreamWriter(Os2, False, System.Text.Encoding.UTF8)
+        If (File.Exists(AddressFile) = False) Then
+            Dim sw4 As StreamWriter = New StreamWriter(AddressFile, False, System.Text.Encoding.UTF8)
             sw4.WriteLine("12345@mail.com")
             sw4.WriteLine("Invoice File")
             sw4.WriteLine("Attachmen file")
@@ -566,7 +566,7 @@ Partial Public Class dalderixProductData
         Myprinter = ""
         Myprinter1 = ""
         Myprinter2 = ""
-        Dim SR95 As StreamReader = New StreamReader(Os2, System.Text.Encoding.UTF8)
+        Dim SR95 As StreamReader = New StreamReader(AddressFile, System.Text.Encoding.UTF8)
         While SR95.Peek <> -1
             Select Case Find1
                 Case 0
@@ -597,7 +597,7 @@ Partial Public Class dalderixProductData
         " -to " & Chr(34) & Myprinter & Chr(34) & _
         " -subject " & Chr(34) & Myprinter1 & Chr(34) & _
         " -body " & Chr(34) & Myprinter2 & Chr(34) & _
-        " -attach " & Chr(34) & Os1 & Chr(34)
+        " -attach " & Chr(34) & AttachFile & Chr(34)
 
         OpenNETCF.Diagnostics.Process.Start("tmail.exe", SmailTemp1)
 
@@ -606,8 +606,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
         ' Nothing is mailed until an export has completed.
         If TimeOutFile = "" Then Exit Sub
-        Dim Os2 As String = OpenDataDirData & "\MailAddressPro.txt"
-        MailOutfile(TimeOutFile, Os2)
+        MailOutfile(TimeOutFile, OpenDataDirData & "\MailAddressPro.txt")
     End Sub
     ''' <summary>
     ''' CheckBox6, 7 and 8 act as one choice of format. Unchecking the chosen box leaves none
@@ -667,20 +666,20 @@ Partial Public Class dalderixProductData
 
 #Region "VScrollBar1_ValueChanged"
     ''' <summary>
-    ''' Loads the record at the scroll position into FillerSeq and redraws. While GotNo1 is non-zero
+    ''' Loads the record at the scroll position into RecordLine and redraws. While IgnoreScroll is non-zero
     ''' this handler does nothing.
     ''' </summary>
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim ComePos, ComeBefore As Integer
-        If GotNo1 <> 0 Then Exit Sub
-        ' Without FillerPos the '^' count starts from the top of the file. With it, the scan
-        ' starts at a 100000-byte boundary taken from FillerPos.
-        If FillerPos = "" Then
-            Countd1 = VScrollBar1.Value
-            DgId1 = ComputeLengthBe(OpenTextDir1, Countd1)
+        If IgnoreScroll <> 0 Then Exit Sub
+        ' Without ChunkCounts the '^' count starts from the top of the file. With it, the scan
+        ' starts at a 100000-byte boundary taken from ChunkCounts.
+        If ChunkCounts = "" Then
+            TopIndex = VScrollBar1.Value
+            TopOffset = RecordOffset(RecordFile, TopIndex)
         Else
             Dim V As Integer
-            Countd1 = VScrollBar1.Value
+            TopIndex = VScrollBar1.Value
             ComePos = 0
             ComeBefore = 0
             Dim LastSeekPos As Integer = 0
@@ -692,11 +691,11 @@ Partial Public Class dalderixProductData
             ' offset past the byte order mark. LastSeekPos keeps the last entry below the position.
             ' For example, entries 0000000, 0000412, 0000830 with position 500 give ComePos 2,
             ' ComeBefore 200003 and LastSeekPos 412.
-            For V = 0 To FillerPos.Length - 1 Step 7
-                ' Each 7-character slice is converted to Integer, so FillerPos must hold only
+            For V = 0 To ChunkCounts.Length - 1 Step 7
+                ' Each 7-character slice is converted to Integer, so ChunkCounts must hold only
                 ' digits and its length must be a multiple of 7.
-                Vtemp1 = FillerPos.Substring(V, 7)
-                If Vtemp1 >= Countd1 Then
+                Vtemp1 = ChunkCounts.Substring(V, 7)
+                If Vtemp1 >= TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
                 End If
@@ -706,28 +705,28 @@ Partial Public Class dalderixProductData
             ' The count preset below takes the record that ends first in the chunk to start before
             ' it. When the byte before the chunk is a CR or LF, that record starts in the chunk,
             ' so one less record lies before it.
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
-            V = Sr23.BaseStream.ReadByte()
-            Sr23.Close()
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(ComeBefore - 1, SeekOrigin.Begin)
+            V = RecordReader.BaseStream.ReadByte()
+            RecordReader.Close()
             If V = 10 Or V = 13 Then LastSeekPos = LastSeekPos - 1
             ' When no entry was passed the count starts at 0, and Posin is raised by one to match
-            ' ComputeLengthBe, which starts counting at -1.
+            ' RecordOffset, which starts counting at -1.
             If ComePos = 0 Then
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
 
             End If
         End If
 
         ' A result of -1 (not found), or a position inside the byte order mark, falls back to the
         ' first byte after it.
-        If DgId1 < 3 Then DgId1 = 3
+        If TopOffset < 3 Then TopOffset = 3
         ' The line read starts at the matched '^' byte.
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine().ToString()
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Position = TopOffset
+        RecordLine = RecordReader.ReadLine().ToString()
 
         InitDraw3()
 
@@ -735,17 +734,17 @@ Partial Public Class dalderixProductData
 #End Region
 
     ''' <summary>
-    ''' Same scan as ComputeLengthBe, but it starts at byte offset ComePos with the '^' count preset
+    ''' Same scan as RecordOffset, but it starts at byte offset ComePos with the '^' count preset
     ''' to ComeBefore. Returns the file offset of the '^' that brings the count to Posin, or -1 if
     ''' the end of the file comes first.
     ''' </summary>
-    Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
+    Public Function RecordOffsetFrom(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
         Dim Find1, ReadTot, linew, getchar As Integer
         getchar = 0
         Dim tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
-        ' DataLong is borrowed as the running '^' counter for FindLengthBe and is restored before
+        ' DataLong is borrowed as the running '^' counter for FindRecordMark and is restored before
         ' returning.
         DataLong = ComeBefore
         Dim read1 As StreamReader = New StreamReader(Sfn, System.Text.Encoding.UTF8)
@@ -766,7 +765,7 @@ Partial Public Class dalderixProductData
             End If
             finfo1.BaseStream.Read(list, 0, getchar)
             finfo1.Close()
-            Find1 = FindLengthBe(list, Posin)
+            Find1 = FindRecordMark(list, Posin)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
 
@@ -784,7 +783,7 @@ Partial Public Class dalderixProductData
     End Function
 
     ''' <summary>
-    ''' Same as FindLengthBe.
+    ''' Same as FindRecordMark.
     ''' </summary>
     Public Function FindLengthBe1(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
         Dim endp1 As Integer = -1
@@ -807,7 +806,7 @@ Partial Public Class dalderixProductData
     ''' Returns the byte offset of the (Posin + 1)-th '^' after the 3-byte byte order mark, or -1.
     ''' Posin 0 finds the first '^'.
     ''' </summary>
-    Public Function ComputeLengthBe(ByVal Sfn As String, ByVal Posin As Integer)
+    Public Function RecordOffset(ByVal Sfn As String, ByVal Posin As Integer)
 
         Dim Find1, ReadTot, linew, getchar As Integer
         getchar = 0
@@ -833,7 +832,7 @@ Partial Public Class dalderixProductData
             End If
             finfo1.BaseStream.Read(list, 0, getchar)
             finfo1.Close()
-            Find1 = FindLengthBe(list, Posin)
+            Find1 = FindRecordMark(list, Posin)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
 
@@ -851,7 +850,7 @@ Partial Public Class dalderixProductData
     ''' equals Posin1, or -1. Searching raw bytes is exact for UTF-8 data, because bytes inside
     ''' multi-byte characters are never below 0x80.
     ''' </summary>
-    Public Function FindLengthBe(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
+    Public Function FindRecordMark(ByVal list() As Byte, ByVal Posin1 As Integer) As Int32
         Dim endp1 As Integer = -1
         Dim lin23 As Integer
         Dim str1(0) As Byte

@@ -99,10 +99,10 @@ Partial Public Class dalderixProductData
         ShowWaitCursor()
         ' The number is unchanged from the current record, so this is an update in place.
         ' Otherwise the record is saved under a new number.
-        If Texto3 = FillerSeqNotext Then
+        If Texto3 = SelectedKey Then
             Texto5 = ""
-            PO3 = FillerWriteFile2(Texto5)
-            FillerWriteFile4(LView3)
+            PO3 = BuildRecordAndFindPlace(Texto5)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 1
             ' A result of -2 is read as the key being present. Any other value ends here with
             ' "Data not found".
@@ -112,63 +112,63 @@ Partial Public Class dalderixProductData
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             ' MsgBox style 4 shows Yes and No buttons, and 7 is the value returned for No.
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then Exit Sub
         Else
-            Texto5 = FillerSeqNotext
+            Texto5 = SelectedKey
             ' Any earlier TempProductData1.txt is removed before this pass writes it.
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
             End If
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
-            PO3 = FillerWriteFile21(ProductX1)
-            FillerWriteFile4(LView3)
+            RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
+            PO3 = FindSelectedRecord(ProductX1)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 2
             If PO3 <> -2 Then
                 ReadData(Texto4)
                 HideWaitCursor()
-                ' OpenTextDir1 and OpenTextDir1b are shared with other code. Every early exit from
+                ' RecordFile and TempRecordFile are shared with other code. Every early exit from
                 ' this branch must first reset them to the main data file and TempProductData.txt.
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
-            SR1 = New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
+            ReplaceRecordInTemp(FoundKeyOffset)
+            SR1 = New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             KK = SR1.BaseStream.Length
             SR1.Close()
             ' A file of 3 bytes or fewer holds no records, because records start at offset 3.
-            If KK <= 3 Then File.Delete(OpenTextDir1b)
-            OpenTextDir1 = OpenDataDirData & "\TempProductData1.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            If KK <= 3 Then File.Delete(TempRecordFile)
+            RecordFile = OpenDataDirData & "\TempProductData1.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
             ReadData(Texto4)
-            PO3 = FillerWriteFile2(ProductX1)
+            PO3 = BuildRecordAndFindPlace(ProductX1)
             ' On this second pass a result of -2 means the new number is already in use, so the
             ' save stops.
             If PO3 = -2 Then
                 HideWaitCursor()
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Filler = Translate("Data repeat", LanguageMark)
                 I = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
-                FillerWriteFile1(PO3)
+                InsertRecordInTemp(PO3)
             End If
 
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             I = MsgBox(Filler, 4, MessageTitle)
             If I = 7 Then
-                OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
             ' The key has the form "^" & number & " ~", so Substring(1, Length - 3) strips those
@@ -190,23 +190,23 @@ Partial Public Class dalderixProductData
                 File.Move(Texto5, Texto1)
             End If
         End If
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         ShowWaitCursor()
         ' File.Move does not overwrite, so the data file is deleted before the temp file takes its
         ' name.
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        File.Delete(RecordFile)
+        File.Move(TempRecordFile, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
         End If
-        ComputeLength()
+        CountRecordLines()
         E1.X = 0
         E1.Y = 0
         Panelp2.Location = E1
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
         DirS0 = Texto3
         ' The search compares raw UTF-8 bytes, so the key is searched in its byte form, and all
         ' offsets are byte offsets.
@@ -217,10 +217,10 @@ Partial Public Class dalderixProductData
         SearchLocation = 0
         PO2 = 0
         PO1 = -1
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        PO2 = Sr23.BaseStream.Length
-        Sr23.Close()
-        LGrid1 = PO2
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        PO2 = RecordReader.BaseStream.Length
+        RecordReader.Close()
+        RecordFileLength = PO2
         BufferSearchLen = 3
         PO1 = -1
         ' The key is searched in 100000-byte windows that start at byte 3 and move on by 99950.
@@ -228,10 +228,10 @@ Partial Public Class dalderixProductData
         ' whole inside one window. For example, the window at 3 covers bytes 3 to 100002, and the
         ' next one starts at 99953.
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(BufferSearch, 0, 100000)
-            Sr23.Close()
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(BufferSearchLen, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(BufferSearch, 0, 100000)
+            RecordReader.Close()
             PO1 = FindSequence(BufferSearch, Byte1)
             BufferSearchLen = BufferSearchLen + 99950
         Loop Until (PO1 >= 0 Or (BufferSearchLen >= PO2))
@@ -240,29 +240,29 @@ Partial Public Class dalderixProductData
             ' The loop had already added the step after its last read, so that step is taken back
             ' here. The result is the absolute byte offset of the match.
             SearchLocation = BufferSearchLen - 99950 + PO1
-            Countd1 = ComputeLength1a(SearchLocation)
+            TopIndex = RecordIndexAt(SearchLocation)
             ' A match among the first five records restarts the view at the first record. A match
             ' in the last five goes through EndPos. Any other match is read at its own offset.
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
-                    DgId1 = SearchLocation
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
+                    TopOffset = SearchLocation
                     SeleIndex = 1
-                    Upbot = 1
-                    EditFillerText = Texto3
+                    SelectByKey = 1
+                    SelectedRecord = Texto3
                     EndPos()
                 Else
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = SearchLocation
-                    FillerSeq = Sr23.ReadLine.ToString
-                    DgId1 = SearchLocation
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = SearchLocation
+                    RecordLine = RecordReader.ReadLine.ToString
+                    TopOffset = SearchLocation
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
-                DgId1 = 3
-                FillerSeq = Sr23.ReadLine.ToString
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
+                TopOffset = 3
+                RecordLine = RecordReader.ReadLine.ToString
             End If
         End If
 
@@ -279,8 +279,8 @@ Partial Public Class dalderixProductData
         ' SeleIndex stays 0 unless EndPos already drew the view, so the view is drawn here in that
         ' case.
         If SeleIndex = 0 Then
-            Upbot = 1
-            EditFillerText = Texto3
+            SelectByKey = 1
+            SelectedRecord = Texto3
             InitDraw3()
         End If
         Panel1.Visible = False
@@ -302,7 +302,7 @@ Partial Public Class dalderixProductData
     ''' the index of the record found at Pg1. Each read is at most 100000 bytes, and the last one is
     ''' cut to Pg1 - KK1 bytes.
     ''' </summary>
-    Function ComputeLength1a(ByVal Pg1 As Integer) As Object
+    Function RecordIndexAt(ByVal Pg1 As Integer) As Object
         Dim KK1 As Integer
         Dim By1 As Integer
         Dim PP1 As Integer
@@ -313,8 +313,8 @@ Partial Public Class dalderixProductData
         PP1 = 0
         KK1 = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(KK1, SeekOrigin.Begin)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(KK1, SeekOrigin.Begin)
             By1 = 100000
             If (KK1 + 100000) > Pg1 Then
                 By1 = Pg1 - KK1
@@ -322,9 +322,9 @@ Partial Public Class dalderixProductData
                 ' counted as a "^".
                 ReDim Byte1(By1)
             End If
-            Sr23.BaseStream.Read(Byte1, 0, By1)
-            Sr23.Close()
-            By1 = FindLength1a(Byte1)
+            RecordReader.BaseStream.Read(Byte1, 0, By1)
+            RecordReader.Close()
+            By1 = CountRecordMarks(Byte1)
             PP1 = PP1 + By1
             KK1 = KK1 + 100000
         Loop While KK1 < Pg1
@@ -334,7 +334,7 @@ Partial Public Class dalderixProductData
     ''' Counting a raw byte works because in UTF-8 this ASCII byte never appears inside a multi-byte
     ''' character.
     ''' </summary>
-    Function FindLength1a(ByVal list As Byte()) As Integer
+    Function CountRecordMarks(ByVal list As Byte()) As Integer
         Dim I As Integer
         Dim PP As Integer
         Dim StartupPath3 As Byte()
@@ -343,7 +343,7 @@ Partial Public Class dalderixProductData
         ReDim StartupPath3(0)
         StartupPath3 = System.Text.Encoding.Default.GetBytes("^")
         For I = 0 To list.Length - 1
-            If list(I) = CInt(StartupPath3(0)) Then
+            If list(I) = StartupPath3(0) Then
                 PP = PP + 1
             End If
         Next
@@ -358,15 +358,15 @@ Partial Public Class dalderixProductData
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
-        ElseIf FillerSeqNotext = "" Then
+        ElseIf SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
         ShowWaitCursor()
-        ReadData(EditFillerText)
-        I = FillerWriteFile2(DirS0)
-        FillerWriteFile4(LView3)
+        ReadData(SelectedRecord)
+        I = BuildRecordAndFindPlace(DirS0)
+        FindNextRecordStart(FoundKeyOffset)
         LView2 = 2
         If I <> -2 Then
             HideWaitCursor()
@@ -374,7 +374,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        FillerWriteFile3(LView3)
+        ReplaceRecordInTemp(FoundKeyOffset)
         HideWaitCursor()
         ' Deleting a record takes two separate confirmations.
         Filler = Translate("Do you want to delete?", LanguageMark)
@@ -384,7 +384,7 @@ Partial Public Class dalderixProductData
         KK2 = MsgBox(Filler, 4, MessageTitle)
         If KK2 = 7 Then Exit Sub
         ShowWaitCursor()
-        DirS0 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        DirS0 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         DirS0 = OpenDataDirPhoto & "\" & Trim(DirS0) & ".jpg"
         ' The photo of the deleted record is removed as well, and any failure to do so is ignored.
         If File.Exists(DirS0) Then
@@ -394,23 +394,23 @@ Partial Public Class dalderixProductData
             End Try
         End If
 
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        KK2 = Sr23.BaseStream.Length
-        Sr23.Close()
+        File.Delete(RecordFile)
+        File.Move(TempRecordFile, RecordFile)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        KK2 = RecordReader.BaseStream.Length
+        RecordReader.Close()
         ' At 3 bytes or fewer no records remain. The empty file is deleted and all position
         ' counters are reset.
         If KK2 > 3 Then
-            ComputeLength()
+            CountRecordLines()
         Else
-            FillerSeqNotext = ""
-            File.Delete(OpenTextDir1)
-            UpButtom = 0
-            Countd1 = 0
+            SelectedKey = ""
+            File.Delete(RecordFile)
+            SelectedRow = 0
+            TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
-            DgId1 = 3
+            TopOffset = 3
             ButtomRecord = 0
         End If
         E1.X = 0
@@ -426,10 +426,10 @@ Partial Public Class dalderixProductData
             Dim TextX As String
             Dim Byt1() As Byte
             Dim PO3 As Integer
-            M1 = DgId1
+            M1 = TopOffset
             ' Reads up to 2048 bytes that end at the current record, to find where the previous
             ' record starts. Near the start of the file the window shrinks. For example, with
-            ' DgId1 = 300, M4 becomes -1748, so 300 bytes are read from offset 0.
+            ' TopOffset = 300, M4 becomes -1748, so 300 bytes are read from offset 0.
             M4 = M1 - 2048
             ByteX = 2048
             If M4 < 0 Then
@@ -437,10 +437,10 @@ Partial Public Class dalderixProductData
                 M4 = 0
             End If
             ReDim Byt1(ByteX)
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(M4, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(Byt1, 0, ByteX)
-            Sr23.Close()
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(M4, SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(Byt1, 0, ByteX)
+            RecordReader.Close()
             TextX = System.Text.Encoding.UTF8.GetString(Byt1, 0, ByteX)
             M4 = TextX.Length - 1
             PO3 = 0
@@ -456,28 +456,28 @@ Partial Public Class dalderixProductData
             Loop While PO3 < 2 And ByteX > 0
             If PO3 < 2 Then
                 M1 = 3
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
-                DgId1 = 3
-                Countd1 = 0
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
+                TopOffset = 3
+                TopIndex = 0
             Else
                 TextX1 = TextX.Substring(ByteX + 2)
                 ByteX = UTF8.GetBytes(TextX1).Length
                 ' This moves back by the byte length of the previous record plus its CRLF. For
-                ' example, with DgId1 = 500 and a 40-byte record, DgId1 becomes 460.
+                ' example, with TopOffset = 500 and a 40-byte record, TopOffset becomes 460.
                 M1 = M1 - ByteX - 1
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = M1 + 1
-                DgId1 = M1 + 1
-                Countd1 = Countd1 - 1
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = M1 + 1
+                TopOffset = M1 + 1
+                TopIndex = TopIndex - 1
             End If
-            FillerSeq = Sr23.ReadLine.ToString
+            RecordLine = RecordReader.ReadLine.ToString
             InitDraw3()
         Else
             ' No records are left, so a blank image and a "0/0" title are shown.
             ListBitmap = Nothing
             ListBitmap = New Bitmap(480, 276)
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
             Me.Text = "0/0"
         End If
         Panel1.Visible = False
@@ -497,7 +497,7 @@ Partial Public Class dalderixProductData
     Private Sub MenuItem23_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
         Dim J As Integer
         Dim Text2 As String
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
 
         If Not File.Exists(Text2) Then
@@ -508,7 +508,7 @@ Partial Public Class dalderixProductData
         Filler = Translate("Do you want to delete?", LanguageMark)
         J = MsgBox(Filler, 4, MessageTitle)
         If J = 7 Then Exit Sub
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
             Try
@@ -526,7 +526,7 @@ Partial Public Class dalderixProductData
         MenuItem14.Text = Translate("Import image file", LanguageMark)
         MenuItem22.Text = Translate("View image", LanguageMark)
         MenuItem23.Text = Translate("Delete image", LanguageMark)
-        Filler = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Filler = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Filler = OpenDataDirPhoto & "\" & Trim(Filler) & ".jpg"
         ' The image items are enabled only if the photo still exists, because a failed delete
         ' above raises no message.
@@ -624,7 +624,7 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Public Function ViewImage()
         Dim Text2 As String
-        Text2 = Trim(FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)) & ".jpg"
+        Text2 = Trim(SelectedKey.Substring(1, SelectedKey.Length - 3)) & ".jpg"
         If Not File.Exists(OpenDataDirPhoto & "\" & Text2) Then
             Filler = Translate("Image file not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
@@ -647,7 +647,7 @@ Partial Public Class dalderixProductData
     End Function
 
     Private Sub MenuItem26_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
@@ -686,7 +686,7 @@ Partial Public Class dalderixProductData
         ListView2.Items.Clear()
         ListView2.FullRowSelect = True
         ListView2.Columns.Add(New smartsaleproimport.ColHeader(Translate("File", LanguageMark) & "(jpg)", 238, HorizontalAlignment.Left, True))
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label12.Text = ""
         MenuItem19.Text = Translate("Done", LanguageMark)
         MenuItem20.Text = Translate("Accept", LanguageMark)
@@ -699,28 +699,28 @@ Partial Public Class dalderixProductData
 
     Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
         ' Rooted as in TreeView1_AfterSelect; FillerDir1 is the folder listed.
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = FillerDir2 & "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView2.Items.Clear()
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label12.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
-            Dim Lditem() As String = {p1.Name.ToString()}
+            Dim Lditem() As String = {p1.Name}
             ListView2.Items.Add(New ListViewItem(Lditem))
         Next
         ListView2.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView2.Items.Count
     End Sub
 
     ''' <summary>
-    ''' Keeps the chosen picture in FillerSeqNoJpg and shows its date and size in Label12, as the
+    ''' Keeps the chosen picture in ImportPhotoPath and shows its date and size in Label12, as the
     ''' import screen does: 2560 bytes show "2KB  512Bytes".
     ''' </summary>
     Private Sub ListView2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
         Dim Size_file As Integer
         If ListView2.SelectedIndices.Count > 0 Then
-            FillerSeqNoJpg = FillerDir1 & "\" & ListView2.FocusedItem.SubItems(0).Text
-            Filler = File.GetLastWriteTime(FillerSeqNoJpg).Date.Year.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Month.ToString & "/" & File.GetLastWriteTime(FillerSeqNoJpg).Date.Day.ToString
-            Size_file = New FileInfo(FillerSeqNoJpg).Length
+            ImportPhotoPath = FillerDir1 & "\" & ListView2.FocusedItem.SubItems(0).Text
+            Filler = File.GetLastWriteTime(ImportPhotoPath).Date.Year.ToString & "/" & File.GetLastWriteTime(ImportPhotoPath).Date.Month.ToString & "/" & File.GetLastWriteTime(ImportPhotoPath).Date.Day.ToString
+            Size_file = New FileInfo(ImportPhotoPath).Length
             If Fix(Size_file / 1024) > 0 Then
                 Filler = Filler & "   " & Fix(Size_file / 1024) & "KB  " & (Size_file Mod 1024) & "Bytes"
             Else
@@ -736,18 +736,18 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         Dim Text2 As String
-        If FillerSeqNoJpg = "" Then
+        If ImportPhotoPath = "" Then
             Filler = Translate("File not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If File.Exists(Text2) Then
             Filler = Translate("Do you want to overwrite existing file?", LanguageMark)
             If MsgBox(Filler, 4, MessageTitle) = 7 Then Exit Sub
         End If
-        File.Copy(FillerSeqNoJpg, Text2, True)
+        File.Copy(ImportPhotoPath, Text2, True)
         MenuItem22.Enabled = True
         MenuItem23.Enabled = True
         MenuItem19_Click(sender, e)
@@ -767,12 +767,12 @@ Partial Public Class dalderixProductData
     ''' </summary>
     Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
         Dim Text2 As String
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        Text2 = FillerSeqNotext.Substring(1, FillerSeqNotext.Length - 3)
+        Text2 = SelectedKey.Substring(1, SelectedKey.Length - 3)
         Text2 = OpenDataDirPhoto & "\" & Trim(Text2) & ".jpg"
         If Not File.Exists(Text2) Then
             Filler = Translate("Image file not found.", LanguageMark)
@@ -785,9 +785,9 @@ Partial Public Class dalderixProductData
             File.Delete(Text2)
         Catch ex As Exception
         End Try
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine().ToString()
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Position = TopOffset
+        RecordLine = RecordReader.ReadLine().ToString()
         InitDraw3()
     End Sub
 End Class

@@ -8,8 +8,8 @@ Partial Public Class dalderixProductData
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Fills DisplayText with one page of up to five records and draws it. The caller must already
-    ''' have opened Sr23 at the top record's offset and read that record into FillerSeq. This reads
-    ''' the next four lines and then closes Sr23. Each entry is prefixed "B~" for the selected row
+    ''' have opened RecordReader at the top record's offset and read that record into RecordLine. This reads
+    ''' the next four lines and then closes RecordReader. Each entry is prefixed "B~" for the selected row
     ''' and "W~" for the others.
     ''' </summary>
     Private Sub InitDraw3()
@@ -24,7 +24,7 @@ Partial Public Class dalderixProductData
         Dim Filler As String
         ' This local shadows the form field of the same name, so assignments below never reach the
         ' field that PictureBox3_MouseDown compares.
-        Dim FillerSeqSearch As String
+        Dim LastTapKey As String
         Dim rn As New System.Random
 
         i = 0
@@ -41,39 +41,39 @@ Partial Public Class dalderixProductData
         QuantityNO = 1
         TileWidth = 480
         TileHeight = 276
-        GotNo1 = 1
+        IgnoreScroll = 1
         ' With ButtomRecord records the maximum is ButtomRecord - 1, so 10 records give 9.
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
-        VScrollBar1.Value = Countd1
-        GotNo1 = 0
+        VScrollBar1.Value = TopIndex
+        IgnoreScroll = 0
         VScrollBar1.BringToFront()
-        aa1 = FillerSeq
+        aa1 = RecordLine
 
         Filler = aa1
-        ' With Upbot = 0 the selection is row UpButtom. Otherwise it follows the row whose key,
-        ' the text up to and including the first "~", equals EditFillerText, and UpButtom moves to
+        ' With SelectByKey = 0 the selection is row SelectedRow. Otherwise it follows the row whose key,
+        ' the text up to and including the first "~", equals SelectedRecord, and SelectedRow moves to
         ' that row.
-        If Upbot = 0 Then
-            If UpButtom = 0 Then
+        If SelectByKey = 0 Then
+            If SelectedRow = 0 Then
                 DisplayText(i) = "B~" & Filler & "~"
                 ' Every record needs a "~". Without one, IndexOf returns -1 and Substring(0, -1)
                 ' throws.
-                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                SelectedRecord = aa1
+                Me.Text = TitlePrefix & CStr(TopIndex + 1) & "/" & CStr(DataLong)
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
             End If
         Else
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-            If dd1 = EditFillerText Then
-                UpButtom = 0
+            If dd1 = SelectedRecord Then
+                SelectedRow = 0
                 DisplayText(i) = "B~" & Filler & "~"
-                FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1) & "/" & CStr(DataLong)
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                SelectedRecord = aa1
+                Me.Text = TitlePrefix & CStr(TopIndex + 1) & "/" & CStr(DataLong)
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
             Else
                 DisplayText(i) = "W~" & Filler & "~"
             End If
@@ -81,47 +81,47 @@ Partial Public Class dalderixProductData
 
         For i = 1 To 4
             ' Rows past the last record stay empty, so the last page can show fewer than five.
-            If Countd1 + i < DataLong Then
+            If TopIndex + i < DataLong Then
                 aa1 = ""
                 bb1 = ""
                 cc1 = ""
                 DisplayText(i) = ""
-                aa1 = Sr23.ReadLine().ToString()
+                aa1 = RecordReader.ReadLine().ToString()
 
                 m = aa1.IndexOf("~")
-                FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                 Filler = aa1
-                If Upbot = 0 Then
-                    If i = UpButtom Then
+                If SelectByKey = 0 Then
+                    If i = SelectedRow Then
                         DisplayText(i) = "B~" & Filler & "~"
-                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                        EditFillerText = aa1
+                        SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        SelectedRecord = aa1
                         ' The title shows the 1-based position of the selected record. With
-                        ' Countd1 = 10 and row 2 selected it shows 13/DataLong.
-                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
-                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                        ' TopIndex = 10 and row 2 selected it shows 13/DataLong.
+                        Me.Text = TitlePrefix & CStr(TopIndex + 1 + SelectedRow) & "/" & CStr(DataLong)
+                        LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
                     End If
                 Else
                     dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                    If dd1 = EditFillerText Then
-                        UpButtom = i
+                    If dd1 = SelectedRecord Then
+                        SelectedRow = i
                         DisplayText(i) = "B~" & Filler & "~"
-                        FillerSeqNotext = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
-                        EditFillerText = aa1
-                        Me.Text = FillerS3 & CStr(Countd1 + 1 + UpButtom) & "/" & CStr(DataLong)
-                        FillerSeqSearch = Trim(aa1.Substring(0, aa1.IndexOf("~")))
+                        SelectedKey = Trim(aa1.Substring(0, aa1.IndexOf("~") + 1))
+                        SelectedRecord = aa1
+                        Me.Text = TitlePrefix & CStr(TopIndex + 1 + SelectedRow) & "/" & CStr(DataLong)
+                        LastTapKey = Trim(aa1.Substring(0, aa1.IndexOf("~")))
                     Else
                         DisplayText(i) = "W~" & Filler & "~"
                     End If
                 End If
             End If
         Next i
-        ' Upbot only affects the redraw just done.
-        Upbot = 0
-        Sr23.Close()
+        ' SelectByKey only affects the redraw just done.
+        SelectByKey = 0
+        RecordReader.Close()
         Cp1 = 0
         i = 0
         ' Define a new instance of the DataDraw class.
@@ -151,8 +151,8 @@ Partial Public Class dalderixProductData
         ' A tap counts as a double tap when it comes within two seconds of the previous one and
         ' selects the product that tap selected (the key saved after it). EditMode then opens only
         ' outside search mode.
-        If TimeT3 + 2 >= mo1 Then
-            If FillerSeqSearch = FillerSeqNotext Then
+        If LastTapTime + 2 >= mo1 Then
+            If LastTapKey = SelectedKey Then
                 qq1 = 1
             Else
                 qq1 = 0
@@ -160,7 +160,7 @@ Partial Public Class dalderixProductData
         Else
             qq1 = 0
         End If
-        TimeT3 = mo1
+        LastTapTime = mo1
         ' Rows are about 48 pixels high. Y = 100 gives Int(106 / 51) = 2, the third row. Deeper
         ' taps are clamped to 4, the fifth and last drawn row.
         j3 = Int(e.Y * 1.06 / 51)
@@ -171,22 +171,22 @@ Partial Public Class dalderixProductData
             End If
             ' Taps on a row index at or past the record count are ignored.
             If j3 < ButtomRecord Then
-                UpButtom = j3
-                ' The file is reopened at DgId1, the top row's byte offset, because InitDraw3
+                SelectedRow = j3
+                ' The file is reopened at TopOffset, the top row's byte offset, because InitDraw3
                 ' reads the page from there and closes the reader.
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = DgId1
-                FillerSeq = Sr23.ReadLine().ToString()
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = TopOffset
+                RecordLine = RecordReader.ReadLine().ToString()
                 InitDraw3()
-                If qq1 = 1 And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then
+                If qq1 = 1 And LastTapKey = SelectedKey And Tab9 = 0 Then
                     EditMode()
                 End If
-                FillerSeqSearch = FillerSeqNotext
+                LastTapKey = SelectedKey
             End If
         End If
     End Sub
     ''' <summary>
-    ''' Moves to the last page and selects its last row. DgId1 must end at the byte offset of the
+    ''' Moves to the last page and selects its last row. TopOffset must end at the byte offset of the
     ''' page's first record.
     ''' </summary>
     Public Function EndPos() As Object
@@ -201,13 +201,13 @@ Partial Public Class dalderixProductData
         Dim bufsnd2 As Byte()
 
         bufera2 = "                            "
-        UpButtom = 0
+        SelectedRow = 0
         If ButtomRecord > 4 Then
-            Countd1 = ButtomRecord - 5
-            UpButtom = 4
-            ' Reads at most the last 4096 bytes before LGrid1. A smaller file shrinks the window
+            TopIndex = ButtomRecord - 5
+            SelectedRow = 4
+            ' Reads at most the last 4096 bytes before RecordFileLength. A smaller file shrinks the window
             ' to B bytes from offset 0.
-            B = LGrid1
+            B = RecordFileLength
             n = B - 4096
             n2 = 4096
             If n < 0 Then
@@ -218,12 +218,12 @@ Partial Public Class dalderixProductData
 
             ReDim bufsnd2(n2)
 
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(n, SeekOrigin.Begin)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(n, SeekOrigin.Begin)
 
-            Sr23.BaseStream.Read(bufsnd2, 0, n2)
+            RecordReader.BaseStream.Read(bufsnd2, 0, n2)
 
-            Sr23.Close()
+            RecordReader.Close()
 
             s1 = System.Text.Encoding.UTF8.GetString(bufsnd2, 0, n2)
 
@@ -248,30 +248,30 @@ Partial Public Class dalderixProductData
             ' file at offset 3.
             If CountP < 6 Then
                 B = 3
-                Countd1 = 0
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
-                DgId1 = 3
+                TopIndex = 0
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
+                TopOffset = 3
             Else
-                ' Re-encoding the text after that break gives its byte length, so B + 1 = LGrid1 -
+                ' Re-encoding the text after that break gives its byte length, so B + 1 = RecordFileLength -
                 ' length is the byte offset of the page's first record.
                 ss2 = s1.Substring(n2 + 2)
                 n2 = System.Text.Encoding.UTF8.GetBytes(ss2).Length
 
                 B = B - n2 - 1
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
-                Sr23.BaseStream.Position = B + 1
-                DgId1 = B + 1
+                RecordReader.BaseStream.Position = B + 1
+                TopOffset = B + 1
 
             End If
-            FillerSeq = Sr23.ReadLine().ToString()
+            RecordLine = RecordReader.ReadLine().ToString()
         Else
-            Countd1 = 0
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = 3
-            DgId1 = 3
-            FillerSeq = Sr23.ReadLine().ToString()
+            TopIndex = 0
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = 3
+            TopOffset = 3
+            RecordLine = RecordReader.ReadLine().ToString()
         End If
         InitDraw3()
 
@@ -280,7 +280,7 @@ Partial Public Class dalderixProductData
 
     ''' <summary>
     ''' Shows the list view again. ListBitmap is recreated at 480 by 276, matching TileWidth and TileHeight.
-    ''' It resumes at DgId1 when the view is past the first record, and otherwise restarts at offset
+    ''' It resumes at TopOffset when the view is past the first record, and otherwise restarts at offset
     ''' 3.
     ''' </summary>
     Private Sub MenuItem77_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem77.Click
@@ -294,19 +294,19 @@ Partial Public Class dalderixProductData
         Panelp2.Location = pa1
         Panelp2.Visible = True
 
-        If Countd1 >= 1 Then
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = DgId1
-            FillerSeq = Sr23.ReadLine().ToString()
+        If TopIndex >= 1 Then
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = TopOffset
+            RecordLine = RecordReader.ReadLine().ToString()
         Else
-            UpButtom = 0
-            UpButtom = 0
-            Countd1 = 0
+            SelectedRow = 0
+            SelectedRow = 0
+            TopIndex = 0
             DataSeqNo = 0
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = 3
-            DgId1 = 3
-            FillerSeq = Sr23.ReadLine().ToString()
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Position = 3
+            TopOffset = 3
+            RecordLine = RecordReader.ReadLine().ToString()
         End If
 
         InitDraw3()
@@ -325,7 +325,7 @@ Partial Public Class dalderixProductData
         ListBitmap = Nothing
         ListBitmap = New Bitmap(480, 276)
 
-        UpButtom = 0
+        SelectedRow = 0
         Count = 0
         Dim pa1 As Point
         pa1.X = 0
@@ -350,7 +350,7 @@ Partial Public Class dalderixProductData
     ''' entries with a leading and a trailing comma. Tab6 picks the defaults written when the file
     ''' is missing: 103 for units, 107 for classes, 108 for locations.
     ''' </summary>
-    Function ReadTimeData(ByVal Strt1 As String, ByVal Strt2 As String) As Object
+    Function ReadTimeData(ByVal ListFile As String, ByVal ListCaption As String) As Object
         Dim B1 As System.Drawing.Font
         Dim pa1 As Point
         Dim u As Integer
@@ -360,8 +360,8 @@ Partial Public Class dalderixProductData
         Dim Sw As System.IO.StreamWriter
         Dim SR As System.IO.StreamReader
 
-        If System.IO.File.Exists(Strt1) = False Then
-            Sw = New System.IO.StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        If System.IO.File.Exists(ListFile) = False Then
+            Sw = New System.IO.StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
 
             Select Case Tab6
                 Case 103
@@ -377,7 +377,7 @@ Partial Public Class dalderixProductData
 
         ' Encoding.Default is passed, but this StreamReader overload still detects a UTF-8 byte
         ' order mark, so the file written above reads back as UTF-8.
-        SR = New System.IO.StreamReader(Strt1, System.Text.Encoding.Default)
+        SR = New System.IO.StreamReader(ListFile, System.Text.Encoding.Default)
 
         Me.Filler = SR.ReadLine().ToString()
         SR.Close()
@@ -391,7 +391,7 @@ Partial Public Class dalderixProductData
         ListView1.Font = B1
         ListView1.FullRowSelect = True
 
-        Filler = Translate(Strt2, LanguageMark)
+        Filler = Translate(ListCaption, LanguageMark)
 
         ListView1.Columns.Add(New smartsaleproimport.ColHeader(Filler, 238, HorizontalAlignment.Left, True))
         Filler = ","
@@ -420,7 +420,7 @@ Partial Public Class dalderixProductData
         Panel312.Visible = True
         MenuItem314.Text = Translate("Done", LanguageMark)
         MenuItem315.Text = Translate("Return", LanguageMark)
-        Me.Filler = Translate(Strt2, LanguageMark)
+        Me.Filler = Translate(ListCaption, LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
         ListView1.Columns(0).Text = Me.Filler & CStr(ListView1.Items.Count)
@@ -434,71 +434,47 @@ Partial Public Class dalderixProductData
     End Function
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 103
-        Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
-        Strt2 = "Unit"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductUnitData.txt", "Unit")
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 107
-        Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
-        Strt2 = "Class"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductClassData.txt", "Class")
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim Strt1 As String
-        Dim Strt2 As String
         Tab6 = 108
-        Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
-        Strt2 = "Location"
-        ReadTimeData(Strt1, Strt2)
+        ReadTimeData(OpenDataDirTemp & "\ProductLocationData.txt", "Location")
     End Sub
 
     Private Sub TextBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 103
-            Strt1 = OpenDataDirTemp & "\ProductUnitData.txt"
-            Strt2 = "Unit"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductUnitData.txt", "Unit")
         End If
 
     End Sub
 
     Private Sub TextBox7_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox7.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 107
-            Strt1 = OpenDataDirTemp & "\ProductClassData.txt"
-            Strt2 = "Class"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductClassData.txt", "Class")
         End If
     End Sub
 
     Private Sub TextBox8_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
-        Dim Strt1 As String
-        Dim Strt2 As String
         If e.KeyCode = Keys.Enter Then
             Tab6 = 108
-            Strt1 = OpenDataDirTemp & "\ProductLocationData.txt"
-            Strt2 = "Location"
-            ReadTimeData(Strt1, Strt2)
+            ReadTimeData(OpenDataDirTemp & "\ProductLocationData.txt", "Location")
         End If
 
     End Sub
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         Dim i3 As String
-        ' FillerSeqNotext holds the selected record's key. An empty key leaves nothing to print.
-        If FillerSeqNotext = "" Then
+        ' SelectedKey holds the selected record's key. An empty key leaves nothing to print.
+        If SelectedKey = "" Then
             i3 = Translate("Data not found.", LanguageMark)
             MsgBox(i3, , MessageTitle)
         Else
@@ -514,7 +490,7 @@ Partial Public Class dalderixProductData
         Dim sw As System.IO.StreamWriter
         Dim sr As System.IO.StreamReader
 
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, , MessageTitle)
         Else
@@ -527,22 +503,22 @@ Partial Public Class dalderixProductData
             Dc1 = DataLong
             PAllcount = ButtomRecord
             Pcount = ButtomRecord6
-            LPos1 = LGrid1
+            LPos1 = RecordFileLength
 
             MenuItem312.Text = Translate("Done", LanguageMark)
             MenuItem313.Text = Translate("Search", LanguageMark)
             Label312.Text = Translate("Search Text", LanguageMark)
-            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
             ' The history file keeps the last term on its first line and the comma-delimited list
             ' of recent terms on its second.
-            If System.IO.File.Exists(OpenTextDir1a) = False Then
-                sw = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+            If System.IO.File.Exists(SettingsFile) = False Then
+                sw = New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
                 sw.WriteLine("Search")
                 sw.WriteLine(",Search,text,")
                 sw.Close()
             End If
-            OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-            sr = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+            sr = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
             Filler = sr.ReadLine().ToString()
             ' The box is prefilled with the last term searched.
             TextBox312.Text = Filler
@@ -605,8 +581,8 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, , MessageTitle)
             Exit Sub
         End If
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        SR = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        SR = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = SR.ReadLine().ToString()
         Filler = SR.ReadLine().ToString()
         If Filler = "" Then
@@ -627,14 +603,14 @@ Partial Public Class dalderixProductData
         End If
 
 
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        swProductDataSearch = New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        swProductDataSearch = New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
         swProductDataSearch.WriteLine(TextBox312.Text)
         swProductDataSearch.WriteLine(Filler)
 
         swProductDataSearch.Close()
 
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
 
         DirS0 = TextBox312.Text.ToLower
         If DirS0 = "" Then
@@ -654,9 +630,9 @@ Partial Public Class dalderixProductData
 
         ShowWaitCursor()
 
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        i = Sr23.BaseStream.Length
-        Sr23.Close()
+        RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        i = RecordReader.BaseStream.Length
+        RecordReader.Close()
         ss1 = DirS0.ToUpper
         u3 = System.Text.Encoding.UTF8.GetBytes(ss1).Length
         Dim Bufsnd4 As Byte() = New Byte(u3) {}
@@ -676,16 +652,16 @@ Partial Public Class dalderixProductData
         Next
         u2 = 0
         u = 0
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
         swProductDataTemp = New System.IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, System.Text.Encoding.UTF8)
         swProductDataTemp.NewLine = vbCrLf
-        Sr23.Close()
+        RecordReader.Close()
         ' A matched record is found by byte scanning, not by reading lines. Once An4 is 1, each
         ' byte may equal either the lowercase or the uppercase form at the same position. This
         ' gives case-insensitive matching only where both forms have the same byte length.
         If An4 = 1 Then
 
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             ss1 = DirS0.ToUpper
             Bufsnd4 = System.Text.Encoding.UTF8.GetBytes(ss1)
@@ -701,10 +677,10 @@ Partial Public Class dalderixProductData
 
                 ' Offsets start at 3 to skip the UTF-8 byte order mark that a StreamWriter with
                 ' Encoding.UTF8 writes.
-                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(u3, SeekOrigin.Begin)
                 ' Cleared first, so a short last read leaves no bytes of the window before it.
                 ReDim Bufsnd2(100001)
-                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                RecordReader.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
                 Do
@@ -739,11 +715,11 @@ Partial Public Class dalderixProductData
                     ' appear inside one, or a partial line is written.
                     If n = Bufsnd3.Length Then
                         If i2 < i Then
-                            SR1 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR1 = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             SR1.BaseStream.Position = i2
-                            FillerSeq = SR1.ReadLine().ToString()
+                            RecordLine = SR1.ReadLine().ToString()
                             SR1.Close()
-                            swProductDataTemp.WriteLine(FillerSeq)
+                            swProductDataTemp.WriteLine(RecordLine)
 
                             u2 = u2 + 1
                         End If
@@ -786,10 +762,10 @@ Partial Public Class dalderixProductData
                 Loop
                 u3 = u3 + u4
             Loop Until u3 >= i
-            Sr23.Close()
+            RecordReader.Close()
 
         Else
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             u3 = 3
             u = 0
@@ -798,10 +774,10 @@ Partial Public Class dalderixProductData
             i2 = 0
             Do
 
-                Sr23.BaseStream.Seek(u3, SeekOrigin.Begin)
+                RecordReader.BaseStream.Seek(u3, SeekOrigin.Begin)
                 ' Cleared first, so a short last read leaves no bytes of the window before it.
                 ReDim Bufsnd2(100001)
-                Sr23.BaseStream.Read(Bufsnd2, 0, 100000)
+                RecordReader.BaseStream.Read(Bufsnd2, 0, 100000)
                 u = 0
                 n = 0
                 Do
@@ -830,11 +806,11 @@ Partial Public Class dalderixProductData
                     Next n2
                     If n = Bufsnd3.Length Then
                         If i2 < i Then
-                            SR2 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            SR2 = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             SR2.BaseStream.Position = i2
-                            FillerSeq = SR2.ReadLine().ToString()
+                            RecordLine = SR2.ReadLine().ToString()
                             SR2.Close()
-                            swProductDataTemp.WriteLine(FillerSeq)
+                            swProductDataTemp.WriteLine(RecordLine)
 
                             u2 = u2 + 1
                         End If
@@ -871,13 +847,13 @@ Partial Public Class dalderixProductData
                 Loop
                 u3 = u3 + u4
             Loop Until u3 >= i
-            Sr23.Close()
+            RecordReader.Close()
         End If
         swProductDataTemp.Close()
         Strh = Nothing
         Bufsnd2 = Nothing
         HideWaitCursor()
-        ' The temp file has been rewritten even when nothing matched. OpenTextDir1 was set to the
+        ' The temp file has been rewritten even when nothing matched. RecordFile was set to the
         ' main data file above and stays there on this path.
         If u2 = 0 Then
             Filler = Translate("Search text", LanguageMark)
@@ -889,28 +865,28 @@ Partial Public Class dalderixProductData
 
             DirS0 = ""
 
-            ' From here the browse screen pages through the match file. LGrid1 becomes its byte
+            ' From here the browse screen pages through the match file. RecordFileLength becomes its byte
             ' length and the view restarts at offset 3.
-            OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
+            RecordFile = OpenDataDirData & "\DalderixProductDataTemp.txt"
 
-            If System.IO.File.Exists(OpenTextDir1) = True Then
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                i = Sr23.BaseStream.Length
-                Sr23.Close()
-                LGrid1 = i
-                DgId1 = 3
-                UpButtom = 0
-                Countd1 = 0
+            If System.IO.File.Exists(RecordFile) = True Then
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                i = RecordReader.BaseStream.Length
+                RecordReader.Close()
+                RecordFileLength = i
+                TopOffset = 3
+                SelectedRow = 0
+                TopIndex = 0
                 DataSeqNo = 0
 
 
                 ' A length of 3 or less means the file holds only the byte order mark and no
                 ' record.
                 If i > 3 Then
-                    ComputeLength()
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = 3
-                    FillerSeq = Trim(Sr23.ReadLine().ToString())
+                    CountRecordLines()
+                    RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = 3
+                    RecordLine = Trim(RecordReader.ReadLine().ToString())
                 End If
             End If
             If ButtomRecord >= 0 Then
@@ -922,7 +898,7 @@ Partial Public Class dalderixProductData
             Panelp2.Visible = True
             Label312.Visible = False
             Button6.Visible = False
-            GotNo1 = 0
+            IgnoreScroll = 0
             MenuItem316.Text = Translate("Done", LanguageMark)
             MenuItem326.Text = Translate("Export", LanguageMark)
             Menu = MainMenu314
@@ -960,7 +936,7 @@ Partial Public Class dalderixProductData
         Panel312.Visible = False
         If Tab5 = 6 Then
             Menu = MainMenu6
-            Me.Text = FillerNew
+            Me.Text = NewTitle
         ElseIf Tab5 = 7 Then
             Menu = MainMenu7
         End If
@@ -1001,8 +977,8 @@ Partial Public Class dalderixProductData
         Dim filei As Integer
         Dim filet As Integer
         Dim Sroption As System.IO.StreamReader
-        OpenTextDir1a = OpenDataDirTemp & "\ProductDataSearchtext.txt"
-        Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\ProductDataSearchtext.txt"
+        Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = Sroption.ReadLine().ToString()
         Filler = Sroption.ReadLine().ToString()
         If Filler = "" Then
@@ -1037,65 +1013,65 @@ Partial Public Class dalderixProductData
 
     ''' <summary>
     ''' Done on the search results: the product file again with the counts MenuItem9 kept, at the
-    ''' page of the product selected in the results, which stays selected (Upbot = 1).
+    ''' page of the product selected in the results, which stays selected (SelectByKey = 1).
     ''' </summary>
-    Public Function Com316616() As Object
+    Public Function CloseSearchResults() As Object
         Dim I As Integer
         Dim K As Integer
         Dim S0 As Integer
         Dim CountF As Integer
-        Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+        Dim S As Byte() = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
         Dim targetB(100000) As Byte
         ShowWaitCursor()
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductData.txt"
+        RecordFile = OpenDataDirData & "\DalderixProductData.txt"
         Panelp2.Visible = True
-        UpButtom = 0
-        DirS0 = FillerSeqNotext
+        SelectedRow = 0
+        DirS0 = SelectedKey
         DataLong = Dc1
         ButtomRecord = PAllcount
         ButtomRecord6 = Pcount
-        LGrid1 = LPos1
+        RecordFileLength = LPos1
         ' The key is searched in 100000-byte windows that move on by 99950, as in MenuItem68.
         S0 = 3
         Do
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
-            Sr23.BaseStream.Read(targetB, 0, 100000)
-            Sr23.Close()
+            RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            RecordReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
+            RecordReader.BaseStream.Read(targetB, 0, 100000)
+            RecordReader.Close()
             I = FindSequence(targetB, S)
             S0 = S0 + 99950
-        Loop Until I >= 0 Or S0 >= LGrid1
+        Loop Until I >= 0 Or S0 >= RecordFileLength
         CountF = 0
-        Upbot = 1
-        EditFillerText = FillerSeqNotext
+        SelectByKey = 1
+        SelectedRecord = SelectedKey
         If I >= 0 Then
             K = S0 - 99950 + I
-            Countd1 = ComputeLength1a(K)
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
-                    DgId1 = K
+            TopIndex = RecordIndexAt(K)
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
+                    TopOffset = K
                     CountF = 1
                     EndPos()
                 Else
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = K
-                    FillerSeq = Sr23.ReadLine().ToString()
-                    DgId1 = K
+                    RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = K
+                    RecordLine = RecordReader.ReadLine().ToString()
+                    TopOffset = K
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
-                DgId1 = 3
-                FillerSeq = Sr23.ReadLine().ToString()
+                RecordReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Position = 3
+                TopOffset = 3
+                RecordLine = RecordReader.ReadLine().ToString()
             End If
         End If
         If System.IO.File.Exists(OpenDataDirData & "\DalderixProductDataTemp.txt") = True Then
             System.IO.File.Delete(OpenDataDirData & "\DalderixProductDataTemp.txt")
         End If
         If CountF = 0 Then InitDraw3()
-        GotNo1 = 0
+        IgnoreScroll = 0
         Tab9 = 0
         Menu = MainMenu1
         Label22.Focus()
@@ -1104,7 +1080,7 @@ Partial Public Class dalderixProductData
     End Function
 
     Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
-        Com316616()
+        CloseSearchResults()
     End Sub
 
     ''' <summary>

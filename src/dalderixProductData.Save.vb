@@ -9,19 +9,17 @@ Partial Public Class dalderixProductData
 
 
     ''' <summary>
-    ''' Searches for the key in FillerSeqNotext and keeps EditFillerText as the record. The FSno
-    ''' argument is overwritten, and the return values match FillerWriteFile2.
+    ''' Searches for the key in SelectedKey and keeps SelectedRecord as the record. The FSno
+    ''' argument is overwritten, and the return values match BuildRecordAndFindPlace.
     ''' </summary>
-    Function FillerWriteFile21(ByVal FSno As String) As Integer
+    Function FindSelectedRecord(ByVal FSno As String) As Integer
         Dim A31(1) As Byte
         A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
         Dim A32(1) As Byte
         A32 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
         Dim A121(1) As Byte
-        FSno = FillerSeqNotext
-        Dim SNDt As String
-        SNDt = EditFillerText
-        DirS0 = SNDt
+        FSno = SelectedKey
+        DirS0 = SelectedRecord
         Dim LSno As Object
         LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
         Dim A120((LSno)) As Byte
@@ -38,11 +36,11 @@ Partial Public Class dalderixProductData
         ComExamNo = -1
         ' When ButtomRecord is negative or the file is missing, the result is -1 and nothing is
         ' searched.
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
-            ' The first record starts at byte 3 (see DgId1 = 3 below), so the bytes ahead of it
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
+            ' The first record starts at byte 3 (see TopOffset = 3 below), so the bytes ahead of it
             ' are never searched.
             FindPosData = 3
             ComExamNo = -1
@@ -50,10 +48,10 @@ Partial Public Class dalderixProductData
             ' by 50 bytes and a key of up to 50 bytes that straddles a window edge is still found
             ' whole in one window.
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -61,40 +59,40 @@ Partial Public Class dalderixProductData
                 ' FindPosData has already been advanced past this window, so 99950 is subtracted
                 ' back to get an absolute byte offset. For example, a match at 120 in the second
                 ' window gives 199903 - 99950 + 120 = 100073.
-                LView3 = FindPosData - 99950 + ComExamNo
-                FillerWriteFile21 = -2
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
+                FindSelectedRecord = -2
                 Exit Function
             Else
                 ' The second pass runs only when no duplicate was found. Its hit becomes the
                 ' return value.
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                FileLen = Sr23.BaseStream.Length
-                Sr23.Close()
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                FileLen = RecordReader.BaseStream.Length
+                RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                    Sr23.BaseStream.Read(B5, 0, 100000)
-                    Sr23.Close()
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    RecordReader.BaseStream.Read(B5, 0, 100000)
+                    RecordReader.Close()
                     ComExamNo = FindSequence1(B5, A120)
                     FindPosData = FindPosData + 99950
                 Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
                 If ComExamNo >= 0 Then
                     ComExamNo = FindPosData - 99950 + ComExamNo
-                    FillerWriteFile21 = ComExamNo
+                    FindSelectedRecord = ComExamNo
                     Exit Function
                 End If
             End If
         End If
-        FillerWriteFile21 = ComExamNo
+        FindSelectedRecord = ComExamNo
     End Function
     ''' <summary>
-    ''' Builds the record into DirS0 and its key into FillerSeqNotext, then searches the data file
-    ''' by raw byte offset. It returns -2 for a duplicate key (LView3 gets its offset), the offset
+    ''' Builds the record into DirS0 and its key into SelectedKey, then searches the data file
+    ''' by raw byte offset. It returns -2 for a duplicate key (FoundKeyOffset gets its offset), the offset
     ''' found by FindSequence1, or -1 when nothing is found or the file is missing.
     ''' </summary>
-    Function FillerWriteFile2(ByVal FSno As String) As Integer
+    Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
         Dim A31(1) As Byte
         A31 = System.Text.Encoding.UTF8.GetBytes(Chr(13))
         Dim A32(1) As Byte
@@ -134,10 +132,8 @@ Partial Public Class dalderixProductData
         ' The key is "^", the number, then " ~". The trailing " ~" stops "^A1 ~" from matching
         ' inside "^A12 ~", and the "^" ties the match to a record start.
         FSno = "^" & TextBox1.Text & " ~"
-        FillerSeqNotext = FSno
-        Dim SNDt As String
-        SNDt = FSno & StrtF & StrtC & "~"
-        DirS0 = SNDt
+        SelectedKey = FSno
+        DirS0 = FSno & StrtF & StrtC & "~"
         Dim LSno As Object
         LSno = System.Text.Encoding.UTF8.GetBytes(FSno).Length
         Dim A120((LSno)) As Byte
@@ -152,35 +148,35 @@ Partial Public Class dalderixProductData
         ZSt = 0
         FileLen = 0
         ComExamNo = -1
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             FindPosData = 3
             ComExamNo = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             If ComExamNo >= 0 Then
-                LView3 = FindPosData - 99950 + ComExamNo
-                FillerWriteFile2 = -2
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
+                BuildRecordAndFindPlace = -2
                 Exit Function
             Else
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                FileLen = Sr23.BaseStream.Length
-                Sr23.Close()
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                FileLen = RecordReader.BaseStream.Length
+                RecordReader.Close()
                 FindPosData = 3
                 ComExamNo = -1
                 Do
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                    Sr23.BaseStream.Read(B5, 0, 100000)
-                    Sr23.Close()
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                    RecordReader.BaseStream.Read(B5, 0, 100000)
+                    RecordReader.Close()
                     ComExamNo = FindSequence1(B5, A120)
                     FindPosData = FindPosData + 99950
                 Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -189,18 +185,18 @@ Partial Public Class dalderixProductData
                 End If
             End If
         End If
-        FillerWriteFile2 = ComExamNo
+        BuildRecordAndFindPlace = ComExamNo
     End Function
     ''' <summary>
-    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' Sets NextRecordOffset to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
-    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+    Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim ArrayX As String
         Dim A31(1) As Byte
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         Dim FileLen As Integer
-        FileLen = Sr23.BaseStream.Length
-        Sr23.Close()
+        FileLen = RecordReader.BaseStream.Length
+        RecordReader.Close()
         A31 = System.Text.Encoding.UTF8.GetBytes("^")
         Dim B3(100000) As Byte
         ' Starting one byte past pg3 skips the "^" of the record at pg3 itself.
@@ -208,13 +204,13 @@ Partial Public Class dalderixProductData
         Dim FindPos As Integer
         FindPos = pg3
         Dim CountA As Integer
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
+        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+        RecordReader.BaseStream.Seek(FindPos, System.IO.SeekOrigin.Begin)
         CountA = FileLen - FindPos
         If CountA > 100000 Then CountA = 100000
         Dim B4(CountA) As Byte
-        Sr23.BaseStream.Read(B4, 0, CountA)
-        Sr23.Close()
+        RecordReader.BaseStream.Read(B4, 0, CountA)
+        RecordReader.Close()
         Dim kn As Integer
         kn = 0
         Dim I1 As Integer
@@ -226,19 +222,19 @@ Partial Public Class dalderixProductData
             End If
         Next I1
         ' After a full For loop, I1 is one past the last index. When the rest of the file fit in
-        ' the window, this puts LView4 beyond the file end, so FillerWriteFile3 copies no tail.
+        ' the window, this puts NextRecordOffset beyond the file end, so ReplaceRecordInTemp copies no tail.
         If kn = 0 Then
             FindPos = FindPos + 1
             FindPos = FindPos + I1
         End If
-        LView4 = FindPos
+        NextRecordOffset = FindPos
     End Function
     ''' <summary>
-    ''' Rebuilds the file into OpenTextDir1b in file order: bytes [0, pg3) of the original, then the
-    ''' new record if LView2 is 1, then bytes from LView4 to the end. LView4 must already be set.
+    ''' Rebuilds the file into TempRecordFile in file order: bytes [0, pg3) of the original, then the
+    ''' new record if LView2 is 1, then bytes from NextRecordOffset to the end. NextRecordOffset must already be set.
     ''' When pg3 is negative, only the old copy is deleted and nothing is written.
     ''' </summary>
-    Function FillerWriteFile3(ByVal pg3 As Integer) As String
+    Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
         Dim I As Integer
         Dim lr As Integer
         Dim CountA As Integer
@@ -246,8 +242,8 @@ Partial Public Class dalderixProductData
         Dim SNT As String
         SNT = DirS0
         ' FileMode.CreateNew throws if the file exists, so any earlier copy must go first.
-        If File.Exists(OpenTextDir1b) Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             SNT = SNT & Chr(13) & Chr(10)
@@ -258,115 +254,115 @@ Partial Public Class dalderixProductData
 
             If pg3 > 100000 Then
                 I = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, 100000)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, 100000)
+                RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
+                Fs.Write(B1, 0, 100000)
                 Fs.Close()
                 Dim lr1 As Integer
                 lr1 = 100000
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ' This covers the last partial chunk up to pg3. With pg3 = 250000, the
                         ' chunks are 0-100000, 100000-200000, then lr = 250000 - 300000 + 100000 =
                         ' 50000 bytes from 200000.
                         lr = pg3 - lr1 + 100000
                         ReDim B1(lr)
-                        Sr23.BaseStream.Read(B1, 0, lr)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(B1, 0, lr)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
-                        Sr23.BaseStream.Read(B1, 0, 100000)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(B1, 0, 100000)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     End If
                 Loop Until lr1 > pg3
             Else
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(pg3) As Byte
-                Sr23.BaseStream.Seek(CType(0, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, pg3)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, pg3)
+                RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.CreateNew, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), pg3)
+                Fs = New FileStream(TempRecordFile, FileMode.CreateNew, FileAccess.Write)
+                Fs.Write(B1, 0, pg3)
                 Fs.Close()
             End If
 
-            ' With any other LView2 value, the bytes from pg3 to LView4 are simply left out.
+            ' With any other LView2 value, the bytes from pg3 to NextRecordOffset are simply left out.
             If Me.LView2 = 1 Then
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
-                Fs.Write(A2, CType(0, System.Int64), LSno)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
+                Fs.Write(A2, 0, LSno)
                 Fs.Close()
             End If
 
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             Dim FileLen As Integer
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
             ' pg3 is reused here as the resume point after the replaced span.
-            pg3 = LView4
+            pg3 = NextRecordOffset
             CountA = FileLen - pg3
             If CountA > 100000 Then
                 I = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(100000) As Byte
-                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, 100000)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, 100000)
+                RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), 100000)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
+                Fs.Write(B1, 0, 100000)
                 Fs.Close()
                 Dim lr1 As Integer
                 lr1 = pg3 + 100000
                 Do
                     lr1 = lr1 + 100000
                     If lr1 > FileLen Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         lr = FileLen - lr1 + 100000
                         ReDim B1(lr)
-                        Sr23.BaseStream.Read(B1, 0, lr)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(B1, 0, lr)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, lr)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(CType(lr1 - 100000, System.Int64), System.IO.SeekOrigin.Begin)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                        RecordReader.BaseStream.Seek(lr1 - 100000, System.IO.SeekOrigin.Begin)
                         ReDim B1(100000)
-                        Sr23.BaseStream.Read(B1, 0, 100000)
-                        Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        RecordReader.BaseStream.Read(B1, 0, 100000)
+                        Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         Fs.Write(B1, 0, 100000)
                         Fs.Close()
-                        Sr23.Close()
+                        RecordReader.Close()
                     End If
                 Loop Until lr1 > FileLen
             ElseIf CountA > 0 Then
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 Dim B1(CountA) As Byte
-                Sr23.BaseStream.Seek(CType(pg3, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B1, 0, CountA)
-                Sr23.Close()
+                RecordReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B1, 0, CountA)
+                RecordReader.Close()
                 Dim Fs As FileStream
-                Fs = New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
-                Fs.Write(B1, CType(0, System.Int64), CountA)
+                Fs = New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
+                Fs.Write(B1, 0, CountA)
                 Fs.Close()
             End If
         End If
@@ -378,7 +374,7 @@ Partial Public Class dalderixProductData
             MsgBox(Filler, 0, MessageTitle)
             Exit Sub
         End If
-        ' Line breaks are stripped before the price fields reach CType in FillerWriteFile2.
+        ' Line breaks are stripped before the price fields reach CType in BuildRecordAndFindPlace.
         TextBox5.Text = TextBox5.Text.Replace(Chr(13) & Chr(10), "")
         TextBox6.Text = TextBox6.Text.Replace(Chr(13) & Chr(10), "")
         Dim MstrCode1 As String
@@ -405,18 +401,18 @@ Partial Public Class dalderixProductData
         End If
         MstrCode1 = TextBox1.Text & TextBox2.Text & TextBox3.Text & TextBox4.Text
         MstrCode1 = MstrCode1 & TextBox9.Text & TextBox5.Text & TextBox6.Text & TextBox7.Text & TextBox8.Text
-        ' "~" and "|" are the field separators written by FillerWriteFile2, and "^" opens each
+        ' "~" and "|" are the field separators written by BuildRecordAndFindPlace, and "^" opens each
         ' record, so no field may contain them.
         If MstrCode1.IndexOf(""""c) >= 0 Or MstrCode1.IndexOf("*"c) >= 0 Or MstrCode1.IndexOf("~"c) >= 0 Or MstrCode1.IndexOf("|"c) >= 0 Or MstrCode1.IndexOf("^"c) >= 0 Then
             Filler = Translate("Don't including characters.", LanguageMark)
             MsgBox(Filler & "(" & """" & " and " & "*" & " and " & "|" & " and " & "~" & " and " & "^" & ")", 0, MessageTitle)
         Else
             MstrCode1 = ""
-            ' FillerWriteFile2 overwrites its argument, so the empty string passed here is never
+            ' BuildRecordAndFindPlace overwrites its argument, so the empty string passed here is never
             ' used. A price that is no number (such as "1..2") fails its conversion there and is
             ' refused, as the price boxes refuse it on leaving.
             Try
-                HistFSNo2 = FillerWriteFile2(MstrCode1)
+                HistFSNo2 = BuildRecordAndFindPlace(MstrCode1)
             Catch ex As InvalidCastException
                 Filler = Translate("Only numeric character", LanguageMark)
                 MsgBox(Filler, 0, MessageTitle)
@@ -428,31 +424,31 @@ Partial Public Class dalderixProductData
                 ExamNo3 = MsgBox(Filler, 0, MessageTitle)
                 Exit Sub
             Else
-                FillerWriteFile1(HistFSNo2)
+                InsertRecordInTemp(HistFSNo2)
                 HideWaitCursor()
                 Filler = Translate("Do you want to save?", LanguageMark)
-                ' Style 4 is Yes/No and 7 is No. OpenTextDir1 is replaced only after Yes.
+                ' Style 4 is Yes/No and 7 is No. RecordFile is replaced only after Yes.
                 ExamNo3 = MsgBox(Filler, 4, MessageTitle)
             End If
             If ExamNo3 = 7 Then Exit Sub
             ShowWaitCursor()
             ' File.Move throws if the target exists, so the old file is deleted first. Between
-            ' these two lines, no data file exists under OpenTextDir1.
-            File.Delete(OpenTextDir1)
-            File.Move(OpenTextDir1b, OpenTextDir1)
+            ' these two lines, no data file exists under RecordFile.
+            File.Delete(RecordFile)
+            File.Move(TempRecordFile, RecordFile)
 
-            ComputeLength()
+            CountRecordLines()
             PnlP.X = 0
             PnlP.Y = 0
             Panelp2.Location = PnlP
             Me.Panelp2.Visible = True
-            Me.UpButtom = 0
+            Me.SelectedRow = 0
 
-            DirS0 = FillerSeqNotext
+            DirS0 = SelectedKey
             Dim LSno As Object
-            LSno = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext).Length
+            LSno = System.Text.Encoding.UTF8.GetBytes(SelectedKey).Length
             Dim A120((LSno)) As Byte
-            A120 = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+            A120 = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
             Dim B5(100000) As Byte
             Dim I1 As Integer
             Dim FileLen As Integer
@@ -466,47 +462,47 @@ Partial Public Class dalderixProductData
             ComExamNo = -1
             ' The key is searched for again in the new file to find the saved record's byte
             ' offset.
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length
-            Sr23.Close()
-            LGrid1 = FileLen
+            RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+            FileLen = RecordReader.BaseStream.Length
+            RecordReader.Close()
+            RecordFileLength = FileLen
             FindPosData = 3
             ComExamNo = -1
             Do
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000)
-                Sr23.Close()
+                RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                RecordReader.BaseStream.Seek(CType(FindPosData, System.Int64), System.IO.SeekOrigin.Begin)
+                RecordReader.BaseStream.Read(B5, 0, 100000)
+                RecordReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             ComExamNo2 = 0
             If ComExamNo >= 0 Then
                 ZSt = FindPosData - 99950 + ComExamNo
-                Countd1 = ComputeLength1a(ZSt)
-                If Countd1 >= 5 Then
-                    ' EndPos is used only when Countd1 falls within the last five of DataLong.
-                    If DataLong - 5 < Countd1 Then
-                        DgId1 = ZSt
+                TopIndex = RecordIndexAt(ZSt)
+                If TopIndex >= 5 Then
+                    ' EndPos is used only when TopIndex falls within the last five of DataLong.
+                    If DataLong - 5 < TopIndex Then
+                        TopOffset = ZSt
                         ComExamNo2 = 1
-                        Upbot = 1
-                        EditFillerText = FillerSeqNotext
+                        SelectByKey = 1
+                        SelectedRecord = SelectedKey
                         EndPos()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         ' The position is set before the first ReadLine, so reading starts at this
                         ' byte.
-                        Sr23.BaseStream.Position = ZSt
-                        FillerSeq = Sr23.ReadLine.ToString
-                        DgId1 = ZSt
+                        RecordReader.BaseStream.Position = ZSt
+                        RecordLine = RecordReader.ReadLine.ToString
+                        TopOffset = ZSt
                     End If
                 Else
-                    Countd1 = 0
+                    TopIndex = 0
                     DataSeqNo = 0
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = 3
-                    DgId1 = 3 'Save first record seek position 
-                    FillerSeq = Sr23.ReadLine.ToString
+                    RecordReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
+                    RecordReader.BaseStream.Position = 3
+                    TopOffset = 3 'Save first record seek position 
+                    RecordLine = RecordReader.ReadLine.ToString
                 End If
             End If
             ' Only non-empty values are added to the recent lists.
@@ -522,8 +518,8 @@ Partial Public Class dalderixProductData
             ' InitDraw3 runs unless the EndPos path was taken, including when the key was not
             ' found.
             If ComExamNo2 = 0 Then
-                Upbot = 1
-                EditFillerText = FillerSeqNotext
+                SelectByKey = 1
+                SelectedRecord = SelectedKey
                 InitDraw3()
             End If
             Me.Panel1.Visible = False
@@ -544,7 +540,7 @@ Partial Public Class dalderixProductData
     ''' <summary>
     ''' Keeps a single line ",a,b,c," with the most recent entry first.
     ''' </summary>
-    Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Function WriteUnitData(ByVal ListFile As String, ByVal ListEntry As String)
         Dim X0 As String
         Dim F1 As StreamWriter
 
@@ -552,18 +548,18 @@ Partial Public Class dalderixProductData
         Dim I5 As Integer
         ' Wrapping the value in commas makes IndexOf match whole entries only, so ",box," never
         ' matches inside ",boxes,".
-        Str2 = "," & Strt2 & ","
-        If Not File.Exists(Strt1) Then
-            F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        Str2 = "," & ListEntry & ","
+        If Not File.Exists(ListFile) Then
+            F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
             F1.WriteLine(Str2)
             F1.Close()
         Else
-            Dim Sr23 As StreamReader
-            Sr23 = New StreamReader(Strt1, System.Text.Encoding.Default)
-            Filler = Sr23.ReadLine.ToString
-            Sr23.Close()
+            Dim ListReader As StreamReader
+            ListReader = New StreamReader(ListFile, System.Text.Encoding.Default)
+            Filler = ListReader.ReadLine.ToString
+            ListReader.Close()
             If Filler.IndexOf(Str2) < 0 Then
-                Filler = "," & Strt2 & Filler
+                Filler = "," & ListEntry & Filler
                 ' Over 300 characters, exactly one entry is dropped from the end. LastIndexOf
                 ' starts before the final comma, so the cut lands after the comma that precedes
                 ' the last entry.
@@ -571,13 +567,13 @@ Partial Public Class dalderixProductData
                     I5 = Filler.LastIndexOf(",", Filler.Length - 2)
                     Filler = Filler.Substring(0, I5 + 1)
                 End If
-                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 F1.WriteLine(Filler)
                 F1.Close()
             ElseIf Filler.IndexOf(Str2) > 0 Then
                 Filler = Filler.Replace(Str2, ",")
-                Filler = "," & Strt2 & Filler
-                F1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                Filler = "," & ListEntry & Filler
+                F1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 F1.WriteLine(Filler)
                 F1.Close()
             End If
