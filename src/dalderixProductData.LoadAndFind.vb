@@ -17,12 +17,12 @@ Partial Public Class dalderixProductData
             ' Formats with two decimals, a leading zero, parentheses for negatives and grouped
             ' digits. So 1234.5 shows as "1,234.50" and -3 as "(3.00)", using the device's
             ' separators.
-            TextBox5.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox5.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox5.Focus()
         End If
         If CalculatorTarget = 2 And CalculatorResult <> 0 Then
-            TextBox6.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox6.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox6.Focus()
         End If
