@@ -1015,7 +1015,7 @@ Partial Public Class dalderixProductData
     ''' Done on the search results: the product file again with the counts MenuItem9 kept, at the
     ''' page of the product selected in the results, which stays selected (SelectByKey = 1).
     ''' </summary>
-    Public Function CloseSearchResults() As Object
+    Public Function BackToSelectedRecord() As Object
         Dim I As Integer
         Dim K As Integer
         Dim S0 As Integer
@@ -1080,7 +1080,7 @@ Partial Public Class dalderixProductData
     End Function
 
     Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
-        CloseSearchResults()
+        BackToSelectedRecord()
     End Sub
 
     ''' <summary>
