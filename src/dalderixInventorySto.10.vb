@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The form's helpers and the search of the stock file (JOBS I6, I7): the calculator's result, the
+''' The form's helpers and the search of the stock file: the calculator's result, the
 ''' Unit, Class and Location pickers, and the search panel Panel312.
 ''' </summary>
 Partial Public Class dalderixInventorySto

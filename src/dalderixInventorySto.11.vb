@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The count session (JOBS I8): the product list with the quantity keypad (Label15) and the price
+''' The count session: the product list with the quantity keypad (Label15) and the price
 ''' keypad (Label16); Save writes a stock record for the selected product.
 ''' </summary>
 Partial Public Class dalderixInventorySto

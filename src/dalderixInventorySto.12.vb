@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Export of the listed stock file or search results (JOBS I9) and mail (I10), as the product
+''' Export of the listed stock file or search results and mail, as the product
 ''' screen's: Printscreen shows Panel5 with MnuBar8, MenuItem108 writes the file, MenuItem53 mails it.
 ''' OpenTextDir1 is the file listed, DataLong its record count.
 ''' </summary>

@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Total (JOBS I11) in Panel4 with MainMenu315, and the record's photo StockPhoto\&lt;key without
-''' "^", spaces and "~"&gt;.jpg (I12): view in Panel4 with MainMenu8, import in Panel3 with
+''' Total in Panel4 with MainMenu315, and the record's photo StockPhoto\&lt;key without
+''' "^", spaces and "~"&gt;.jpg: view in Panel4 with MainMenu8, import in Panel3 with
 ''' MainMenu4, delete; as the product screen's images.
 ''' </summary>
 Partial Public Class dalderixInventorySto

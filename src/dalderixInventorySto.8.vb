@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The stock file's list and records (JOBS I1-I5): a stock record is
+''' The stock file's list and records: a stock record is
 ''' "^No ~yyyymmddHHmmss~|Barcode~Name~Unit~Quantity~Price~Amount~Class~Location~" and its key the
 ''' text up to the second "~". OpenTextDir1 is the stock file, OpenTextDir1b the temp file,
 ''' OpenTextDir2 the product file.

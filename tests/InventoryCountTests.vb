@@ -1,4 +1,4 @@
-''' <summary>The inventory screen's count session (JOBS I8): Menu -> New on the file list.</summary>
+''' <summary>The inventory screen's count session: Menu -> New on the file list.</summary>
 <Collection("Screens")>
 Public Class InventoryCountTests
     Private Shared ReadOnly Products() As String = {"^P1 ~|B1~Pen~pc~2.50~1.00~C~L~~", "^P2 ~|B2~Ink~box~4.00~3.00~~~~", "^P3 ~|B3~Pencil~pc~0.50~0.20~~~~"}

@@ -1,6 +1,6 @@
 Imports PPCDalderixInventory.MyDateTimePickerControl
 
-''' <summary>The inventory form's helpers (JOBS I6) and the search of a stock file (I7).</summary>
+''' <summary>The inventory form's helpers and the search of a stock file.</summary>
 <Collection("Screens")>
 Public Class InventoryHelperTests
     Private Shared Function Rec(ByVal No As String, ByVal Stamp As String) As String
