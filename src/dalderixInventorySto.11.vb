@@ -34,8 +34,8 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         DataLong = 0 : ButtomRecord = -1
         If File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Y1 = Sr23.BaseStream.Length : Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Y1 = StockReader.BaseStream.Length : StockReader.Close()
             If Y1 > 3 Then ComputeLength()
         End If
         If NoReg = 1 And DataLong >= 30 Then

@@ -224,9 +224,9 @@ Partial Public Class dalderixInventorySto
             MenuItem41.Enabled = False
             MenuItem42.Enabled = False
         Else
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Position = DgId1
-            FillerSeq = Sr23.ReadLine()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader.BaseStream.Position = DgId1
+            FillerSeq = StockReader.ReadLine()
             InitDraw3()
         End If
     End Sub

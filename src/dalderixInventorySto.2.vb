@@ -23,7 +23,7 @@ Partial Public Class dalderixInventorySto
     Dim DataSeqNo As Integer
     Dim DataLong As Integer
     Dim Sr24 As StreamReader
-    Dim Sr23 As StreamReader
+    Dim StockReader As StreamReader
     ''' <summary>
     ''' Rebuilds OpenTextDir1 into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
     ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
@@ -46,11 +46,11 @@ Partial Public Class dalderixInventorySto
             Abarrary = System.Text.Encoding.UTF8.GetBytes(FillerText1)
             If pg3 > 100000 Then
                 i = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
-                Sr23.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr23.Close()
+                StockReader.BaseStream.Read(Mybarrary, 0, 100000)
+                StockReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -63,11 +63,11 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > pg3 Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         sedm = pg3 - sedn + 100000
                         Dim Mybarrary1(sedm) As Byte
-                        Sr23.BaseStream.Read(Mybarrary1, 0, sedm)
+                        StockReader.BaseStream.Read(Mybarrary1, 0, sedm)
 
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
@@ -76,28 +76,28 @@ Partial Public Class dalderixInventorySto
 
                         
 
-                        Sr23.Close()
+                        StockReader.Close()
 
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
-                        Sr23.BaseStream.Read(Mybarrary1, 0, 100000)
+                        StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
-                        Sr23.Close()
+                        StockReader.Close()
                     End If
                 Loop Until sedn > pg3
             Else
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 ' Dim Mybarrary(pg3) holds pg3 + 1 bytes; only pg3 are read and written.
                 Dim Mybarrary(pg3) As Byte
-                Sr23.BaseStream.Read(Mybarrary, 0, pg3)
+                StockReader.BaseStream.Read(Mybarrary, 0, pg3)
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
@@ -112,11 +112,11 @@ Partial Public Class dalderixInventorySto
             End If
 
 
-            Sr23.Close()
+            StockReader.Close()
 
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
-            Mlen = Sr23.BaseStream.Length
+            Mlen = StockReader.BaseStream.Length
             ' The tail is copied from LView4, not from pg3, so the bytes between pg3 and LView4
             ' are dropped. With LView2 = 1 the new line takes their place; otherwise that span is
             ' simply cut out.
@@ -125,12 +125,12 @@ Partial Public Class dalderixInventorySto
 
             If Slen > 100000 Then
                 i = 0
-                Sr23.Close()
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                StockReader.Close()
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
-                Sr23.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr23.Close()
+                StockReader.BaseStream.Read(Mybarrary, 0, 100000)
+                StockReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -143,45 +143,45 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > Mlen Then
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Slen = Mlen - sedn + 100000
                         Dim Mybarrary1(Slen) As Byte
-                        Sr23.BaseStream.Read(Mybarrary1, 0, Slen)
+                        StockReader.BaseStream.Read(Mybarrary1, 0, Slen)
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
-                        Sr23.Close()
+                        StockReader.Close()
                     Else
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
-                        Sr23.BaseStream.Read(Mybarrary1, 0, 100000)
+                        StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
-                        Sr23.Close()
+                        StockReader.Close()
                     End If
                 Loop Until sedn > Mlen
-                Sr23.Close()
+                StockReader.Close()
             Else
 
 
                 If Slen > 0 Then
-                    Sr23.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                    StockReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                     Dim Mybarrary(Slen) As Byte
-                    Sr23.BaseStream.Read(Mybarrary, 0, Slen)
+                    StockReader.BaseStream.Read(Mybarrary, 0, Slen)
 
                     Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, Slen)
                     oFStream3.Close()
                 End If
-                Sr23.Close()
+                StockReader.Close()
             End If
 
         End If
@@ -675,20 +675,20 @@ Partial Public Class dalderixInventorySto
 
                     ' Finds the saved record in the rebuilt file with the same overlapping window
                     ' scan, starting from byte 3.
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
-                    Mlen = Sr23.BaseStream.Length
-                    Sr23.Close()
+                    Mlen = StockReader.BaseStream.Length
+                    StockReader.Close()
                     LGrid1 = Mlen
 
 
                     N4 = 3
                     Sloc = -1
                     Do
-                        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                        Sr23.BaseStream.Seek(N4, System.IO.SeekOrigin.Begin)
-                        Sr23.BaseStream.Read(Mybarrary, 0, 100000)
-                        Sr23.Close()
+                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader.BaseStream.Seek(N4, System.IO.SeekOrigin.Begin)
+                        StockReader.BaseStream.Read(Mybarrary, 0, 100000)
+                        StockReader.Close()
 
                         Sloc = FindSequence(Mybarrary, Abyte89)
 
@@ -714,20 +714,20 @@ Partial Public Class dalderixInventorySto
                                 EditFillerText = FillerSeqNotext
                                 EndPos()
                             Else
-                                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                                 ' The reader has buffered nothing yet, so setting the base stream
                                 ' position makes ReadLine start at Sloc.
-                                Sr23.BaseStream.Position = Sloc
-                                FillerSeq = Sr23.ReadLine().ToString
+                                StockReader.BaseStream.Position = Sloc
+                                FillerSeq = StockReader.ReadLine().ToString
                                 DgId1 = Sloc
                             End If
                         Else
                             Countd1 = 0
                             DataSeqNo = 0
-                            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                            Sr23.BaseStream.Position = 3
+                            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            StockReader.BaseStream.Position = 3
                             DgId1 = 3
-                            FillerSeq = Sr23.ReadLine().ToString
+                            FillerSeq = StockReader.ReadLine().ToString
                         End If
                     End If
                     ' Only non-blank unit, group and location values are passed to WriteUnitData.

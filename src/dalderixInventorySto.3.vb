@@ -212,7 +212,7 @@ Partial Public Class dalderixInventorySto
                 Exit Sub
             End If
             FillerWriteFile3(LView3)
-            Sr23.Close()
+            StockReader.Close()
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
@@ -262,7 +262,7 @@ Partial Public Class dalderixInventorySto
             ' Here -2 means the new key already exists.
             If R1 = -2 Then
                 HideWaitCursor()
-                Sr23.Close()
+                StockReader.Close()
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
@@ -275,7 +275,7 @@ Partial Public Class dalderixInventorySto
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
-                Sr23.Close()
+                StockReader.Close()
                 OpenTextDir1 = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
@@ -341,9 +341,9 @@ Partial Public Class dalderixInventorySto
 
         FP2 = 0
 
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        FP1 = Sr23.BaseStream.Length()
-        Sr23.Close()
+        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        FP1 = StockReader.BaseStream.Length()
+        StockReader.Close()
         LGrid1 = FP1
         ' Scanning starts at 3 to skip the byte order mark. Windows of 100000 bytes advance by
         ' 99950, so they overlap by 50 bytes and a key of up to 50 bytes that straddles a window
@@ -351,10 +351,10 @@ Partial Public Class dalderixInventorySto
         FP5 = 3
         Fp6 = -1
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(FP5, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(Sr12, 0, 100000)
-            Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
+            StockReader.BaseStream.Read(Sr12, 0, 100000)
+            StockReader.Close()
             Fp6 = FindSequence(Sr12, Sr13)
             FP5 = FP5 + 99950
         Loop Until (Fp6 >= 0 Or FP5 >= FP1)
@@ -378,10 +378,10 @@ Partial Public Class dalderixInventorySto
                     EditFillerText = MStore2
                     EndPos()
                 Else
-                    Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = FP2
+                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader.BaseStream.Position = FP2
 
-                    FillerSeq = Sr23.ReadLine.ToString
+                    FillerSeq = StockReader.ReadLine.ToString
                     DgId1 = RP1
                 End If
             Else
@@ -390,10 +390,10 @@ Partial Public Class dalderixInventorySto
                 ' offset 3.
                 Countd1 = 0
                 DataSeqNo = 0
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = Sr23.ReadLine.ToString
+                FillerSeq = StockReader.ReadLine.ToString
             End If
 
         End If
@@ -443,8 +443,8 @@ Partial Public Class dalderixInventorySto
         Dim FP2 As Integer = 0
         FP5 = 3
         Do
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(FP5, SeekOrigin.Begin)
+            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
             FP1 = 100000
 
             ' The last block is trimmed so bytes at or after Pg1 are not counted. The extra zero
@@ -453,8 +453,8 @@ Partial Public Class dalderixInventorySto
                 FP1 = Pg1 - FP5
                 ReDim Sr12(FP1)
             End If
-            Sr23.BaseStream.Read(Sr12, 0, FP1)
-            Sr23.Close()
+            StockReader.BaseStream.Read(Sr12, 0, FP1)
+            StockReader.Close()
             NumCount3 = FindLength1a(Sr12)
             FP2 = FP2 + NumCount3
             FP5 = FP5 + 100000
@@ -514,7 +514,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
         FillerWriteFile3(LView3)
-        Sr23.Close()
+        StockReader.Close()
         Dim CountX As Integer
 
         HideWaitCursor()
@@ -545,10 +545,10 @@ Partial Public Class dalderixInventorySto
 
         File.Delete(OpenTextDir1)
         File.Move(OpenTextDir1b, OpenTextDir1)
-        Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
-        CountX = Sr23.BaseStream.Length
-        Sr23.Close()
+        CountX = StockReader.BaseStream.Length
+        StockReader.Close()
         ' More than 3 bytes means records remain beyond the byte order mark.
         If CountX > 3 Then
             ComputeLength()
@@ -587,10 +587,10 @@ Partial Public Class dalderixInventorySto
                 FP3 = 0
             End If
             ReDim Sr13(FP4)
-            Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(FP3, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(Sr13, 0, FP4)
-            Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader.BaseStream.Seek(FP3, SeekOrigin.Begin)
+            StockReader.BaseStream.Read(Sr13, 0, FP4)
+            StockReader.Close()
             Sr12 = System.Text.Encoding.UTF8.GetString(Sr13, 0, FP4)
             FP3 = Sr12.Length() - 1
             Dim KKpl As Integer = 0
@@ -607,8 +607,8 @@ Partial Public Class dalderixInventorySto
             ' This also happens when the previous record is longer than the window.
             If KKpl < 2 Then
                 FP2 = 3
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Position = 3
                 DgId1 = 3 : Countd1 = 0
             Else
                 ' Measured in UTF-8 bytes because string indexes differ from file offsets when
@@ -616,13 +616,13 @@ Partial Public Class dalderixInventorySto
                 Sr14 = Sr12.Substring(FP4 + 2)
                 FP4 = System.Text.Encoding.UTF8.GetBytes(Sr14).Length
                 FP2 = FP2 - FP4 - 1
-                Sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = FP2 + 1
+                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Position = FP2 + 1
                 DgId1 = FP2 + 1
                 Countd1 = Countd1 - 1
             End If
 
-            FillerSeq = Sr23.ReadLine.ToString
+            FillerSeq = StockReader.ReadLine.ToString
             InitDraw3()
 
         Else

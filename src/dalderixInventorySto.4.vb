@@ -165,9 +165,9 @@ Partial Public Class dalderixInventorySto
             Dim Filler2 As Integer
             Filler2 = 0
             FillerLength = 0
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            FillerLength = CInt(Sr23.BaseStream.Length)
-            Sr23.Close()
+            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            FillerLength = CInt(StockReader.BaseStream.Length)
+            StockReader.Close()
             SearchStr = DirS0.ToUpper
             Fj = System.Text.Encoding.UTF8.GetBytes(SearchStr).Length
             ReDim Dirs2(Fj)
@@ -185,18 +185,18 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor()
         FF1 = 0
         Srcount = 0
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
         ' The results file is overwritten on every search. StreamWriter with Encoding.UTF8 writes
         ' a 3-byte byte order mark ahead of the records.
         Sr23b = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
         Sr23b.NewLine = vbCrLf
-        Sr23.Close()
+        StockReader.Close()
         If CheckBox5.Checked = False Then
             ' DigNum 1 means the term holds a character from 65 to 255, so the scan compares
             ' against both lowercase and uppercase bytes. Otherwise only the lowercase bytes are
             ' used.
             If DigNum = 1 Then
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
                 SearchStr = DirS0.ToUpper
                 Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                 ' Offsets start at 3 to pass the three bytes of a UTF-8 byte order mark. Fj is
@@ -208,10 +208,10 @@ Partial Public Class dalderixInventorySto
                 SearchL = 100000 - Dirsptr.Length + 1
                 Fj22 = 0
                 Do
-                    Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                    StockReader.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
                     ' A short last read must not leave the previous chunk's bytes behind it.
                     Array.Clear(DirS, 0, DirS.Length)
-                    Sr23.BaseStream.Read(DirS, 0, 100000)
+                    StockReader.BaseStream.Read(DirS, 0, 100000)
                     Fj23 = 0
                     For FF1 = 0 To 100000
                         ' Each '^' byte is taken as a record start. Fj22 keeps the file offset of
@@ -248,7 +248,7 @@ Partial Public Class dalderixInventorySto
                                 Sr23d = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                                 Sr23d.BaseStream.Position = Fj22
                                 ' A separate reader fetches the full record, so the chunk buffer
-                                ' and the position of Sr23 stay untouched. The line is copied as
+                                ' and the position of StockReader stay untouched. The line is copied as
                                 ' is to the results file.
                                 FillerSeq = Sr23d.ReadLine.ToString
                                 Sr23d.Close()
@@ -293,20 +293,20 @@ Partial Public Class dalderixInventorySto
                     ' counted twice.
                     Fj = Fj + SearchL
                 Loop Until Fj >= FillerLength
-                Sr23.Close()
+                StockReader.Close()
             Else
                 ' This is the same scan as above, but terms without such characters compare only
                 ' the lowercase bytes.
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
 
                 Fj = 3
                 FF1 = 0
                 SearchL = 100000 - Dirsptr.Length + 1
                 Fj22 = 0
                 Do
-                    Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                    StockReader.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
                     Array.Clear(DirS, 0, DirS.Length)
-                    Sr23.BaseStream.Read(DirS, 0, 100000)
+                    StockReader.BaseStream.Read(DirS, 0, 100000)
                     Fj23 = 0
                     For FF1 = 0 To 100000
                         If DirS(FF1) = DirS3(0) Then
@@ -366,14 +366,14 @@ Partial Public Class dalderixInventorySto
                     Loop
                     Fj = Fj + SearchL
                 Loop Until Fj >= FillerLength
-                Sr23.Close()
+                StockReader.Close()
             End If
         Else
             ' With text and a date range together, each record found by the byte scan is also
             ' checked against the range.
             If TextBox312.Text <> "" Then
                 If DigNum = 1 Then
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
                     SearchStr = DirS0.ToUpper
                     Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                     Fj = 3
@@ -381,9 +381,9 @@ Partial Public Class dalderixInventorySto
                     SearchL = 100000 - Dirsptr.Length + 1
                     Fj22 = 0
                     Do
-                        Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                        StockReader.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
                         Array.Clear(DirS, 0, DirS.Length)
-                        Sr23.BaseStream.Read(DirS, 0, 100000)
+                        StockReader.BaseStream.Read(DirS, 0, 100000)
                         Fj23 = 0
                         For FF1 = 0 To 100000
                             If DirS(FF1) = DirS3(0) Then
@@ -455,19 +455,19 @@ Partial Public Class dalderixInventorySto
                         Loop
                         Fj = Fj + SearchL
                     Loop Until Fj >= FillerLength
-                    Sr23.Close()
+                    StockReader.Close()
                 Else
 
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
 
                     Fj = 3
                     FF1 = 0
                     SearchL = 100000 - Dirsptr.Length + 1
                     Fj22 = 0
                     Do
-                        Sr23.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
+                        StockReader.BaseStream.Seek(Fj, IO.SeekOrigin.Begin)
                         Array.Clear(DirS, 0, DirS.Length)
-                        Sr23.BaseStream.Read(DirS, 0, 100000)
+                        StockReader.BaseStream.Read(DirS, 0, 100000)
                         Fj23 = 0
                         For FF1 = 0 To 100000
                             If DirS(FF1) = DirS3(0) Then
@@ -535,14 +535,14 @@ Partial Public Class dalderixInventorySto
                         Loop
                         Fj = Fj + SearchL
                     Loop Until Fj >= FillerLength
-                    Sr23.Close()
+                    StockReader.Close()
                 End If
             Else
                 ' With a date range only there is no term to scan for, so the file is read line by
                 ' line and each line's date is tested.
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
-                Do While Not (Sr23.Peek = -1)
-                    FillerSeq = Sr23.ReadLine.ToString
+                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                Do While Not (StockReader.Peek = -1)
+                    FillerSeq = StockReader.ReadLine.ToString
                     Dates_j = FillerSeq.IndexOf("~")
                     Try
                         SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
@@ -553,7 +553,7 @@ Partial Public Class dalderixInventorySto
                     Catch ex As Exception
                     End Try
                 Loop
-                Sr23.Close()
+                StockReader.Close()
 
             End If
         End If
@@ -575,9 +575,9 @@ Partial Public Class dalderixInventorySto
         DirS0 = ""
         OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
         If System.IO.File.Exists(OpenTextDir1) Then
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
-            FillerLength = CInt(Sr23.BaseStream.Length)
-            Sr23.Close()
+            StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+            FillerLength = CInt(StockReader.BaseStream.Length)
+            StockReader.Close()
             LGrid1 = FillerLength
             DgId1 = 3
             UpButtom = 0
@@ -586,10 +586,10 @@ Partial Public Class dalderixInventorySto
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.
             If (FillerLength > 3) Then
                 ComputeLength()
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
                 ' The 3-byte byte order mark is skipped before the first record is read.
-                Sr23.BaseStream.Position = 3
-                FillerSeq = Trim(Sr23.ReadLine.ToString())
+                StockReader.BaseStream.Position = 3
+                FillerSeq = Trim(StockReader.ReadLine.ToString())
             End If
         End If
         If ButtomRecord >= 0 Then

@@ -398,9 +398,9 @@ Partial Public Class dalderixInventorySto
             ReDim targetABC(1)
             targetABC = System.Text.Encoding.UTF8.GetBytes("^")
             S0 = CInt(La1 / 2)
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
-            Sr23.BaseStream.Read(targetB, 0, 100000)
+            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
+            StockReader.BaseStream.Read(targetB, 0, 100000)
 
             J = 0
             ' The probe looks for the "^" record marker within the first 10000 bytes after the
@@ -412,11 +412,11 @@ Partial Public Class dalderixInventorySto
                 J = J + 1
             Loop
 
-            Sr23.Close()
-            Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-            Sr23.BaseStream.Position = S0 + J
-            FillerSeq = Sr23.ReadLine().ToString
-            Sr23.Close()
+            StockReader.Close()
+            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader.BaseStream.Position = S0 + J
+            FillerSeq = StockReader.ReadLine().ToString
+            StockReader.Close()
 
             ' The probed record is cut to the length of the search text; a shorter record is taken
             ' whole. The comparison is done in lower case on both sides.
@@ -436,9 +436,9 @@ Partial Public Class dalderixInventorySto
 
         I = -1
 Loop1:
-        Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-        Sr23.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
-        Sr23.BaseStream.Read(targetB, 0, 100000)
+        StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
+        StockReader.BaseStream.Read(targetB, 0, 100000)
         I = FindSequence(targetB, S)
         ' Each pass reads 100000 bytes but advances only 99950, so consecutive windows overlap by
         ' 50 bytes. A search key of up to 50 bytes that straddles a window edge is therefore
@@ -446,7 +446,7 @@ Loop1:
         ' the next starts at 99953.
         S0 = S0 + 99950
         If I >= 0 Or S0 >= La1 Then GoTo Jumpout1
-        Sr23.Close()
+        StockReader.Close()
         GoTo Loop1
 
 Jumpout1:
@@ -454,8 +454,8 @@ Jumpout1:
 
         If I >= 0 Then
             '  K is the match starting position
-            Sr23.BaseStream.Close()
-            Sr23.Close()
+            StockReader.BaseStream.Close()
+            StockReader.Close()
             ' S0 has already been advanced past the window that matched, so 99950 is taken back
             ' off. Example: a hit at I = 10 in the window starting at 99953 leaves S0 at 199903,
             ' giving K = 199903 - 99950 + 10 = 99963.
@@ -476,18 +476,18 @@ Jumpout1:
                     EditFillerText = FillerSeqNotext
                     EndPos()
                 Else
-                    Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                    Sr23.BaseStream.Position = K
-                    FillerSeq = Sr23.ReadLine().ToString()
+                    StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader.BaseStream.Position = K
+                    FillerSeq = StockReader.ReadLine().ToString()
                     DgId1 = K
                 End If
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                Sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                Sr23.BaseStream.Position = 3
+                StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader.BaseStream.Position = 3
                 DgId1 = 3
-                FillerSeq = Sr23.ReadLine().ToString()
+                FillerSeq = StockReader.ReadLine().ToString()
             End If
         End If
         ' End of database search

@@ -96,13 +96,13 @@ Partial Public Class dalderixInventorySto
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
         UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
         If File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Dim FileLength As Integer = Sr23.BaseStream.Length : Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
             ' Only the byte order mark: no record, so the file goes.
             If FileLength > 3 Then
                 ComputeLength()
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Position = 3 : FillerSeq = Trim(Sr23.ReadLine())
+                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader.BaseStream.Position = 3 : FillerSeq = Trim(StockReader.ReadLine())
             Else
                 File.Delete(OpenTextDir1)
             End If
@@ -171,17 +171,17 @@ Partial Public Class dalderixInventorySto
         Dim FileLength, StartFindRec, tcount As Integer
         Dim FindArea(100000) As Byte
         DataLong = 0 : Pos = ""
-        Sr23 = New StreamReader(FileName, Encoding.UTF8)
-        FileLength = Sr23.BaseStream.Length : Sr23.Close()
+        StockReader = New StreamReader(FileName, Encoding.UTF8)
+        FileLength = StockReader.BaseStream.Length : StockReader.Close()
         StartFindRec = 3
         Do
-            Sr23 = New StreamReader(FileName, Encoding.UTF8)
-            Sr23.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
+            StockReader = New StreamReader(FileName, Encoding.UTF8)
+            StockReader.BaseStream.Seek(StartFindRec, SeekOrigin.Begin)
             tcount = 100000
             If StartFindRec + 100000 > FileLength Then
                 tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
             End If
-            Sr23.BaseStream.Read(FindArea, 0, tcount) : Sr23.Close()
+            StockReader.BaseStream.Read(FindArea, 0, tcount) : StockReader.Close()
             FindLength(FindArea)
             If FileLength > 1000000 Then Pos = Pos & DataLong.ToString("0000000")
             StartFindRec = StartFindRec + 100000
@@ -325,8 +325,8 @@ Partial Public Class dalderixInventorySto
     End Function
     ''' <summary>
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
-    ''' layout (DrawMode 0). FillerSeq holds the top record and Sr23 stands just past it; this reads
-    ''' the next four lines and closes Sr23. The selected row ("B~", the others "W~") is row UpButtom,
+    ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
+    ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row UpButtom,
     ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
     ''' line to EditFillerText.
     ''' </summary>
@@ -350,7 +350,7 @@ Partial Public Class dalderixInventorySto
         For i = 0 To 4
             If i > 0 Then
                 If Countd1 + i >= DataLong Then Exit For
-                aa1 = Sr23.ReadLine()
+                aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
             If (Upbot = 0 And i = UpButtom) Or (Upbot <> 0 And dd1 = EditFillerText) Then
@@ -364,7 +364,7 @@ Partial Public Class dalderixInventorySto
             End If
         Next i
         Upbot = 0
-        Sr23.Close()
+        StockReader.Close()
         Dim Draw1 As New DataDraw(0)
         Draw1.setLocation(0)
         p = Graphics.FromImage(ListBitmap)
@@ -393,10 +393,10 @@ Partial Public Class dalderixInventorySto
             End If
             Dim ValviroArray(OldPoint) As Byte
             Dim ValviroTemp As String
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
-            Sr23.BaseStream.Read(ValviroArray, 0, OldPoint)
-            Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
+            StockReader.BaseStream.Read(ValviroArray, 0, OldPoint)
+            StockReader.Close()
             ValviroTemp = Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
             NewPoint = ValviroTemp.Length - 1
             CountLF = 0
@@ -416,9 +416,9 @@ Partial Public Class dalderixInventorySto
                 DgId1 = xPos1 - OldPoint
             End If
         End If
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine()
+        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader.BaseStream.Position = DgId1
+        FillerSeq = StockReader.ReadLine()
         InitDraw3()
     End Function
 
@@ -450,9 +450,9 @@ Partial Public Class dalderixInventorySto
             End If
         End If
         If DgId1 < 3 Then DgId1 = 3
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine()
+        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader.BaseStream.Position = DgId1
+        FillerSeq = StockReader.ReadLine()
         InitDraw3()
     End Sub
 
@@ -470,9 +470,9 @@ Partial Public Class dalderixInventorySto
         If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
             UpButtom = Row
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Position = DgId1
-            FillerSeq = Sr23.ReadLine()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader.BaseStream.Position = DgId1
+            FillerSeq = StockReader.ReadLine()
             InitDraw3()
             If Again And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then EditMode()
             FillerSeqSearch = FillerSeqNotext
@@ -576,9 +576,9 @@ Partial Public Class dalderixInventorySto
         If Countd1 < 1 Then
             UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3
         End If
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        Sr23.BaseStream.Position = DgId1
-        FillerSeq = Sr23.ReadLine()
+        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader.BaseStream.Position = DgId1
+        FillerSeq = StockReader.ReadLine()
         InitDraw3()
         Panel1.Visible = False : Panel6.Visible = False
         Menu = MainMenu1

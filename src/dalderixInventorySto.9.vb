@@ -68,15 +68,15 @@ Partial Public Class dalderixInventorySto
         ComExamNo = -1
         ShowWaitCursor()
         If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            FileLen = Sr23.BaseStream.Length : Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            FileLen = StockReader.BaseStream.Length : StockReader.Close()
             ' Windows of 100000 bytes from byte 3 step 99950, so a key up to 50 bytes long that
             ' straddles a window edge is whole in the next one.
             FindPosData = 3
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000) : Sr23.Close()
+                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
+                StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -86,9 +86,9 @@ Partial Public Class dalderixInventorySto
             End If
             FindPosData = 3
             Do
-                Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                Sr23.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
-                Sr23.BaseStream.Read(B5, 0, 100000) : Sr23.Close()
+                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
+                StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence1(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
@@ -102,14 +102,14 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Function FillerWriteFile4(ByVal pg3 As Integer) As String
         Dim FileLen, CountA, I1 As Integer
-        Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        FileLen = Sr23.BaseStream.Length
+        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        FileLen = StockReader.BaseStream.Length
         pg3 = pg3 + 1
         CountA = FileLen - pg3
         If CountA > 100000 Then CountA = 100000
         Dim B4(CountA) As Byte
-        Sr23.BaseStream.Seek(pg3, SeekOrigin.Begin)
-        Sr23.BaseStream.Read(B4, 0, CountA) : Sr23.Close()
+        StockReader.BaseStream.Seek(pg3, SeekOrigin.Begin)
+        StockReader.BaseStream.Read(B4, 0, CountA) : StockReader.Close()
         For I1 = 0 To CountA - 1
             If B4(I1) = 94 Then Exit For
         Next I1
@@ -123,8 +123,8 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
         If pg3 < 0 And DataLong > 0 And File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            pg3 = Sr23.BaseStream.Length : Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            pg3 = StockReader.BaseStream.Length : StockReader.Close()
         End If
         If pg3 >= 0 Then
             LView4 = pg3 : LView2 = 1
