@@ -67,9 +67,9 @@ Partial Public Class dalderixInventorySto
         File.Move(OpenTextDir1b, OpenTextDir1)
         DisplayText(6) = "successful"
         DisplayText(7) = Translate("Save successful", LanguageMark)
-        Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
-        Sr24.BaseStream.Position = ADgId1
-        FillerSeq = Sr24.ReadLine()
+        ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)
+        ProductReader.BaseStream.Position = ADgId1
+        FillerSeq = ProductReader.ReadLine()
         InitDraw31()
         Label12.Focus()
     End Sub

@@ -22,7 +22,7 @@ Partial Public Class dalderixInventorySto
     Dim EditFillerText, OpenTextDir1, OpenTextDir2 As String
     Dim DataSeqNo As Integer
     Dim DataLong As Integer
-    Dim Sr24 As StreamReader
+    Dim ProductReader As StreamReader
     Dim StockReader As StreamReader
     ''' <summary>
     ''' Rebuilds OpenTextDir1 into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
@@ -212,11 +212,11 @@ Partial Public Class dalderixInventorySto
             Abarrary = System.Text.Encoding.UTF8.GetBytes(FillerText1)
             If pg3 > 100000 Then
                 i = 0
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
-                Sr24.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr24.Close()
+                ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
+                ProductReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -226,23 +226,23 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > pg3 Then
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         sedm = pg3 - sedn + 100000
                         Dim Mybarrary1(sedm) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, sedm)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
                     Else
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, 100000)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
@@ -251,11 +251,11 @@ Partial Public Class dalderixInventorySto
                     End If
                 Loop Until sedn > pg3
             Else
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(pg3) As Byte
-                Sr24.BaseStream.Read(Mybarrary, 0, pg3)
-                Sr24.Close()
+                ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
+                ProductReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
@@ -269,19 +269,19 @@ Partial Public Class dalderixInventorySto
 
 
             'write end data into file name
-            Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Mlen = Sr24.BaseStream.Length
-            Sr24.Close()
+            ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            Mlen = ProductReader.BaseStream.Length
+            ProductReader.Close()
             ' The tail starts at pg3 itself, the same point where the prefix stopped, so every
             ' original byte is kept.
             Slen = Mlen - pg3
             If Slen > 100000 Then
                 i = 0
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
-                Sr24.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr24.Close()
+                ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
+                ProductReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -291,23 +291,23 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > Mlen Then
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Slen = Mlen - sedn + 100000
                         Dim Mybarrary1(Slen) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, Slen)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, Slen)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
                     Else
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, 100000)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
@@ -317,23 +317,23 @@ Partial Public Class dalderixInventorySto
                 Loop Until sedn > Mlen
 
             Else
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(Slen) As Byte
-                Sr24.BaseStream.Read(Mybarrary, 0, Slen)
+                ProductReader.BaseStream.Read(Mybarrary, 0, Slen)
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, Slen)
                 oFStream3.Close()
-                Sr24.Close()
+                ProductReader.Close()
             End If
         Else
             ' With no records (ADataLong = 0) or no file, pg3 becomes 0, and the temp file is
             ' written fresh below holding only this record.
             If ADataLong > 0 And System.IO.File.Exists(OpenTextDir2) Then
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                pg3 = Sr24.BaseStream.Length
-                Sr24.Close()
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                pg3 = ProductReader.BaseStream.Length
+                ProductReader.Close()
             Else
                 pg3 = 0
             End If
@@ -343,11 +343,11 @@ Partial Public Class dalderixInventorySto
             Abarrary = System.Text.Encoding.UTF8.GetBytes(FillerText1)
             If pg3 > 100000 Then
                 i = 0
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
-                Sr24.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr24.Close()
+                ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
+                ProductReader.Close()
 
                 Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
@@ -357,23 +357,23 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > pg3 Then
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         sedm = pg3 - sedn + 100000
                         Dim Mybarrary1(sedm) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, sedm)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
                     Else
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                        Sr24.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
-                        Sr24.BaseStream.Read(Mybarrary1, 0, 100000)
-                        Sr24.Close()
+                        ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
+                        ProductReader.Close()
 
                         Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
@@ -383,11 +383,11 @@ Partial Public Class dalderixInventorySto
                 Loop Until sedn > pg3
             Else
                 If pg3 > 0 Then
-                    Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                    Sr24.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
+                    ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                    ProductReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                     Dim Mybarrary(pg3) As Byte
-                    Sr24.BaseStream.Read(Mybarrary, 0, pg3)
-                    Sr24.Close()
+                    ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
+                    ProductReader.Close()
 
                     Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, pg3)
@@ -477,9 +477,9 @@ Partial Public Class dalderixInventorySto
         ' When the file is absent or AButtomRecord is negative, no search is made and -1 is
         ' returned.
         If AButtomRecord >= 0 And System.IO.File.Exists(OpenTextDir2) Then
-            Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            N1 = Sr24.BaseStream.Length
-            Sr24.Close()
+            ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            N1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             ' The scan starts at byte 3 to step over the 3-byte UTF-8 preamble that a StreamWriter
             ' with Encoding.UTF8 puts at the head of the file.
@@ -487,10 +487,10 @@ Partial Public Class dalderixInventorySto
             Lofind = -1
             Do
 
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(N2, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(Mybarrary, 0, 100000)
-                Sr24.Close()
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(N2, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
+                ProductReader.Close()
 
                 Lofind = FindSequence(Mybarrary, Abyte89)
 
@@ -510,20 +510,20 @@ Partial Public Class dalderixInventorySto
                 Exit Function
             End If
 
-            Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            N1 = Sr24.BaseStream.Length
-            Sr24.Close()
+            ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            N1 = ProductReader.BaseStream.Length
+            ProductReader.Close()
 
             N2 = 3
             Lofind = -1
             Do
 
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(N2, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(Mybarrary, 0, 100000)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(N2, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 Lofind = FindSequence1(Mybarrary, Abyte89)
 
-                Sr24.Close()
+                ProductReader.Close()
                 N2 = N2 + 99950
 
             Loop Until Lofind >= 0 Or N2 >= N1

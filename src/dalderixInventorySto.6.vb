@@ -70,18 +70,18 @@ Partial Public Class dalderixInventorySto
             DataSeqNo = 0
             OpenTextDir2 = OpenDataDirData & "\DalderixProductData.txt"
             If File.Exists(OpenTextDir2) = True Then
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                L = Sr24.BaseStream.Length
-                Sr24.Close()
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                L = ProductReader.BaseStream.Length
+                ProductReader.Close()
                 ' The first 3 bytes are skipped here and in the search, so a file of 3 bytes or
                 ' fewer holds no record.
                 If L > 3 Then
                     ComputeLengthA() ' to create regulat filer pos data 
-                    Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                    Sr24.BaseStream.Position = 3
-                    ' FillerSeq holds the first record and Sr24 stays open just past it;
-                    ' InitDraw31 reads the following rows from Sr24 and closes it.
-                    FillerSeq = Trim(Sr24.ReadLine.ToString)
+                    ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                    ProductReader.BaseStream.Position = 3
+                    ' FillerSeq holds the first record and ProductReader stays open just past it;
+                    ' InitDraw31 reads the following rows from ProductReader and closes it.
+                    FillerSeq = Trim(ProductReader.ReadLine.ToString)
                 Else
                     File.Delete(OpenTextDir2) ' delete Zero length file data
                 End If
@@ -132,9 +132,9 @@ Partial Public Class dalderixInventorySto
                 MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), , MessageTitle)
                 Exit Function
             End If
-            Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            L = Sr24.BaseStream.Length
-            Sr24.Close()
+            ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            L = ProductReader.BaseStream.Length
+            ProductReader.Close()
             '*****************
             Dim Buff5() As Byte
             Dim StrData1 As String
@@ -166,12 +166,12 @@ Partial Public Class dalderixInventorySto
                     ' A fresh buffer for each window, so a short last window leaves zeros, not the
                     ' bytes of the window before, past the end of the file.
                     ReDim ReadTextBuf(100001)
-                    Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                    ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                     ' Offsets are raw byte offsets on the stream, and a fresh reader is opened for
                     ' each 100000-byte window.
-                    Sr24.BaseStream.Seek(Nb2, SeekOrigin.Begin)
-                    Sr24.BaseStream.Read(ReadTextBuf, 0, 100000)
-                    Sr24.Close()
+                    ProductReader.BaseStream.Seek(Nb2, SeekOrigin.Begin)
+                    ProductReader.BaseStream.Read(ReadTextBuf, 0, 100000)
+                    ProductReader.Close()
                     M = 0
                     For I = 0 To 100000
                         If ReadTextBuf(I) = (Buff1(0)) Then
@@ -248,10 +248,10 @@ Partial Public Class dalderixInventorySto
                 L1 = 0 : GNo = 100000 - DirByte.Length + 1 : I3 = 0
                 Do
                     ReDim ReadTextBuf(100001)
-                    Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                    Sr24.BaseStream.Seek(Nb2, SeekOrigin.Begin)
-                    Sr24.BaseStream.Read(ReadTextBuf, 0, 100000)
-                    Sr24.Close()
+                    ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                    ProductReader.BaseStream.Seek(Nb2, SeekOrigin.Begin)
+                    ProductReader.BaseStream.Read(ReadTextBuf, 0, 100000)
+                    ProductReader.Close()
                     M = 0
                     For I = 0 To 100000
                         If ReadTextBuf(I) = (Buff1(0)) Then
@@ -323,18 +323,18 @@ Partial Public Class dalderixInventorySto
                 ' the matches, not the full product file.
                 OpenTextDir2 = OpenDataDirData & "\DalderixProductDataTemp.txt"
                 If File.Exists(OpenTextDir2) = True Then
-                    Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                    L = Sr24.BaseStream.Length
-                    Sr24.Close()
+                    ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                    L = ProductReader.BaseStream.Length
+                    ProductReader.Close()
                     ALGrid1 = L
                     ADgId1 = 3 : AUpButtom = 0 : ACountd1 = 0 : DataSeqNo = 0
                     If L > 3 Then
                         ComputeLengthA() ' to create regulat filer pos data 
-                        Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                        ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                         ' The StreamWriter with Encoding.UTF8 starts the temp file with the 3-byte
                         ' UTF-8 byte order mark, so records start at 3 here too.
-                        Sr24.BaseStream.Position = 3
-                        FillerSeq = Trim(Sr24.ReadLine.ToString)
+                        ProductReader.BaseStream.Position = 3
+                        FillerSeq = Trim(ProductReader.ReadLine.ToString)
                     End If
                 End If
                 APoint1.X = 0
@@ -405,7 +405,7 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Draws 5 rows: row 0 is FillerSeq, rows 1 to 4 are the next lines of Sr24, which must be open
+    ''' Draws 5 rows: row 0 is FillerSeq, rows 1 to 4 are the next lines of ProductReader, which must be open
     ''' just after FillerSeq and is closed here. Row AUpButtom gets the "B~" prefix, the others
     ''' "W~".
     ''' </summary>
@@ -462,7 +462,7 @@ Partial Public Class dalderixInventorySto
                 TextData3 = ""
                 TextData4 = ""
                 DisplayText(R1) = ""
-                TextData1 = Sr24.ReadLine.ToString()
+                TextData1 = ProductReader.ReadLine.ToString()
                 J = TextData1.IndexOf("~")
                 TextData3 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
                 TextData4 = Trim(TextData1.Substring(0, TextData1.IndexOf("~")))
@@ -481,7 +481,7 @@ Partial Public Class dalderixInventorySto
                 End If
             End If
         Next R1
-        Sr24.Close()
+        ProductReader.Close()
         IpAuto = 0
         R1 = 0
         DataDrawNo1(R1) = New DataDraw1(R1)
@@ -587,11 +587,11 @@ Partial Public Class dalderixInventorySto
             ' No record starts before byte 3, so smaller offsets are raised to 3.
             If ADgId1 < 3 Then ADgId1 = 3
             DisplayText(6) = "" : DisplayText(7) = ""
-            ' Sr24 stays open after this line; InitDraw31 reads the next rows from it and closes
+            ' ProductReader stays open after this line; InitDraw31 reads the next rows from it and closes
             ' it.
-            Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr24.BaseStream.Position = ADgId1
-            FillerSeq = Sr24.ReadLine.ToString()
+            ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Position = ADgId1
+            FillerSeq = ProductReader.ReadLine.ToString()
             InitDraw31()
         End If
     End Sub
@@ -608,10 +608,10 @@ Partial Public Class dalderixInventorySto
                 DisplayText(6) = ""
                 DisplayText(7) = ""
                 AUpButtom = YY1
-                Sr24 = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' Reloads from the top row's offset, so only the highlighted row changes.
-                Sr24.BaseStream.Position = ADgId1
-                FillerSeq = Sr24.ReadLine.ToString()
+                ProductReader.BaseStream.Position = ADgId1
+                FillerSeq = ProductReader.ReadLine.ToString()
                 Call InitDraw31()
             End If
         End If

@@ -47,10 +47,10 @@ Partial Public Class dalderixInventorySto
 
             Dim ValviroArray((OldPoint)) As Byte
             Dim ValviroTemp As String
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr24.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
-            Sr24.BaseStream.Read(ValviroArray, 0, OldPoint)
-            Sr24.Close()
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
+            ProductReader.BaseStream.Read(ValviroArray, 0, OldPoint)
+            ProductReader.Close()
             ValviroTemp = System.Text.Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
             NewPoint = ValviroTemp.Length - 1
             CountLF = 0
@@ -70,8 +70,8 @@ Partial Public Class dalderixInventorySto
             If CountLF < 6 Then
                 xPos1 = 3  'next line
                 ACountd1 = 0
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
                 ADgId1 = 3
             Else
                 ' The text after the sixth-from-last CRLF is re-encoded to get its length in
@@ -81,19 +81,19 @@ Partial Public Class dalderixInventorySto
                 tmp34 = ValviroTemp.Substring(OldPoint + 2)
                 OldPoint = System.Text.Encoding.UTF8.GetBytes(tmp34).Length
                 xPos1 = xPos1 - OldPoint - 1
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' The position is set on the base stream before the reader reads anything, so
                 ' ReadLine starts exactly at this byte.
-                Sr24.BaseStream.Position = xPos1 + 1 'next line
+                ProductReader.BaseStream.Position = xPos1 + 1 'next line
                 ADgId1 = xPos1 + 1
             End If
-            FillerSeq = Sr24.ReadLine().ToString()
+            FillerSeq = ProductReader.ReadLine().ToString()
         Else
             ACountd1 = 0
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr24.BaseStream.Position = 3
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Position = 3
             ADgId1 = 3
-            FillerSeq = Sr24.ReadLine().ToString()
+            FillerSeq = ProductReader.ReadLine().ToString()
         End If
         InitDraw31()
     End Function
@@ -243,16 +243,16 @@ Partial Public Class dalderixInventorySto
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductData.txt"
         If System.IO.File.Exists(OpenTextDir2) = True Then
 
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tmp5 = Sr24.BaseStream.Length  ' max. record size
-            Sr24.Close()
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            tmp5 = ProductReader.BaseStream.Length  ' max. record size
+            ProductReader.Close()
             ' A file of 3 bytes or less holds only the UTF-8 mark, so it is deleted rather than
             ' paged.
             If tmp5 > 3 Then
                 ComputeLengthA()
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
-                FillerSeq = Trim(Sr24.ReadLine().ToString())
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
+                FillerSeq = Trim(ProductReader.ReadLine().ToString())
             Else
                 System.IO.File.Delete(OpenTextDir2)
             End If
@@ -447,9 +447,9 @@ Partial Public Class dalderixInventorySto
             MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), 0, MessageTitle)
             Exit Sub
         End If
-        Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-        tmp34 = Sr24.BaseStream.Length  ' max. record size
-        Sr24.Close()
+        ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        tmp34 = ProductReader.BaseStream.Length  ' max. record size
+        ProductReader.Close()
 
         Dim ValviroArray(100001) As Byte
 
@@ -486,10 +486,10 @@ Partial Public Class dalderixInventorySto
                 ' A fresh buffer for each window, so a short last window leaves zeros, not the
                 ' bytes of the window before, past the end of the file.
                 ReDim ValviroArray(100001)
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(ValviroArray, 0, 100000)
-                Sr24.Close()
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(ValviroArray, 0, 100000)
+                ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
                     If ValviroArray(CountLF) = SF(0) Then
@@ -574,10 +574,10 @@ Partial Public Class dalderixInventorySto
             tmp39 = 0
             Do
                 ReDim ValviroArray(100001)
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(ValviroArray, 0, 100000)
-                Sr24.Close()
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(ValviroArray, 0, 100000)
+                ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
                     If ValviroArray(CountLF) = SF(0) Then
@@ -664,9 +664,9 @@ Partial Public Class dalderixInventorySto
         ' ALGrid1 is set to its length, and AEndPos uses that as the end offset of the last page.
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
         If System.IO.File.Exists(OpenTextDir2) = True Then
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tmp34 = Sr24.BaseStream.Length  ' max. record size
-            Sr24.Close()
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            tmp34 = ProductReader.BaseStream.Length  ' max. record size
+            ProductReader.Close()
             ALGrid1 = tmp34
             ADgId1 = 3
             AUpButtom = 0
@@ -675,9 +675,9 @@ Partial Public Class dalderixInventorySto
             ' A length of 3 bytes or less means the file holds only the UTF-8 mark and no records.
             If tmp34 > 3 Then
                 ComputeLengthA()
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
-                FillerSeq = Trim(Sr24.ReadLine().ToString())
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
+                FillerSeq = Trim(ProductReader.ReadLine().ToString())
             End If
         End If
 

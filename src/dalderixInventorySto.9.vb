@@ -146,8 +146,8 @@ Partial Public Class dalderixInventorySto
         OpenTextDir2 = OpenDataDirData & "\DalderixProductData.txt"
         AButtomRecord = -1 : ADataLong = 0
         If File.Exists(OpenTextDir2) Then
-            Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
-            Y1 = Sr24.BaseStream.Length : Sr24.Close()
+            ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)
+            Y1 = ProductReader.BaseStream.Length : ProductReader.Close()
             If Y1 > 3 Then ComputeLengthA()
         End If
         Y1 = ProFillerWriteFile2("")
