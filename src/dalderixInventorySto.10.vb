@@ -98,7 +98,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Search (list menu): Panel312 with the term box, the history button, "Period" and its two
-    ''' date pickers, as the product screen's MenuItem9. The list's counts are kept for Com316616,
+    ''' date pickers, as the product screen's MenuItem9. The list's counts are kept for BackToSelectedRecord,
     ''' and Tab9 = 9 keeps a double tap from opening Edit until the search is left.
     ''' </summary>
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click

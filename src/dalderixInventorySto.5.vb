@@ -20,7 +20,7 @@ Partial Public Class dalderixInventorySto
     Dim GotNo1 As Short
 	Dim OpenTextDir1a As String
     ''' <summary>
-    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. Com316616 copies it into Upbot
+    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into Upbot
     ''' and resets it to 0.
     ''' </summary>
     Dim UpbotBoolen As Short
@@ -351,7 +351,7 @@ Partial Public Class dalderixInventorySto
   ''' Finds the first occurrence of FillerSeqNotext as UTF-8 bytes in the data file. It leaves DgId1
   ''' at the byte offset of the chosen record and sets Tab6 to 309.
   ''' </summary>
-  Public Function Com316616() As Object
+  Public Function BackToSelectedRecord() As Object
         Dim S0 As Integer
         Dim J As Integer
         Dim I As Integer
@@ -525,12 +525,12 @@ Jumpout1:
     End Function
   Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
         Dim B26 As Object
-        B26 = Com316616()
+        B26 = BackToSelectedRecord()
     End Sub
   Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem616.Click
         Dim B26 As Object
         UpbotBoolen = 1
-        B26 = Com316616()
+        B26 = BackToSelectedRecord()
     End Sub
   Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus
         Dim Boxcost As Double
