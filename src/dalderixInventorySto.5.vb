@@ -524,13 +524,11 @@ Jumpout1:
         ' ************End of Procedure
     End Function
   Private Sub MenuItem316_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem316.Click
-        Dim B26 As Object
-        B26 = BackToSelectedRecord()
+        BackToSelectedRecord()
     End Sub
   Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem616.Click
-        Dim B26 As Object
         UpbotBoolen = 1
-        B26 = BackToSelectedRecord()
+        BackToSelectedRecord()
     End Sub
   Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus
         Dim Boxcost As Double
