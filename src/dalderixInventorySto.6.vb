@@ -691,7 +691,7 @@ Partial Public Class dalderixInventorySto
         g.Dispose()
         Return bitmap1
     End Function
-    Private Sub PICTUREBOX4_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
+    Private Sub PictureBox4_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
         Dim XX1, YY1 As Integer
         Dim TXT0 As String
         Dim L1, L2 As String
