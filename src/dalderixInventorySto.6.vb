@@ -727,7 +727,7 @@ Partial Public Class dalderixInventorySto
             Label15.Text = CStr(CInt(Label15.Text))
         End If
     End Sub
-    Private Sub PICTUREbox5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
+    Private Sub PictureBox5_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
         Dim XX1, YY1 As Integer
         Dim TXT0 As String
         Dim L1, L2 As String
