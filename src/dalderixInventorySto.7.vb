@@ -2,7 +2,7 @@ Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Private FillerQuantity As String
     Private FillerS7 As String
-    Private Dot4 As Int16
+    Private StockFileExisted As Int16
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
     Friend WithEvents MainMenu2 As System.Windows.Forms.MainMenu
@@ -264,12 +264,12 @@ Partial Public Class dalderixInventorySto
         Else
             Filler = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        ' Dot4 records whether the stock file already existed. MenuItem29 calls ReadOpen only when
+        ' StockFileExisted records whether the stock file already existed. MenuItem29 calls ReadOpen only when
         ' it did not.
         If System.IO.File.Exists(Filler) = True Then
-            Dot4 = 1
+            StockFileExisted = 1
         Else
-            Dot4 = 0
+            StockFileExisted = 0
         End If
 
         ADgId1 = 3
@@ -703,7 +703,7 @@ Partial Public Class dalderixInventorySto
 
     Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
 
-        If Dot4 = 0 Then
+        If StockFileExisted = 0 Then
             ReadOpen()
         End If
 
