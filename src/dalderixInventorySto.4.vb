@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
         Dim DtS1 As DateTime
         Dim DtS2, DtS3 As String
         Dim Sr23s As IO.StreamReader
-        Dim Sr23b, Sr23c As IO.StreamWriter
+        Dim ResultWriter, Sr23c As IO.StreamWriter
         Dim Fj, FF1, Fj23 As Integer
         Dim SearchStr, SearchText1 As String
         Dim SpaceS As String = "                          "
@@ -188,8 +188,8 @@ Partial Public Class dalderixInventorySto
         StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
         ' The results file is overwritten on every search. StreamWriter with Encoding.UTF8 writes
         ' a 3-byte byte order mark ahead of the records.
-        Sr23b = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
-        Sr23b.NewLine = vbCrLf
+        ResultWriter = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
+        ResultWriter.NewLine = vbCrLf
         StockReader.Close()
         If CheckBox5.Checked = False Then
             ' DigNum 1 means the term holds a character from 65 to 255, so the scan compares
@@ -252,7 +252,7 @@ Partial Public Class dalderixInventorySto
                                 ' is to the results file.
                                 FillerSeq = Sr23d.ReadLine.ToString
                                 Sr23d.Close()
-                                Sr23b.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(FillerSeq)
                                 Srcount = Srcount + 1
                             End If
 
@@ -333,7 +333,7 @@ Partial Public Class dalderixInventorySto
                                 Sr23d.BaseStream.Position = Fj22
                                 FillerSeq = Sr23d.ReadLine.ToString
                                 Sr23d.Close()
-                                Sr23b.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(FillerSeq)
                                 Srcount = Srcount + 1
                             End If
                             Fj23 = Fj23 + 1
@@ -419,7 +419,7 @@ Partial Public Class dalderixInventorySto
                                     Try
                                         SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            Sr23b.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(FillerSeq)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -499,7 +499,7 @@ Partial Public Class dalderixInventorySto
                                         SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
 
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            Sr23b.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(FillerSeq)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -547,7 +547,7 @@ Partial Public Class dalderixInventorySto
                     Try
                         SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                            Sr23b.WriteLine(FillerSeq)
+                            ResultWriter.WriteLine(FillerSeq)
                             Srcount = Srcount + 1
                         End If
                     Catch ex As Exception
@@ -557,7 +557,7 @@ Partial Public Class dalderixInventorySto
 
             End If
         End If
-        Sr23b.Close()
+        ResultWriter.Close()
         SearchF = Nothing
         DirS = Nothing
         HideWaitCursor()
