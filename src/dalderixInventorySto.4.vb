@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
         Dim DtS1 As DateTime
         Dim DtS2, DtS3 As String
         Dim Sr23s As IO.StreamReader
-        Dim ResultWriter, Sr23c As IO.StreamWriter
+        Dim ResultWriter, HistoryWriter As IO.StreamWriter
         Dim Fj, FF1, Fj23 As Integer
         Dim SearchStr, SearchText1 As String
         Dim SpaceS As String = "                          "
@@ -107,7 +107,7 @@ Partial Public Class dalderixInventorySto
         End If
         OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
         ' The history file is rewritten in full on every search.
-        Sr23c = New IO.StreamWriter(OpenTextDir1a, False, Encoding.UTF8)
+        HistoryWriter = New IO.StreamWriter(OpenTextDir1a, False, Encoding.UTF8)
         Dim DtS() As String
         ' The two branches differ only in the trailing flag: "~1" when the date filter was on,
         ' "~0" when it was off. The picker parts are not zero padded, so month 3 day 5 appears as
@@ -144,9 +144,9 @@ Partial Public Class dalderixInventorySto
             SearchStr = String.Concat(DtS)
         End If
         ' The saved first line is the typed text, "~", the range, "~" and the flag.
-        Sr23c.WriteLine(TextBox312.Text & "~" & SearchStr)
-        Sr23c.WriteLine(Filler)
-        Sr23c.Close()
+        HistoryWriter.WriteLine(TextBox312.Text & "~" & SearchStr)
+        HistoryWriter.WriteLine(Filler)
+        HistoryWriter.Close()
         ' The byte scan and the date-only read both use the file named by OpenTextDir1c.
         OpenTextDir1 = OpenTextDir1c
 
