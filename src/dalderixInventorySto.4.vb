@@ -14,7 +14,7 @@ Partial Public Class dalderixInventorySto
         Dim W44 As String
         Dim DtS1 As DateTime
         Dim DtS2, DtS3 As String
-        Dim Sr23s As IO.StreamReader
+        Dim HistoryReader As IO.StreamReader
         Dim ResultWriter, HistoryWriter As IO.StreamWriter
         Dim Fj, FF1, Fj23 As Integer
         Dim SearchStr, SearchText1 As String
@@ -78,15 +78,15 @@ Partial Public Class dalderixInventorySto
         ' The history file holds two lines: the last search, then a comma-wrapped list of past
         ' terms.
         OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
-        Sr23s = New System.IO.StreamReader(OpenTextDir1a, Encoding.Default)
+        HistoryReader = New System.IO.StreamReader(OpenTextDir1a, Encoding.Default)
         ' The first line is read only to reach the second.
-        Filler = Sr23s.ReadLine.ToString
-        Filler = Sr23s.ReadLine.ToString
+        Filler = HistoryReader.ReadLine.ToString
+        Filler = HistoryReader.ReadLine.ToString
         ' An empty history starts from ",Search,text,".
         If Filler = "" Then
             Filler = ",Search,text,"
         End If
-        Sr23s.Close()
+        HistoryReader.Close()
         ' Wrapping the term in commas matches whole entries only. With ",bolt,nut," a search for
         ' "nut" removes ",nut,", leaving ",bolt,", and then prepends it to give ",nut,bolt,". A
         ' new term "screw" gives ",screw,bolt,nut,".
