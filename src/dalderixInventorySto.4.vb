@@ -20,7 +20,7 @@ Partial Public Class dalderixInventorySto
         Dim SearchStr, SearchText1 As String
         Dim SpaceS As String = "                          "
         Dim Fj22, FF22 As Integer
-        Dim Sr23d As IO.StreamReader
+        Dim RecordReader As IO.StreamReader
         Dim FillerLength As Integer
         Dim Dates_j As Integer
         Dim DirS3(1) As Byte
@@ -245,13 +245,13 @@ Partial Public Class dalderixInventorySto
                         If FF22 = Dirsptr.Length Then
                             ' Only a marker offset inside the file is read.
                             If Fj22 < FillerLength Then
-                                Sr23d = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                                Sr23d.BaseStream.Position = Fj22
+                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader.BaseStream.Position = Fj22
                                 ' A separate reader fetches the full record, so the chunk buffer
                                 ' and the position of StockReader stay untouched. The line is copied as
                                 ' is to the results file.
-                                FillerSeq = Sr23d.ReadLine.ToString
-                                Sr23d.Close()
+                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordReader.Close()
                                 ResultWriter.WriteLine(FillerSeq)
                                 Srcount = Srcount + 1
                             End If
@@ -329,10 +329,10 @@ Partial Public Class dalderixInventorySto
                         Next
                         If FF22 = Dirsptr.Length Then
                             If Fj22 < FillerLength Then
-                                Sr23d = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                                Sr23d.BaseStream.Position = Fj22
-                                FillerSeq = Sr23d.ReadLine.ToString
-                                Sr23d.Close()
+                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader.BaseStream.Position = Fj22
+                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordReader.Close()
                                 ResultWriter.WriteLine(FillerSeq)
                                 Srcount = Srcount + 1
                             End If
@@ -406,10 +406,10 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    Sr23d = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                                    Sr23d.BaseStream.Position = Fj22
-                                    FillerSeq = Sr23d.ReadLine.ToString
-                                    Sr23d.Close()
+                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader.BaseStream.Position = Fj22
+                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordReader.Close()
                                     ' The record date is the 8 characters after the first '~', in
                                     ' yyyyMMdd form. It is compared as a string against DtS2 and
                                     ' DtS3, and both ends are inclusive.
@@ -490,10 +490,10 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    Sr23d = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                                    Sr23d.BaseStream.Position = Fj22
-                                    FillerSeq = Sr23d.ReadLine.ToString
-                                    Sr23d.Close()
+                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader.BaseStream.Position = Fj22
+                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordReader.Close()
                                     Dates_j = FillerSeq.IndexOf("~")
                                     Try
                                         SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
