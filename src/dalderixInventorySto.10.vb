@@ -48,7 +48,7 @@ Partial Public Class dalderixInventorySto
         End If
         Dim SR As New StreamReader(Strt1, Encoding.Default)
         ' Dropping the leading comma makes each entry end at a comma; empty entries are skipped.
-        Filler = SR.ReadLine().ToString().Substring(1)
+        Filler = SR.ReadLine().Substring(1)
         SR.Close()
         ListView1.Columns.Clear()
         ListView1.Font = New Font("Arial", 10, FontStyle.Regular)
@@ -129,7 +129,7 @@ Partial Public Class dalderixInventorySto
         End If
         Dim SR As New StreamReader(OpenTextDir1a, Encoding.Default)
         ' MenuItem313 writes the first line as text~period~flag: the box gets the text.
-        TextBox312.Text = SR.ReadLine().ToString().Split("~"c)(0)
+        TextBox312.Text = SR.ReadLine().Split("~"c)(0)
         SR.Close()
         Panel312.Location = Point1
         Panel312.Visible = True

@@ -51,7 +51,7 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir = "\" & FullDir Else FillerDir = FillerDir0 & "\" & FullDir
     End Sub
 

@@ -149,13 +149,13 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView3.Items.Clear()
         FillerSeqNoJpg = ""
         Label20.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
-            ListView3.Items.Add(New ListViewItem(p1.Name.ToString()))
+            ListView3.Items.Add(New ListViewItem(p1.Name))
         Next
         ListView3.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView3.Items.Count
     End Sub

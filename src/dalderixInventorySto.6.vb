@@ -656,7 +656,7 @@ Partial Public Class dalderixInventorySto
             Else
                 num8 = 3
             End If
-            text1 = CStr(CInt(num))
+            text1 = CStr(num)
             If (num = 10) Then
                 text1 = ""
             End If
