@@ -187,7 +187,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
-            If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+            If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, StockPhoto(), True)
         MenuItem41.Enabled = True
@@ -215,7 +215,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Translate("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If MsgBox(Translate("Do you want to delete?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+        If MsgBox(Translate("Do you want to delete?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         Try
             File.Delete(StockPhoto())
         Catch ex As Exception

@@ -223,8 +223,7 @@ Partial Public Class dalderixInventorySto
         Filler = Translate("The inventory data will be saved in the file", LanguageMark)
         Filler = Filler & "(" & TextBox10.Text & ")"
         tmp0 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
-        ' MsgBox returns 7 for No.
-        If tmp0 = 7 Then
+        If tmp0 = MsgBoxResult.No Then
             Exit Sub
         End If
 
