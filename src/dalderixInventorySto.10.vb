@@ -15,12 +15,12 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub dalderixInventorySto_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         If CalculatorTarget = 1 And CalculatorResult <> 0 Then
-            TextBox5.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox5.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox5.Focus()
         End If
         If CalculatorTarget = 2 And CalculatorResult <> 0 Then
-            TextBox6.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox6.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox6.Focus()
         End If
