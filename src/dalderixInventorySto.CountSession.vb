@@ -45,13 +45,13 @@ Partial Public Class dalderixInventorySto
                 NewPoint = 0
             End If
 
-            Dim ValviroArray((OldPoint)) As Byte
+            Dim WindowBytes((OldPoint)) As Byte
             Dim ValviroTemp As String
             ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
-            ProductReader.BaseStream.Read(ValviroArray, 0, OldPoint)
+            ProductReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             ProductReader.Close()
-            ValviroTemp = System.Text.Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
+            ValviroTemp = System.Text.Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
             NewPoint = ValviroTemp.Length - 1
             CountLF = 0
             Do
@@ -450,7 +450,7 @@ Partial Public Class dalderixInventorySto
         tmp34 = ProductReader.BaseStream.Length  ' max. record size
         ProductReader.Close()
 
-        Dim ValviroArray(100001) As Byte
+        Dim WindowBytes(100001) As Byte
 
         Dim CountLF, CountLength2, MaxLength As Int32
         tmp33 = DirS0.ToUpper
@@ -484,14 +484,14 @@ Partial Public Class dalderixInventorySto
             Do
                 ' A fresh buffer for each window, so a short last window leaves zeros, not the
                 ' bytes of the window before, past the end of the file.
-                ReDim ValviroArray(100001)
+                ReDim WindowBytes(100001)
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                ProductReader.BaseStream.Read(ValviroArray, 0, 100000)
+                ProductReader.BaseStream.Read(WindowBytes, 0, 100000)
                 ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
-                    If ValviroArray(CountLF) = SF(0) Then
+                    If WindowBytes(CountLF) = SF(0) Then
                         ' tmp39 holds the absolute file offset of the latest "^" byte, which is
                         ' the start of the record being scanned. That record is reread from this
                         ' offset when the key matches.
@@ -500,7 +500,7 @@ Partial Public Class dalderixInventorySto
                     ' A candidate key position is only accepted after some "^" has been seen, so a
                     ' match is always tied to a record start.
                     If tmp39 > 0 Then
-                        If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                        If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                             Exit For
                         End If
                     End If
@@ -511,7 +511,7 @@ Partial Public Class dalderixInventorySto
                     For tmp35 = 0 To F2.Length - 1
                         ' A byte passes if it equals the same byte of either the lower-case key or
                         ' the upper-case key. This is what makes the match ignore case.
-                        If F2(tmp35) <> ValviroArray(CountLength2 + tmp35) And SF3(tmp35) <> ValviroArray(CountLength2 + tmp35) Then
+                        If F2(tmp35) <> WindowBytes(CountLength2 + tmp35) And SF3(tmp35) <> WindowBytes(CountLength2 + tmp35) Then
                             Exit For
                         End If
                         tmp1 = tmp1 + 1
@@ -536,11 +536,11 @@ Partial Public Class dalderixInventorySto
                         ' key occurs in it.
                         tmp39 = 0
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
                             If tmp39 > 0 Then
-                                If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                                If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                                     Exit For
                                 End If
                             End If
@@ -550,10 +550,10 @@ Partial Public Class dalderixInventorySto
                     Else
                         tmp41 = CountLength2 + 1
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
-                            If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                            If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                                 Exit For
                             End If
 
@@ -572,18 +572,18 @@ Partial Public Class dalderixInventorySto
             MaxLength = 100000 - F2.Length + 1
             tmp39 = 0
             Do
-                ReDim ValviroArray(100001)
+                ReDim WindowBytes(100001)
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                ProductReader.BaseStream.Read(ValviroArray, 0, 100000)
+                ProductReader.BaseStream.Read(WindowBytes, 0, 100000)
                 ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
-                    If ValviroArray(CountLF) = SF(0) Then
+                    If WindowBytes(CountLF) = SF(0) Then
                         tmp39 = tmp38 + CountLF
                     End If
                     If tmp39 > 0 Then
-                        If ValviroArray(CountLF) = F2(0) Then
+                        If WindowBytes(CountLF) = F2(0) Then
                             Exit For
                         End If
                     End If
@@ -592,7 +592,7 @@ Partial Public Class dalderixInventorySto
                 Do While CountLength2 <= 100000
                     tmp1 = 0
                     For tmp35 = 0 To F2.Length - 1
-                        If F2(tmp35) <> ValviroArray(CountLength2 + tmp35) Then
+                        If F2(tmp35) <> WindowBytes(CountLength2 + tmp35) Then
                             Exit For
                         End If
                         tmp1 = tmp1 + 1
@@ -612,11 +612,11 @@ Partial Public Class dalderixInventorySto
                         tmp41 = CountLength2 + 1
                         tmp39 = 0
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
                             If tmp39 > 0 Then
-                                If ValviroArray(CountLF) = F2(0) Then
+                                If WindowBytes(CountLF) = F2(0) Then
                                     Exit For
                                 End If
                             End If
@@ -626,10 +626,10 @@ Partial Public Class dalderixInventorySto
                     Else
                         tmp41 = CountLength2 + 1
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
-                            If ValviroArray(CountLF) = F2(0) Then
+                            If WindowBytes(CountLF) = F2(0) Then
                                 Exit For
                             End If
                         Next
@@ -645,7 +645,7 @@ Partial Public Class dalderixInventorySto
         PrintFile2.Close()
 
         SF1 = Nothing
-        ValviroArray = Nothing
+        WindowBytes = Nothing
         HideWaitCursor()
 
         ' When nothing matches, the method returns before OpenTextDir2 is switched. Paging then

@@ -391,13 +391,13 @@ Partial Public Class dalderixInventorySto
                 OldPoint = 4096 + NewPoint
                 NewPoint = 0
             End If
-            Dim ValviroArray(OldPoint) As Byte
+            Dim WindowBytes(OldPoint) As Byte
             Dim ValviroTemp As String
             StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
             StockReader.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
-            StockReader.BaseStream.Read(ValviroArray, 0, OldPoint)
+            StockReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             StockReader.Close()
-            ValviroTemp = Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
+            ValviroTemp = Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
             NewPoint = ValviroTemp.Length - 1
             CountLF = 0
             ' The sixth CR LF from the end stands before the fifth record from the end; with fewer in
