@@ -46,19 +46,19 @@ Partial Public Class dalderixInventorySto
             End If
 
             Dim WindowBytes((OldPoint)) As Byte
-            Dim ValviroTemp As String
+            Dim WindowText As String
             ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
             ProductReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             ProductReader.Close()
-            ValviroTemp = System.Text.Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
-            NewPoint = ValviroTemp.Length - 1
+            WindowText = System.Text.Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
+            NewPoint = WindowText.Length - 1
             CountLF = 0
             Do
                 ' The scan runs backwards from the end of the window and counts CRLF pairs until
                 ' six are found, which marks the start of the last page. A CRLF at the window's
                 ' first character counts too and ends the scan.
-                OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
+                OldPoint = WindowText.LastIndexOf(vbCrLf, NewPoint)
                 If OldPoint >= 0 Then
                     CountLF = CountLF + 1
                     NewPoint = OldPoint - 1
@@ -78,7 +78,7 @@ Partial Public Class dalderixInventorySto
                 ' bytes, because string indexes and file offsets differ once a line holds
                 ' multi-byte UTF-8 characters. Example: with ALGrid1 = 10000 and a 300-byte tail,
                 ' reading resumes at offset 9700.
-                tmp34 = ValviroTemp.Substring(OldPoint + 2)
+                tmp34 = WindowText.Substring(OldPoint + 2)
                 OldPoint = System.Text.Encoding.UTF8.GetBytes(tmp34).Length
                 xPos1 = xPos1 - OldPoint - 1
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)

@@ -392,18 +392,18 @@ Partial Public Class dalderixInventorySto
                 NewPoint = 0
             End If
             Dim WindowBytes(OldPoint) As Byte
-            Dim ValviroTemp As String
+            Dim WindowText As String
             StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
             StockReader.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
             StockReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             StockReader.Close()
-            ValviroTemp = Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
-            NewPoint = ValviroTemp.Length - 1
+            WindowText = Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
+            NewPoint = WindowText.Length - 1
             CountLF = 0
             ' The sixth CR LF from the end stands before the fifth record from the end; with fewer in
             ' the window the page starts at the first record.
             Do
-                OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
+                OldPoint = WindowText.LastIndexOf(vbCrLf, NewPoint)
                 If OldPoint >= 0 Then
                     CountLF = CountLF + 1
                     NewPoint = OldPoint - 1
@@ -412,7 +412,7 @@ Partial Public Class dalderixInventorySto
             If CountLF < 6 Then
                 Countd1 = 0
             Else
-                OldPoint = Encoding.UTF8.GetBytes(ValviroTemp.Substring(OldPoint + 2)).Length
+                OldPoint = Encoding.UTF8.GetBytes(WindowText.Substring(OldPoint + 2)).Length
                 DgId1 = xPos1 - OldPoint
             End If
         End If
