@@ -2,7 +2,7 @@ Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Private FillerQuantity As String
     Private FillerS7 As String
-    Private Dot4 As Int16
+    Private StockFileExisted As Int16
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
     Friend WithEvents MainMenu2 As System.Windows.Forms.MainMenu
@@ -45,20 +45,20 @@ Partial Public Class dalderixInventorySto
                 NewPoint = 0
             End If
 
-            Dim ValviroArray((OldPoint)) As Byte
-            Dim ValviroTemp As String
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr24.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
-            Sr24.BaseStream.Read(ValviroArray, 0, OldPoint)
-            Sr24.Close()
-            ValviroTemp = System.Text.Encoding.UTF8.GetString(ValviroArray, 0, OldPoint)
-            NewPoint = ValviroTemp.Length - 1
+            Dim WindowBytes((OldPoint)) As Byte
+            Dim WindowText As String
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Seek(NewPoint, System.IO.SeekOrigin.Begin)
+            ProductReader.BaseStream.Read(WindowBytes, 0, OldPoint)
+            ProductReader.Close()
+            WindowText = System.Text.Encoding.UTF8.GetString(WindowBytes, 0, OldPoint)
+            NewPoint = WindowText.Length - 1
             CountLF = 0
             Do
                 ' The scan runs backwards from the end of the window and counts CRLF pairs until
                 ' six are found, which marks the start of the last page. A CRLF at the window's
                 ' first character counts too and ends the scan.
-                OldPoint = ValviroTemp.LastIndexOf(vbCrLf, NewPoint)
+                OldPoint = WindowText.LastIndexOf(vbCrLf, NewPoint)
                 If OldPoint >= 0 Then
                     CountLF = CountLF + 1
                     NewPoint = OldPoint - 1
@@ -70,30 +70,30 @@ Partial Public Class dalderixInventorySto
             If CountLF < 6 Then
                 xPos1 = 3  'next line
                 ACountd1 = 0
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
                 ADgId1 = 3
             Else
                 ' The text after the sixth-from-last CRLF is re-encoded to get its length in
                 ' bytes, because string indexes and file offsets differ once a line holds
                 ' multi-byte UTF-8 characters. Example: with ALGrid1 = 10000 and a 300-byte tail,
                 ' reading resumes at offset 9700.
-                tmp34 = ValviroTemp.Substring(OldPoint + 2)
+                tmp34 = WindowText.Substring(OldPoint + 2)
                 OldPoint = System.Text.Encoding.UTF8.GetBytes(tmp34).Length
                 xPos1 = xPos1 - OldPoint - 1
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' The position is set on the base stream before the reader reads anything, so
                 ' ReadLine starts exactly at this byte.
-                Sr24.BaseStream.Position = xPos1 + 1 'next line
+                ProductReader.BaseStream.Position = xPos1 + 1 'next line
                 ADgId1 = xPos1 + 1
             End If
-            FillerSeq = Sr24.ReadLine().ToString()
+            FillerSeq = ProductReader.ReadLine().ToString()
         Else
             ACountd1 = 0
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            Sr24.BaseStream.Position = 3
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            ProductReader.BaseStream.Position = 3
             ADgId1 = 3
-            FillerSeq = Sr24.ReadLine().ToString()
+            FillerSeq = ProductReader.ReadLine().ToString()
         End If
         InitDraw31()
     End Function
@@ -223,8 +223,7 @@ Partial Public Class dalderixInventorySto
         Filler = Translate("The inventory data will be saved in the file", LanguageMark)
         Filler = Filler & "(" & TextBox10.Text & ")"
         tmp0 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
-        ' MsgBox returns 7 for No.
-        If tmp0 = 7 Then
+        If tmp0 = MsgBoxResult.No Then
             Exit Sub
         End If
 
@@ -243,16 +242,16 @@ Partial Public Class dalderixInventorySto
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductData.txt"
         If System.IO.File.Exists(OpenTextDir2) = True Then
 
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tmp5 = Sr24.BaseStream.Length  ' max. record size
-            Sr24.Close()
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            tmp5 = ProductReader.BaseStream.Length  ' max. record size
+            ProductReader.Close()
             ' A file of 3 bytes or less holds only the UTF-8 mark, so it is deleted rather than
             ' paged.
             If tmp5 > 3 Then
                 ComputeLengthA()
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
-                FillerSeq = Trim(Sr24.ReadLine().ToString())
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
+                FillerSeq = Trim(ProductReader.ReadLine().ToString())
             Else
                 System.IO.File.Delete(OpenTextDir2)
             End If
@@ -264,12 +263,12 @@ Partial Public Class dalderixInventorySto
         Else
             Filler = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        ' Dot4 records whether the stock file already existed. MenuItem29 calls ReadOpen only when
+        ' StockFileExisted records whether the stock file already existed. MenuItem29 calls ReadOpen only when
         ' it did not.
         If System.IO.File.Exists(Filler) = True Then
-            Dot4 = 1
+            StockFileExisted = 1
         Else
-            Dot4 = 0
+            StockFileExisted = 0
         End If
 
         ADgId1 = 3
@@ -447,11 +446,11 @@ Partial Public Class dalderixInventorySto
             MsgBox(Translate("Search text", LanguageMark) & DirS0 & " " & Translate("Not found", LanguageMark), 0, MessageTitle)
             Exit Sub
         End If
-        Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-        tmp34 = Sr24.BaseStream.Length  ' max. record size
-        Sr24.Close()
+        ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+        tmp34 = ProductReader.BaseStream.Length  ' max. record size
+        ProductReader.Close()
 
-        Dim ValviroArray(100001) As Byte
+        Dim WindowBytes(100001) As Byte
 
         Dim CountLF, CountLength2, MaxLength As Int32
         tmp33 = DirS0.ToUpper
@@ -485,14 +484,14 @@ Partial Public Class dalderixInventorySto
             Do
                 ' A fresh buffer for each window, so a short last window leaves zeros, not the
                 ' bytes of the window before, past the end of the file.
-                ReDim ValviroArray(100001)
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(ValviroArray, 0, 100000)
-                Sr24.Close()
+                ReDim WindowBytes(100001)
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(WindowBytes, 0, 100000)
+                ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
-                    If ValviroArray(CountLF) = SF(0) Then
+                    If WindowBytes(CountLF) = SF(0) Then
                         ' tmp39 holds the absolute file offset of the latest "^" byte, which is
                         ' the start of the record being scanned. That record is reread from this
                         ' offset when the key matches.
@@ -501,7 +500,7 @@ Partial Public Class dalderixInventorySto
                     ' A candidate key position is only accepted after some "^" has been seen, so a
                     ' match is always tied to a record start.
                     If tmp39 > 0 Then
-                        If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                        If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                             Exit For
                         End If
                     End If
@@ -512,7 +511,7 @@ Partial Public Class dalderixInventorySto
                     For tmp35 = 0 To F2.Length - 1
                         ' A byte passes if it equals the same byte of either the lower-case key or
                         ' the upper-case key. This is what makes the match ignore case.
-                        If F2(tmp35) <> ValviroArray(CountLength2 + tmp35) And SF3(tmp35) <> ValviroArray(CountLength2 + tmp35) Then
+                        If F2(tmp35) <> WindowBytes(CountLength2 + tmp35) And SF3(tmp35) <> WindowBytes(CountLength2 + tmp35) Then
                             Exit For
                         End If
                         tmp1 = tmp1 + 1
@@ -537,11 +536,11 @@ Partial Public Class dalderixInventorySto
                         ' key occurs in it.
                         tmp39 = 0
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
                             If tmp39 > 0 Then
-                                If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                                If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                                     Exit For
                                 End If
                             End If
@@ -551,10 +550,10 @@ Partial Public Class dalderixInventorySto
                     Else
                         tmp41 = CountLength2 + 1
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
-                            If ValviroArray(CountLF) = F2(0) Or ValviroArray(CountLF) = SF3(0) Then
+                            If WindowBytes(CountLF) = F2(0) Or WindowBytes(CountLF) = SF3(0) Then
                                 Exit For
                             End If
 
@@ -573,18 +572,18 @@ Partial Public Class dalderixInventorySto
             MaxLength = 100000 - F2.Length + 1
             tmp39 = 0
             Do
-                ReDim ValviroArray(100001)
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
-                Sr24.BaseStream.Read(ValviroArray, 0, 100000)
-                Sr24.Close()
+                ReDim WindowBytes(100001)
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Seek(tmp38, System.IO.SeekOrigin.Begin)
+                ProductReader.BaseStream.Read(WindowBytes, 0, 100000)
+                ProductReader.Close()
                 CountLength2 = 0
                 For CountLF = 0 To 100000
-                    If ValviroArray(CountLF) = SF(0) Then
+                    If WindowBytes(CountLF) = SF(0) Then
                         tmp39 = tmp38 + CountLF
                     End If
                     If tmp39 > 0 Then
-                        If ValviroArray(CountLF) = F2(0) Then
+                        If WindowBytes(CountLF) = F2(0) Then
                             Exit For
                         End If
                     End If
@@ -593,7 +592,7 @@ Partial Public Class dalderixInventorySto
                 Do While CountLength2 <= 100000
                     tmp1 = 0
                     For tmp35 = 0 To F2.Length - 1
-                        If F2(tmp35) <> ValviroArray(CountLength2 + tmp35) Then
+                        If F2(tmp35) <> WindowBytes(CountLength2 + tmp35) Then
                             Exit For
                         End If
                         tmp1 = tmp1 + 1
@@ -613,11 +612,11 @@ Partial Public Class dalderixInventorySto
                         tmp41 = CountLength2 + 1
                         tmp39 = 0
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
                             If tmp39 > 0 Then
-                                If ValviroArray(CountLF) = F2(0) Then
+                                If WindowBytes(CountLF) = F2(0) Then
                                     Exit For
                                 End If
                             End If
@@ -627,10 +626,10 @@ Partial Public Class dalderixInventorySto
                     Else
                         tmp41 = CountLength2 + 1
                         For CountLF = tmp41 To 100000
-                            If ValviroArray(CountLF) = SF(0) Then
+                            If WindowBytes(CountLF) = SF(0) Then
                                 tmp39 = tmp38 + CountLF
                             End If
-                            If ValviroArray(CountLF) = F2(0) Then
+                            If WindowBytes(CountLF) = F2(0) Then
                                 Exit For
                             End If
                         Next
@@ -646,7 +645,7 @@ Partial Public Class dalderixInventorySto
         PrintFile2.Close()
 
         SF1 = Nothing
-        ValviroArray = Nothing
+        WindowBytes = Nothing
         HideWaitCursor()
 
         ' When nothing matches, the method returns before OpenTextDir2 is switched. Paging then
@@ -664,9 +663,9 @@ Partial Public Class dalderixInventorySto
         ' ALGrid1 is set to its length, and AEndPos uses that as the end offset of the last page.
         OpenTextDir2 = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
         If System.IO.File.Exists(OpenTextDir2) = True Then
-            Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-            tmp34 = Sr24.BaseStream.Length  ' max. record size
-            Sr24.Close()
+            ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+            tmp34 = ProductReader.BaseStream.Length  ' max. record size
+            ProductReader.Close()
             ALGrid1 = tmp34
             ADgId1 = 3
             AUpButtom = 0
@@ -675,9 +674,9 @@ Partial Public Class dalderixInventorySto
             ' A length of 3 bytes or less means the file holds only the UTF-8 mark and no records.
             If tmp34 > 3 Then
                 ComputeLengthA()
-                Sr24 = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
-                Sr24.BaseStream.Position = 3
-                FillerSeq = Trim(Sr24.ReadLine().ToString())
+                ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
+                ProductReader.BaseStream.Position = 3
+                FillerSeq = Trim(ProductReader.ReadLine().ToString())
             End If
         End If
 
@@ -703,7 +702,7 @@ Partial Public Class dalderixInventorySto
 
     Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
 
-        If Dot4 = 0 Then
+        If StockFileExisted = 0 Then
             ReadOpen()
         End If
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The count session (JOBS I8): the product list with the quantity keypad (Label15) and the price
+''' The count session: the product list with the quantity keypad (Label15) and the price
 ''' keypad (Label16); Save writes a stock record for the selected product.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -34,8 +34,8 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         DataLong = 0 : ButtomRecord = -1
         If File.Exists(OpenTextDir1) Then
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Y1 = Sr23.BaseStream.Length : Sr23.Close()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            Y1 = StockReader.BaseStream.Length : StockReader.Close()
             If Y1 > 3 Then ComputeLength()
         End If
         If NoReg = 1 And DataLong >= 30 Then
@@ -67,9 +67,9 @@ Partial Public Class dalderixInventorySto
         File.Move(OpenTextDir1b, OpenTextDir1)
         DisplayText(6) = "successful"
         DisplayText(7) = Translate("Save successful", LanguageMark)
-        Sr24 = New StreamReader(OpenTextDir2, Encoding.UTF8)
-        Sr24.BaseStream.Position = ADgId1
-        FillerSeq = Sr24.ReadLine()
+        ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)
+        ProductReader.BaseStream.Position = ADgId1
+        FillerSeq = ProductReader.ReadLine()
         InitDraw31()
         Label12.Focus()
     End Sub

@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Total (JOBS I11) in Panel4 with MainMenu315, and the record's photo StockPhoto\&lt;key without
-''' "^", spaces and "~"&gt;.jpg (I12): view in Panel4 with MainMenu8, import in Panel3 with
+''' Total in Panel4 with MainMenu315, and the record's photo StockPhoto\&lt;key without
+''' "^", spaces and "~"&gt;.jpg: view in Panel4 with MainMenu8, import in Panel3 with
 ''' MainMenu4, delete; as the product screen's images.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -149,13 +149,13 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     Private Sub TreeView2_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView2.AfterSelect
-        FullDir = e.Node.FullPath.ToString
+        FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView3.Items.Clear()
         FillerSeqNoJpg = ""
         Label20.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
-            ListView3.Items.Add(New ListViewItem(p1.Name.ToString()))
+            ListView3.Items.Add(New ListViewItem(p1.Name))
         Next
         ListView3.Columns(0).Text = Translate("File", LanguageMark) & "(jpg):" & ListView3.Items.Count
     End Sub
@@ -187,7 +187,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
-            If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+            If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         End If
         File.Copy(FillerSeqNoJpg, StockPhoto(), True)
         MenuItem41.Enabled = True
@@ -215,7 +215,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Translate("Image file not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If MsgBox(Translate("Do you want to delete?", LanguageMark), 4, MessageTitle) = 7 Then Exit Sub
+        If MsgBox(Translate("Do you want to delete?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         Try
             File.Delete(StockPhoto())
         Catch ex As Exception
@@ -224,9 +224,9 @@ Partial Public Class dalderixInventorySto
             MenuItem41.Enabled = False
             MenuItem42.Enabled = False
         Else
-            Sr23 = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            Sr23.BaseStream.Position = DgId1
-            FillerSeq = Sr23.ReadLine()
+            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader.BaseStream.Position = DgId1
+            FillerSeq = StockReader.ReadLine()
             InitDraw3()
         End If
     End Sub

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The form's helpers and the search of the stock file (JOBS I6, I7): the calculator's result, the
+''' The form's helpers and the search of the stock file: the calculator's result, the
 ''' Unit, Class and Location pickers, and the search panel Panel312.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -15,12 +15,12 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub dalderixInventorySto_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         If CalculatorTarget = 1 And CalculatorResult <> 0 Then
-            TextBox5.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox5.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox5.Focus()
         End If
         If CalculatorTarget = 2 And CalculatorResult <> 0 Then
-            TextBox6.Text = FormatNumber(CalculatorResult, 2, TriState.True, TriState.True, TriState.True)
+            TextBox6.Text = FormatNumber(CalculatorResult, DecimalPlaces, TriState.True, TriState.True, TriState.True)
             CalculatorTarget = 0 : CalculatorResult = 0
             TextBox6.Focus()
         End If
@@ -48,7 +48,7 @@ Partial Public Class dalderixInventorySto
         End If
         Dim SR As New StreamReader(Strt1, Encoding.Default)
         ' Dropping the leading comma makes each entry end at a comma; empty entries are skipped.
-        Filler = SR.ReadLine().ToString().Substring(1)
+        Filler = SR.ReadLine().Substring(1)
         SR.Close()
         ListView1.Columns.Clear()
         ListView1.Font = New Font("Arial", 10, FontStyle.Regular)
@@ -98,7 +98,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Search (list menu): Panel312 with the term box, the history button, "Period" and its two
-    ''' date pickers, as the product screen's MenuItem9. The list's counts are kept for Com316616,
+    ''' date pickers, as the product screen's MenuItem9. The list's counts are kept for BackToSelectedRecord,
     ''' and Tab9 = 9 keeps a double tap from opening Edit until the search is left.
     ''' </summary>
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
@@ -129,7 +129,7 @@ Partial Public Class dalderixInventorySto
         End If
         Dim SR As New StreamReader(OpenTextDir1a, Encoding.Default)
         ' MenuItem313 writes the first line as text~period~flag: the box gets the text.
-        TextBox312.Text = SR.ReadLine().ToString().Split("~"c)(0)
+        TextBox312.Text = SR.ReadLine().Split("~"c)(0)
         SR.Close()
         Panel312.Location = Point1
         Panel312.Visible = True
