@@ -1222,7 +1222,7 @@ Public Class smartsaleproimport
             LLtext9 = ""
         Next
         Dim InsertOffset As Integer
-        ' FillerWriteFile2 also stores the whole record in NewRecord, which FillerWriteFile1 and
+        ' FillerWriteFile2 also stores the whole record in NewRecord, which InsertRecordInTemp and
         ' FillerWriteFile3 write out, so it must run before them.
         InsertOffset = FillerWriteFile2(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
@@ -1245,7 +1245,7 @@ Public Class smartsaleproimport
         End If
         ' For a new number, InsertOffset is the byte offset of the first record that sorts after it,
         ' or -1 to append at the end.
-        FillerWriteFile1(InsertOffset)
+        InsertRecordInTemp(InsertOffset)
         File.Delete(ProductFile)
         File.Move(TempFile, ProductFile)
         ButtomRecord = ButtomRecord + 1
@@ -1257,7 +1257,7 @@ Public Class smartsaleproimport
     ''' the record plus CRLF, then bytes [pg3, end). A negative pg3 appends the record at the end
     ''' instead.
     ''' </summary>
-    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
         Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
