@@ -1223,20 +1223,20 @@ Public Class smartsaleproimport
         Next
         Dim InsertOffset As Integer
         ' FillerWriteFile2 also stores the whole record in NewRecord, which InsertRecordInTemp and
-        ' FillerWriteFile3 write out, so it must run before them.
+        ' ReplaceRecordInTemp write out, so it must run before them.
         InsertOffset = FillerWriteFile2(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
         ' file is left unchanged.
         If InsertOffset = -2 And MenuItem3.Checked = False Then Exit Function
         If InsertOffset = -2 Then
             ' For overwrite, FillerWriteFile4 finds where the old record ends (NextRecordOffset).
-            ' FillerWriteFile3 then copies everything before FoundOffset, the new record, and
+            ' ReplaceRecordInTemp then copies everything before FoundOffset, the new record, and
             ' everything from NextRecordOffset on into the temp file.
             FillerWriteFile4(FoundOffset)
-            ' FillerWriteFile3 writes the new record only when Lview2 = 1. TreeView1_AfterSelect
+            ' ReplaceRecordInTemp writes the new record only when Lview2 = 1. TreeView1_AfterSelect
             ' also assigns Lview2, so it must be set here, right before the call.
             Lview2 = 1
-            FillerWriteFile3(FoundOffset)
+            ReplaceRecordInTemp(FoundOffset)
             ' The temp file replaces the data file after every row, so rows imported before a
             ' failure stay saved.
             File.Delete(ProductFile)
@@ -1560,7 +1560,7 @@ Public Class smartsaleproimport
     ''' Builds the temp file from bytes [0, pg3) of the data file, then the record in NewRecord plus
     ''' CRLF when Lview2 = 1, then bytes [NextRecordOffset, end).
     ''' </summary>
-    Public Function FillerWriteFile3(ByVal pg3 As Integer) As String
+    Public Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
         Dim strReadFile3 As String
         Dim strWriteFile3 As String = NewRecord
         Dim strBitLength3 As Integer
