@@ -1229,10 +1229,10 @@ Public Class smartsaleproimport
         ' file is left unchanged.
         If InsertOffset = -2 And MenuItem3.Checked = False Then Exit Function
         If InsertOffset = -2 Then
-            ' For overwrite, FillerWriteFile4 finds where the old record ends (NextRecordOffset).
+            ' For overwrite, FindNextRecordStart finds where the old record ends (NextRecordOffset).
             ' ReplaceRecordInTemp then copies everything before FoundOffset, the new record, and
             ' everything from NextRecordOffset on into the temp file.
-            FillerWriteFile4(FoundOffset)
+            FindNextRecordStart(FoundOffset)
             ' ReplaceRecordInTemp writes the new record only when Lview2 = 1. TreeView1_AfterSelect
             ' also assigns Lview2, so it must be set here, right before the call.
             Lview2 = 1
@@ -1535,7 +1535,7 @@ Public Class smartsaleproimport
     ''' or to the file length when none follows. Example: an old record at 503 with the next one at
     ''' 560 gives NextRecordOffset = 560, so the old record and its CRLF are both replaced.
     ''' </summary>
-    Public Function FillerWriteFile4(ByVal pg3 As Integer) As String
+    Public Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim tb1 As Integer
         Dim pagelength110() As Byte
         Dim t5 As Byte() = New Byte(1) {}
