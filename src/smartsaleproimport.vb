@@ -1697,7 +1697,7 @@ Public Class smartsaleproimport
     ''' Counts CR bytes from byte 3 onward into RecordCount, the number of records, in 100000-byte
     ''' chunks. LGrid1 keeps the file length.
     ''' </summary>
-    Public Function ComputeLength()
+    Public Function CountRecordLines()
         Dim strBitLength3 As Integer
         Dim tb1 As Integer
         Dim tb2 As Integer
@@ -1729,7 +1729,7 @@ Public Class smartsaleproimport
 
     End Function
     ''' <summary>
-    ''' Adds to RecordCount rather than starting a fresh count, so ComputeLength resets it to 0 first.
+    ''' Adds to RecordCount rather than starting a fresh count, so CountRecordLines resets it to 0 first.
     ''' A CR byte never occurs inside a multibyte UTF-8 character, so each one counted ends a line.
     ''' </summary>
     Public Function FindLength(ByVal list() As Byte) As Integer
@@ -1892,7 +1892,7 @@ Public Class smartsaleproimport
             ' A file of 3 bytes or fewer holds at most the byte-order mark, so it is deleted and
             ' the first row creates it afresh.
             If LLen > 3 Then
-                ComputeLength()
+                CountRecordLines()
             Else
                 File.Delete(ProductFile)
             End If
