@@ -1721,7 +1721,7 @@ Public Class smartsaleproimport
             End If
             ProductReader.BaseStream.Read(pagelength2, 0, tb2)
             ProductReader.Close()
-            tb2 = FindLength(pagelength2)
+            tb2 = CountLineEnds(pagelength2)
             tb1 = tb1 + 100000
         Loop Until tb1 >= strBitLength3
         ButtomRecord = RecordCount
@@ -1732,7 +1732,7 @@ Public Class smartsaleproimport
     ''' Adds to RecordCount rather than starting a fresh count, so CountRecordLines resets it to 0 first.
     ''' A CR byte never occurs inside a multibyte UTF-8 character, so each one counted ends a line.
     ''' </summary>
-    Public Function FindLength(ByVal list() As Byte) As Integer
+    Public Function CountLineEnds(ByVal list() As Byte) As Integer
         Dim find As Byte() = New Byte(0) {}
         find = System.Text.Encoding.Default.GetBytes(vbCr)
         Dim i As Integer
