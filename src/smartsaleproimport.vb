@@ -22,7 +22,7 @@ Public Class smartsaleproimport
     Dim LGrid1Up As Integer = 0
     Dim FoundOffset As Integer = 0
     Dim NextRecordOffset As Integer = 0
-    Dim LGrid1 As Integer
+    Dim RecordFileLength As Integer
     Dim Crecord As Integer = 0
     Dim RecordCount, ButtomRecord, ButtomRecord6 As Integer
     Dim strLongString As String
@@ -1695,7 +1695,7 @@ Public Class smartsaleproimport
     End Function
     ''' <summary>
     ''' Counts CR bytes from byte 3 onward into RecordCount, the number of records, in 100000-byte
-    ''' chunks. LGrid1 keeps the file length.
+    ''' chunks. RecordFileLength keeps the file length.
     ''' </summary>
     Public Function CountRecordLines()
         Dim strBitLength3 As Integer
@@ -1707,7 +1707,7 @@ Public Class smartsaleproimport
         ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
         strBitLength3 = ProductReader.BaseStream.Length
         ProductReader.Close()
-        LGrid1 = strBitLength3
+        RecordFileLength = strBitLength3
         tb1 = 3
         Do
             ProductReader = New StreamReader(ProductFile, System.Text.Encoding.UTF8)
