@@ -115,7 +115,7 @@ Partial Public Class dalderixInventorySto
         If ButtomRecord >= 0 Then
             InitDraw3()
         Else
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
             Me.Text = FillerS3 & "0/0"
         End If
         Label22.Focus()
@@ -523,7 +523,7 @@ Partial Public Class dalderixInventorySto
         If ButtomRecord > 0 Then
             EndPos()
         Else
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
             Me.Text = FillerS3 & "0/0"
         End If
         Panel1.Visible = False : Panel6.Visible = False

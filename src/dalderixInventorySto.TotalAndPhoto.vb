@@ -51,7 +51,7 @@ Partial Public Class dalderixInventorySto
             DisplayText(100) = DisplayText(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), DecimalPlaces, -1, -1, -1) & "~"
             DisplayText(100) = DisplayText(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), DecimalPlaces, -1, -1, -1) & "~"
         Next
-        TotalBitmap = MakeBitmap1(Color.White, 10, 30)
+        TotalBitmap = MakeWhiteBitmap(Color.White, 10, 30)
         Dim Tile As New MTotDraw(0)
         PictureBox2.Image = TotalBitmap
         Label23.Text = Translate("Total", LanguageMark)

@@ -629,7 +629,7 @@ Partial Public Class dalderixInventorySto
             ' The file is now empty: a blank picture is shown and the title becomes "0/0".
             ListBitmap = Nothing
             ListBitmap = New Bitmap(480, 264)
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
 
             Text = "0/0"
         End If
@@ -677,7 +677,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Returns a white bitmap the size of PictureBox3.
     ''' </summary>
-    Public Function MakeBitmap1(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
+    Public Function MakeWhiteBitmap(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim gr As Graphics = Graphics.FromImage(bmp)
         gr.FillRectangle(New SolidBrush(Color.White), 0, 0, PictureBox3.Width, PictureBox3.Height)
