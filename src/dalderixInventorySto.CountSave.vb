@@ -36,7 +36,7 @@ Partial Public Class dalderixInventorySto
         If File.Exists(OpenTextDir1) Then
             StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
             Y1 = StockReader.BaseStream.Length : StockReader.Close()
-            If Y1 > 3 Then ComputeLength()
+            If Y1 > 3 Then CountRecordLines()
         End If
         If NoReg = 1 And DataLong >= 30 Then
             Filler = Translate("The trail version is limited to 30 records", LanguageMark)

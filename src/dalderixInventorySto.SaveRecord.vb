@@ -651,7 +651,7 @@ Partial Public Class dalderixInventorySto
                     File.Delete(OpenTextDir1)
                     File.Move(OpenTextDir1b, OpenTextDir1)
 
-                    ComputeLength()
+                    CountRecordLines()
 
                     Pll.X = 0
                     Pll.Y = 0

@@ -585,7 +585,7 @@ Partial Public Class dalderixInventorySto
             DataSeqNo = 0
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.
             If (FillerLength > 3) Then
-                ComputeLength()
+                CountRecordLines()
                 StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
                 ' The 3-byte byte order mark is skipped before the first record is read.
                 StockReader.BaseStream.Position = 3

@@ -100,7 +100,7 @@ Partial Public Class dalderixInventorySto
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
             ' Only the byte order mark: no record, so the file goes.
             If FileLength > 3 Then
-                ComputeLength()
+                CountRecordLines()
                 StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
                 StockReader.BaseStream.Position = 3 : FillerSeq = Trim(StockReader.ReadLine())
             Else
@@ -143,17 +143,17 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Counts records as CR bytes from offset 3, as the product screen's ComputeLength: DataLong,
+    ''' Counts records as CR bytes from offset 3, as the product screen's CountRecordLines: DataLong,
     ''' ButtomRecord and ButtomRecord6, LGrid1 the file length; above 1,000,000 bytes FillerPos keeps
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
-    Public Function ComputeLength()
+    Public Function CountRecordLines()
         LGrid1 = CountRecords(OpenTextDir1, FillerPos)
         ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
     End Function
 
     ''' <summary>
-    ''' The product list's counts, as ComputeLength counts the stock file: ADataLong, AButtomRecord,
+    ''' The product list's counts, as CountRecordLines counts the stock file: ADataLong, AButtomRecord,
     ''' AButtomRecord6, ALGrid1 and FillerPos1 of OpenTextDir2. DataLong is borrowed as the counter.
     ''' </summary>
     Public Function ComputeLengthA()

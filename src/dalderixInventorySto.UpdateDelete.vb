@@ -551,7 +551,7 @@ Partial Public Class dalderixInventorySto
         StockReader.Close()
         ' More than 3 bytes means records remain beyond the byte order mark.
         If CountX > 3 Then
-            ComputeLength()
+            CountRecordLines()
         Else
             FillerSeqNotext = ""
 
