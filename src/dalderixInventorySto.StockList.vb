@@ -182,7 +182,7 @@ Partial Public Class dalderixInventorySto
                 tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
             End If
             StockReader.BaseStream.Read(FindArea, 0, tcount) : StockReader.Close()
-            FindLength(FindArea)
+            CountLineEnds(FindArea)
             If FileLength > 1000000 Then Pos = Pos & DataLong.ToString("0000000")
             StartFindRec = StartFindRec + 100000
         Loop Until StartFindRec >= FileLength
@@ -192,7 +192,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Adds the CR bytes of list to DataLong and returns the running total.
     ''' </summary>
-    Function FindLength(ByVal list() As Byte) As Integer
+    Function CountLineEnds(ByVal list() As Byte) As Integer
         Dim Index As Integer
         For Index = 0 To list.Length - 1
             If list(Index) = 13 Then DataLong = DataLong + 1
