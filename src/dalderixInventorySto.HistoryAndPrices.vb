@@ -460,7 +460,7 @@ Jumpout1:
             ' off. Example: a hit at I = 10 in the window starting at 99953 leaves S0 at 199903,
             ' giving K = 199903 - 99950 + 10 = 99963.
             K = S0 - 99950 + I
-            Countd1 = ComputeLength1a(K)
+            Countd1 = RecordIndexAt(K)
             ' A Countd1 below 5 falls back to the first record at byte 3. A Countd1 within 5 of
             ' DataLong takes the EndPos path and is the only case that sets CountF = 1.
             If Countd1 >= 5 Then

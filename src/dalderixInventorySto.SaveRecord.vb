@@ -702,7 +702,7 @@ Partial Public Class dalderixInventorySto
                         ' Same conversion as before: N4 has moved one step past the window that
                         ' matched.
                         Sloc = N4 - 99950 + Sloc
-                        Countd1 = ComputeLength1a(Sloc)
+                        Countd1 = RecordIndexAt(Sloc)
                         ' When Countd1 is 5 or more and DataLong - 5 is below it, EndPos shows the
                         ' end of the data; otherwise the line at Sloc is read. Below 5 the view
                         ' goes back to the first record at byte 3.

@@ -365,7 +365,7 @@ Partial Public Class dalderixInventorySto
             RP1 = FP5 - 99950 + Fp6
             FP2 = RP1
             ' The number of "^" bytes before the match is the index of this record.
-            Countd1 = ComputeLength1a(RP1)
+            Countd1 = RecordIndexAt(RP1)
 
             If Countd1 >= 5 Then
 
@@ -434,7 +434,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Counts "^" bytes from offset 3 up to Pg1, reading in 100000-byte blocks.
     ''' </summary>
-    Public Function ComputeLength1a(ByVal Pg1 As Integer)
+    Public Function RecordIndexAt(ByVal Pg1 As Integer)
 
         Dim Sr12(100000) As Byte
         Dim FP5 As Integer
@@ -460,7 +460,7 @@ Partial Public Class dalderixInventorySto
             FP5 = FP5 + 100000
         Loop Until FP5 >= Pg1
 
-        ComputeLength1a = FP2
+        RecordIndexAt = FP2
     End Function
 
     ''' <summary>
