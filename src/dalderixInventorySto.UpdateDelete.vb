@@ -455,7 +455,7 @@ Partial Public Class dalderixInventorySto
             End If
             StockReader.BaseStream.Read(Sr12, 0, FP1)
             StockReader.Close()
-            NumCount3 = FindLength1a(Sr12)
+            NumCount3 = CountRecordMarks(Sr12)
             FP2 = FP2 + NumCount3
             FP5 = FP5 + 100000
         Loop Until FP5 >= Pg1
@@ -467,7 +467,7 @@ Partial Public Class dalderixInventorySto
     ''' "^" is a single ASCII byte and never occurs inside a multibyte UTF-8 sequence, so each match
     ''' marks a record start.
     ''' </summary>
-    Public Function FindLength1a(ByVal list() As Byte) As Integer
+    Public Function CountRecordMarks(ByVal list() As Byte) As Integer
         Dim Count As Integer = 0
         Dim Array1(0) As Byte
         Array1 = System.Text.Encoding.Default.GetBytes("^")
