@@ -557,7 +557,7 @@ Partial Public Class dalderixInventorySto
         If GotNo1 = 0 Then
             If FillerPos1 = "" Then
                 ACountd1 = VScrollBar2.Value
-                ADgId1 = ComputeLengthBe(OpenTextDir2, ACountd1, "^")
+                ADgId1 = RecordOffset(OpenTextDir2, ACountd1, "^")
             Else
                 ACountd1 = VScrollBar2.Value
                 Dim I1 As Integer

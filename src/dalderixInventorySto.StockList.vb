@@ -205,7 +205,7 @@ Partial Public Class dalderixInventorySto
     ''' Returns the byte offset of the (Posin + 1)-th Marker after the byte order mark of Sfn, or -1.
     ''' DataLong is borrowed as the counter and put back.
     ''' </summary>
-    Public Function ComputeLengthBe(ByVal Sfn As String, ByVal Posin As Integer, ByVal Marker As String)
+    Public Function RecordOffset(ByVal Sfn As String, ByVal Posin As Integer, ByVal Marker As String)
         Dim Find1, ReadTot, linew, getchar, tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
@@ -230,7 +230,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' As ComputeLengthBe, from byte ComePos with the count preset to ComeBefore.
+    ''' As RecordOffset, from byte ComePos with the count preset to ComeBefore.
     ''' </summary>
     Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
         Dim Find1, ReadTot, linew, getchar, tempvar As Integer
@@ -430,7 +430,7 @@ Partial Public Class dalderixInventorySto
         If GotNo1 <> 0 Then Exit Sub
         Countd1 = VScrollBar1.Value
         If FillerPos = "" Then
-            DgId1 = ComputeLengthBe(OpenTextDir1, Countd1, "^")
+            DgId1 = RecordOffset(OpenTextDir1, Countd1, "^")
         Else
             ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
