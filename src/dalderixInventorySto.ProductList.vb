@@ -579,9 +579,9 @@ Partial Public Class dalderixInventorySto
                     Data3 = Data3 + 1
                 Next
                 If Data3 = 0 Then
-                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1 + 1, Data2, Data5)
+                    ADgId1 = RecordOffsetFrom(OpenTextDir2, ACountd1 + 1, Data2, Data5)
                 Else
-                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1, Data2, Data5)
+                    ADgId1 = RecordOffsetFrom(OpenTextDir2, ACountd1, Data2, Data5)
                 End If
             End If
             ' No record starts before byte 3, so smaller offsets are raised to 3.

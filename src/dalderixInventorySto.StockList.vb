@@ -232,7 +232,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' As RecordOffset, from byte ComePos with the count preset to ComeBefore.
     ''' </summary>
-    Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
+    Public Function RecordOffsetFrom(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
         Dim Find1, ReadTot, linew, getchar, tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
@@ -444,9 +444,9 @@ Partial Public Class dalderixInventorySto
                 ComePos = ComePos + 1
             Next V
             If ComePos = 0 Then
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
             End If
         End If
         If DgId1 < 3 Then DgId1 = 3
