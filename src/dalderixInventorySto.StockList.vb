@@ -221,7 +221,7 @@ Partial Public Class dalderixInventorySto
                 getchar = ReadTot - linew : ReDim list(getchar)
             End If
             finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
-            Find1 = FindLengthBe(list, Posin, Marker)
+            Find1 = FindRecordMark(list, Posin, Marker)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
         DataLong = tempvar
@@ -248,7 +248,7 @@ Partial Public Class dalderixInventorySto
                 getchar = ReadTot - linew : ReDim list(getchar)
             End If
             finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
-            Find1 = FindLengthBe(list, Posin, "^")
+            Find1 = FindRecordMark(list, Posin, "^")
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
         DataLong = tempvar
@@ -259,7 +259,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Counts Marker bytes of list into DataLong; returns the index where DataLong reaches Posin1, or -1.
     ''' </summary>
-    Public Function FindLengthBe(ByVal list() As Byte, ByVal Posin1 As Integer, ByVal Marker As String) As Int32
+    Public Function FindRecordMark(ByVal list() As Byte, ByVal Posin1 As Integer, ByVal Marker As String) As Int32
         Dim lin23 As Integer
         Dim str1() As Byte = Encoding.UTF8.GetBytes(Marker)
         For lin23 = 0 To list.Length - 1
