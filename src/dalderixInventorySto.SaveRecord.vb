@@ -600,7 +600,7 @@ Partial Public Class dalderixInventorySto
 
                 FSno = ""
 
-                Y1 = FillerWriteFile2(FSno)
+                Y1 = BuildRecordAndFindPlace(FSno)
 
                 ' -2 means the number is already in the file; nothing is written.
                 If Y1 = -2 Then

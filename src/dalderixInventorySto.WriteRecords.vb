@@ -32,7 +32,7 @@ Partial Public Class dalderixInventorySto
     ''' date, the time of saving) into FillerSeqNotext; the amount is quantity x price. Returns as
     ''' FillerWriteFile22. The FSno argument is overwritten.
     ''' </summary>
-    Function FillerWriteFile2(ByVal FSno As String) As Integer
+    Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
         Dim Quantity, Price As Double
         Dim Record As String
         If TextBox5.Text <> "" Then Quantity = CDbl(TextBox5.Text)
