@@ -62,7 +62,7 @@ Partial Public Class dalderixInventorySto
             Filler = Translate("Data repeat", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
-        FillerWriteFile1(Y1)
+        InsertRecordInTemp(Y1)
         If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
         File.Move(OpenTextDir1b, OpenTextDir1)
         DisplayText(6) = "successful"

@@ -610,7 +610,7 @@ Partial Public Class dalderixInventorySto
                 Else
                     ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
                     ' confirms, so answering No leaves the data unchanged.
-                    FillerWriteFile1(Y1)
+                    InsertRecordInTemp(Y1)
                     HideWaitCursor()
                     Yes = 0
                     If MenuItem31.Checked = True Then

@@ -270,7 +270,7 @@ Partial Public Class dalderixInventorySto
                 Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile1(R1)
+            InsertRecordInTemp(R1)
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)

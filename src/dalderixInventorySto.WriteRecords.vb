@@ -121,7 +121,7 @@ Partial Public Class dalderixInventorySto
     ''' FillerWriteFile3); a negative pg3 appends it, or starts a new file (byte order mark, the
     ''' record) when there are no records or no file.
     ''' </summary>
-    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
         If pg3 < 0 And DataLong > 0 And File.Exists(OpenTextDir1) Then
             StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
             pg3 = StockReader.BaseStream.Length : StockReader.Close()
