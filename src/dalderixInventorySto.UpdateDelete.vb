@@ -228,7 +228,7 @@ Partial Public Class dalderixInventorySto
 
             OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
-            R1 = FillerWriteFile21(TempField)
+            R1 = FindSelectedRecord(TempField)
             FillerWriteFile4(LView3)
             LView2 = 2
 

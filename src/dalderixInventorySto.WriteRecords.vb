@@ -51,7 +51,7 @@ Partial Public Class dalderixInventorySto
     ''' Looks for the loaded key FillerSeqNotext, with EditFillerText as the record; returns as
     ''' FillerWriteFile22. The FSno argument is not used.
     ''' </summary>
-    Function FillerWriteFile21(ByVal FSno As String) As Integer
+    Function FindSelectedRecord(ByVal FSno As String) As Integer
         Return FillerWriteFile22(FillerSeqNotext, EditFillerText)
     End Function
 
