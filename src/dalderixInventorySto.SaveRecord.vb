@@ -29,7 +29,7 @@ Partial Public Class dalderixInventorySto
     ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
     ''' bytes, preamble included, are copied without decoding. A negative pg3 writes nothing.
     ''' </summary>
-    Function FillerWriteFile3(ByVal pg3 As Integer) As String
+    Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
 
         Dim sedn, sedm, Mlen, Slen, i As Integer
         Dim FillerText1 As String

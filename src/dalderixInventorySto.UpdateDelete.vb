@@ -211,7 +211,7 @@ Partial Public Class dalderixInventorySto
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(LView3)
             StockReader.Close()
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
@@ -244,7 +244,7 @@ Partial Public Class dalderixInventorySto
 
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(LView3)
             Dim Fps1 As New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
             Dim FpsId As Integer = Fps1.BaseStream.Length
             Fps1.Close()
@@ -513,7 +513,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        FillerWriteFile3(LView3)
+        ReplaceRecordInTemp(LView3)
         StockReader.Close()
         Dim CountX As Integer
 

@@ -118,7 +118,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Builds OpenTextDir1b as OpenTextDir1 with DirS0 and CR LF inserted at byte pg3 (through
-    ''' FillerWriteFile3); a negative pg3 appends it, or starts a new file (byte order mark, the
+    ''' ReplaceRecordInTemp); a negative pg3 appends it, or starts a new file (byte order mark, the
     ''' record) when there are no records or no file.
     ''' </summary>
     Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
@@ -128,7 +128,7 @@ Partial Public Class dalderixInventorySto
         End If
         If pg3 >= 0 Then
             LView4 = pg3 : LView2 = 1
-            FillerWriteFile3(pg3)
+            ReplaceRecordInTemp(pg3)
         Else
             Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
             Sw2.NewLine = vbCrLf
