@@ -202,7 +202,7 @@ Partial Public Class dalderixInventorySto
         If MStore2 = FillerSeqNotext Then
             TempField = ""
             R1 = FillerWriteFile22(MStore2, MStore4)
-            FillerWriteFile4(LView3)
+            FindNextRecordStart(LView3)
             LView2 = 1
             ' FillerWriteFile22 returns -2 when the key is found.
             If R1 <> -2 Then
@@ -229,7 +229,7 @@ Partial Public Class dalderixInventorySto
             OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
             R1 = FindSelectedRecord(TempField)
-            FillerWriteFile4(LView3)
+            FindNextRecordStart(LView3)
             LView2 = 2
 
             If R1 <> -2 Then
@@ -505,7 +505,7 @@ Partial Public Class dalderixInventorySto
         ' Passing the key as both arguments finds the record; -2 means it was found.
         R1 = FillerWriteFile22(FillerSeqNotext, FillerSeqNotext)
 
-        FillerWriteFile4(LView3)
+        FindNextRecordStart(LView3)
         LView2 = 2
         If R1 <> -2 Then
             HideWaitCursor()

@@ -100,7 +100,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
-    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+    Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim FileLen, CountA, I1 As Integer
         StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
         FileLen = StockReader.BaseStream.Length
