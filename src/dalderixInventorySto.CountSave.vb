@@ -27,14 +27,14 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         If TextBox10.Text.IndexOf(".") < 0 Then
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
         Else
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         DataLong = 0 : ButtomRecord = -1
-        If File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Y1 = StockReader.BaseStream.Length : StockReader.Close()
             If Y1 > 3 Then CountRecordLines()
         End If
@@ -63,8 +63,8 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         InsertRecordInTemp(Y1)
-        If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        If File.Exists(RecordFile) Then File.Delete(RecordFile)
+        File.Move(OpenTextDir1b, RecordFile)
         DisplayText(6) = "successful"
         DisplayText(7) = Translate("Save successful", LanguageMark)
         ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)

@@ -4,7 +4,7 @@ Imports System.Text
 ''' <summary>
 ''' Export of the listed stock file or search results and mail, as the product
 ''' screen's: Printscreen shows Panel5 with MnuBar8, MenuItem108 writes the file, MenuItem53 mails it.
-''' OpenTextDir1 is the file listed, DataLong its record count.
+''' RecordFile is the file listed, DataLong its record count.
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
@@ -67,7 +67,7 @@ Partial Public Class dalderixInventorySto
 
 #Region "MenuItem108_Click"
     ''' <summary>
-    ''' Exports the DataLong records of OpenTextDir1 to FillerDir\&lt;TextBox18&gt;.txt (each column
+    ''' Exports the DataLong records of RecordFile to FillerDir\&lt;TextBox18&gt;.txt (each column
     ''' followed by a tab), .csv (quoted, comma separated) or .xml (a StockData element a record under
     ''' an InventoryData root, the columns as attributes named as the form's labels). Columns: all ten
     ''' (CheckBox1), No and Quantity (2), Barcode and Quantity (3), No, Barcode and Quantity (4), else
@@ -109,7 +109,7 @@ Partial Public Class dalderixInventorySto
             Dim sw96 As StreamWriter = Nothing
             If CountVal < 2 Then sw96 = New StreamWriter(Datef, False, Encoding.UTF8)
             If DataLong > 0 Then
-                Dim Sr96 As New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Dim Sr96 As New StreamReader(RecordFile, Encoding.UTF8)
                 Sr96.BaseStream.Position = 3
                 For i As Integer = 0 To DataLong - 1
                     Fields = Trim(Sr96.ReadLine()).Split("~"c)

@@ -368,7 +368,7 @@ Partial Public Class dalderixInventorySto
 
         ShowWaitCursor()
 
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
         Panelp2.Visible = True
         UpButtom = 0
 
@@ -398,7 +398,7 @@ Partial Public Class dalderixInventorySto
             ReDim targetABC(1)
             targetABC = System.Text.Encoding.UTF8.GetBytes("^")
             S0 = CInt(La1 / 2)
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
             StockReader.BaseStream.Read(targetB, 0, 100000)
 
@@ -413,7 +413,7 @@ Partial Public Class dalderixInventorySto
             Loop
 
             StockReader.Close()
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Position = S0 + J
             FillerSeq = StockReader.ReadLine().ToString
             StockReader.Close()
@@ -436,7 +436,7 @@ Partial Public Class dalderixInventorySto
 
         I = -1
 Loop1:
-        StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
         StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
         StockReader.BaseStream.Read(targetB, 0, 100000)
         I = FindSequence(targetB, S)
@@ -476,7 +476,7 @@ Jumpout1:
                     EditFillerText = FillerSeqNotext
                     EndPos()
                 Else
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = K
                     FillerSeq = StockReader.ReadLine().ToString()
                     DgId1 = K
@@ -484,7 +484,7 @@ Jumpout1:
             Else
                 Countd1 = 0
                 DataSeqNo = 0
-                StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
                 DgId1 = 3
                 FillerSeq = StockReader.ReadLine().ToString()

@@ -19,13 +19,13 @@ Partial Public Class dalderixInventorySto
     Dim OpenTextDir1b As String
     Dim Upbot As Short
     Dim DirS0 As String
-    Dim EditFillerText, OpenTextDir1, OpenTextDir2 As String
+    Dim EditFillerText, RecordFile, OpenTextDir2 As String
     Dim DataSeqNo As Integer
     Dim DataLong As Integer
     Dim ProductReader As StreamReader
     Dim StockReader As StreamReader
     ''' <summary>
-    ''' Rebuilds OpenTextDir1 into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
+    ''' Rebuilds RecordFile into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
     ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
     ''' bytes, preamble included, are copied without decoding. A negative pg3 writes nothing.
     ''' </summary>
@@ -46,7 +46,7 @@ Partial Public Class dalderixInventorySto
             Abarrary = System.Text.Encoding.UTF8.GetBytes(FillerText1)
             If pg3 > 100000 Then
                 i = 0
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
@@ -63,7 +63,7 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > pg3 Then
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         sedm = pg3 - sedn + 100000
                         Dim Mybarrary1(sedm) As Byte
@@ -79,7 +79,7 @@ Partial Public Class dalderixInventorySto
                         StockReader.Close()
 
                     Else
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
@@ -93,7 +93,7 @@ Partial Public Class dalderixInventorySto
                     End If
                 Loop Until sedn > pg3
             Else
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 ' Dim Mybarrary(pg3) holds pg3 + 1 bytes; only pg3 are read and written.
                 Dim Mybarrary(pg3) As Byte
@@ -114,7 +114,7 @@ Partial Public Class dalderixInventorySto
 
             StockReader.Close()
 
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             Mlen = StockReader.BaseStream.Length
             ' The tail is copied from LView4, not from pg3, so the bytes between pg3 and LView4
@@ -126,7 +126,7 @@ Partial Public Class dalderixInventorySto
             If Slen > 100000 Then
                 i = 0
                 StockReader.Close()
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
@@ -143,7 +143,7 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > Mlen Then
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Slen = Mlen - sedn + 100000
                         Dim Mybarrary1(Slen) As Byte
@@ -155,7 +155,7 @@ Partial Public Class dalderixInventorySto
 
                         StockReader.Close()
                     Else
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
@@ -536,7 +536,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Save handler: checks the input, builds the new data file in OpenTextDir1b, asks for
-    ''' confirmation, swaps it in for OpenTextDir1, then moves the view to the saved record.
+    ''' confirmation, swaps it in for RecordFile, then moves the view to the saved record.
     ''' </summary>
     Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
         Dim Pll As Point
@@ -608,7 +608,7 @@ Partial Public Class dalderixInventorySto
                     Filler = Translate("Data repeat", LanguageMark)
                     Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                 Else
-                    ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
+                    ' Only the temp file is built here. RecordFile stays as it is until the user
                     ' confirms, so answering No leaves the data unchanged.
                     InsertRecordInTemp(Y1)
                     HideWaitCursor()
@@ -648,8 +648,8 @@ Partial Public Class dalderixInventorySto
                     ShowWaitCursor()
                     ' File.Move fails when the target exists, so the old file goes first. Between
                     ' these two calls the data exists only in OpenTextDir1b.
-                    File.Delete(OpenTextDir1)
-                    File.Move(OpenTextDir1b, OpenTextDir1)
+                    File.Delete(RecordFile)
+                    File.Move(OpenTextDir1b, RecordFile)
 
                     CountRecordLines()
 
@@ -675,7 +675,7 @@ Partial Public Class dalderixInventorySto
 
                     ' Finds the saved record in the rebuilt file with the same overlapping window
                     ' scan, starting from byte 3.
-                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
                     Mlen = StockReader.BaseStream.Length
                     StockReader.Close()
@@ -685,7 +685,7 @@ Partial Public Class dalderixInventorySto
                     N4 = 3
                     Sloc = -1
                     Do
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(N4, System.IO.SeekOrigin.Begin)
                         StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                         StockReader.Close()
@@ -714,7 +714,7 @@ Partial Public Class dalderixInventorySto
                                 EditFillerText = FillerSeqNotext
                                 EndPos()
                             Else
-                                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 ' The reader has buffered nothing yet, so setting the base stream
                                 ' position makes ReadLine start at Sloc.
                                 StockReader.BaseStream.Position = Sloc
@@ -724,7 +724,7 @@ Partial Public Class dalderixInventorySto
                         Else
                             Countd1 = 0
                             DataSeqNo = 0
-                            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             StockReader.BaseStream.Position = 3
                             DgId1 = 3
                             FillerSeq = StockReader.ReadLine().ToString

@@ -148,7 +148,7 @@ Partial Public Class dalderixInventorySto
         HistoryWriter.WriteLine(Filler)
         HistoryWriter.Close()
         ' The byte scan and the date-only read both use the file named by OpenTextDir1c.
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
 
         If TextBox312.Text <> "" Then
             ' The term is lowercased here, and the scan also builds an uppercase copy of it.
@@ -165,7 +165,7 @@ Partial Public Class dalderixInventorySto
             Dim Filler2 As Integer
             Filler2 = 0
             FillerLength = 0
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
             SearchStr = DirS0.ToUpper
@@ -185,7 +185,7 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor()
         FF1 = 0
         Srcount = 0
-        StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
         ' The results file is overwritten on every search. StreamWriter with Encoding.UTF8 writes
         ' a 3-byte byte order mark ahead of the records.
         ResultWriter = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
@@ -196,7 +196,7 @@ Partial Public Class dalderixInventorySto
             ' against both lowercase and uppercase bytes. Otherwise only the lowercase bytes are
             ' used.
             If DigNum = 1 Then
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 SearchStr = DirS0.ToUpper
                 Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                 ' Offsets start at 3 to pass the three bytes of a UTF-8 byte order mark. Fj is
@@ -245,7 +245,7 @@ Partial Public Class dalderixInventorySto
                         If FF22 = Dirsptr.Length Then
                             ' Only a marker offset inside the file is read.
                             If Fj22 < FillerLength Then
-                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 RecordReader.BaseStream.Position = Fj22
                                 ' A separate reader fetches the full record, so the chunk buffer
                                 ' and the position of StockReader stay untouched. The line is copied as
@@ -297,7 +297,7 @@ Partial Public Class dalderixInventorySto
             Else
                 ' This is the same scan as above, but terms without such characters compare only
                 ' the lowercase bytes.
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
 
                 Fj = 3
                 FF1 = 0
@@ -329,7 +329,7 @@ Partial Public Class dalderixInventorySto
                         Next
                         If FF22 = Dirsptr.Length Then
                             If Fj22 < FillerLength Then
-                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 RecordReader.BaseStream.Position = Fj22
                                 FillerSeq = RecordReader.ReadLine.ToString
                                 RecordReader.Close()
@@ -373,7 +373,7 @@ Partial Public Class dalderixInventorySto
             ' checked against the range.
             If TextBox312.Text <> "" Then
                 If DigNum = 1 Then
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                     SearchStr = DirS0.ToUpper
                     Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                     Fj = 3
@@ -406,7 +406,7 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
                                     FillerSeq = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
@@ -458,7 +458,7 @@ Partial Public Class dalderixInventorySto
                     StockReader.Close()
                 Else
 
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
 
                     Fj = 3
                     FF1 = 0
@@ -490,7 +490,7 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
                                     FillerSeq = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
@@ -540,7 +540,7 @@ Partial Public Class dalderixInventorySto
             Else
                 ' With a date range only there is no term to scan for, so the file is read line by
                 ' line and each line's date is tested.
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 Do While Not (StockReader.Peek = -1)
                     FillerSeq = StockReader.ReadLine.ToString
                     Dates_j = FillerSeq.IndexOf("~")
@@ -573,9 +573,9 @@ Partial Public Class dalderixInventorySto
         End If
         ' DirS0 is cleared so the next search starts without the last term.
         DirS0 = ""
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
-        If System.IO.File.Exists(OpenTextDir1) Then
-            StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+        RecordFile = OpenDataDirData & "\DalderixProductDataTemp.txt"
+        If System.IO.File.Exists(RecordFile) Then
+            StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
             LGrid1 = FillerLength
@@ -586,7 +586,7 @@ Partial Public Class dalderixInventorySto
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.
             If (FillerLength > 3) Then
                 CountRecordLines()
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 ' The 3-byte byte order mark is skipped before the first record is read.
                 StockReader.BaseStream.Position = 3
                 FillerSeq = Trim(StockReader.ReadLine.ToString())

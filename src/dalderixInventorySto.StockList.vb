@@ -4,7 +4,7 @@ Imports System.Text
 ''' <summary>
 ''' The stock file's list and records: a stock record is
 ''' "^No ~yyyymmddHHmmss~|Barcode~Name~Unit~Quantity~Price~Amount~Class~Location~" and its key the
-''' text up to the second "~". OpenTextDir1 is the stock file, OpenTextDir1b the temp file,
+''' text up to the second "~". RecordFile is the stock file, OpenTextDir1b the temp file,
 ''' OpenTextDir2 the product file.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -86,25 +86,25 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         If Trim(TextBox10.Text) = "" Then Exit Sub
         If TextBox10.Text.IndexOf(".") < 0 Then
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
         Else
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        OpenTextDir1c = OpenTextDir1
+        OpenTextDir1c = RecordFile
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
         FillerS3 = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
         UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
-        If File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
             ' Only the byte order mark: no record, so the file goes.
             If FileLength > 3 Then
                 CountRecordLines()
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
                 StockReader.BaseStream.Position = 3 : FillerSeq = Trim(StockReader.ReadLine())
             Else
-                File.Delete(OpenTextDir1)
+                File.Delete(RecordFile)
             End If
         End If
         Panel2.Visible = False
@@ -148,7 +148,7 @@ Partial Public Class dalderixInventorySto
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
     Public Function CountRecordLines()
-        LGrid1 = CountRecords(OpenTextDir1, FillerPos)
+        LGrid1 = CountRecords(RecordFile, FillerPos)
         ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
     End Function
 
@@ -393,7 +393,7 @@ Partial Public Class dalderixInventorySto
             End If
             Dim WindowBytes(OldPoint) As Byte
             Dim WindowText As String
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
             StockReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             StockReader.Close()
@@ -416,7 +416,7 @@ Partial Public Class dalderixInventorySto
                 DgId1 = xPos1 - OldPoint
             End If
         End If
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = DgId1
         FillerSeq = StockReader.ReadLine()
         InitDraw3()
@@ -430,7 +430,7 @@ Partial Public Class dalderixInventorySto
         If GotNo1 <> 0 Then Exit Sub
         Countd1 = VScrollBar1.Value
         If FillerPos = "" Then
-            DgId1 = RecordOffset(OpenTextDir1, Countd1, "^")
+            DgId1 = RecordOffset(RecordFile, Countd1, "^")
         Else
             ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
@@ -444,13 +444,13 @@ Partial Public Class dalderixInventorySto
                 ComePos = ComePos + 1
             Next V
             If ComePos = 0 Then
-                DgId1 = RecordOffsetFrom(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = RecordOffsetFrom(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, Countd1, ComeBefore, LastSeekPos)
             End If
         End If
         If DgId1 < 3 Then DgId1 = 3
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = DgId1
         FillerSeq = StockReader.ReadLine()
         InitDraw3()
@@ -470,7 +470,7 @@ Partial Public Class dalderixInventorySto
         If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
             UpButtom = Row
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Position = DgId1
             FillerSeq = StockReader.ReadLine()
             InitDraw3()
@@ -576,7 +576,7 @@ Partial Public Class dalderixInventorySto
         If Countd1 < 1 Then
             UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3
         End If
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = DgId1
         FillerSeq = StockReader.ReadLine()
         InitDraw3()

@@ -30,7 +30,7 @@ Partial Public Class dalderixInventorySto
         End If
         Fields = EditFillerText.Split("~"c)
         Product = Fields(0) : Day = Fields(1).Substring(0, 8)
-        Dim Sr96 As New StreamReader(OpenTextDir1, Encoding.UTF8)
+        Dim Sr96 As New StreamReader(RecordFile, Encoding.UTF8)
         Sr96.BaseStream.Position = 3
         For i As Integer = 0 To DataLong - 1
             Fields = Trim(Sr96.ReadLine()).Split("~"c)
@@ -224,7 +224,7 @@ Partial Public Class dalderixInventorySto
             MenuItem41.Enabled = False
             MenuItem42.Enabled = False
         Else
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Position = DgId1
             FillerSeq = StockReader.ReadLine()
             InitDraw3()

@@ -224,7 +224,7 @@ Partial Public Class dalderixInventorySto
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
             End If
-            OpenTextDir1 = OpenTextDir1c
+            RecordFile = OpenTextDir1c
 
             OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
@@ -235,7 +235,7 @@ Partial Public Class dalderixInventorySto
             If R1 <> -2 Then
                 ReadData(MStore4)
                 HideWaitCursor()
-                OpenTextDir1 = OpenTextDir1c
+                RecordFile = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data not found.", LanguageMark)
@@ -254,7 +254,7 @@ Partial Public Class dalderixInventorySto
 
 
             ' Second pass: reads the first pass's output and writes TempProductData.
-            OpenTextDir1 = OpenDataDirData + "\TempProductData1.txt"
+            RecordFile = OpenDataDirData + "\TempProductData1.txt"
             OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
             ReadData(MStore4)
@@ -263,7 +263,7 @@ Partial Public Class dalderixInventorySto
             If R1 = -2 Then
                 HideWaitCursor()
                 StockReader.Close()
-                OpenTextDir1 = OpenTextDir1c
+                RecordFile = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data repeat", LanguageMark)
@@ -276,7 +276,7 @@ Partial Public Class dalderixInventorySto
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
                 StockReader.Close()
-                OpenTextDir1 = OpenTextDir1c
+                RecordFile = OpenTextDir1c
                 OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
@@ -306,16 +306,16 @@ Partial Public Class dalderixInventorySto
 
         End If
 
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
 
         OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
 
 
         ShowWaitCursor()
-        ' The temp output replaces the data file. Every exit path above resets OpenTextDir1 and
+        ' The temp output replaces the data file. Every exit path above resets RecordFile and
         ' OpenTextDir1b to these defaults.
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        File.Delete(RecordFile)
+        File.Move(OpenTextDir1b, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -341,7 +341,7 @@ Partial Public Class dalderixInventorySto
 
         FP2 = 0
 
-        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         FP1 = StockReader.BaseStream.Length()
         StockReader.Close()
         LGrid1 = FP1
@@ -351,7 +351,7 @@ Partial Public Class dalderixInventorySto
         FP5 = 3
         Fp6 = -1
         Do
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
             StockReader.BaseStream.Read(Sr12, 0, 100000)
             StockReader.Close()
@@ -378,7 +378,7 @@ Partial Public Class dalderixInventorySto
                     EditFillerText = MStore2
                     EndPos()
                 Else
-                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = FP2
 
                     FillerSeq = StockReader.ReadLine.ToString
@@ -390,7 +390,7 @@ Partial Public Class dalderixInventorySto
                 ' offset 3.
                 Countd1 = 0
                 DataSeqNo = 0
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
                 DgId1 = 3
                 FillerSeq = StockReader.ReadLine.ToString
@@ -443,7 +443,7 @@ Partial Public Class dalderixInventorySto
         Dim FP2 As Integer = 0
         FP5 = 3
         Do
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
             FP1 = 100000
 
@@ -543,9 +543,9 @@ Partial Public Class dalderixInventorySto
         End If
 
 
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
-        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        File.Delete(RecordFile)
+        File.Move(OpenTextDir1b, RecordFile)
+        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
         CountX = StockReader.BaseStream.Length
         StockReader.Close()
@@ -555,7 +555,7 @@ Partial Public Class dalderixInventorySto
         Else
             FillerSeqNotext = ""
 
-            File.Delete(OpenTextDir1)
+            File.Delete(RecordFile)
             UpButtom = 0
             Countd1 = 0
             DataLong = 0
@@ -587,7 +587,7 @@ Partial Public Class dalderixInventorySto
                 FP3 = 0
             End If
             ReDim Sr13(FP4)
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP3, SeekOrigin.Begin)
             StockReader.BaseStream.Read(Sr13, 0, FP4)
             StockReader.Close()
@@ -607,7 +607,7 @@ Partial Public Class dalderixInventorySto
             ' This also happens when the previous record is longer than the window.
             If KKpl < 2 Then
                 FP2 = 3
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
                 DgId1 = 3 : Countd1 = 0
             Else
@@ -616,7 +616,7 @@ Partial Public Class dalderixInventorySto
                 Sr14 = Sr12.Substring(FP4 + 2)
                 FP4 = System.Text.Encoding.UTF8.GetBytes(Sr14).Length
                 FP2 = FP2 - FP4 - 1
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = FP2 + 1
                 DgId1 = FP2 + 1
                 Countd1 = Countd1 - 1

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Writing stock records: the search for a key in the stock file (OpenTextDir1) and the temp file
+''' Writing stock records: the search for a key in the stock file (RecordFile) and the temp file
 ''' OpenTextDir1b that the save, update and delete handlers then swap in.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -57,7 +57,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' As the import screen's two-argument FillerWriteFile2: S6 goes to DirS0 and key FSno is looked
-    ''' for in OpenTextDir1. Returns -2 when it is there (LView3 its offset), else the offset of the
+    ''' for in RecordFile. Returns -2 when it is there (LView3 its offset), else the offset of the
     ''' first later key, or -1 (none, no records, no file).
     ''' </summary>
     Function FillerWriteFile22(ByVal FSno As String, ByVal S6 As String) As Integer
@@ -67,14 +67,14 @@ Partial Public Class dalderixInventorySto
         DirS0 = S6
         ComExamNo = -1
         ShowWaitCursor()
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             FileLen = StockReader.BaseStream.Length : StockReader.Close()
             ' Windows of 100000 bytes from byte 3 step 99950, so a key up to 50 bytes long that
             ' straddles a window edge is whole in the next one.
             FindPosData = 3
             Do
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
                 StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
                 StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence(B5, A120)
@@ -86,7 +86,7 @@ Partial Public Class dalderixInventorySto
             End If
             FindPosData = 3
             Do
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
                 StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
                 StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence1(B5, A120)
@@ -102,7 +102,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim FileLen, CountA, I1 As Integer
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLen = StockReader.BaseStream.Length
         pg3 = pg3 + 1
         CountA = FileLen - pg3
@@ -117,13 +117,13 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Builds OpenTextDir1b as OpenTextDir1 with DirS0 and CR LF inserted at byte pg3 (through
+    ''' Builds OpenTextDir1b as RecordFile with DirS0 and CR LF inserted at byte pg3 (through
     ''' ReplaceRecordInTemp); a negative pg3 appends it, or starts a new file (byte order mark, the
     ''' record) when there are no records or no file.
     ''' </summary>
     Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
-        If pg3 < 0 And DataLong > 0 And File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If pg3 < 0 And DataLong > 0 And File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             pg3 = StockReader.BaseStream.Length : StockReader.Close()
         End If
         If pg3 >= 0 Then
