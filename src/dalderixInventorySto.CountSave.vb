@@ -31,7 +31,7 @@ Partial Public Class dalderixInventorySto
         Else
             RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         DataLong = 0 : ButtomRecord = -1
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
@@ -64,7 +64,7 @@ Partial Public Class dalderixInventorySto
         End If
         InsertRecordInTemp(Y1)
         If File.Exists(RecordFile) Then File.Delete(RecordFile)
-        File.Move(OpenTextDir1b, RecordFile)
+        File.Move(TempRecordFile, RecordFile)
         DisplayText(6) = "successful"
         DisplayText(7) = Translate("Save successful", LanguageMark)
         ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)

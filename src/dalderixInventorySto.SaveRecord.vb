@@ -16,7 +16,7 @@ Partial Public Class dalderixInventorySto
     Dim FillerSeqNotext, Filler, FillerSeq As String
     Dim Tab21, DgId1 As Integer
     Dim LView2, LView3, LView4, LGrid1 As Integer
-    Dim OpenTextDir1b As String
+    Dim TempRecordFile As String
     Dim Upbot As Short
     Dim DirS0 As String
     Dim EditFillerText, RecordFile, OpenTextDir2 As String
@@ -25,7 +25,7 @@ Partial Public Class dalderixInventorySto
     Dim ProductReader As StreamReader
     Dim StockReader As StreamReader
     ''' <summary>
-    ''' Rebuilds RecordFile into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
+    ''' Rebuilds RecordFile into TempRecordFile in three parts: bytes [0, pg3), then DirS0 plus
     ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
     ''' bytes, preamble included, are copied without decoding. A negative pg3 writes nothing.
     ''' </summary>
@@ -36,8 +36,8 @@ Partial Public Class dalderixInventorySto
         FillerText1 = DirS0
         ' Deleted first so nothing from an earlier run survives. Every later write either creates
         ' the file or appends to it.
-        If File.Exists(OpenTextDir1b) Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             FillerText1 = FillerText1 & vbCrLf
@@ -52,7 +52,7 @@ Partial Public Class dalderixInventorySto
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                 StockReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -70,7 +70,7 @@ Partial Public Class dalderixInventorySto
                         StockReader.BaseStream.Read(Mybarrary1, 0, sedm)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -85,7 +85,7 @@ Partial Public Class dalderixInventorySto
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -99,14 +99,14 @@ Partial Public Class dalderixInventorySto
                 Dim Mybarrary(pg3) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, pg3)
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
                 oFStream3.Close()
 
             End If
 
             If LView2 = 1 Then
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Abarrary, 0, Slen)
                 oFStream3.Close()
             End If
@@ -132,7 +132,7 @@ Partial Public Class dalderixInventorySto
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                 StockReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -149,7 +149,7 @@ Partial Public Class dalderixInventorySto
                         Dim Mybarrary1(Slen) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, Slen)
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
@@ -161,7 +161,7 @@ Partial Public Class dalderixInventorySto
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -177,7 +177,7 @@ Partial Public Class dalderixInventorySto
                     Dim Mybarrary(Slen) As Byte
                     StockReader.BaseStream.Read(Mybarrary, 0, Slen)
 
-                    Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                    Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, Slen)
                     oFStream3.Close()
                 End If
@@ -189,7 +189,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Builds OpenTextDir1b from OpenTextDir2. With pg3 &gt;= 0 the record DirS0 plus CRLF is
+    ''' Builds TempRecordFile from OpenTextDir2. With pg3 &gt;= 0 the record DirS0 plus CRLF is
     ''' inserted at byte pg3 and nothing is removed; with pg3 &lt; 0 it is appended after the whole
     ''' file.
     ''' </summary>
@@ -199,8 +199,8 @@ Partial Public Class dalderixInventorySto
         Dim sedn, sedm, Mlen, Slen, i As Integer
         Dim FillerText1 As String
         FillerText1 = DirS0
-        If System.IO.File.Exists(OpenTextDir1b) Then
-            System.IO.File.Delete(OpenTextDir1b)
+        If System.IO.File.Exists(TempRecordFile) Then
+            System.IO.File.Delete(TempRecordFile)
         End If
 
         If pg3 >= 0 Then
@@ -218,7 +218,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -233,7 +233,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -244,7 +244,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -257,13 +257,13 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
                 oFStream3.Close()
 
             End If
 
-            Dim oFStream5 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+            Dim oFStream5 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
             oFStream5.Write(Abarrary, 0, Slen)
             oFStream5.Close()
 
@@ -283,7 +283,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -298,7 +298,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, Slen)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
@@ -309,7 +309,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -322,7 +322,7 @@ Partial Public Class dalderixInventorySto
                 Dim Mybarrary(Slen) As Byte
                 ProductReader.BaseStream.Read(Mybarrary, 0, Slen)
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, Slen)
                 oFStream3.Close()
                 ProductReader.Close()
@@ -349,7 +349,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -364,7 +364,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -375,7 +375,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -389,7 +389,7 @@ Partial Public Class dalderixInventorySto
                     ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
                     ProductReader.Close()
 
-                    Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                    Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, pg3)
                     oFStream3.Close()
                 End If
@@ -397,7 +397,7 @@ Partial Public Class dalderixInventorySto
             ' The StreamWriter writes the UTF-8 preamble before the line, so a file started here
             ' has the 3-byte head that the searches skip.
             If pg3 = 0 Then
-                Dim sw As New System.IO.StreamWriter(OpenTextDir1b, False, System.Text.Encoding.UTF8)
+                Dim sw As New System.IO.StreamWriter(TempRecordFile, False, System.Text.Encoding.UTF8)
                 sw.NewLine = vbCrLf
                 sw.WriteLine(DirS0)
 
@@ -406,7 +406,7 @@ Partial Public Class dalderixInventorySto
 
             Else
 
-                Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream4.Write(Abarrary, 0, Slen)
                 oFStream4.Close()
             End If
@@ -535,7 +535,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Save handler: checks the input, builds the new data file in OpenTextDir1b, asks for
+    ''' Save handler: checks the input, builds the new data file in TempRecordFile, asks for
     ''' confirmation, swaps it in for RecordFile, then moves the view to the saved record.
     ''' </summary>
     Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
@@ -647,9 +647,9 @@ Partial Public Class dalderixInventorySto
 
                     ShowWaitCursor()
                     ' File.Move fails when the target exists, so the old file goes first. Between
-                    ' these two calls the data exists only in OpenTextDir1b.
+                    ' these two calls the data exists only in TempRecordFile.
                     File.Delete(RecordFile)
-                    File.Move(OpenTextDir1b, RecordFile)
+                    File.Move(TempRecordFile, RecordFile)
 
                     CountRecordLines()
 

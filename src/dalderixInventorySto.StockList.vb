@@ -4,7 +4,7 @@ Imports System.Text
 ''' <summary>
 ''' The stock file's list and records: a stock record is
 ''' "^No ~yyyymmddHHmmss~|Barcode~Name~Unit~Quantity~Price~Amount~Class~Location~" and its key the
-''' text up to the second "~". RecordFile is the stock file, OpenTextDir1b the temp file,
+''' text up to the second "~". RecordFile is the stock file, TempRecordFile the temp file,
 ''' OpenTextDir2 the product file.
 ''' </summary>
 Partial Public Class dalderixInventorySto
@@ -19,7 +19,7 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
         Label11.Text = Translate("File", LanguageMark)
@@ -91,7 +91,7 @@ Partial Public Class dalderixInventorySto
             RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
         OpenTextDir1c = RecordFile
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         FillerS3 = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
         UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3

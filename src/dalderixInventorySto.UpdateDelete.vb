@@ -226,7 +226,7 @@ Partial Public Class dalderixInventorySto
             End If
             RecordFile = OpenTextDir1c
 
-            OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
             R1 = FindSelectedRecord(TempField)
             FindNextRecordStart(LView3)
@@ -236,7 +236,7 @@ Partial Public Class dalderixInventorySto
                 ReadData(MStore4)
                 HideWaitCursor()
                 RecordFile = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
@@ -245,17 +245,17 @@ Partial Public Class dalderixInventorySto
                 Exit Sub
             End If
             ReplaceRecordInTemp(LView3)
-            Dim Fps1 As New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
+            Dim Fps1 As New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             Dim FpsId As Integer = Fps1.BaseStream.Length
             Fps1.Close()
             ' 3 bytes is only the UTF-8 byte order mark, meaning no records are left, so the file
             ' is removed.
-            If FpsId <= 3 Then File.Delete(OpenTextDir1b)
+            If FpsId <= 3 Then File.Delete(TempRecordFile)
 
 
             ' Second pass: reads the first pass's output and writes TempProductData.
             RecordFile = OpenDataDirData + "\TempProductData1.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
             ReadData(MStore4)
             R1 = FillerWriteFile22(MStore2, MStore4)
@@ -264,7 +264,7 @@ Partial Public Class dalderixInventorySto
                 HideWaitCursor()
                 StockReader.Close()
                 RecordFile = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data repeat", LanguageMark)
                 Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
@@ -277,7 +277,7 @@ Partial Public Class dalderixInventorySto
             If Rmsg = MsgBoxResult.No Then
                 StockReader.Close()
                 RecordFile = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
             ' Photo name = key without "^", spaces and "~": "^A1 ~yyyymmdd000123~" becomes
@@ -308,14 +308,14 @@ Partial Public Class dalderixInventorySto
 
         RecordFile = OpenTextDir1c
 
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
 
         ShowWaitCursor()
         ' The temp output replaces the data file. Every exit path above resets RecordFile and
-        ' OpenTextDir1b to these defaults.
+        ' TempRecordFile to these defaults.
         File.Delete(RecordFile)
-        File.Move(OpenTextDir1b, RecordFile)
+        File.Move(TempRecordFile, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -544,7 +544,7 @@ Partial Public Class dalderixInventorySto
 
 
         File.Delete(RecordFile)
-        File.Move(OpenTextDir1b, RecordFile)
+        File.Move(TempRecordFile, RecordFile)
         StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
         CountX = StockReader.BaseStream.Length

@@ -3,7 +3,7 @@ Imports System.Text
 
 ''' <summary>
 ''' Writing stock records: the search for a key in the stock file (RecordFile) and the temp file
-''' OpenTextDir1b that the save, update and delete handlers then swap in.
+''' TempRecordFile that the save, update and delete handlers then swap in.
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
@@ -117,7 +117,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Builds OpenTextDir1b as RecordFile with DirS0 and CR LF inserted at byte pg3 (through
+    ''' Builds TempRecordFile as RecordFile with DirS0 and CR LF inserted at byte pg3 (through
     ''' ReplaceRecordInTemp); a negative pg3 appends it, or starts a new file (byte order mark, the
     ''' record) when there are no records or no file.
     ''' </summary>
@@ -130,7 +130,7 @@ Partial Public Class dalderixInventorySto
             LView4 = pg3 : LView2 = 1
             ReplaceRecordInTemp(pg3)
         Else
-            Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+            Dim Sw2 As New StreamWriter(TempRecordFile, False, Encoding.UTF8)
             Sw2.NewLine = vbCrLf
             Sw2.WriteLine(DirS0) : Sw2.Close()
         End If
@@ -160,7 +160,7 @@ Partial Public Class dalderixInventorySto
         End If
         ProFillerWriteFile1(Y1)
         If File.Exists(OpenTextDir2) Then File.Delete(OpenTextDir2)
-        File.Move(OpenTextDir1b, OpenTextDir2)
+        File.Move(TempRecordFile, OpenTextDir2)
         Return 0
     End Function
 End Class
