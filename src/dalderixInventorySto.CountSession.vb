@@ -329,18 +329,18 @@ Partial Public Class dalderixInventorySto
 
         Label314.Text = Translate("To", LanguageMark)
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        If System.IO.File.Exists(OpenTextDir1a) = False Then
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        If System.IO.File.Exists(SettingsFile) = False Then
             ' The history file is seeded with both lines, because MenuItem514 always reads two
             ' lines from it.
-            Dim s1 As New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+            Dim s1 As New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
             s1.WriteLine("Search")
             s1.WriteLine(",Search,text,")
             s1.Close()
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim s2 As New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim s2 As New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = s2.ReadLine().ToString()
         TextBox312.Text = Filler
         s2.Close()
@@ -389,8 +389,8 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim St2 As New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim St2 As New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = St2.ReadLine().ToString()
         Filler = St2.ReadLine().ToString()
         If Filler = "" Then
@@ -414,8 +414,8 @@ Partial Public Class dalderixInventorySto
             End If
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim [OF] As New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim [OF] As New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
 
         ' The history file holds the last search text on its first line and the comma-separated
         ' list on its second line. MenuItem28 reads the first line back into the search box.
@@ -713,9 +713,9 @@ Partial Public Class dalderixInventorySto
         Tab2 = 0
         PanelP3.Visible = False
 
-        OpenTextDir1a = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
-        If System.IO.File.Exists(OpenTextDir1a) = True Then
-            System.IO.File.Delete(OpenTextDir1a)
+        SettingsFile = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
+        If System.IO.File.Exists(SettingsFile) = True Then
+            System.IO.File.Delete(SettingsFile)
         End If
 
         LineNOB1 = 0

@@ -17,17 +17,17 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Shows the export panel: the folder tree and the file name, format and columns that MenuItem108
-    ''' last saved in OpenTextDir1a (format digit 0 txt, 1 csv, 2 xml; column digit 0 to 3 for
+    ''' last saved in SettingsFile (format digit 0 txt, 1 csv, 2 xml; column digit 0 to 3 for
     ''' CheckBox1 to CheckBox4, 4 none).
     ''' </summary>
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         FillerDir0 = FolderTree(TreeView1)
-        OpenTextDir1a = OpenDataDirTemp & "\InventoryExport.txt"
+        SettingsFile = OpenDataDirTemp & "\InventoryExport.txt"
         TextBox18.Text = "InventoryData"
-        If File.Exists(OpenTextDir1a) Then
-            Dim Sr95 As New StreamReader(OpenTextDir1a, Encoding.Default)
+        If File.Exists(SettingsFile) Then
+            Dim Sr95 As New StreamReader(SettingsFile, Encoding.Default)
             TextBox18.Text = Sr95.ReadLine()
             Setting = Sr95.ReadLine() & "00"
             Sr95.Close()
@@ -91,7 +91,7 @@ Partial Public Class dalderixInventorySto
         Columns = Array.FindIndex(New CheckBox() {CheckBox1, CheckBox2, CheckBox3, CheckBox4}, Function(Box) Box.Checked)
         If Columns < 0 Then Columns = 4
         Try
-            Dim sw95 As New StreamWriter(OpenTextDir1a, False, Encoding.Default)
+            Dim sw95 As New StreamWriter(SettingsFile, False, Encoding.Default)
             sw95.WriteLine(TextBox18.Text)
             sw95.WriteLine(CountVal & Columns)
             sw95.Close()

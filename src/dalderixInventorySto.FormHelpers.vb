@@ -120,14 +120,14 @@ Partial Public Class dalderixInventorySto
         Label314.Text = Translate("To", LanguageMark)
         CheckBox5.Text = Translate("Period", LanguageMark)
         ' The history file keeps the last search on its first line and the terms on its second.
-        OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
-        If File.Exists(OpenTextDir1a) = False Then
-            Dim Sw As New StreamWriter(OpenTextDir1a, False, Encoding.UTF8)
+        SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
+        If File.Exists(SettingsFile) = False Then
+            Dim Sw As New StreamWriter(SettingsFile, False, Encoding.UTF8)
             Sw.WriteLine("Search")
             Sw.WriteLine(",Search,text,")
             Sw.Close()
         End If
-        Dim SR As New StreamReader(OpenTextDir1a, Encoding.Default)
+        Dim SR As New StreamReader(SettingsFile, Encoding.Default)
         ' MenuItem313 writes the first line as text~period~flag: the box gets the text.
         TextBox312.Text = SR.ReadLine().Split("~"c)(0)
         SR.Close()

@@ -18,7 +18,7 @@ Partial Public Class dalderixInventorySto
     Dim LView1 As Integer
 	Dim LPos1 As Integer
     Dim GotNo1 As Short
-	Dim OpenTextDir1a As String
+	Dim SettingsFile As String
     ''' <summary>
     ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into Upbot
     ''' and resets it to 0.
@@ -50,11 +50,11 @@ Partial Public Class dalderixInventorySto
 
         ' Screen 309 keeps its own term list. All other screens share the product list.
         If Tab6 = 309 Then
-            OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
         Else
-            OpenTextDir1a = OpenDataDirTemp & "\ProductSearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\ProductSearchtext.txt"
         End If
-        Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         ' The first line of the terms file is skipped and the second holds the terms. The file
         ' needs at least two lines, because ReadLine returns Nothing past the end.
         Filler = Sroption.ReadLine().ToString()
@@ -133,11 +133,11 @@ Partial Public Class dalderixInventorySto
 
 
             If Tab6 = 309 Then
-                OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+                SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
             Else
-                OpenTextDir1a = OpenDataDirTemp & "\ProductSearchtext.txt"
+                SettingsFile = OpenDataDirTemp & "\ProductSearchtext.txt"
             End If
-            Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
             Filler = Sroption.ReadLine().ToString()
             Filler = Sroption.ReadLine().ToString()
             If Filler = "" Then

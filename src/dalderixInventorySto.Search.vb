@@ -77,8 +77,8 @@ Partial Public Class dalderixInventorySto
         End If
         ' The history file holds two lines: the last search, then a comma-wrapped list of past
         ' terms.
-        OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
-        HistoryReader = New System.IO.StreamReader(OpenTextDir1a, Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
+        HistoryReader = New System.IO.StreamReader(SettingsFile, Encoding.Default)
         ' The first line is read only to reach the second.
         Filler = HistoryReader.ReadLine.ToString
         Filler = HistoryReader.ReadLine.ToString
@@ -105,9 +105,9 @@ Partial Public Class dalderixInventorySto
                 End If
             End If
         End If
-        OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+        SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
         ' The history file is rewritten in full on every search.
-        HistoryWriter = New IO.StreamWriter(OpenTextDir1a, False, Encoding.UTF8)
+        HistoryWriter = New IO.StreamWriter(SettingsFile, False, Encoding.UTF8)
         Dim DtS() As String
         ' The two branches differ only in the trailing flag: "~1" when the date filter was on,
         ' "~0" when it was off. The picker parts are not zero padded, so month 3 day 5 appears as
