@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
     Dim ADataLong As Integer
     Dim FillerSeqNotext, Filler, FillerSeq As String
     Dim Tab21, DgId1 As Integer
-    Dim LView2, LView3, LView4, LGrid1 As Integer
+    Dim LView2, FoundKeyOffset, LView4, LGrid1 As Integer
     Dim TempRecordFile As String
     Dim Upbot As Short
     Dim DirS0 As String
@@ -416,7 +416,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Builds the record line into DirS0 and looks for its key "^number ~" in OpenTextDir2. Returns
-    ''' -2 when FindSequence finds the key, with its offset left in LView3. Otherwise it returns the
+    ''' -2 when FindSequence finds the key, with its offset left in FoundKeyOffset. Otherwise it returns the
     ''' offset found by FindSequence1, or -1. The FSno argument is overwritten.
     ''' </summary>
     Public Function ProFillerWriteFile2(ByVal FSno As String) As Integer
@@ -504,7 +504,7 @@ Partial Public Class dalderixInventorySto
                 ' N2 has already moved past the window that matched, so 99950 is taken back to
                 ' turn the index in the buffer into a file offset. Example: a match at index 120
                 ' in the window read from 99953 gives 199903 - 99950 + 120 = 100073.
-                LView3 = N2 - 99950 + Lofind
+                FoundKeyOffset = N2 - 99950 + Lofind
                 ' -2 can never be a byte offset, so it cannot be mistaken for a position.
                 ProFillerWriteFile2 = -2
                 Exit Function

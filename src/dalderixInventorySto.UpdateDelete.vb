@@ -202,7 +202,7 @@ Partial Public Class dalderixInventorySto
         If MStore2 = FillerSeqNotext Then
             TempField = ""
             R1 = FillerWriteFile22(MStore2, MStore4)
-            FindNextRecordStart(LView3)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 1
             ' FillerWriteFile22 returns -2 when the key is found.
             If R1 <> -2 Then
@@ -211,7 +211,7 @@ Partial Public Class dalderixInventorySto
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
-            ReplaceRecordInTemp(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             StockReader.Close()
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
@@ -229,7 +229,7 @@ Partial Public Class dalderixInventorySto
             TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
             R1 = FindSelectedRecord(TempField)
-            FindNextRecordStart(LView3)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 2
 
             If R1 <> -2 Then
@@ -244,7 +244,7 @@ Partial Public Class dalderixInventorySto
 
                 Exit Sub
             End If
-            ReplaceRecordInTemp(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             Dim Fps1 As New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             Dim FpsId As Integer = Fps1.BaseStream.Length
             Fps1.Close()
@@ -505,7 +505,7 @@ Partial Public Class dalderixInventorySto
         ' Passing the key as both arguments finds the record; -2 means it was found.
         R1 = FillerWriteFile22(FillerSeqNotext, FillerSeqNotext)
 
-        FindNextRecordStart(LView3)
+        FindNextRecordStart(FoundKeyOffset)
         LView2 = 2
         If R1 <> -2 Then
             HideWaitCursor()
@@ -513,7 +513,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        ReplaceRecordInTemp(LView3)
+        ReplaceRecordInTemp(FoundKeyOffset)
         StockReader.Close()
         Dim CountX As Integer
 

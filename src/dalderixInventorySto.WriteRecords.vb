@@ -57,7 +57,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' As the import screen's two-argument FillerWriteFile2: S6 goes to DirS0 and key FSno is looked
-    ''' for in RecordFile. Returns -2 when it is there (LView3 its offset), else the offset of the
+    ''' for in RecordFile. Returns -2 when it is there (FoundKeyOffset its offset), else the offset of the
     ''' first later key, or -1 (none, no records, no file).
     ''' </summary>
     Function FillerWriteFile22(ByVal FSno As String, ByVal S6 As String) As Integer
@@ -81,7 +81,7 @@ Partial Public Class dalderixInventorySto
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             If ComExamNo >= 0 Then
-                LView3 = FindPosData - 99950 + ComExamNo
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
                 Return -2
             End If
             FindPosData = 3
