@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
     Dim ADataLong As Integer
     Dim FillerSeqNotext, Filler, FillerSeq As String
     Dim Tab21, DgId1 As Integer
-    Dim LView2, FoundKeyOffset, LView4, LGrid1 As Integer
+    Dim LView2, FoundKeyOffset, NextRecordOffset, LGrid1 As Integer
     Dim TempRecordFile As String
     Dim Upbot As Short
     Dim DirS0 As String
@@ -26,7 +26,7 @@ Partial Public Class dalderixInventorySto
     Dim StockReader As StreamReader
     ''' <summary>
     ''' Rebuilds RecordFile into TempRecordFile in three parts: bytes [0, pg3), then DirS0 plus
-    ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
+    ''' CRLF when LView2 = 1, then the bytes from NextRecordOffset to the end. Only BaseStream is read, so the
     ''' bytes, preamble included, are copied without decoding. A negative pg3 writes nothing.
     ''' </summary>
     Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
@@ -117,10 +117,10 @@ Partial Public Class dalderixInventorySto
             StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             Mlen = StockReader.BaseStream.Length
-            ' The tail is copied from LView4, not from pg3, so the bytes between pg3 and LView4
+            ' The tail is copied from NextRecordOffset, not from pg3, so the bytes between pg3 and NextRecordOffset
             ' are dropped. With LView2 = 1 the new line takes their place; otherwise that span is
             ' simply cut out.
-            pg3 = LView4
+            pg3 = NextRecordOffset
             Slen = Mlen - pg3
 
             If Slen > 100000 Then

@@ -98,7 +98,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' Sets NextRecordOffset to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
     Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim FileLen, CountA, I1 As Integer
@@ -113,7 +113,7 @@ Partial Public Class dalderixInventorySto
         For I1 = 0 To CountA - 1
             If B4(I1) = 94 Then Exit For
         Next I1
-        LView4 = pg3 + I1
+        NextRecordOffset = pg3 + I1
     End Function
 
     ''' <summary>
@@ -127,7 +127,7 @@ Partial Public Class dalderixInventorySto
             pg3 = StockReader.BaseStream.Length : StockReader.Close()
         End If
         If pg3 >= 0 Then
-            LView4 = pg3 : LView2 = 1
+            NextRecordOffset = pg3 : LView2 = 1
             ReplaceRecordInTemp(pg3)
         Else
             Dim Sw2 As New StreamWriter(TempRecordFile, False, Encoding.UTF8)
