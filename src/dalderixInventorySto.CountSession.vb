@@ -320,7 +320,7 @@ Partial Public Class dalderixInventorySto
         Dc1 = DataLong
         PAllcount = ButtomRecord
         Pcount = ButtomRecord6
-        LPos1 = LGrid1
+        LPos1 = RecordFileLength
 
         MenuItem513.Text = Translate("Done", LanguageMark)
         MenuItem514.Text = Translate("Search", LanguageMark)

@@ -113,7 +113,7 @@ Partial Public Class dalderixInventorySto
         Dc1 = DataLong
         PAllcount = ButtomRecord
         Pcount = ButtomRecord6
-        LPos1 = LGrid1
+        LPos1 = RecordFileLength
         MenuItem312.Text = Translate("Done", LanguageMark)
         MenuItem313.Text = Translate("Search", LanguageMark)
         Label312.Text = Translate("Search Text", LanguageMark)

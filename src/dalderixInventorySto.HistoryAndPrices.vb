@@ -387,9 +387,9 @@ Partial Public Class dalderixInventorySto
         DataLong = Dc1
         ButtomRecord = PAllcount
         ButtomRecord6 = Pcount
-        LGrid1 = LPos1
+        RecordFileLength = LPos1
         Tab6 = 309
-        La1 = LGrid1
+        La1 = RecordFileLength
 
         ' Large files are first probed at their midpoint. The scan then starts there instead of at
         ' the first record, which is correct only if records are sorted by their leading text.

@@ -15,7 +15,7 @@ Partial Public Class dalderixInventorySto
     Dim ADataLong As Integer
     Dim FillerSeqNotext, Filler, FillerSeq As String
     Dim Tab21, DgId1 As Integer
-    Dim LView2, FoundKeyOffset, NextRecordOffset, LGrid1 As Integer
+    Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
     Dim TempRecordFile As String
     Dim Upbot As Short
     Dim DirS0 As String
@@ -679,7 +679,7 @@ Partial Public Class dalderixInventorySto
 
                     Mlen = StockReader.BaseStream.Length
                     StockReader.Close()
-                    LGrid1 = Mlen
+                    RecordFileLength = Mlen
 
 
                     N4 = 3

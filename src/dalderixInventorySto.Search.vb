@@ -578,7 +578,7 @@ Partial Public Class dalderixInventorySto
             StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
-            LGrid1 = FillerLength
+            RecordFileLength = FillerLength
             DgId1 = 3
             UpButtom = 0
             Countd1 = 0

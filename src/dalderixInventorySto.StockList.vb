@@ -144,11 +144,11 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Counts records as CR bytes from offset 3, as the product screen's CountRecordLines: DataLong,
-    ''' ButtomRecord and ButtomRecord6, LGrid1 the file length; above 1,000,000 bytes FillerPos keeps
+    ''' ButtomRecord and ButtomRecord6, RecordFileLength the file length; above 1,000,000 bytes FillerPos keeps
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
     Public Function CountRecordLines()
-        LGrid1 = CountRecords(RecordFile, FillerPos)
+        RecordFileLength = CountRecords(RecordFile, FillerPos)
         ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
     End Function
 
@@ -384,7 +384,7 @@ Partial Public Class dalderixInventorySto
         If ButtomRecord > 4 Then
             Countd1 = ButtomRecord - 5
             UpButtom = 4
-            xPos1 = LGrid1
+            xPos1 = RecordFileLength
             NewPoint = xPos1 - 4096
             OldPoint = 4096
             If NewPoint < 0 Then

@@ -344,7 +344,7 @@ Partial Public Class dalderixInventorySto
         StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         FP1 = StockReader.BaseStream.Length()
         StockReader.Close()
-        LGrid1 = FP1
+        RecordFileLength = FP1
         ' Scanning starts at 3 to skip the byte order mark. Windows of 100000 bytes advance by
         ' 99950, so they overlap by 50 bytes and a key of up to 50 bytes that straddles a window
         ' boundary is still found.
