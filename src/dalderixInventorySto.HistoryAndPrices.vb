@@ -460,11 +460,11 @@ Jumpout1:
             ' off. Example: a hit at I = 10 in the window starting at 99953 leaves S0 at 199903,
             ' giving K = 199903 - 99950 + 10 = 99963.
             K = S0 - 99950 + I
-            Countd1 = RecordIndexAt(K)
-            ' A Countd1 below 5 falls back to the first record at byte 3. A Countd1 within 5 of
+            TopIndex = RecordIndexAt(K)
+            ' A TopIndex below 5 falls back to the first record at byte 3. A TopIndex within 5 of
             ' DataLong takes the EndPos path and is the only case that sets CountF = 1.
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
                     DgId1 = K
                     CountF = 1
 
@@ -482,7 +482,7 @@ Jumpout1:
                     DgId1 = K
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
                 StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3

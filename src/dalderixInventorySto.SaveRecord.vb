@@ -9,7 +9,7 @@ Imports System.Math
 Imports System.Net.Sockets
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Dim Countd1 As Integer
+    Dim TopIndex As Integer
     Dim UpButtom As Integer
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
@@ -702,12 +702,12 @@ Partial Public Class dalderixInventorySto
                         ' Same conversion as before: N4 has moved one step past the window that
                         ' matched.
                         Sloc = N4 - 99950 + Sloc
-                        Countd1 = RecordIndexAt(Sloc)
-                        ' When Countd1 is 5 or more and DataLong - 5 is below it, EndPos shows the
+                        TopIndex = RecordIndexAt(Sloc)
+                        ' When TopIndex is 5 or more and DataLong - 5 is below it, EndPos shows the
                         ' end of the data; otherwise the line at Sloc is read. Below 5 the view
                         ' goes back to the first record at byte 3.
-                        If Countd1 >= 5 Then
-                            If DataLong - 5 < Countd1 Then
+                        If TopIndex >= 5 Then
+                            If DataLong - 5 < TopIndex Then
                                 DgId1 = Sloc
                                 I2 = 1
                                 Upbot = 1
@@ -722,7 +722,7 @@ Partial Public Class dalderixInventorySto
                                 DgId1 = Sloc
                             End If
                         Else
-                            Countd1 = 0
+                            TopIndex = 0
                             DataSeqNo = 0
                             StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             StockReader.BaseStream.Position = 3

@@ -581,7 +581,7 @@ Partial Public Class dalderixInventorySto
             RecordFileLength = FillerLength
             DgId1 = 3
             UpButtom = 0
-            Countd1 = 0
+            TopIndex = 0
             DataSeqNo = 0
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.
             If (FillerLength > 3) Then

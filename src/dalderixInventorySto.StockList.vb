@@ -94,7 +94,7 @@ Partial Public Class dalderixInventorySto
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         FillerS3 = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
+        UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
@@ -343,13 +343,13 @@ Partial Public Class dalderixInventorySto
         TileWidth = 480 : TileHeight = 264
         GotNo1 = 1
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
-        VScrollBar1.Value = Countd1
+        VScrollBar1.Value = TopIndex
         GotNo1 = 0
         VScrollBar1.BringToFront()
         aa1 = FillerSeq
         For i = 0 To 4
             If i > 0 Then
-                If Countd1 + i >= DataLong Then Exit For
+                If TopIndex + i >= DataLong Then Exit For
                 aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
@@ -358,7 +358,7 @@ Partial Public Class dalderixInventorySto
                 DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
                 EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1 + i) & "/" & CStr(DataLong)
+                Me.Text = FillerS3 & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
             Else
                 DisplayText(i) = "W~" & aa1 & "~"
             End If
@@ -379,10 +379,10 @@ Partial Public Class dalderixInventorySto
     Public Function EndPos()
         Dim xPos1, CountLF, OldPoint, NewPoint As Int32
         UpButtom = 0
-        Countd1 = 0
+        TopIndex = 0
         DgId1 = 3
         If ButtomRecord > 4 Then
-            Countd1 = ButtomRecord - 5
+            TopIndex = ButtomRecord - 5
             UpButtom = 4
             xPos1 = RecordFileLength
             NewPoint = xPos1 - 4096
@@ -410,7 +410,7 @@ Partial Public Class dalderixInventorySto
                 End If
             Loop Until CountLF >= 6 Or OldPoint <= 0
             If CountLF < 6 Then
-                Countd1 = 0
+                TopIndex = 0
             Else
                 OldPoint = Encoding.UTF8.GetBytes(WindowText.Substring(OldPoint + 2)).Length
                 DgId1 = xPos1 - OldPoint
@@ -428,15 +428,15 @@ Partial Public Class dalderixInventorySto
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim V, Vtemp1, ComePos, ComeBefore, LastSeekPos As Integer
         If GotNo1 <> 0 Then Exit Sub
-        Countd1 = VScrollBar1.Value
+        TopIndex = VScrollBar1.Value
         If FillerPos = "" Then
-            DgId1 = RecordOffset(RecordFile, Countd1, "^")
+            DgId1 = RecordOffset(RecordFile, TopIndex, "^")
         Else
             ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
             For V = 0 To FillerPos.Length - 1 Step 7
                 Vtemp1 = FillerPos.Substring(V, 7)
-                If Vtemp1 > Countd1 Then
+                If Vtemp1 > TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
                 End If
@@ -444,9 +444,9 @@ Partial Public Class dalderixInventorySto
                 ComePos = ComePos + 1
             Next V
             If ComePos = 0 Then
-                DgId1 = RecordOffsetFrom(RecordFile, Countd1 + 1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = RecordOffsetFrom(RecordFile, Countd1, ComeBefore, LastSeekPos)
+                DgId1 = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
             End If
         End If
         If DgId1 < 3 Then DgId1 = 3
@@ -573,8 +573,8 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
-        If Countd1 < 1 Then
-            UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3
+        If TopIndex < 1 Then
+            UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DgId1 = 3
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = DgId1

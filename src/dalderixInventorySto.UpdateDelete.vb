@@ -365,13 +365,13 @@ Partial Public Class dalderixInventorySto
             RP1 = FP5 - 99950 + Fp6
             FP2 = RP1
             ' The number of "^" bytes before the match is the index of this record.
-            Countd1 = RecordIndexAt(RP1)
+            TopIndex = RecordIndexAt(RP1)
 
-            If Countd1 >= 5 Then
+            If TopIndex >= 5 Then
 
                 ' For a record among the last five, the display is positioned from the end
                 ' (EndPos).
-                If DataLong - 5 < Countd1 Then
+                If DataLong - 5 < TopIndex Then
                     DgId1 = RP1
                     Sp2 = 1
                     Upbot = 1
@@ -388,7 +388,7 @@ Partial Public Class dalderixInventorySto
 
                 ' Fewer than 5 records precede it, so the display starts at the first record, at
                 ' offset 3.
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
@@ -557,7 +557,7 @@ Partial Public Class dalderixInventorySto
 
             File.Delete(RecordFile)
             UpButtom = 0
-            Countd1 = 0
+            TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
             DgId1 = 3
@@ -609,7 +609,7 @@ Partial Public Class dalderixInventorySto
                 FP2 = 3
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3 : Countd1 = 0
+                DgId1 = 3 : TopIndex = 0
             Else
                 ' Measured in UTF-8 bytes because string indexes differ from file offsets when
                 ' text is not ASCII.
@@ -619,7 +619,7 @@ Partial Public Class dalderixInventorySto
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = FP2 + 1
                 DgId1 = FP2 + 1
-                Countd1 = Countd1 - 1
+                TopIndex = TopIndex - 1
             End If
 
             FillerSeq = StockReader.ReadLine.ToString
