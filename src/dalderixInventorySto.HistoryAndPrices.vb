@@ -348,7 +348,7 @@ Partial Public Class dalderixInventorySto
         End Select
     End Sub
   ''' <summary>
-  ''' Finds the first occurrence of FillerSeqNotext as UTF-8 bytes in the data file. It leaves DgId1
+  ''' Finds the first occurrence of FillerSeqNotext as UTF-8 bytes in the data file. It leaves TopOffset
   ''' at the byte offset of the chosen record and sets Tab6 to 309.
   ''' </summary>
   Public Function BackToSelectedRecord() As Object
@@ -430,7 +430,7 @@ Partial Public Class dalderixInventorySto
             End If
         Else
             ' Byte 3 is the position this procedure always treats as the first record (see also
-            ' the fallback that sets DgId1 = 3).
+            ' the fallback that sets TopOffset = 3).
             S0 = 3
         End If
 
@@ -465,7 +465,7 @@ Jumpout1:
             ' DataLong takes the EndPos path and is the only case that sets CountF = 1.
             If TopIndex >= 5 Then
                 If DataLong - 5 < TopIndex Then
-                    DgId1 = K
+                    TopOffset = K
                     CountF = 1
 
                     If UpbotBoolen = 1 Then
@@ -479,14 +479,14 @@ Jumpout1:
                     StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = K
                     FillerSeq = StockReader.ReadLine().ToString()
-                    DgId1 = K
+                    TopOffset = K
                 End If
             Else
                 TopIndex = 0
                 DataSeqNo = 0
                 StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
                 FillerSeq = StockReader.ReadLine().ToString()
             End If
         End If

@@ -14,7 +14,7 @@ Partial Public Class dalderixInventorySto
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
     Dim FillerSeqNotext, Filler, FillerSeq As String
-    Dim Tab21, DgId1 As Integer
+    Dim Tab21, TopOffset As Integer
     Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
     Dim TempRecordFile As String
     Dim Upbot As Short
@@ -708,7 +708,7 @@ Partial Public Class dalderixInventorySto
                         ' goes back to the first record at byte 3.
                         If TopIndex >= 5 Then
                             If DataLong - 5 < TopIndex Then
-                                DgId1 = Sloc
+                                TopOffset = Sloc
                                 I2 = 1
                                 Upbot = 1
                                 EditFillerText = FillerSeqNotext
@@ -719,14 +719,14 @@ Partial Public Class dalderixInventorySto
                                 ' position makes ReadLine start at Sloc.
                                 StockReader.BaseStream.Position = Sloc
                                 FillerSeq = StockReader.ReadLine().ToString
-                                DgId1 = Sloc
+                                TopOffset = Sloc
                             End If
                         Else
                             TopIndex = 0
                             DataSeqNo = 0
                             StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             StockReader.BaseStream.Position = 3
-                            DgId1 = 3
+                            TopOffset = 3
                             FillerSeq = StockReader.ReadLine().ToString
                         End If
                     End If

@@ -579,7 +579,7 @@ Partial Public Class dalderixInventorySto
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
             RecordFileLength = FillerLength
-            DgId1 = 3
+            TopOffset = 3
             UpButtom = 0
             TopIndex = 0
             DataSeqNo = 0

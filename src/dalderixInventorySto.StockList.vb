@@ -94,7 +94,7 @@ Partial Public Class dalderixInventorySto
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         FillerS3 = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
+        UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
@@ -374,13 +374,13 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Moves to the last page, as AEndPos for the product list: DgId1 ends at the page's first record.
+    ''' Moves to the last page, as AEndPos for the product list: TopOffset ends at the page's first record.
     ''' </summary>
     Public Function EndPos()
         Dim xPos1, CountLF, OldPoint, NewPoint As Int32
         UpButtom = 0
         TopIndex = 0
-        DgId1 = 3
+        TopOffset = 3
         If ButtomRecord > 4 Then
             TopIndex = ButtomRecord - 5
             UpButtom = 4
@@ -413,11 +413,11 @@ Partial Public Class dalderixInventorySto
                 TopIndex = 0
             Else
                 OldPoint = Encoding.UTF8.GetBytes(WindowText.Substring(OldPoint + 2)).Length
-                DgId1 = xPos1 - OldPoint
+                TopOffset = xPos1 - OldPoint
             End If
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
+        StockReader.BaseStream.Position = TopOffset
         FillerSeq = StockReader.ReadLine()
         InitDraw3()
     End Function
@@ -430,7 +430,7 @@ Partial Public Class dalderixInventorySto
         If GotNo1 <> 0 Then Exit Sub
         TopIndex = VScrollBar1.Value
         If FillerPos = "" Then
-            DgId1 = RecordOffset(RecordFile, TopIndex, "^")
+            TopOffset = RecordOffset(RecordFile, TopIndex, "^")
         Else
             ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
@@ -444,14 +444,14 @@ Partial Public Class dalderixInventorySto
                 ComePos = ComePos + 1
             Next V
             If ComePos = 0 Then
-                DgId1 = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
             End If
         End If
-        If DgId1 < 3 Then DgId1 = 3
+        If TopOffset < 3 Then TopOffset = 3
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
+        StockReader.BaseStream.Position = TopOffset
         FillerSeq = StockReader.ReadLine()
         InitDraw3()
     End Sub
@@ -471,7 +471,7 @@ Partial Public Class dalderixInventorySto
         If Row < ButtomRecord Then
             UpButtom = Row
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-            StockReader.BaseStream.Position = DgId1
+            StockReader.BaseStream.Position = TopOffset
             FillerSeq = StockReader.ReadLine()
             InitDraw3()
             If Again And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then EditMode()
@@ -574,10 +574,10 @@ Partial Public Class dalderixInventorySto
         ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
         If TopIndex < 1 Then
-            UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DgId1 = 3
+            UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : TopOffset = 3
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
+        StockReader.BaseStream.Position = TopOffset
         FillerSeq = StockReader.ReadLine()
         InitDraw3()
         Panel1.Visible = False : Panel6.Visible = False

@@ -225,7 +225,7 @@ Partial Public Class dalderixInventorySto
             MenuItem42.Enabled = False
         Else
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-            StockReader.BaseStream.Position = DgId1
+            StockReader.BaseStream.Position = TopOffset
             FillerSeq = StockReader.ReadLine()
             InitDraw3()
         End If

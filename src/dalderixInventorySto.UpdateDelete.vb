@@ -372,7 +372,7 @@ Partial Public Class dalderixInventorySto
                 ' For a record among the last five, the display is positioned from the end
                 ' (EndPos).
                 If DataLong - 5 < TopIndex Then
-                    DgId1 = RP1
+                    TopOffset = RP1
                     Sp2 = 1
                     Upbot = 1
                     EditFillerText = MStore2
@@ -382,7 +382,7 @@ Partial Public Class dalderixInventorySto
                     StockReader.BaseStream.Position = FP2
 
                     FillerSeq = StockReader.ReadLine.ToString
-                    DgId1 = RP1
+                    TopOffset = RP1
                 End If
             Else
 
@@ -392,7 +392,7 @@ Partial Public Class dalderixInventorySto
                 DataSeqNo = 0
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3
+                TopOffset = 3
                 FillerSeq = StockReader.ReadLine.ToString
             End If
 
@@ -560,7 +560,7 @@ Partial Public Class dalderixInventorySto
             TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
-            DgId1 = 3
+            TopOffset = 3
             ButtomRecord = 0
 
         End If
@@ -579,7 +579,7 @@ Partial Public Class dalderixInventorySto
             Dim Sr14 As String
             ' Looks back at most 2048 bytes before the deleted record's old position to find where
             ' the previous record starts.
-            FP2 = DgId1
+            FP2 = TopOffset
             FP3 = FP2 - 2048
             FP4 = 2048
             If FP3 < 0 Then
@@ -609,7 +609,7 @@ Partial Public Class dalderixInventorySto
                 FP2 = 3
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3 : TopIndex = 0
+                TopOffset = 3 : TopIndex = 0
             Else
                 ' Measured in UTF-8 bytes because string indexes differ from file offsets when
                 ' text is not ASCII.
@@ -618,7 +618,7 @@ Partial Public Class dalderixInventorySto
                 FP2 = FP2 - FP4 - 1
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = FP2 + 1
-                DgId1 = FP2 + 1
+                TopOffset = FP2 + 1
                 TopIndex = TopIndex - 1
             End If
 
