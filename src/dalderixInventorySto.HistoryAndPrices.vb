@@ -370,7 +370,7 @@ Partial Public Class dalderixInventorySto
 
         RecordFile = OpenTextDir1c
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
 
         DirS0 = CodeS
         S9 = System.Text.Encoding.UTF8.GetBytes(CodeS).Length

@@ -10,7 +10,7 @@ Imports System.Net.Sockets
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Dim TopIndex As Integer
-    Dim UpButtom As Integer
+    Dim SelectedRow As Integer
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
     Dim FillerSeqNotext, Filler, FillerSeq As String
@@ -658,7 +658,7 @@ Partial Public Class dalderixInventorySto
                     Panelp2.Location = Pll
                     Panelp2.Visible = True
 
-                    UpButtom = 0
+                    SelectedRow = 0
                     DirS0 = FillerSeqNotext
 
                     Dim i, N3, Mlen As Integer

@@ -580,7 +580,7 @@ Partial Public Class dalderixInventorySto
             StockReader.Close()
             RecordFileLength = FillerLength
             TopOffset = 3
-            UpButtom = 0
+            SelectedRow = 0
             TopIndex = 0
             DataSeqNo = 0
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.

@@ -94,7 +94,7 @@ Partial Public Class dalderixInventorySto
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         FillerS3 = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
+        SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
@@ -326,7 +326,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
     ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
-    ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row UpButtom,
+    ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
     ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
     ''' line to EditFillerText.
     ''' </summary>
@@ -353,8 +353,8 @@ Partial Public Class dalderixInventorySto
                 aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
-            If (Upbot = 0 And i = UpButtom) Or (Upbot <> 0 And dd1 = EditFillerText) Then
-                UpButtom = i
+            If (Upbot = 0 And i = SelectedRow) Or (Upbot <> 0 And dd1 = EditFillerText) Then
+                SelectedRow = i
                 DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
                 EditFillerText = aa1
@@ -378,12 +378,12 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Function EndPos()
         Dim xPos1, CountLF, OldPoint, NewPoint As Int32
-        UpButtom = 0
+        SelectedRow = 0
         TopIndex = 0
         TopOffset = 3
         If ButtomRecord > 4 Then
             TopIndex = ButtomRecord - 5
-            UpButtom = 4
+            SelectedRow = 4
             xPos1 = RecordFileLength
             NewPoint = xPos1 - 4096
             OldPoint = 4096
@@ -469,7 +469,7 @@ Partial Public Class dalderixInventorySto
         Row = Int(e.Y * 1.06 / 51)
         If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
-            UpButtom = Row
+            SelectedRow = Row
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Position = TopOffset
             FillerSeq = StockReader.ReadLine()
@@ -574,7 +574,7 @@ Partial Public Class dalderixInventorySto
         ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
         If TopIndex < 1 Then
-            UpButtom = 0 : TopIndex = 0 : DataSeqNo = 0 : TopOffset = 3
+            SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : TopOffset = 3
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = TopOffset

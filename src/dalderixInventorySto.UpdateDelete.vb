@@ -325,7 +325,7 @@ Partial Public Class dalderixInventorySto
         Pnt.Y = 0
         Panelp2.Location = Pnt
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
         DirS0 = MStore2
 
         Dim Po1 As Object
@@ -556,7 +556,7 @@ Partial Public Class dalderixInventorySto
             FillerSeqNotext = ""
 
             File.Delete(RecordFile)
-            UpButtom = 0
+            SelectedRow = 0
             TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
