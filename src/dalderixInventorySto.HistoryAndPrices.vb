@@ -20,7 +20,7 @@ Partial Public Class dalderixInventorySto
     Dim GotNo1 As Short
 	Dim SettingsFile As String
     ''' <summary>
-    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into Upbot
+    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into SelectByKey
     ''' and resets it to 0.
     ''' </summary>
     Dim UpbotBoolen As Short
@@ -469,7 +469,7 @@ Jumpout1:
                     CountF = 1
 
                     If UpbotBoolen = 1 Then
-                        Upbot = 1
+                        SelectByKey = 1
                     End If
                     UpbotBoolen = 0
 
@@ -497,10 +497,10 @@ Jumpout1:
         End If
         Tab6 = 309
         ' Every path that does not set CountF = 1 ends here, including a hit whose record was read
-        ' at K. So UpbotBoolen is turned into Upbot and cleared once per search on every path.
+        ' at K. So UpbotBoolen is turned into SelectByKey and cleared once per search on every path.
         If CountF = 0 Then '   Not Found
             If UpbotBoolen = 1 Then
-                Upbot = 1
+                SelectByKey = 1
             End If
             UpbotBoolen = 0
             EditFillerText = FillerSeqNotext

@@ -17,7 +17,7 @@ Partial Public Class dalderixInventorySto
     Dim Tab21, TopOffset As Integer
     Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
     Dim TempRecordFile As String
-    Dim Upbot As Short
+    Dim SelectByKey As Short
     Dim DirS0 As String
     Dim EditFillerText, RecordFile, OpenTextDir2 As String
     Dim DataSeqNo As Integer
@@ -710,7 +710,7 @@ Partial Public Class dalderixInventorySto
                             If DataLong - 5 < TopIndex Then
                                 TopOffset = Sloc
                                 I2 = 1
-                                Upbot = 1
+                                SelectByKey = 1
                                 EditFillerText = FillerSeqNotext
                                 EndPos()
                             Else
@@ -746,7 +746,7 @@ Partial Public Class dalderixInventorySto
                     ' case, including when the record was not found.
                     If I2 = 0 Then
 
-                        Upbot = 1
+                        SelectByKey = 1
                         EditFillerText = FillerSeqNotext
                         InitDraw3()
 

@@ -327,7 +327,7 @@ Partial Public Class dalderixInventorySto
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
     ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
     ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
-    ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
+    ''' or with SelectByKey the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
     ''' line to EditFillerText.
     ''' </summary>
     Private Sub InitDraw3()
@@ -353,7 +353,7 @@ Partial Public Class dalderixInventorySto
                 aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
-            If (Upbot = 0 And i = SelectedRow) Or (Upbot <> 0 And dd1 = EditFillerText) Then
+            If (SelectByKey = 0 And i = SelectedRow) Or (SelectByKey <> 0 And dd1 = EditFillerText) Then
                 SelectedRow = i
                 DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
@@ -363,7 +363,7 @@ Partial Public Class dalderixInventorySto
                 DisplayText(i) = "W~" & aa1 & "~"
             End If
         Next i
-        Upbot = 0
+        SelectByKey = 0
         StockReader.Close()
         Dim Draw1 As New DataDraw(0)
         Draw1.setLocation(0)

@@ -374,7 +374,7 @@ Partial Public Class dalderixInventorySto
                 If DataLong - 5 < TopIndex Then
                     TopOffset = RP1
                     Sp2 = 1
-                    Upbot = 1
+                    SelectByKey = 1
                     EditFillerText = MStore2
                     EndPos()
                 Else
@@ -412,7 +412,7 @@ Partial Public Class dalderixInventorySto
         End If
 
         If Sp2 = 0 Then
-            Upbot = 1
+            SelectByKey = 1
             EditFillerText = MStore2
             InitDraw3()
         End If
