@@ -17,7 +17,7 @@ Partial Public Class dalderixInventorySto
 	Dim Pcount As Object
     Dim LView1 As Integer
 	Dim LPos1 As Integer
-    Dim GotNo1 As Short
+    Dim IgnoreScroll As Short
 	Dim SettingsFile As String
     ''' <summary>
     ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into SelectByKey
@@ -506,7 +506,7 @@ Jumpout1:
             EditFillerText = FillerSeqNotext
             Call InitDraw3()
         End If
-        GotNo1 = 0
+        IgnoreScroll = 0
         Tab9 = 0
         TabA = 0
         Panelp2.Visible = True

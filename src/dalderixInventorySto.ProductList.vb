@@ -429,13 +429,13 @@ Partial Public Class dalderixInventorySto
         TileWidth = 480 : TileHeight = 268
         ' Called in when a row is selected. 
         '*****************
-        GotNo1 = 1
-        ' GotNo1 stays 1 while the scroll bar is set, so VScrollBar2_ValueChanged ignores this
+        IgnoreScroll = 1
+        ' IgnoreScroll stays 1 while the scroll bar is set, so VScrollBar2_ValueChanged ignores this
         ' change instead of reloading. Maximum is AButtomRecord minus 1, 39 for 40.
         VScrollBar2.Maximum = AButtomRecord - 5 + 4
         VScrollBar2.Value = ACountd1
         VScrollBar2.BringToFront()
-        GotNo1 = 0
+        IgnoreScroll = 0
         '*****************
         Dim TextData1 As String
         Dim TextData2, TextData3, TextData4 As String
@@ -554,7 +554,7 @@ Partial Public Class dalderixInventorySto
         End If
     End Function
     Private Sub VScrollBar2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
-        If GotNo1 = 0 Then
+        If IgnoreScroll = 0 Then
             If FillerPos1 = "" Then
                 ACountd1 = VScrollBar2.Value
                 ADgId1 = RecordOffset(OpenTextDir2, ACountd1, "^")

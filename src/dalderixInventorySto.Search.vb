@@ -603,7 +603,7 @@ Partial Public Class dalderixInventorySto
         CheckBox5.Visible = False
         m_picker1.Visible = False
         m_picker2.Visible = False
-        GotNo1 = 0
+        IgnoreScroll = 0
         Menu = MainMenu614
         TabA = 313
         MenuItem616.Text = Translate("Done", LanguageMark)

@@ -341,10 +341,10 @@ Partial Public Class dalderixInventorySto
         DrawMode = 0
         OverSeqGameNo = 1 : QuantityNO = 1
         TileWidth = 480 : TileHeight = 264
-        GotNo1 = 1
+        IgnoreScroll = 1
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
         VScrollBar1.Value = TopIndex
-        GotNo1 = 0
+        IgnoreScroll = 0
         VScrollBar1.BringToFront()
         aa1 = FillerSeq
         For i = 0 To 4
@@ -423,11 +423,11 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Loads the page at the scroll position, as the product screen's; nothing while GotNo1 is set.
+    ''' Loads the page at the scroll position, as the product screen's; nothing while IgnoreScroll is set.
     ''' </summary>
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim V, Vtemp1, ComePos, ComeBefore, LastSeekPos As Integer
-        If GotNo1 <> 0 Then Exit Sub
+        If IgnoreScroll <> 0 Then Exit Sub
         TopIndex = VScrollBar1.Value
         If FillerPos = "" Then
             TopOffset = RecordOffset(RecordFile, TopIndex, "^")
