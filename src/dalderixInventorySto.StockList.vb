@@ -13,7 +13,7 @@ Partial Public Class dalderixInventorySto
     Private FillerS3 As String
     Private FillerPos As String
     Private FillerSeqSearch As String
-    Private TimeT3 As Integer
+    Private LastTapTime As Integer
 
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Point1 As New Point
@@ -464,8 +464,8 @@ Partial Public Class dalderixInventorySto
         Dim Row, TapTime As Integer
         Dim Again As Boolean
         TapTime = Now.Hour * 3600 + Now.Minute * 60 + Now.Second
-        Again = TimeT3 + 2 >= TapTime
-        TimeT3 = TapTime
+        Again = LastTapTime + 2 >= TapTime
+        LastTapTime = TapTime
         Row = Int(e.Y * 1.06 / 51)
         If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
