@@ -11,7 +11,7 @@ Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Private TabA As Integer
     Private FillerS3 As String
-    Private FillerPos As String
+    Private ChunkCounts As String
     Private FillerSeqSearch As String
     Private LastTapTime As Integer
 
@@ -144,11 +144,11 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Counts records as CR bytes from offset 3, as the product screen's CountRecordLines: DataLong,
-    ''' ButtomRecord and ButtomRecord6, RecordFileLength the file length; above 1,000,000 bytes FillerPos keeps
+    ''' ButtomRecord and ButtomRecord6, RecordFileLength the file length; above 1,000,000 bytes ChunkCounts keeps
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
     Public Function CountRecordLines()
-        RecordFileLength = CountRecords(RecordFile, FillerPos)
+        RecordFileLength = CountRecords(RecordFile, ChunkCounts)
         ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
     End Function
 
@@ -429,13 +429,13 @@ Partial Public Class dalderixInventorySto
         Dim V, Vtemp1, ComePos, ComeBefore, LastSeekPos As Integer
         If IgnoreScroll <> 0 Then Exit Sub
         TopIndex = VScrollBar1.Value
-        If FillerPos = "" Then
+        If ChunkCounts = "" Then
             TopOffset = RecordOffset(RecordFile, TopIndex, "^")
         Else
-            ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
+            ' ChunkCounts holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
-            For V = 0 To FillerPos.Length - 1 Step 7
-                Vtemp1 = FillerPos.Substring(V, 7)
+            For V = 0 To ChunkCounts.Length - 1 Step 7
+                Vtemp1 = ChunkCounts.Substring(V, 7)
                 If Vtemp1 > TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
