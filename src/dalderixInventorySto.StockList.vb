@@ -12,7 +12,7 @@ Partial Public Class dalderixInventorySto
     Private TabA As Integer
     Private FillerS3 As String
     Private ChunkCounts As String
-    Private FillerSeqSearch As String
+    Private LastTapKey As String
     Private LastTapTime As Integer
 
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -474,8 +474,8 @@ Partial Public Class dalderixInventorySto
             StockReader.BaseStream.Position = TopOffset
             FillerSeq = StockReader.ReadLine()
             InitDraw3()
-            If Again And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then EditMode()
-            FillerSeqSearch = FillerSeqNotext
+            If Again And LastTapKey = FillerSeqNotext And Tab9 = 0 Then EditMode()
+            LastTapKey = FillerSeqNotext
         End If
     End Sub
 
