@@ -10,7 +10,7 @@ Imports System.Text
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Private TabA As Integer
-    Private FillerS3 As String
+    Private TitlePrefix As String
     Private ChunkCounts As String
     Private LastTapKey As String
     Private LastTapTime As Integer
@@ -92,7 +92,7 @@ Partial Public Class dalderixInventorySto
         End If
         OpenTextDir1c = RecordFile
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
-        FillerS3 = Trim(TextBox10.Text) & " "
+        TitlePrefix = Trim(TextBox10.Text) & " "
         FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
         SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
@@ -116,7 +116,7 @@ Partial Public Class dalderixInventorySto
             InitDraw3()
         Else
             PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
-            Me.Text = FillerS3 & "0/0"
+            Me.Text = TitlePrefix & "0/0"
         End If
         Label22.Focus()
     End Sub
@@ -358,7 +358,7 @@ Partial Public Class dalderixInventorySto
                 DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
                 EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
+                Me.Text = TitlePrefix & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
             Else
                 DisplayText(i) = "W~" & aa1 & "~"
             End If
@@ -524,7 +524,7 @@ Partial Public Class dalderixInventorySto
             EndPos()
         Else
             PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
-            Me.Text = FillerS3 & "0/0"
+            Me.Text = TitlePrefix & "0/0"
         End If
         Panel1.Visible = False : Panel6.Visible = False
         Menu = MainMenu1
