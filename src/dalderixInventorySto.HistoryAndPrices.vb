@@ -24,7 +24,7 @@ Partial Public Class dalderixInventorySto
     ''' and resets it to 0.
     ''' </summary>
     Dim UpbotBoolen As Short
-	Dim FillerNew As String
+	Dim NewTitle As String
 
     Private WithEvents m_picker2 As PPCDalderixInventory.MyDateTimePickerControl.MyDateTimePicker
     Private WithEvents m_picker1 As PPCDalderixInventory.MyDateTimePickerControl.MyDateTimePicker
@@ -230,7 +230,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -243,7 +243,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -256,7 +256,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -310,7 +310,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -324,7 +324,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -338,7 +338,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If

@@ -370,7 +370,7 @@ Partial Public Class dalderixInventorySto
     End Sub
     ''' <summary>
     ''' Closes the list without calling AReadData; Tab5 = 7 picks MainMenu7 and keeps the
-    ''' FillerMeText title, any other value MainMenu6 and FillerNew.
+    ''' FillerMeText title, any other value MainMenu6 and NewTitle.
     ''' </summary>
     Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         PanelP3.Visible = False
@@ -379,7 +379,7 @@ Partial Public Class dalderixInventorySto
         If Tab5 = 7 Then
             Me.Menu = MainMenu7
         Else
-            Me.Text = FillerNew
+            Me.Text = NewTitle
             Me.Menu = MainMenu6
         End If
         TextBox1.Focus()
@@ -399,7 +399,7 @@ Partial Public Class dalderixInventorySto
             Me.Menu = MainMenu7
         Else
             Me.Menu = MainMenu6
-            Me.Text = FillerNew
+            Me.Text = NewTitle
         End If
         TextBox1.Focus()
     End Sub

@@ -683,7 +683,7 @@ Partial Public Class dalderixInventorySto
                     ' unchanged.
                     If Tab5 = 6 Then
 
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                         Menu = MainMenu6
                     ElseIf Tab5 = 7 Then
                         Menu = MainMenu7
@@ -697,7 +697,7 @@ Partial Public Class dalderixInventorySto
                     Panel312.Visible = False
                     If Tab5 = 6 Then
                         Menu = MainMenu6
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                     ElseIf Tab5 = 7 Then
 
                         Menu = MainMenu7
@@ -711,7 +711,7 @@ Partial Public Class dalderixInventorySto
                     Panel312.Visible = False
                     If Tab5 = 6 Then
                         Menu = MainMenu6
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                     ElseIf Tab5 = 7 Then
                         Menu = MainMenu7
                     End If

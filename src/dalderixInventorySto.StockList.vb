@@ -489,8 +489,8 @@ Partial Public Class dalderixInventorySto
         Tab5 = 6
         MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark)
-        FillerNew = Translate("New", LanguageMark)
-        Me.Text = FillerNew : Menu = MainMenu6
+        NewTitle = Translate("New", LanguageMark)
+        Me.Text = NewTitle : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
 
