@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Private FillerSeqNoJpg As String
+    Private ImportPhotoPath As String
     ''' <summary>
     ''' Where the photo view goes back to: 0 the list, 7 the edit form.
     ''' </summary>
@@ -136,7 +136,7 @@ Partial Public Class dalderixInventorySto
         ListView3.Items.Clear()
         ListView3.FullRowSelect = True
         ListView3.Columns.Add(New ColHeader(Translate("File", LanguageMark) & "(jpg)", 236, HorizontalAlignment.Left, True))
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label20.Text = ""
         Label19.Text = Translate("Folder", LanguageMark)
         MenuItem44.Text = Translate("Done", LanguageMark)
@@ -152,7 +152,7 @@ Partial Public Class dalderixInventorySto
         FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView3.Items.Clear()
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label20.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
             ListView3.Items.Add(New ListViewItem(p1.Name))
@@ -161,14 +161,14 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Keeps the chosen picture in FillerSeqNoJpg and shows its date and size in Label20.
+    ''' Keeps the chosen picture in ImportPhotoPath and shows its date and size in Label20.
     ''' </summary>
     Private Sub ListView3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView3.SelectedIndexChanged
         Dim Size_file As Integer
         If ListView3.SelectedIndices.Count > 0 Then
-            FillerSeqNoJpg = FillerDir1 & "\" & ListView3.FocusedItem.SubItems(0).Text
-            Filler = File.GetLastWriteTime(FillerSeqNoJpg).ToString("yyyy/M/d")
-            Size_file = New FileInfo(FillerSeqNoJpg).Length
+            ImportPhotoPath = FillerDir1 & "\" & ListView3.FocusedItem.SubItems(0).Text
+            Filler = File.GetLastWriteTime(ImportPhotoPath).ToString("yyyy/M/d")
+            Size_file = New FileInfo(ImportPhotoPath).Length
             If Fix(Size_file / 1024) > 0 Then
                 Filler = Filler & "   " & Fix(Size_file / 1024) & "KB  " & (Size_file Mod 1024) & "Bytes"
             Else
@@ -182,14 +182,14 @@ Partial Public Class dalderixInventorySto
     ''' Accept: copies the chosen picture as the record's photo, asking before it replaces one.
     ''' </summary>
     Private Sub MenuItem45_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
-        If FillerSeqNoJpg = "" Then
+        If ImportPhotoPath = "" Then
             MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
             If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         End If
-        File.Copy(FillerSeqNoJpg, StockPhoto(), True)
+        File.Copy(ImportPhotoPath, StockPhoto(), True)
         MenuItem41.Enabled = True
         MenuItem42.Enabled = True
         MenuItem44_Click(sender, e)
