@@ -473,7 +473,7 @@ Jumpout1:
                     End If
                     UpbotBoolen = 0
 
-                    EditFillerText = FillerSeqNotext
+                    SelectedRecord = FillerSeqNotext
                     EndPos()
                 Else
                     StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -503,7 +503,7 @@ Jumpout1:
                 SelectByKey = 1
             End If
             UpbotBoolen = 0
-            EditFillerText = FillerSeqNotext
+            SelectedRecord = FillerSeqNotext
             Call InitDraw3()
         End If
         IgnoreScroll = 0

@@ -19,7 +19,7 @@ Partial Public Class dalderixInventorySto
     Dim TempRecordFile As String
     Dim SelectByKey As Short
     Dim DirS0 As String
-    Dim EditFillerText, RecordFile, OpenTextDir2 As String
+    Dim SelectedRecord, RecordFile, OpenTextDir2 As String
     Dim DataSeqNo As Integer
     Dim DataLong As Integer
     Dim ProductReader As StreamReader
@@ -711,7 +711,7 @@ Partial Public Class dalderixInventorySto
                                 TopOffset = Sloc
                                 I2 = 1
                                 SelectByKey = 1
-                                EditFillerText = FillerSeqNotext
+                                SelectedRecord = FillerSeqNotext
                                 EndPos()
                             Else
                                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -747,7 +747,7 @@ Partial Public Class dalderixInventorySto
                     If I2 = 0 Then
 
                         SelectByKey = 1
-                        EditFillerText = FillerSeqNotext
+                        SelectedRecord = FillerSeqNotext
                         InitDraw3()
 
                     End If

@@ -18,7 +18,7 @@ Partial Public Class dalderixInventorySto
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Point1 As New Point
         Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
-        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
+        FillerSeq = "" : FillerSeqNotext = "" : SelectedRecord = ""
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
@@ -93,7 +93,7 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1c = RecordFile
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         TitlePrefix = Trim(TextBox10.Text) & " "
-        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
+        FillerSeq = "" : FillerSeqNotext = "" : SelectedRecord = ""
         SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
@@ -327,8 +327,8 @@ Partial Public Class dalderixInventorySto
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
     ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
     ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
-    ''' or with SelectByKey the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
-    ''' line to EditFillerText.
+    ''' or with SelectByKey the row whose key is SelectedRecord; its key goes to FillerSeqNotext and its
+    ''' line to SelectedRecord.
     ''' </summary>
     Private Sub InitDraw3()
         Dim i As Integer
@@ -353,11 +353,11 @@ Partial Public Class dalderixInventorySto
                 aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
-            If (SelectByKey = 0 And i = SelectedRow) Or (SelectByKey <> 0 And dd1 = EditFillerText) Then
+            If (SelectByKey = 0 And i = SelectedRow) Or (SelectByKey <> 0 And dd1 = SelectedRecord) Then
                 SelectedRow = i
                 DisplayText(i) = "B~" & aa1 & "~"
                 FillerSeqNotext = dd1
-                EditFillerText = aa1
+                SelectedRecord = aa1
                 Me.Text = TitlePrefix & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
             Else
                 DisplayText(i) = "W~" & aa1 & "~"
@@ -509,7 +509,7 @@ Partial Public Class dalderixInventorySto
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         ShowAddForm()
     End Sub
 
@@ -542,7 +542,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         FillerMeText = Me.Text
         Panelp2.Visible = False
         Panel6.Location = Point1 : Panel1.Location = Point1

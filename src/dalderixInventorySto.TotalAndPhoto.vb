@@ -28,7 +28,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        Fields = EditFillerText.Split("~"c)
+        Fields = SelectedRecord.Split("~"c)
         Product = Fields(0) : Day = Fields(1).Substring(0, 8)
         Dim Sr96 As New StreamReader(RecordFile, Encoding.UTF8)
         Sr96.BaseStream.Position = 3

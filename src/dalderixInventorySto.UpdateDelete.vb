@@ -375,7 +375,7 @@ Partial Public Class dalderixInventorySto
                     TopOffset = RP1
                     Sp2 = 1
                     SelectByKey = 1
-                    EditFillerText = MStore2
+                    SelectedRecord = MStore2
                     EndPos()
                 Else
                     StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -413,7 +413,7 @@ Partial Public Class dalderixInventorySto
 
         If Sp2 = 0 Then
             SelectByKey = 1
-            EditFillerText = MStore2
+            SelectedRecord = MStore2
             InitDraw3()
         End If
 
@@ -500,7 +500,7 @@ Partial Public Class dalderixInventorySto
         End If
 
         ShowWaitCursor()
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         Dim R1 As Integer
         ' Passing the key as both arguments finds the record; -2 means it was found.
         R1 = FillerWriteFile22(FillerSeqNotext, FillerSeqNotext)

@@ -48,11 +48,11 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Looks for the loaded key FillerSeqNotext, with EditFillerText as the record; returns as
+    ''' Looks for the loaded key FillerSeqNotext, with SelectedRecord as the record; returns as
     ''' FillerWriteFile22. The FSno argument is not used.
     ''' </summary>
     Function FindSelectedRecord(ByVal FSno As String) As Integer
-        Return FillerWriteFile22(FillerSeqNotext, EditFillerText)
+        Return FillerWriteFile22(FillerSeqNotext, SelectedRecord)
     End Function
 
     ''' <summary>
