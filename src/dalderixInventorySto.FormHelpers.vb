@@ -103,7 +103,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         Dim Point1 As New Point
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, , MessageTitle)
             Exit Sub

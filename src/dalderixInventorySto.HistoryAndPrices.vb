@@ -348,7 +348,7 @@ Partial Public Class dalderixInventorySto
         End Select
     End Sub
   ''' <summary>
-  ''' Finds the first occurrence of FillerSeqNotext as UTF-8 bytes in the data file. It leaves TopOffset
+  ''' Finds the first occurrence of SelectedKey as UTF-8 bytes in the data file. It leaves TopOffset
   ''' at the byte offset of the chosen record and sets Tab6 to 309.
   ''' </summary>
   Public Function BackToSelectedRecord() As Object
@@ -363,7 +363,7 @@ Partial Public Class dalderixInventorySto
 
         Dim CodeF As String
         Dim CodeS As String
-        CodeS = FillerSeqNotext
+        CodeS = SelectedKey
 
 
         ShowWaitCursor()
@@ -473,7 +473,7 @@ Jumpout1:
                     End If
                     UpbotBoolen = 0
 
-                    SelectedRecord = FillerSeqNotext
+                    SelectedRecord = SelectedKey
                     EndPos()
                 Else
                     StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -503,7 +503,7 @@ Jumpout1:
                 SelectByKey = 1
             End If
             UpbotBoolen = 0
-            SelectedRecord = FillerSeqNotext
+            SelectedRecord = SelectedKey
             Call InitDraw3()
         End If
         IgnoreScroll = 0

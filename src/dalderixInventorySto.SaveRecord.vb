@@ -13,7 +13,7 @@ Partial Public Class dalderixInventorySto
     Dim SelectedRow As Integer
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
-    Dim FillerSeqNotext, Filler, FillerSeq As String
+    Dim SelectedKey, Filler, FillerSeq As String
     Dim Tab21, TopOffset As Integer
     Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
     Dim TempRecordFile As String
@@ -659,14 +659,14 @@ Partial Public Class dalderixInventorySto
                     Panelp2.Visible = True
 
                     SelectedRow = 0
-                    DirS0 = FillerSeqNotext
+                    DirS0 = SelectedKey
 
                     Dim i, N3, Mlen As Integer
                     Dim N4, Slen As Object
 
-                    Slen = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext).Length
+                    Slen = System.Text.Encoding.UTF8.GetBytes(SelectedKey).Length
                     Dim Abyte89(Slen) As Byte
-                    Abyte89 = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+                    Abyte89 = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
 
                     Dim Mybarrary(100000) As Byte
                     i = 0
@@ -711,7 +711,7 @@ Partial Public Class dalderixInventorySto
                                 TopOffset = Sloc
                                 I2 = 1
                                 SelectByKey = 1
-                                SelectedRecord = FillerSeqNotext
+                                SelectedRecord = SelectedKey
                                 EndPos()
                             Else
                                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
@@ -747,7 +747,7 @@ Partial Public Class dalderixInventorySto
                     If I2 = 0 Then
 
                         SelectByKey = 1
-                        SelectedRecord = FillerSeqNotext
+                        SelectedRecord = SelectedKey
                         InitDraw3()
 
                     End If

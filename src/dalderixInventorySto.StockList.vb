@@ -18,7 +18,7 @@ Partial Public Class dalderixInventorySto
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Point1 As New Point
         Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
-        FillerSeq = "" : FillerSeqNotext = "" : SelectedRecord = ""
+        FillerSeq = "" : SelectedKey = "" : SelectedRecord = ""
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
@@ -93,7 +93,7 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1c = RecordFile
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         TitlePrefix = Trim(TextBox10.Text) & " "
-        FillerSeq = "" : FillerSeqNotext = "" : SelectedRecord = ""
+        FillerSeq = "" : SelectedKey = "" : SelectedRecord = ""
         SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
@@ -327,7 +327,7 @@ Partial Public Class dalderixInventorySto
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
     ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
     ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
-    ''' or with SelectByKey the row whose key is SelectedRecord; its key goes to FillerSeqNotext and its
+    ''' or with SelectByKey the row whose key is SelectedRecord; its key goes to SelectedKey and its
     ''' line to SelectedRecord.
     ''' </summary>
     Private Sub InitDraw3()
@@ -356,7 +356,7 @@ Partial Public Class dalderixInventorySto
             If (SelectByKey = 0 And i = SelectedRow) Or (SelectByKey <> 0 And dd1 = SelectedRecord) Then
                 SelectedRow = i
                 DisplayText(i) = "B~" & aa1 & "~"
-                FillerSeqNotext = dd1
+                SelectedKey = dd1
                 SelectedRecord = aa1
                 Me.Text = TitlePrefix & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
             Else
@@ -474,8 +474,8 @@ Partial Public Class dalderixInventorySto
             StockReader.BaseStream.Position = TopOffset
             FillerSeq = StockReader.ReadLine()
             InitDraw3()
-            If Again And LastTapKey = FillerSeqNotext And Tab9 = 0 Then EditMode()
-            LastTapKey = FillerSeqNotext
+            If Again And LastTapKey = SelectedKey And Tab9 = 0 Then EditMode()
+            LastTapKey = SelectedKey
         End If
     End Sub
 
@@ -505,7 +505,7 @@ Partial Public Class dalderixInventorySto
     ''' New(Protect): the add form filled from the selected record, its date too.
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
@@ -537,7 +537,7 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Function EditMode()
         Dim Point1 As New Point
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
@@ -556,7 +556,7 @@ Partial Public Class dalderixInventorySto
         MenuItem41.Text = Translate("View image", LanguageMark)
         MenuItem42.Text = Translate("Delete image", LanguageMark)
         ' The photo is named by the key without "^", spaces and "~".
-        Filler = OpenDataDirStockPhoto & "\" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
+        Filler = OpenDataDirStockPhoto & "\" & SelectedKey.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
         MenuItem41.Enabled = File.Exists(Filler) : MenuItem42.Enabled = File.Exists(Filler)
         Tab5 = 7
         TextBox1.Focus()

@@ -24,7 +24,7 @@ Partial Public Class dalderixInventorySto
         Dim Day, Product As String
         ' Day in slots 0 to 3, month in 4 to 7: quantity, amount, records, the product's quantity.
         Dim Sums(7) As Double
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -74,14 +74,14 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     Private Function StockPhoto() As String
-        Return OpenDataDirStockPhoto & "\" & Trim(FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1)) & ".jpg"
+        Return OpenDataDirStockPhoto & "\" & Trim(SelectedKey.Replace("~", "").Replace(" ", "").Substring(1)) & ".jpg"
     End Function
 
     ''' <summary>
     ''' Shows the selected record's photo in Panel4 with MainMenu8, read through a FileStream.
     ''' </summary>
     Public Sub ViewImage()
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -207,7 +207,7 @@ Partial Public Class dalderixInventorySto
     ''' the edit form (MenuItem42: View and Delete image are disabled).
     ''' </summary>
     Private Sub MenuItem57_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem57.Click, MenuItem42.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If

@@ -184,7 +184,7 @@ Partial Public Class dalderixInventorySto
         ' Takes the 6 characters before the closing "~" of the loaded key, so "^A1
         ' ~yyyymmdd000123~" gives "000123". The new key keeps this suffix. The loaded key must be
         ' at least 7 characters long.
-        Dim Cut1 As String = FillerSeqNotext.Substring(FillerSeqNotext.Length - 7, 6)
+        Dim Cut1 As String = SelectedKey.Substring(SelectedKey.Length - 7, 6)
 
 
         MStore3 = MStore3 & Cut1
@@ -199,7 +199,7 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor()
 
         ' Same key: the record is replaced in place.
-        If MStore2 = FillerSeqNotext Then
+        If MStore2 = SelectedKey Then
             TempField = ""
             R1 = FillerWriteFile22(MStore2, MStore4)
             FindNextRecordStart(FoundKeyOffset)
@@ -219,7 +219,7 @@ Partial Public Class dalderixInventorySto
             If Rmsg = MsgBoxResult.No Then Exit Sub
 
         Else
-            Dim TempFl As String = FillerSeqNotext
+            Dim TempFl As String = SelectedKey
             ' A temp file left over from an earlier run is removed before the first pass.
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -493,7 +493,7 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
@@ -503,7 +503,7 @@ Partial Public Class dalderixInventorySto
         ReadData(SelectedRecord)
         Dim R1 As Integer
         ' Passing the key as both arguments finds the record; -2 means it was found.
-        R1 = FillerWriteFile22(FillerSeqNotext, FillerSeqNotext)
+        R1 = FillerWriteFile22(SelectedKey, SelectedKey)
 
         FindNextRecordStart(FoundKeyOffset)
         LView2 = 2
@@ -526,7 +526,7 @@ Partial Public Class dalderixInventorySto
         Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
         ShowWaitCursor()
-        Filler = FillerSeqNotext.Replace("~", "")
+        Filler = SelectedKey.Replace("~", "")
         Filler = Filler.Replace(" ", "")
         Filler = Filler.Substring(1)
         Dim StockPhotoSave As String = OpenDataDirStockPhoto & "\" & Trim(Filler) & ".jpg"
@@ -553,7 +553,7 @@ Partial Public Class dalderixInventorySto
         If CountX > 3 Then
             CountRecordLines()
         Else
-            FillerSeqNotext = ""
+            SelectedKey = ""
 
             File.Delete(RecordFile)
             SelectedRow = 0

@@ -29,7 +29,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Builds the form's stock record into DirS0 and its key "^No ~yyyymmddHHmmss~" (the picker's
-    ''' date, the time of saving) into FillerSeqNotext; the amount is quantity x price. Returns as
+    ''' date, the time of saving) into SelectedKey; the amount is quantity x price. Returns as
     ''' FillerWriteFile22. The FSno argument is overwritten.
     ''' </summary>
     Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
@@ -43,16 +43,16 @@ Partial Public Class dalderixInventorySto
         Record = Record & TextBox7.Text & "~" & Trim(TextBox8.Text) & "~" & Trim(TextBox9.Text) & "~"
         TextBox1.Text = Trim(TextBox1.Text)
         FSno = "^" & TextBox1.Text & " ~" & m_picker.Value.ToString("yyyyMMdd") & Now.ToString("HHmmss") & "~"
-        FillerSeqNotext = FSno
+        SelectedKey = FSno
         Return FillerWriteFile22(FSno, FSno & Record)
     End Function
 
     ''' <summary>
-    ''' Looks for the loaded key FillerSeqNotext, with SelectedRecord as the record; returns as
+    ''' Looks for the loaded key SelectedKey, with SelectedRecord as the record; returns as
     ''' FillerWriteFile22. The FSno argument is not used.
     ''' </summary>
     Function FindSelectedRecord(ByVal FSno As String) As Integer
-        Return FillerWriteFile22(FillerSeqNotext, SelectedRecord)
+        Return FillerWriteFile22(SelectedKey, SelectedRecord)
     End Function
 
     ''' <summary>
