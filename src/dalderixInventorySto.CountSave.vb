@@ -69,7 +69,7 @@ Partial Public Class dalderixInventorySto
         DisplayText(7) = Translate("Save successful", LanguageMark)
         ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)
         ProductReader.BaseStream.Position = ADgId1
-        FillerSeq = ProductReader.ReadLine()
+        RecordLine = ProductReader.ReadLine()
         InitDraw31()
         Label12.Focus()
     End Sub

@@ -87,13 +87,13 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Position = xPos1 + 1 'next line
                 ADgId1 = xPos1 + 1
             End If
-            FillerSeq = ProductReader.ReadLine().ToString()
+            RecordLine = ProductReader.ReadLine().ToString()
         Else
             ACountd1 = 0
             ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Position = 3
             ADgId1 = 3
-            FillerSeq = ProductReader.ReadLine().ToString()
+            RecordLine = ProductReader.ReadLine().ToString()
         End If
         InitDraw31()
     End Function
@@ -251,7 +251,7 @@ Partial Public Class dalderixInventorySto
                 ComputeLengthA()
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Position = 3
-                FillerSeq = Trim(ProductReader.ReadLine().ToString())
+                RecordLine = Trim(ProductReader.ReadLine().ToString())
             Else
                 System.IO.File.Delete(OpenTextDir2)
             End If
@@ -524,9 +524,9 @@ Partial Public Class dalderixInventorySto
                         If tmp39 < tmp34 Then
                             Dim Sr25 As New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                             Sr25.BaseStream.Position = tmp39
-                            FillerSeq = Sr25.ReadLine().ToString()
+                            RecordLine = Sr25.ReadLine().ToString()
                             Sr25.Close()
-                            PrintFile2.WriteLine(FillerSeq)
+                            PrintFile2.WriteLine(RecordLine)
                             tmp40 = tmp40 + 1
                         End If
 
@@ -603,9 +603,9 @@ Partial Public Class dalderixInventorySto
                         If tmp39 < tmp34 Then
                             Dim Sr25 As New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                             Sr25.BaseStream.Position = tmp39
-                            FillerSeq = Sr25.ReadLine().ToString()
+                            RecordLine = Sr25.ReadLine().ToString()
                             Sr25.Close()
-                            PrintFile2.WriteLine(FillerSeq)
+                            PrintFile2.WriteLine(RecordLine)
                             tmp40 = tmp40 + 1
                         End If
 
@@ -676,7 +676,7 @@ Partial Public Class dalderixInventorySto
                 ComputeLengthA()
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Position = 3
-                FillerSeq = Trim(ProductReader.ReadLine().ToString())
+                RecordLine = Trim(ProductReader.ReadLine().ToString())
             End If
         End If
 

@@ -415,12 +415,12 @@ Partial Public Class dalderixInventorySto
             StockReader.Close()
             StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Position = S0 + J
-            FillerSeq = StockReader.ReadLine().ToString
+            RecordLine = StockReader.ReadLine().ToString
             StockReader.Close()
 
             ' The probed record is cut to the length of the search text; a shorter record is taken
             ' whole. The comparison is done in lower case on both sides.
-            CodeF = Mid(FillerSeq, 1, CodeS.Length)
+            CodeF = Mid(RecordLine, 1, CodeS.Length)
 
             ' If the middle record already sorts after the search text, the match can only be in
             ' the first half, so scanning restarts at byte 3. Otherwise it starts at the midpoint
@@ -478,7 +478,7 @@ Jumpout1:
                 Else
                     StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = K
-                    FillerSeq = StockReader.ReadLine().ToString()
+                    RecordLine = StockReader.ReadLine().ToString()
                     TopOffset = K
                 End If
             Else
@@ -487,7 +487,7 @@ Jumpout1:
                 StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
                 TopOffset = 3
-                FillerSeq = StockReader.ReadLine().ToString()
+                RecordLine = StockReader.ReadLine().ToString()
             End If
         End If
         ' End of database search

@@ -79,9 +79,9 @@ Partial Public Class dalderixInventorySto
                     ComputeLengthA() ' to create regulat filer pos data 
                     ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                     ProductReader.BaseStream.Position = 3
-                    ' FillerSeq holds the first record and ProductReader stays open just past it;
+                    ' RecordLine holds the first record and ProductReader stays open just past it;
                     ' InitDraw31 reads the following rows from ProductReader and closes it.
-                    FillerSeq = Trim(ProductReader.ReadLine.ToString)
+                    RecordLine = Trim(ProductReader.ReadLine.ToString)
                 Else
                     File.Delete(OpenTextDir2) ' delete Zero length file data
                 End If
@@ -202,9 +202,9 @@ Partial Public Class dalderixInventorySto
                             If I3 < L Then
                                 Dim Sr25 As StreamReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                                 Sr25.BaseStream.Position = I3
-                                FillerSeq = Sr25.ReadLine.ToString()
+                                RecordLine = Sr25.ReadLine.ToString()
                                 Sr25.Close()
-                                sw.WriteLine(FillerSeq)
+                                sw.WriteLine(RecordLine)
                                 J = J + 1 ' Temp File Record Length
                             End If
                             Nb1 = M + 1
@@ -274,9 +274,9 @@ Partial Public Class dalderixInventorySto
                             If I3 < L Then
                                 Dim Sr25 As StreamReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                                 Sr25.BaseStream.Position = I3
-                                FillerSeq = Sr25.ReadLine.ToString()
+                                RecordLine = Sr25.ReadLine.ToString()
                                 Sr25.Close()
-                                sw.WriteLine(FillerSeq)
+                                sw.WriteLine(RecordLine)
                                 J = J + 1  ' temp File Record Length
                             End If
                             Nb1 = M + 1
@@ -334,7 +334,7 @@ Partial Public Class dalderixInventorySto
                         ' The StreamWriter with Encoding.UTF8 starts the temp file with the 3-byte
                         ' UTF-8 byte order mark, so records start at 3 here too.
                         ProductReader.BaseStream.Position = 3
-                        FillerSeq = Trim(ProductReader.ReadLine.ToString)
+                        RecordLine = Trim(ProductReader.ReadLine.ToString)
                     End If
                 End If
                 APoint1.X = 0
@@ -405,8 +405,8 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Draws 5 rows: row 0 is FillerSeq, rows 1 to 4 are the next lines of ProductReader, which must be open
-    ''' just after FillerSeq and is closed here. Row AUpButtom gets the "B~" prefix, the others
+    ''' Draws 5 rows: row 0 is RecordLine, rows 1 to 4 are the next lines of ProductReader, which must be open
+    ''' just after RecordLine and is closed here. Row AUpButtom gets the "B~" prefix, the others
     ''' "W~".
     ''' </summary>
     Private Sub InitDraw31()
@@ -439,7 +439,7 @@ Partial Public Class dalderixInventorySto
         '*****************
         Dim TextData1 As String
         Dim TextData2, TextData3, TextData4 As String
-        TextData1 = FillerSeq
+        TextData1 = RecordLine
         TextData2 = TextData1
         If AUpButtom = 0 Then
             DisplayText(R1) = "B~" & TextData2 & "~"
@@ -591,7 +591,7 @@ Partial Public Class dalderixInventorySto
             ' it.
             ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Position = ADgId1
-            FillerSeq = ProductReader.ReadLine.ToString()
+            RecordLine = ProductReader.ReadLine.ToString()
             InitDraw31()
         End If
     End Sub
@@ -611,7 +611,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' Reloads from the top row's offset, so only the highlighted row changes.
                 ProductReader.BaseStream.Position = ADgId1
-                FillerSeq = ProductReader.ReadLine.ToString()
+                RecordLine = ProductReader.ReadLine.ToString()
                 Call InitDraw31()
             End If
         End If

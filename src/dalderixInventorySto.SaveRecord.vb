@@ -13,7 +13,7 @@ Partial Public Class dalderixInventorySto
     Dim SelectedRow As Integer
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
-    Dim SelectedKey, Filler, FillerSeq As String
+    Dim SelectedKey, Filler, RecordLine As String
     Dim Tab21, TopOffset As Integer
     Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
     Dim TempRecordFile As String
@@ -718,7 +718,7 @@ Partial Public Class dalderixInventorySto
                                 ' The reader has buffered nothing yet, so setting the base stream
                                 ' position makes ReadLine start at Sloc.
                                 StockReader.BaseStream.Position = Sloc
-                                FillerSeq = StockReader.ReadLine().ToString
+                                RecordLine = StockReader.ReadLine().ToString
                                 TopOffset = Sloc
                             End If
                         Else
@@ -727,7 +727,7 @@ Partial Public Class dalderixInventorySto
                             StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             StockReader.BaseStream.Position = 3
                             TopOffset = 3
-                            FillerSeq = StockReader.ReadLine().ToString
+                            RecordLine = StockReader.ReadLine().ToString
                         End If
                     End If
                     ' Only non-blank unit, group and location values are passed to WriteUnitData.

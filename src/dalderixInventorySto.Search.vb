@@ -250,9 +250,9 @@ Partial Public Class dalderixInventorySto
                                 ' A separate reader fetches the full record, so the chunk buffer
                                 ' and the position of StockReader stay untouched. The line is copied as
                                 ' is to the results file.
-                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordLine = RecordReader.ReadLine.ToString
                                 RecordReader.Close()
-                                ResultWriter.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(RecordLine)
                                 Srcount = Srcount + 1
                             End If
 
@@ -331,9 +331,9 @@ Partial Public Class dalderixInventorySto
                             If Fj22 < FillerLength Then
                                 RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 RecordReader.BaseStream.Position = Fj22
-                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordLine = RecordReader.ReadLine.ToString
                                 RecordReader.Close()
-                                ResultWriter.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(RecordLine)
                                 Srcount = Srcount + 1
                             End If
                             Fj23 = Fj23 + 1
@@ -408,18 +408,18 @@ Partial Public Class dalderixInventorySto
                                 If Fj22 < FillerLength Then
                                     RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
-                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordLine = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
                                     ' The record date is the 8 characters after the first '~', in
                                     ' yyyyMMdd form. It is compared as a string against DtS2 and
                                     ' DtS3, and both ends are inclusive.
-                                    Dates_j = FillerSeq.IndexOf("~")
+                                    Dates_j = RecordLine.IndexOf("~")
                                     ' A line too short to hold the date is skipped without a
                                     ' message.
                                     Try
-                                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            ResultWriter.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(RecordLine)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -492,14 +492,14 @@ Partial Public Class dalderixInventorySto
                                 If Fj22 < FillerLength Then
                                     RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
-                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordLine = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
-                                    Dates_j = FillerSeq.IndexOf("~")
+                                    Dates_j = RecordLine.IndexOf("~")
                                     Try
-                                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
 
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            ResultWriter.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(RecordLine)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -542,12 +542,12 @@ Partial Public Class dalderixInventorySto
                 ' line and each line's date is tested.
                 StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 Do While Not (StockReader.Peek = -1)
-                    FillerSeq = StockReader.ReadLine.ToString
-                    Dates_j = FillerSeq.IndexOf("~")
+                    RecordLine = StockReader.ReadLine.ToString
+                    Dates_j = RecordLine.IndexOf("~")
                     Try
-                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                            ResultWriter.WriteLine(FillerSeq)
+                            ResultWriter.WriteLine(RecordLine)
                             Srcount = Srcount + 1
                         End If
                     Catch ex As Exception
@@ -589,7 +589,7 @@ Partial Public Class dalderixInventorySto
                 StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 ' The 3-byte byte order mark is skipped before the first record is read.
                 StockReader.BaseStream.Position = 3
-                FillerSeq = Trim(StockReader.ReadLine.ToString())
+                RecordLine = Trim(StockReader.ReadLine.ToString())
             End If
         End If
         If ButtomRecord >= 0 Then

@@ -18,7 +18,7 @@ Partial Public Class dalderixInventorySto
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Point1 As New Point
         Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
-        FillerSeq = "" : SelectedKey = "" : SelectedRecord = ""
+        RecordLine = "" : SelectedKey = "" : SelectedRecord = ""
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
@@ -93,7 +93,7 @@ Partial Public Class dalderixInventorySto
         OpenTextDir1c = RecordFile
         TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         TitlePrefix = Trim(TextBox10.Text) & " "
-        FillerSeq = "" : SelectedKey = "" : SelectedRecord = ""
+        RecordLine = "" : SelectedKey = "" : SelectedRecord = ""
         SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
         If File.Exists(RecordFile) Then
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
@@ -102,7 +102,7 @@ Partial Public Class dalderixInventorySto
             If FileLength > 3 Then
                 CountRecordLines()
                 StockReader = New StreamReader(RecordFile, Encoding.UTF8)
-                StockReader.BaseStream.Position = 3 : FillerSeq = Trim(StockReader.ReadLine())
+                StockReader.BaseStream.Position = 3 : RecordLine = Trim(StockReader.ReadLine())
             Else
                 File.Delete(RecordFile)
             End If
@@ -325,7 +325,7 @@ Partial Public Class dalderixInventorySto
     End Function
     ''' <summary>
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
-    ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
+    ''' layout (DrawMode 0). RecordLine holds the top record and StockReader stands just past it; this reads
     ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
     ''' or with SelectByKey the row whose key is SelectedRecord; its key goes to SelectedKey and its
     ''' line to SelectedRecord.
@@ -346,7 +346,7 @@ Partial Public Class dalderixInventorySto
         VScrollBar1.Value = TopIndex
         IgnoreScroll = 0
         VScrollBar1.BringToFront()
-        aa1 = FillerSeq
+        aa1 = RecordLine
         For i = 0 To 4
             If i > 0 Then
                 If TopIndex + i >= DataLong Then Exit For
@@ -418,7 +418,7 @@ Partial Public Class dalderixInventorySto
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = TopOffset
-        FillerSeq = StockReader.ReadLine()
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
     End Function
 
@@ -452,7 +452,7 @@ Partial Public Class dalderixInventorySto
         If TopOffset < 3 Then TopOffset = 3
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = TopOffset
-        FillerSeq = StockReader.ReadLine()
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
     End Sub
 
@@ -472,7 +472,7 @@ Partial Public Class dalderixInventorySto
             SelectedRow = Row
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Position = TopOffset
-            FillerSeq = StockReader.ReadLine()
+            RecordLine = StockReader.ReadLine()
             InitDraw3()
             If Again And LastTapKey = SelectedKey And Tab9 = 0 Then EditMode()
             LastTapKey = SelectedKey
@@ -578,7 +578,7 @@ Partial Public Class dalderixInventorySto
         End If
         StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         StockReader.BaseStream.Position = TopOffset
-        FillerSeq = StockReader.ReadLine()
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
         Panel1.Visible = False : Panel6.Visible = False
         Menu = MainMenu1

@@ -226,7 +226,7 @@ Partial Public Class dalderixInventorySto
         Else
             StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Position = TopOffset
-            FillerSeq = StockReader.ReadLine()
+            RecordLine = StockReader.ReadLine()
             InitDraw3()
         End If
     End Sub

@@ -381,7 +381,7 @@ Partial Public Class dalderixInventorySto
                     StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = FP2
 
-                    FillerSeq = StockReader.ReadLine.ToString
+                    RecordLine = StockReader.ReadLine.ToString
                     TopOffset = RP1
                 End If
             Else
@@ -393,7 +393,7 @@ Partial Public Class dalderixInventorySto
                 StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
                 TopOffset = 3
-                FillerSeq = StockReader.ReadLine.ToString
+                RecordLine = StockReader.ReadLine.ToString
             End If
 
         End If
@@ -622,7 +622,7 @@ Partial Public Class dalderixInventorySto
                 TopIndex = TopIndex - 1
             End If
 
-            FillerSeq = StockReader.ReadLine.ToString
+            RecordLine = StockReader.ReadLine.ToString
             InitDraw3()
 
         Else
