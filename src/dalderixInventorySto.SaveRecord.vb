@@ -193,7 +193,7 @@ Partial Public Class dalderixInventorySto
     ''' inserted at byte pg3 and nothing is removed; with pg3 &lt; 0 it is appended after the whole
     ''' file.
     ''' </summary>
-    Public Function ProFillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function ProductInsertRecordInTemp(ByVal pg3 As Integer) As String
 
         'write  data data into text file, unicode 
         Dim sedn, sedm, Mlen, Slen, i As Integer

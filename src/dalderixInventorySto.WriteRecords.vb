@@ -138,7 +138,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Adds the form's product to Data\DalderixProductData.txt when its number is not there
-    ''' (ProFillerWriteFile2, ProFillerWriteFile1). Returns 1, which stops the save, when the trial
+    ''' (ProFillerWriteFile2, ProductInsertRecordInTemp). Returns 1, which stops the save, when the trial
     ''' product file already holds 30 records; else 0.
     ''' </summary>
     Public Function WritePro(ByVal Mode As Integer) As Short
@@ -158,7 +158,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Return 1
         End If
-        ProFillerWriteFile1(Y1)
+        ProductInsertRecordInTemp(Y1)
         If File.Exists(OpenTextDir2) Then File.Delete(OpenTextDir2)
         File.Move(TempRecordFile, OpenTextDir2)
         Return 0
