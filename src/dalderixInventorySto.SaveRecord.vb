@@ -419,7 +419,7 @@ Partial Public Class dalderixInventorySto
     ''' -2 when FindSequence finds the key, with its offset left in FoundKeyOffset. Otherwise it returns the
     ''' offset found by FindSequence1, or -1. The FSno argument is overwritten.
     ''' </summary>
-    Public Function ProFillerWriteFile2(ByVal FSno As String) As Integer
+    Public Function ProductBuildRecordAndFindPlace(ByVal FSno As String) As Integer
 
         'write data into text file, unicode 
         Dim Lastp, mc As Single
@@ -506,7 +506,7 @@ Partial Public Class dalderixInventorySto
                 ' in the window read from 99953 gives 199903 - 99950 + 120 = 100073.
                 FoundKeyOffset = N2 - 99950 + Lofind
                 ' -2 can never be a byte offset, so it cannot be mistaken for a position.
-                ProFillerWriteFile2 = -2
+                ProductBuildRecordAndFindPlace = -2
                 Exit Function
             End If
 
@@ -531,7 +531,7 @@ Partial Public Class dalderixInventorySto
                 Lofind = N2 - 99950 + Lofind
             End If
         End If
-        ProFillerWriteFile2 = Lofind
+        ProductBuildRecordAndFindPlace = Lofind
     End Function
 
     ''' <summary>

@@ -138,7 +138,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Adds the form's product to Data\DalderixProductData.txt when its number is not there
-    ''' (ProFillerWriteFile2, ProductInsertRecordInTemp). Returns 1, which stops the save, when the trial
+    ''' (ProductBuildRecordAndFindPlace, ProductInsertRecordInTemp). Returns 1, which stops the save, when the trial
     ''' product file already holds 30 records; else 0.
     ''' </summary>
     Public Function WritePro(ByVal Mode As Integer) As Short
@@ -150,7 +150,7 @@ Partial Public Class dalderixInventorySto
             Y1 = ProductReader.BaseStream.Length : ProductReader.Close()
             If Y1 > 3 Then ComputeLengthA()
         End If
-        Y1 = ProFillerWriteFile2("")
+        Y1 = ProductBuildRecordAndFindPlace("")
         If Y1 = -2 Then Return 0
         If NoReg = 1 And ADataLong >= 30 Then
             HideWaitCursor()
