@@ -46,7 +46,7 @@ Partial Public Class dalderixInventorySto
         ProductNo = Trim(Fields(0).Substring(1))
         If MenuItem31.Checked = True Then
             FSno = "^" & ProductNo & " ~"
-            If FillerWriteFile22(FSno, FSno) = -2 Then
+            If FindRecordPlace(FSno, FSno) = -2 Then
                 HideWaitCursor()
                 Filler = Translate("Do you want to Save?", LanguageMark) & Translate("Find the same product in the data.", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
@@ -56,7 +56,7 @@ Partial Public Class dalderixInventorySto
         FSno = "^" & ProductNo & " ~" & Now.ToString("yyyyMMddHHmmss") & "~"
         Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, DecimalPlaces, -1, -1, -1) & "~"
         Record = Record & FormatNumber(Price, DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, DecimalPlaces, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
-        Y1 = FillerWriteFile22(FSno, Record)
+        Y1 = FindRecordPlace(FSno, Record)
         HideWaitCursor()
         If Y1 = -2 Then
             Filler = Translate("Data repeat", LanguageMark)

@@ -619,7 +619,7 @@ Partial Public Class dalderixInventorySto
 
                         FSno1 = FSno
                         DirS0 = FSno1
-                        Y1 = FillerWriteFile22(FSno, FSno1)
+                        Y1 = FindRecordPlace(FSno, FSno1)
                         If Y1 = -2 Then
 
                             HideWaitCursor()

@@ -201,10 +201,10 @@ Partial Public Class dalderixInventorySto
         ' Same key: the record is replaced in place.
         If MStore2 = SelectedKey Then
             TempField = ""
-            R1 = FillerWriteFile22(MStore2, MStore4)
+            R1 = FindRecordPlace(MStore2, MStore4)
             FindNextRecordStart(FoundKeyOffset)
             LView2 = 1
-            ' FillerWriteFile22 returns -2 when the key is found.
+            ' FindRecordPlace returns -2 when the key is found.
             If R1 <> -2 Then
                 HideWaitCursor()
                 Filler = Translate("Data not found.", LanguageMark)
@@ -258,7 +258,7 @@ Partial Public Class dalderixInventorySto
             TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
             ReadData(MStore4)
-            R1 = FillerWriteFile22(MStore2, MStore4)
+            R1 = FindRecordPlace(MStore2, MStore4)
             ' Here -2 means the new key already exists.
             If R1 = -2 Then
                 HideWaitCursor()
@@ -503,7 +503,7 @@ Partial Public Class dalderixInventorySto
         ReadData(SelectedRecord)
         Dim R1 As Integer
         ' Passing the key as both arguments finds the record; -2 means it was found.
-        R1 = FillerWriteFile22(SelectedKey, SelectedKey)
+        R1 = FindRecordPlace(SelectedKey, SelectedKey)
 
         FindNextRecordStart(FoundKeyOffset)
         LView2 = 2

@@ -30,7 +30,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Builds the form's stock record into DirS0 and its key "^No ~yyyymmddHHmmss~" (the picker's
     ''' date, the time of saving) into SelectedKey; the amount is quantity x price. Returns as
-    ''' FillerWriteFile22. The FSno argument is overwritten.
+    ''' FindRecordPlace. The FSno argument is overwritten.
     ''' </summary>
     Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
         Dim Quantity, Price As Double
@@ -44,15 +44,15 @@ Partial Public Class dalderixInventorySto
         TextBox1.Text = Trim(TextBox1.Text)
         FSno = "^" & TextBox1.Text & " ~" & m_picker.Value.ToString("yyyyMMdd") & Now.ToString("HHmmss") & "~"
         SelectedKey = FSno
-        Return FillerWriteFile22(FSno, FSno & Record)
+        Return FindRecordPlace(FSno, FSno & Record)
     End Function
 
     ''' <summary>
     ''' Looks for the loaded key SelectedKey, with SelectedRecord as the record; returns as
-    ''' FillerWriteFile22. The FSno argument is not used.
+    ''' FindRecordPlace. The FSno argument is not used.
     ''' </summary>
     Function FindSelectedRecord(ByVal FSno As String) As Integer
-        Return FillerWriteFile22(SelectedKey, SelectedRecord)
+        Return FindRecordPlace(SelectedKey, SelectedRecord)
     End Function
 
     ''' <summary>
@@ -60,7 +60,7 @@ Partial Public Class dalderixInventorySto
     ''' for in RecordFile. Returns -2 when it is there (FoundKeyOffset its offset), else the offset of the
     ''' first later key, or -1 (none, no records, no file).
     ''' </summary>
-    Function FillerWriteFile22(ByVal FSno As String, ByVal S6 As String) As Integer
+    Function FindRecordPlace(ByVal FSno As String, ByVal S6 As String) As Integer
         Dim FileLen, FindPosData, ComExamNo As Integer
         Dim B5(100000) As Byte
         Dim A120() As Byte = Encoding.UTF8.GetBytes(FSno)
