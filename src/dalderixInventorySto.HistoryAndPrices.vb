@@ -20,10 +20,10 @@ Partial Public Class dalderixInventorySto
     Dim IgnoreScroll As Short
 	Dim SettingsFile As String
     ''' <summary>
-    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into SelectByKey
+    ''' SelectByKeyRequest is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into SelectByKey
     ''' and resets it to 0.
     ''' </summary>
-    Dim UpbotBoolen As Short
+    Dim SelectByKeyRequest As Short
 	Dim NewTitle As String
 
     Private WithEvents m_picker2 As PPCDalderixInventory.MyDateTimePickerControl.MyDateTimePicker
@@ -468,10 +468,10 @@ Jumpout1:
                     TopOffset = K
                     CountF = 1
 
-                    If UpbotBoolen = 1 Then
+                    If SelectByKeyRequest = 1 Then
                         SelectByKey = 1
                     End If
-                    UpbotBoolen = 0
+                    SelectByKeyRequest = 0
 
                     SelectedRecord = SelectedKey
                     EndPos()
@@ -497,12 +497,12 @@ Jumpout1:
         End If
         Tab6 = 309
         ' Every path that does not set CountF = 1 ends here, including a hit whose record was read
-        ' at K. So UpbotBoolen is turned into SelectByKey and cleared once per search on every path.
+        ' at K. So SelectByKeyRequest is turned into SelectByKey and cleared once per search on every path.
         If CountF = 0 Then '   Not Found
-            If UpbotBoolen = 1 Then
+            If SelectByKeyRequest = 1 Then
                 SelectByKey = 1
             End If
-            UpbotBoolen = 0
+            SelectByKeyRequest = 0
             SelectedRecord = SelectedKey
             Call InitDraw3()
         End If
@@ -527,7 +527,7 @@ Jumpout1:
         BackToSelectedRecord()
     End Sub
   Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem616.Click
-        UpbotBoolen = 1
+        SelectByKeyRequest = 1
         BackToSelectedRecord()
     End Sub
   Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus
