@@ -141,30 +141,30 @@ Partial Public Class dalderixInventorySto
 #End Region
 
     ''' <summary>
-    ''' Starts tmail.exe to mail Os1 as an attachment, as the product screen's MailOutfile: Os2 holds
+    ''' Starts tmail.exe to mail AttachFile as an attachment, as the product screen's MailOutfile: AddressFile holds
     ''' the address, subject and body on its first three lines and is created when missing.
     ''' </summary>
-    Public Sub MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
+    Public Sub MailOutfile(ByVal AttachFile As String, ByVal AddressFile As String)
         Dim Lines() As String = {"", "", ""}
-        If File.Exists(Os1) = False Then
+        If File.Exists(AttachFile) = False Then
             MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If File.Exists(Os2) = False Then
-            Dim sw4 As New StreamWriter(Os2, False, Encoding.UTF8)
+        If File.Exists(AddressFile) = False Then
+            Dim sw4 As New StreamWriter(AddressFile, False, Encoding.UTF8)
             sw4.WriteLine("12345@mail.com")
             sw4.WriteLine("Invoice File")
             sw4.WriteLine("Attachmen file")
             sw4.Close()
         End If
-        Dim SR95 As New StreamReader(Os2, Encoding.UTF8)
+        Dim SR95 As New StreamReader(AddressFile, Encoding.UTF8)
         For Find1 As Integer = 0 To 2
             If SR95.Peek <> -1 Then Lines(Find1) = SR95.ReadLine().Replace(Chr(34), "")
         Next
         SR95.Close()
         OpenNETCF.Diagnostics.Process.Start("tmail.exe", "-service " & Chr(34) & "EMAIL" & Chr(34) & _
             " -to " & Chr(34) & Lines(0) & Chr(34) & " -subject " & Chr(34) & Lines(1) & Chr(34) & _
-            " -body " & Chr(34) & Lines(2) & Chr(34) & " -attach " & Chr(34) & Os1 & Chr(34))
+            " -body " & Chr(34) & Lines(2) & Chr(34) & " -attach " & Chr(34) & AttachFile & Chr(34))
     End Sub
 
     Private Sub MenuItem53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
