@@ -27,15 +27,15 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Shows the Unit, Class or Location picker, as the product screen's: Strt1 holds one line of
-    ''' entries between commas, written with two defaults (Tab6 103, 107, 108) when missing; Strt2
+    ''' Shows the Unit, Class or Location picker, as the product screen's: ListFile holds one line of
+    ''' entries between commas, written with two defaults (Tab6 103, 107, 108) when missing; ListCaption
     ''' heads the list. MenuItem314 (Done) and MenuItem315 (Return) go back to the form.
     ''' </summary>
-    Function ReadTimeData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Function ReadTimeData(ByVal ListFile As String, ByVal ListCaption As String)
         Dim Point1 As New Point
         Dim u, i As Integer
-        If File.Exists(Strt1) = False Then
-            Dim Sw As New StreamWriter(Strt1, False, Encoding.UTF8)
+        If File.Exists(ListFile) = False Then
+            Dim Sw As New StreamWriter(ListFile, False, Encoding.UTF8)
             Select Case Tab6
                 Case 103
                     Sw.WriteLine(",Pcs,Kg,")
@@ -46,14 +46,14 @@ Partial Public Class dalderixInventorySto
             End Select
             Sw.Close()
         End If
-        Dim SR As New StreamReader(Strt1, Encoding.Default)
+        Dim SR As New StreamReader(ListFile, Encoding.Default)
         ' Dropping the leading comma makes each entry end at a comma; empty entries are skipped.
         Filler = SR.ReadLine().Substring(1)
         SR.Close()
         ListView1.Columns.Clear()
         ListView1.Font = New Font("Arial", 10, FontStyle.Regular)
         ListView1.FullRowSelect = True
-        ListView1.Columns.Add(New ColHeader(Translate(Strt2, LanguageMark), 238, HorizontalAlignment.Left, True))
+        ListView1.Columns.Add(New ColHeader(Translate(ListCaption, LanguageMark), 238, HorizontalAlignment.Left, True))
         ListView1.Items.Clear()
         i = 0
         Do
@@ -69,7 +69,7 @@ Partial Public Class dalderixInventorySto
         MenuItem315.Text = Translate("Return", LanguageMark)
         Menu = MainMenu313
         ' The header shows the label followed by the item count.
-        ListView1.Columns(0).Text = Translate(Strt2, LanguageMark) & CStr(ListView1.Items.Count)
+        ListView1.Columns(0).Text = Translate(ListCaption, LanguageMark) & CStr(ListView1.Items.Count)
         Label312.Visible = False
         Button5.Visible = False
         Label314.Visible = False
