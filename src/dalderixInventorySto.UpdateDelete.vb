@@ -16,17 +16,17 @@ Partial Public Class dalderixInventorySto
     ''' to the front, and a value already listed moves to the front. If the file is missing, it is
     ''' created holding just ",value,".
     ''' </summary>
-    Public Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Public Function WriteUnitData(ByVal ListFile As String, ByVal ListEntry As String)
         ' Wrapping the value in commas makes IndexOf match a whole entry only, so "kg" does not
         ' match inside ",kgs,".
-        Dim Strt3 As String = "," & Strt2 & ","
+        Dim Strt3 As String = "," & ListEntry & ","
         Dim Sw1 As StreamWriter
-        If File.Exists(Strt1) = False Then
-            Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        If File.Exists(ListFile) = False Then
+            Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
             Sw1.WriteLine(Strt3)
             Sw1.Close()
         Else
-            Dim Sr1 As New StreamReader(Strt1, System.Text.Encoding.Default)
+            Dim Sr1 As New StreamReader(ListFile, System.Text.Encoding.Default)
             Filler = Sr1.ReadLine.ToString
             Sr1.Close()
             ' Fp4 = 0 means the value is already first, so the file is left untouched.
@@ -34,7 +34,7 @@ Partial Public Class dalderixInventorySto
             If Fp4 < 0 Then
                 ' The stored line already starts with a comma, so prepending ",value" keeps the
                 ' shape: ",box," with "pcs" becomes ",pcs,box,".
-                Filler = "," & Strt2 & Filler
+                Filler = "," & ListEntry & Filler
                 ' Past 300 characters the oldest entry is dropped. Searching back from Length-2
                 ' skips the trailing comma and finds the comma before the last entry, and the cut
                 ' keeps that comma. Only one entry is dropped per call.
@@ -42,14 +42,14 @@ Partial Public Class dalderixInventorySto
                     Dim Fp1 As Integer = Filler.LastIndexOf(",", Filler.Length - 2)
                     Filler = Filler.Substring(0, Fp1 + 1)
                 End If
-                Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 Sw1.WriteLine(Filler)
                 Sw1.Close()
             Else
                 If Fp4 > 0 Then
                     Filler = Filler.Replace(Strt3, ",")
-                    Filler = "," & Strt2 & Filler
-                    Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                    Filler = "," & ListEntry & Filler
+                    Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                     Sw1.WriteLine(Filler)
                     Sw1.Close()
                 End If
