@@ -27,16 +27,16 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
         If TextBox10.Text.IndexOf(".") < 0 Then
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
         Else
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         DataLong = 0 : ButtomRecord = -1
-        If File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Y1 = StockReader.BaseStream.Length : StockReader.Close()
-            If Y1 > 3 Then ComputeLength()
+            If Y1 > 3 Then CountRecordLines()
         End If
         If NoReg = 1 And DataLong >= 30 Then
             Filler = Translate("The trail version is limited to 30 records", LanguageMark)
@@ -46,7 +46,7 @@ Partial Public Class dalderixInventorySto
         ProductNo = Trim(Fields(0).Substring(1))
         If MenuItem31.Checked = True Then
             FSno = "^" & ProductNo & " ~"
-            If FillerWriteFile22(FSno, FSno) = -2 Then
+            If FindRecordPlace(FSno, FSno) = -2 Then
                 HideWaitCursor()
                 Filler = Translate("Do you want to Save?", LanguageMark) & Translate("Find the same product in the data.", LanguageMark)
                 If MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
@@ -56,20 +56,20 @@ Partial Public Class dalderixInventorySto
         FSno = "^" & ProductNo & " ~" & Now.ToString("yyyyMMddHHmmss") & "~"
         Record = FSno & Fields(1) & "~" & Fields(2) & "~" & Fields(3) & "~" & FormatNumber(Quantity, DecimalPlaces, -1, -1, -1) & "~"
         Record = Record & FormatNumber(Price, DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Quantity * Price, DecimalPlaces, -1, -1, -1) & "~" & Fields(6) & "~" & Fields(7) & "~"
-        Y1 = FillerWriteFile22(FSno, Record)
+        Y1 = FindRecordPlace(FSno, Record)
         HideWaitCursor()
         If Y1 = -2 Then
             Filler = Translate("Data repeat", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Exit Sub
         End If
-        FillerWriteFile1(Y1)
-        If File.Exists(OpenTextDir1) Then File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        InsertRecordInTemp(Y1)
+        If File.Exists(RecordFile) Then File.Delete(RecordFile)
+        File.Move(TempRecordFile, RecordFile)
         DisplayText(6) = "successful"
         DisplayText(7) = Translate("Save successful", LanguageMark)
         ProductReader = New StreamReader(OpenTextDir2, Encoding.UTF8)
         ProductReader.BaseStream.Position = ADgId1
-        FillerSeq = ProductReader.ReadLine()
+        RecordLine = ProductReader.ReadLine()
         InitDraw31()
         Label12.Focus()
     End Sub

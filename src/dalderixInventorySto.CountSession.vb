@@ -87,13 +87,13 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Position = xPos1 + 1 'next line
                 ADgId1 = xPos1 + 1
             End If
-            FillerSeq = ProductReader.ReadLine().ToString()
+            RecordLine = ProductReader.ReadLine().ToString()
         Else
             ACountd1 = 0
             ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Position = 3
             ADgId1 = 3
-            FillerSeq = ProductReader.ReadLine().ToString()
+            RecordLine = ProductReader.ReadLine().ToString()
         End If
         InitDraw31()
     End Function
@@ -251,7 +251,7 @@ Partial Public Class dalderixInventorySto
                 ComputeLengthA()
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Position = 3
-                FillerSeq = Trim(ProductReader.ReadLine().ToString())
+                RecordLine = Trim(ProductReader.ReadLine().ToString())
             Else
                 System.IO.File.Delete(OpenTextDir2)
             End If
@@ -320,7 +320,7 @@ Partial Public Class dalderixInventorySto
         Dc1 = DataLong
         PAllcount = ButtomRecord
         Pcount = ButtomRecord6
-        LPos1 = LGrid1
+        LPos1 = RecordFileLength
 
         MenuItem513.Text = Translate("Done", LanguageMark)
         MenuItem514.Text = Translate("Search", LanguageMark)
@@ -329,18 +329,18 @@ Partial Public Class dalderixInventorySto
 
         Label314.Text = Translate("To", LanguageMark)
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        If System.IO.File.Exists(OpenTextDir1a) = False Then
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        If System.IO.File.Exists(SettingsFile) = False Then
             ' The history file is seeded with both lines, because MenuItem514 always reads two
             ' lines from it.
-            Dim s1 As New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+            Dim s1 As New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
             s1.WriteLine("Search")
             s1.WriteLine(",Search,text,")
             s1.Close()
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim s2 As New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim s2 As New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = s2.ReadLine().ToString()
         TextBox312.Text = Filler
         s2.Close()
@@ -389,8 +389,8 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim St2 As New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim St2 As New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         Filler = St2.ReadLine().ToString()
         Filler = St2.ReadLine().ToString()
         If Filler = "" Then
@@ -414,8 +414,8 @@ Partial Public Class dalderixInventorySto
             End If
         End If
 
-        OpenTextDir1a = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
-        Dim [OF] As New System.IO.StreamWriter(OpenTextDir1a, False, System.Text.Encoding.UTF8)
+        SettingsFile = OpenDataDirTemp & "\" & "ProductSearchtext.txt"
+        Dim [OF] As New System.IO.StreamWriter(SettingsFile, False, System.Text.Encoding.UTF8)
 
         ' The history file holds the last search text on its first line and the comma-separated
         ' list on its second line. MenuItem28 reads the first line back into the search box.
@@ -524,9 +524,9 @@ Partial Public Class dalderixInventorySto
                         If tmp39 < tmp34 Then
                             Dim Sr25 As New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                             Sr25.BaseStream.Position = tmp39
-                            FillerSeq = Sr25.ReadLine().ToString()
+                            RecordLine = Sr25.ReadLine().ToString()
                             Sr25.Close()
-                            PrintFile2.WriteLine(FillerSeq)
+                            PrintFile2.WriteLine(RecordLine)
                             tmp40 = tmp40 + 1
                         End If
 
@@ -603,9 +603,9 @@ Partial Public Class dalderixInventorySto
                         If tmp39 < tmp34 Then
                             Dim Sr25 As New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                             Sr25.BaseStream.Position = tmp39
-                            FillerSeq = Sr25.ReadLine().ToString()
+                            RecordLine = Sr25.ReadLine().ToString()
                             Sr25.Close()
-                            PrintFile2.WriteLine(FillerSeq)
+                            PrintFile2.WriteLine(RecordLine)
                             tmp40 = tmp40 + 1
                         End If
 
@@ -676,7 +676,7 @@ Partial Public Class dalderixInventorySto
                 ComputeLengthA()
                 ProductReader = New System.IO.StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ProductReader.BaseStream.Position = 3
-                FillerSeq = Trim(ProductReader.ReadLine().ToString())
+                RecordLine = Trim(ProductReader.ReadLine().ToString())
             End If
         End If
 
@@ -713,9 +713,9 @@ Partial Public Class dalderixInventorySto
         Tab2 = 0
         PanelP3.Visible = False
 
-        OpenTextDir1a = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
-        If System.IO.File.Exists(OpenTextDir1a) = True Then
-            System.IO.File.Delete(OpenTextDir1a)
+        SettingsFile = OpenDataDirData & "\" & "DalderixProductDataTemp3.txt"
+        If System.IO.File.Exists(SettingsFile) = True Then
+            System.IO.File.Delete(SettingsFile)
         End If
 
         LineNOB1 = 0

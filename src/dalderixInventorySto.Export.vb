@@ -4,7 +4,7 @@ Imports System.Text
 ''' <summary>
 ''' Export of the listed stock file or search results and mail, as the product
 ''' screen's: Printscreen shows Panel5 with MnuBar8, MenuItem108 writes the file, MenuItem53 mails it.
-''' OpenTextDir1 is the file listed, DataLong its record count.
+''' RecordFile is the file listed, DataLong its record count.
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
@@ -17,17 +17,17 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Shows the export panel: the folder tree and the file name, format and columns that MenuItem108
-    ''' last saved in OpenTextDir1a (format digit 0 txt, 1 csv, 2 xml; column digit 0 to 3 for
+    ''' last saved in SettingsFile (format digit 0 txt, 1 csv, 2 xml; column digit 0 to 3 for
     ''' CheckBox1 to CheckBox4, 4 none).
     ''' </summary>
     Public Sub Printscreen()
         Dim Setting As String = "00"
         FillerDir = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         FillerDir0 = FolderTree(TreeView1)
-        OpenTextDir1a = OpenDataDirTemp & "\InventoryExport.txt"
+        SettingsFile = OpenDataDirTemp & "\InventoryExport.txt"
         TextBox18.Text = "InventoryData"
-        If File.Exists(OpenTextDir1a) Then
-            Dim Sr95 As New StreamReader(OpenTextDir1a, Encoding.Default)
+        If File.Exists(SettingsFile) Then
+            Dim Sr95 As New StreamReader(SettingsFile, Encoding.Default)
             TextBox18.Text = Sr95.ReadLine()
             Setting = Sr95.ReadLine() & "00"
             Sr95.Close()
@@ -67,7 +67,7 @@ Partial Public Class dalderixInventorySto
 
 #Region "MenuItem108_Click"
     ''' <summary>
-    ''' Exports the DataLong records of OpenTextDir1 to FillerDir\&lt;TextBox18&gt;.txt (each column
+    ''' Exports the DataLong records of RecordFile to FillerDir\&lt;TextBox18&gt;.txt (each column
     ''' followed by a tab), .csv (quoted, comma separated) or .xml (a StockData element a record under
     ''' an InventoryData root, the columns as attributes named as the form's labels). Columns: all ten
     ''' (CheckBox1), No and Quantity (2), Barcode and Quantity (3), No, Barcode and Quantity (4), else
@@ -91,7 +91,7 @@ Partial Public Class dalderixInventorySto
         Columns = Array.FindIndex(New CheckBox() {CheckBox1, CheckBox2, CheckBox3, CheckBox4}, Function(Box) Box.Checked)
         If Columns < 0 Then Columns = 4
         Try
-            Dim sw95 As New StreamWriter(OpenTextDir1a, False, Encoding.Default)
+            Dim sw95 As New StreamWriter(SettingsFile, False, Encoding.Default)
             sw95.WriteLine(TextBox18.Text)
             sw95.WriteLine(CountVal & Columns)
             sw95.Close()
@@ -109,7 +109,7 @@ Partial Public Class dalderixInventorySto
             Dim sw96 As StreamWriter = Nothing
             If CountVal < 2 Then sw96 = New StreamWriter(Datef, False, Encoding.UTF8)
             If DataLong > 0 Then
-                Dim Sr96 As New StreamReader(OpenTextDir1, Encoding.UTF8)
+                Dim Sr96 As New StreamReader(RecordFile, Encoding.UTF8)
                 Sr96.BaseStream.Position = 3
                 For i As Integer = 0 To DataLong - 1
                     Fields = Trim(Sr96.ReadLine()).Split("~"c)
@@ -141,30 +141,30 @@ Partial Public Class dalderixInventorySto
 #End Region
 
     ''' <summary>
-    ''' Starts tmail.exe to mail Os1 as an attachment, as the product screen's MailOutfile: Os2 holds
+    ''' Starts tmail.exe to mail AttachFile as an attachment, as the product screen's MailOutfile: AddressFile holds
     ''' the address, subject and body on its first three lines and is created when missing.
     ''' </summary>
-    Public Sub MailOutfile(ByVal Os1 As String, ByVal Os2 As String)
+    Public Sub MailOutfile(ByVal AttachFile As String, ByVal AddressFile As String)
         Dim Lines() As String = {"", "", ""}
-        If File.Exists(Os1) = False Then
+        If File.Exists(AttachFile) = False Then
             MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        If File.Exists(Os2) = False Then
-            Dim sw4 As New StreamWriter(Os2, False, Encoding.UTF8)
+        If File.Exists(AddressFile) = False Then
+            Dim sw4 As New StreamWriter(AddressFile, False, Encoding.UTF8)
             sw4.WriteLine("12345@mail.com")
             sw4.WriteLine("Invoice File")
             sw4.WriteLine("Attachmen file")
             sw4.Close()
         End If
-        Dim SR95 As New StreamReader(Os2, Encoding.UTF8)
+        Dim SR95 As New StreamReader(AddressFile, Encoding.UTF8)
         For Find1 As Integer = 0 To 2
             If SR95.Peek <> -1 Then Lines(Find1) = SR95.ReadLine().Replace(Chr(34), "")
         Next
         SR95.Close()
         OpenNETCF.Diagnostics.Process.Start("tmail.exe", "-service " & Chr(34) & "EMAIL" & Chr(34) & _
             " -to " & Chr(34) & Lines(0) & Chr(34) & " -subject " & Chr(34) & Lines(1) & Chr(34) & _
-            " -body " & Chr(34) & Lines(2) & Chr(34) & " -attach " & Chr(34) & Os1 & Chr(34))
+            " -body " & Chr(34) & Lines(2) & Chr(34) & " -attach " & Chr(34) & AttachFile & Chr(34))
     End Sub
 
     Private Sub MenuItem53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem53.Click

@@ -17,14 +17,14 @@ Partial Public Class dalderixInventorySto
 	Dim Pcount As Object
     Dim LView1 As Integer
 	Dim LPos1 As Integer
-    Dim GotNo1 As Short
-	Dim OpenTextDir1a As String
+    Dim IgnoreScroll As Short
+	Dim SettingsFile As String
     ''' <summary>
-    ''' UpbotBoolen is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into Upbot
+    ''' SelectByKeyRequest is a one-shot request set by MenuItem616_Click. BackToSelectedRecord copies it into SelectByKey
     ''' and resets it to 0.
     ''' </summary>
-    Dim UpbotBoolen As Short
-	Dim FillerNew As String
+    Dim SelectByKeyRequest As Short
+	Dim NewTitle As String
 
     Private WithEvents m_picker2 As PPCDalderixInventory.MyDateTimePickerControl.MyDateTimePicker
     Private WithEvents m_picker1 As PPCDalderixInventory.MyDateTimePickerControl.MyDateTimePicker
@@ -50,11 +50,11 @@ Partial Public Class dalderixInventorySto
 
         ' Screen 309 keeps its own term list. All other screens share the product list.
         If Tab6 = 309 Then
-            OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
         Else
-            OpenTextDir1a = OpenDataDirTemp & "\ProductSearchtext.txt"
+            SettingsFile = OpenDataDirTemp & "\ProductSearchtext.txt"
         End If
-        Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+        Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
         ' The first line of the terms file is skipped and the second holds the terms. The file
         ' needs at least two lines, because ReadLine returns Nothing past the end.
         Filler = Sroption.ReadLine().ToString()
@@ -133,11 +133,11 @@ Partial Public Class dalderixInventorySto
 
 
             If Tab6 = 309 Then
-                OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+                SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
             Else
-                OpenTextDir1a = OpenDataDirTemp & "\ProductSearchtext.txt"
+                SettingsFile = OpenDataDirTemp & "\ProductSearchtext.txt"
             End If
-            Sroption = New System.IO.StreamReader(OpenTextDir1a, System.Text.Encoding.Default)
+            Sroption = New System.IO.StreamReader(SettingsFile, System.Text.Encoding.Default)
             Filler = Sroption.ReadLine().ToString()
             Filler = Sroption.ReadLine().ToString()
             If Filler = "" Then
@@ -230,7 +230,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -243,7 +243,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -256,7 +256,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -310,7 +310,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -324,7 +324,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -338,7 +338,7 @@ Partial Public Class dalderixInventorySto
                 Panel312.Visible = False
                 If Tab5 = 6 Then
                     Menu = MainMenu6
-                    Me.Text = FillerNew
+                    Me.Text = NewTitle
                 ElseIf Tab5 = 7 Then
                     Menu = MainMenu7
                 End If
@@ -348,7 +348,7 @@ Partial Public Class dalderixInventorySto
         End Select
     End Sub
   ''' <summary>
-  ''' Finds the first occurrence of FillerSeqNotext as UTF-8 bytes in the data file. It leaves DgId1
+  ''' Finds the first occurrence of SelectedKey as UTF-8 bytes in the data file. It leaves TopOffset
   ''' at the byte offset of the chosen record and sets Tab6 to 309.
   ''' </summary>
   Public Function BackToSelectedRecord() As Object
@@ -363,14 +363,14 @@ Partial Public Class dalderixInventorySto
 
         Dim CodeF As String
         Dim CodeS As String
-        CodeS = FillerSeqNotext
+        CodeS = SelectedKey
 
 
         ShowWaitCursor()
 
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
 
         DirS0 = CodeS
         S9 = System.Text.Encoding.UTF8.GetBytes(CodeS).Length
@@ -387,9 +387,9 @@ Partial Public Class dalderixInventorySto
         DataLong = Dc1
         ButtomRecord = PAllcount
         ButtomRecord6 = Pcount
-        LGrid1 = LPos1
+        RecordFileLength = LPos1
         Tab6 = 309
-        La1 = LGrid1
+        La1 = RecordFileLength
 
         ' Large files are first probed at their midpoint. The scan then starts there instead of at
         ' the first record, which is correct only if records are sorted by their leading text.
@@ -398,7 +398,7 @@ Partial Public Class dalderixInventorySto
             ReDim targetABC(1)
             targetABC = System.Text.Encoding.UTF8.GetBytes("^")
             S0 = CInt(La1 / 2)
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
             StockReader.BaseStream.Read(targetB, 0, 100000)
 
@@ -413,14 +413,14 @@ Partial Public Class dalderixInventorySto
             Loop
 
             StockReader.Close()
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Position = S0 + J
-            FillerSeq = StockReader.ReadLine().ToString
+            RecordLine = StockReader.ReadLine().ToString
             StockReader.Close()
 
             ' The probed record is cut to the length of the search text; a shorter record is taken
             ' whole. The comparison is done in lower case on both sides.
-            CodeF = Mid(FillerSeq, 1, CodeS.Length)
+            CodeF = Mid(RecordLine, 1, CodeS.Length)
 
             ' If the middle record already sorts after the search text, the match can only be in
             ' the first half, so scanning restarts at byte 3. Otherwise it starts at the midpoint
@@ -430,13 +430,13 @@ Partial Public Class dalderixInventorySto
             End If
         Else
             ' Byte 3 is the position this procedure always treats as the first record (see also
-            ' the fallback that sets DgId1 = 3).
+            ' the fallback that sets TopOffset = 3).
             S0 = 3
         End If
 
         I = -1
 Loop1:
-        StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
         StockReader.BaseStream.Seek(S0, System.IO.SeekOrigin.Begin)
         StockReader.BaseStream.Read(targetB, 0, 100000)
         I = FindSequence(targetB, S)
@@ -460,34 +460,34 @@ Jumpout1:
             ' off. Example: a hit at I = 10 in the window starting at 99953 leaves S0 at 199903,
             ' giving K = 199903 - 99950 + 10 = 99963.
             K = S0 - 99950 + I
-            Countd1 = ComputeLength1a(K)
-            ' A Countd1 below 5 falls back to the first record at byte 3. A Countd1 within 5 of
+            TopIndex = RecordIndexAt(K)
+            ' A TopIndex below 5 falls back to the first record at byte 3. A TopIndex within 5 of
             ' DataLong takes the EndPos path and is the only case that sets CountF = 1.
-            If Countd1 >= 5 Then
-                If DataLong - 5 < Countd1 Then
-                    DgId1 = K
+            If TopIndex >= 5 Then
+                If DataLong - 5 < TopIndex Then
+                    TopOffset = K
                     CountF = 1
 
-                    If UpbotBoolen = 1 Then
-                        Upbot = 1
+                    If SelectByKeyRequest = 1 Then
+                        SelectByKey = 1
                     End If
-                    UpbotBoolen = 0
+                    SelectByKeyRequest = 0
 
-                    EditFillerText = FillerSeqNotext
+                    SelectedRecord = SelectedKey
                     EndPos()
                 Else
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = K
-                    FillerSeq = StockReader.ReadLine().ToString()
-                    DgId1 = K
+                    RecordLine = StockReader.ReadLine().ToString()
+                    TopOffset = K
                 End If
             Else
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
-                StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3
-                FillerSeq = StockReader.ReadLine().ToString()
+                TopOffset = 3
+                RecordLine = StockReader.ReadLine().ToString()
             End If
         End If
         ' End of database search
@@ -497,16 +497,16 @@ Jumpout1:
         End If
         Tab6 = 309
         ' Every path that does not set CountF = 1 ends here, including a hit whose record was read
-        ' at K. So UpbotBoolen is turned into Upbot and cleared once per search on every path.
+        ' at K. So SelectByKeyRequest is turned into SelectByKey and cleared once per search on every path.
         If CountF = 0 Then '   Not Found
-            If UpbotBoolen = 1 Then
-                Upbot = 1
+            If SelectByKeyRequest = 1 Then
+                SelectByKey = 1
             End If
-            UpbotBoolen = 0
-            EditFillerText = FillerSeqNotext
+            SelectByKeyRequest = 0
+            SelectedRecord = SelectedKey
             Call InitDraw3()
         End If
-        GotNo1 = 0
+        IgnoreScroll = 0
         Tab9 = 0
         TabA = 0
         Panelp2.Visible = True
@@ -527,7 +527,7 @@ Jumpout1:
         BackToSelectedRecord()
     End Sub
   Private Sub MenuItem616_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem616.Click
-        UpbotBoolen = 1
+        SelectByKeyRequest = 1
         BackToSelectedRecord()
     End Sub
   Private Sub TextBox6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.LostFocus

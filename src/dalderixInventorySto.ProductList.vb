@@ -79,9 +79,9 @@ Partial Public Class dalderixInventorySto
                     ComputeLengthA() ' to create regulat filer pos data 
                     ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                     ProductReader.BaseStream.Position = 3
-                    ' FillerSeq holds the first record and ProductReader stays open just past it;
+                    ' RecordLine holds the first record and ProductReader stays open just past it;
                     ' InitDraw31 reads the following rows from ProductReader and closes it.
-                    FillerSeq = Trim(ProductReader.ReadLine.ToString)
+                    RecordLine = Trim(ProductReader.ReadLine.ToString)
                 Else
                     File.Delete(OpenTextDir2) ' delete Zero length file data
                 End If
@@ -202,9 +202,9 @@ Partial Public Class dalderixInventorySto
                             If I3 < L Then
                                 Dim Sr25 As StreamReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                                 Sr25.BaseStream.Position = I3
-                                FillerSeq = Sr25.ReadLine.ToString()
+                                RecordLine = Sr25.ReadLine.ToString()
                                 Sr25.Close()
-                                sw.WriteLine(FillerSeq)
+                                sw.WriteLine(RecordLine)
                                 J = J + 1 ' Temp File Record Length
                             End If
                             Nb1 = M + 1
@@ -274,9 +274,9 @@ Partial Public Class dalderixInventorySto
                             If I3 < L Then
                                 Dim Sr25 As StreamReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                                 Sr25.BaseStream.Position = I3
-                                FillerSeq = Sr25.ReadLine.ToString()
+                                RecordLine = Sr25.ReadLine.ToString()
                                 Sr25.Close()
-                                sw.WriteLine(FillerSeq)
+                                sw.WriteLine(RecordLine)
                                 J = J + 1  ' temp File Record Length
                             End If
                             Nb1 = M + 1
@@ -334,7 +334,7 @@ Partial Public Class dalderixInventorySto
                         ' The StreamWriter with Encoding.UTF8 starts the temp file with the 3-byte
                         ' UTF-8 byte order mark, so records start at 3 here too.
                         ProductReader.BaseStream.Position = 3
-                        FillerSeq = Trim(ProductReader.ReadLine.ToString)
+                        RecordLine = Trim(ProductReader.ReadLine.ToString)
                     End If
                 End If
                 APoint1.X = 0
@@ -370,7 +370,7 @@ Partial Public Class dalderixInventorySto
     End Sub
     ''' <summary>
     ''' Closes the list without calling AReadData; Tab5 = 7 picks MainMenu7 and keeps the
-    ''' FillerMeText title, any other value MainMenu6 and FillerNew.
+    ''' FillerMeText title, any other value MainMenu6 and NewTitle.
     ''' </summary>
     Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         PanelP3.Visible = False
@@ -379,7 +379,7 @@ Partial Public Class dalderixInventorySto
         If Tab5 = 7 Then
             Me.Menu = MainMenu7
         Else
-            Me.Text = FillerNew
+            Me.Text = NewTitle
             Me.Menu = MainMenu6
         End If
         TextBox1.Focus()
@@ -399,14 +399,14 @@ Partial Public Class dalderixInventorySto
             Me.Menu = MainMenu7
         Else
             Me.Menu = MainMenu6
-            Me.Text = FillerNew
+            Me.Text = NewTitle
         End If
         TextBox1.Focus()
     End Sub
 
     ''' <summary>
-    ''' Draws 5 rows: row 0 is FillerSeq, rows 1 to 4 are the next lines of ProductReader, which must be open
-    ''' just after FillerSeq and is closed here. Row AUpButtom gets the "B~" prefix, the others
+    ''' Draws 5 rows: row 0 is RecordLine, rows 1 to 4 are the next lines of ProductReader, which must be open
+    ''' just after RecordLine and is closed here. Row AUpButtom gets the "B~" prefix, the others
     ''' "W~".
     ''' </summary>
     Private Sub InitDraw31()
@@ -429,17 +429,17 @@ Partial Public Class dalderixInventorySto
         TileWidth = 480 : TileHeight = 268
         ' Called in when a row is selected. 
         '*****************
-        GotNo1 = 1
-        ' GotNo1 stays 1 while the scroll bar is set, so VScrollBar2_ValueChanged ignores this
+        IgnoreScroll = 1
+        ' IgnoreScroll stays 1 while the scroll bar is set, so VScrollBar2_ValueChanged ignores this
         ' change instead of reloading. Maximum is AButtomRecord minus 1, 39 for 40.
         VScrollBar2.Maximum = AButtomRecord - 5 + 4
         VScrollBar2.Value = ACountd1
         VScrollBar2.BringToFront()
-        GotNo1 = 0
+        IgnoreScroll = 0
         '*****************
         Dim TextData1 As String
         Dim TextData2, TextData3, TextData4 As String
-        TextData1 = FillerSeq
+        TextData1 = RecordLine
         TextData2 = TextData1
         If AUpButtom = 0 Then
             DisplayText(R1) = "B~" & TextData2 & "~"
@@ -554,10 +554,10 @@ Partial Public Class dalderixInventorySto
         End If
     End Function
     Private Sub VScrollBar2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
-        If GotNo1 = 0 Then
+        If IgnoreScroll = 0 Then
             If FillerPos1 = "" Then
                 ACountd1 = VScrollBar2.Value
-                ADgId1 = ComputeLengthBe(OpenTextDir2, ACountd1, "^")
+                ADgId1 = RecordOffset(OpenTextDir2, ACountd1, "^")
             Else
                 ACountd1 = VScrollBar2.Value
                 Dim I1 As Integer
@@ -579,9 +579,9 @@ Partial Public Class dalderixInventorySto
                     Data3 = Data3 + 1
                 Next
                 If Data3 = 0 Then
-                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1 + 1, Data2, Data5)
+                    ADgId1 = RecordOffsetFrom(OpenTextDir2, ACountd1 + 1, Data2, Data5)
                 Else
-                    ADgId1 = ComputeLengthBe1(OpenTextDir2, ACountd1, Data2, Data5)
+                    ADgId1 = RecordOffsetFrom(OpenTextDir2, ACountd1, Data2, Data5)
                 End If
             End If
             ' No record starts before byte 3, so smaller offsets are raised to 3.
@@ -591,7 +591,7 @@ Partial Public Class dalderixInventorySto
             ' it.
             ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
             ProductReader.BaseStream.Position = ADgId1
-            FillerSeq = ProductReader.ReadLine.ToString()
+            RecordLine = ProductReader.ReadLine.ToString()
             InitDraw31()
         End If
     End Sub
@@ -611,7 +611,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader = New StreamReader(OpenTextDir2, System.Text.Encoding.UTF8)
                 ' Reloads from the top row's offset, so only the highlighted row changes.
                 ProductReader.BaseStream.Position = ADgId1
-                FillerSeq = ProductReader.ReadLine.ToString()
+                RecordLine = ProductReader.ReadLine.ToString()
                 Call InitDraw31()
             End If
         End If

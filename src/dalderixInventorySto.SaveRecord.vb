@@ -9,35 +9,35 @@ Imports System.Math
 Imports System.Net.Sockets
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Dim Countd1 As Integer
-    Dim UpButtom As Integer
+    Dim TopIndex As Integer
+    Dim SelectedRow As Integer
     Dim AButtomRecord As Integer
     Dim ADataLong As Integer
-    Dim FillerSeqNotext, Filler, FillerSeq As String
-    Dim Tab21, DgId1 As Integer
-    Dim LView2, LView3, LView4, LGrid1 As Integer
-    Dim OpenTextDir1b As String
-    Dim Upbot As Short
+    Dim SelectedKey, Filler, RecordLine As String
+    Dim Tab21, TopOffset As Integer
+    Dim LView2, FoundKeyOffset, NextRecordOffset, RecordFileLength As Integer
+    Dim TempRecordFile As String
+    Dim SelectByKey As Short
     Dim DirS0 As String
-    Dim EditFillerText, OpenTextDir1, OpenTextDir2 As String
+    Dim SelectedRecord, RecordFile, OpenTextDir2 As String
     Dim DataSeqNo As Integer
     Dim DataLong As Integer
     Dim ProductReader As StreamReader
     Dim StockReader As StreamReader
     ''' <summary>
-    ''' Rebuilds OpenTextDir1 into OpenTextDir1b in three parts: bytes [0, pg3), then DirS0 plus
-    ''' CRLF when LView2 = 1, then the bytes from LView4 to the end. Only BaseStream is read, so the
+    ''' Rebuilds RecordFile into TempRecordFile in three parts: bytes [0, pg3), then DirS0 plus
+    ''' CRLF when LView2 = 1, then the bytes from NextRecordOffset to the end. Only BaseStream is read, so the
     ''' bytes, preamble included, are copied without decoding. A negative pg3 writes nothing.
     ''' </summary>
-    Function FillerWriteFile3(ByVal pg3 As Integer) As String
+    Function ReplaceRecordInTemp(ByVal pg3 As Integer) As String
 
         Dim sedn, sedm, Mlen, Slen, i As Integer
         Dim FillerText1 As String
         FillerText1 = DirS0
         ' Deleted first so nothing from an earlier run survives. Every later write either creates
         ' the file or appends to it.
-        If File.Exists(OpenTextDir1b) Then
-            File.Delete(OpenTextDir1b)
+        If File.Exists(TempRecordFile) Then
+            File.Delete(TempRecordFile)
         End If
         If pg3 >= 0 Then
             FillerText1 = FillerText1 & vbCrLf
@@ -46,13 +46,13 @@ Partial Public Class dalderixInventorySto
             Abarrary = System.Text.Encoding.UTF8.GetBytes(FillerText1)
             If pg3 > 100000 Then
                 i = 0
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                 StockReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -63,14 +63,14 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > pg3 Then
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         sedm = pg3 - sedn + 100000
                         Dim Mybarrary1(sedm) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, sedm)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -79,13 +79,13 @@ Partial Public Class dalderixInventorySto
                         StockReader.Close()
 
                     Else
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -93,20 +93,20 @@ Partial Public Class dalderixInventorySto
                     End If
                 Loop Until sedn > pg3
             Else
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 ' Dim Mybarrary(pg3) holds pg3 + 1 bytes; only pg3 are read and written.
                 Dim Mybarrary(pg3) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, pg3)
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
                 oFStream3.Close()
 
             End If
 
             If LView2 = 1 Then
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Abarrary, 0, Slen)
                 oFStream3.Close()
             End If
@@ -114,25 +114,25 @@ Partial Public Class dalderixInventorySto
 
             StockReader.Close()
 
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
             Mlen = StockReader.BaseStream.Length
-            ' The tail is copied from LView4, not from pg3, so the bytes between pg3 and LView4
+            ' The tail is copied from NextRecordOffset, not from pg3, so the bytes between pg3 and NextRecordOffset
             ' are dropped. With LView2 = 1 the new line takes their place; otherwise that span is
             ' simply cut out.
-            pg3 = LView4
+            pg3 = NextRecordOffset
             Slen = Mlen - pg3
 
             If Slen > 100000 Then
                 i = 0
                 StockReader.Close()
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Seek(pg3, System.IO.SeekOrigin.Begin)
                 Dim Mybarrary(100000) As Byte
                 StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                 StockReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -143,25 +143,25 @@ Partial Public Class dalderixInventorySto
                 Do
                     sedn = sedn + 100000
                     If sedn > Mlen Then
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Slen = Mlen - sedn + 100000
                         Dim Mybarrary1(Slen) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, Slen)
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
                         StockReader.Close()
                     Else
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(sedn - 100000, System.IO.SeekOrigin.Begin)
                         Dim Mybarrary1(100000) As Byte
                         StockReader.BaseStream.Read(Mybarrary1, 0, 100000)
 
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -177,7 +177,7 @@ Partial Public Class dalderixInventorySto
                     Dim Mybarrary(Slen) As Byte
                     StockReader.BaseStream.Read(Mybarrary, 0, Slen)
 
-                    Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                    Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, Slen)
                     oFStream3.Close()
                 End If
@@ -189,18 +189,18 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Builds OpenTextDir1b from OpenTextDir2. With pg3 &gt;= 0 the record DirS0 plus CRLF is
+    ''' Builds TempRecordFile from OpenTextDir2. With pg3 &gt;= 0 the record DirS0 plus CRLF is
     ''' inserted at byte pg3 and nothing is removed; with pg3 &lt; 0 it is appended after the whole
     ''' file.
     ''' </summary>
-    Public Function ProFillerWriteFile1(ByVal pg3 As Integer) As String
+    Public Function ProductInsertRecordInTemp(ByVal pg3 As Integer) As String
 
         'write  data data into text file, unicode 
         Dim sedn, sedm, Mlen, Slen, i As Integer
         Dim FillerText1 As String
         FillerText1 = DirS0
-        If System.IO.File.Exists(OpenTextDir1b) Then
-            System.IO.File.Delete(OpenTextDir1b)
+        If System.IO.File.Exists(TempRecordFile) Then
+            System.IO.File.Delete(TempRecordFile)
         End If
 
         If pg3 >= 0 Then
@@ -218,7 +218,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -233,7 +233,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -244,7 +244,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -257,13 +257,13 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, pg3)
                 oFStream3.Close()
 
             End If
 
-            Dim oFStream5 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+            Dim oFStream5 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
             oFStream5.Write(Abarrary, 0, Slen)
             oFStream5.Close()
 
@@ -283,7 +283,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -298,7 +298,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, Slen)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, Slen)
                         oFStream4.Close()
 
@@ -309,7 +309,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -322,7 +322,7 @@ Partial Public Class dalderixInventorySto
                 Dim Mybarrary(Slen) As Byte
                 ProductReader.BaseStream.Read(Mybarrary, 0, Slen)
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, Slen)
                 oFStream3.Close()
                 ProductReader.Close()
@@ -349,7 +349,7 @@ Partial Public Class dalderixInventorySto
                 ProductReader.BaseStream.Read(Mybarrary, 0, 100000)
                 ProductReader.Close()
 
-                Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                 oFStream3.Write(Mybarrary, 0, 100000)
                 oFStream3.Close()
 
@@ -364,7 +364,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, sedm)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, sedm)
                         oFStream4.Close()
 
@@ -375,7 +375,7 @@ Partial Public Class dalderixInventorySto
                         ProductReader.BaseStream.Read(Mybarrary1, 0, 100000)
                         ProductReader.Close()
 
-                        Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                        Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                         oFStream4.Write(Mybarrary1, 0, 100000)
                         oFStream4.Close()
 
@@ -389,7 +389,7 @@ Partial Public Class dalderixInventorySto
                     ProductReader.BaseStream.Read(Mybarrary, 0, pg3)
                     ProductReader.Close()
 
-                    Dim oFStream3 As New FileStream(OpenTextDir1b, FileMode.Create, FileAccess.Write)
+                    Dim oFStream3 As New FileStream(TempRecordFile, FileMode.Create, FileAccess.Write)
                     oFStream3.Write(Mybarrary, 0, pg3)
                     oFStream3.Close()
                 End If
@@ -397,7 +397,7 @@ Partial Public Class dalderixInventorySto
             ' The StreamWriter writes the UTF-8 preamble before the line, so a file started here
             ' has the 3-byte head that the searches skip.
             If pg3 = 0 Then
-                Dim sw As New System.IO.StreamWriter(OpenTextDir1b, False, System.Text.Encoding.UTF8)
+                Dim sw As New System.IO.StreamWriter(TempRecordFile, False, System.Text.Encoding.UTF8)
                 sw.NewLine = vbCrLf
                 sw.WriteLine(DirS0)
 
@@ -406,7 +406,7 @@ Partial Public Class dalderixInventorySto
 
             Else
 
-                Dim oFStream4 As New FileStream(OpenTextDir1b, FileMode.Append, FileAccess.Write)
+                Dim oFStream4 As New FileStream(TempRecordFile, FileMode.Append, FileAccess.Write)
                 oFStream4.Write(Abarrary, 0, Slen)
                 oFStream4.Close()
             End If
@@ -416,10 +416,10 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Builds the record line into DirS0 and looks for its key "^number ~" in OpenTextDir2. Returns
-    ''' -2 when FindSequence finds the key, with its offset left in LView3. Otherwise it returns the
+    ''' -2 when FindSequence finds the key, with its offset left in FoundKeyOffset. Otherwise it returns the
     ''' offset found by FindSequence1, or -1. The FSno argument is overwritten.
     ''' </summary>
-    Public Function ProFillerWriteFile2(ByVal FSno As String) As Integer
+    Public Function ProductBuildRecordAndFindPlace(ByVal FSno As String) As Integer
 
         'write data into text file, unicode 
         Dim Lastp, mc As Single
@@ -504,9 +504,9 @@ Partial Public Class dalderixInventorySto
                 ' N2 has already moved past the window that matched, so 99950 is taken back to
                 ' turn the index in the buffer into a file offset. Example: a match at index 120
                 ' in the window read from 99953 gives 199903 - 99950 + 120 = 100073.
-                LView3 = N2 - 99950 + Lofind
+                FoundKeyOffset = N2 - 99950 + Lofind
                 ' -2 can never be a byte offset, so it cannot be mistaken for a position.
-                ProFillerWriteFile2 = -2
+                ProductBuildRecordAndFindPlace = -2
                 Exit Function
             End If
 
@@ -531,12 +531,12 @@ Partial Public Class dalderixInventorySto
                 Lofind = N2 - 99950 + Lofind
             End If
         End If
-        ProFillerWriteFile2 = Lofind
+        ProductBuildRecordAndFindPlace = Lofind
     End Function
 
     ''' <summary>
-    ''' Save handler: checks the input, builds the new data file in OpenTextDir1b, asks for
-    ''' confirmation, swaps it in for OpenTextDir1, then moves the view to the saved record.
+    ''' Save handler: checks the input, builds the new data file in TempRecordFile, asks for
+    ''' confirmation, swaps it in for RecordFile, then moves the view to the saved record.
     ''' </summary>
     Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
         Dim Pll As Point
@@ -600,7 +600,7 @@ Partial Public Class dalderixInventorySto
 
                 FSno = ""
 
-                Y1 = FillerWriteFile2(FSno)
+                Y1 = BuildRecordAndFindPlace(FSno)
 
                 ' -2 means the number is already in the file; nothing is written.
                 If Y1 = -2 Then
@@ -608,9 +608,9 @@ Partial Public Class dalderixInventorySto
                     Filler = Translate("Data repeat", LanguageMark)
                     Wro = MsgBox(Filler, MsgBoxStyle.OKOnly, MessageTitle)
                 Else
-                    ' Only the temp file is built here. OpenTextDir1 stays as it is until the user
+                    ' Only the temp file is built here. RecordFile stays as it is until the user
                     ' confirms, so answering No leaves the data unchanged.
-                    FillerWriteFile1(Y1)
+                    InsertRecordInTemp(Y1)
                     HideWaitCursor()
                     Yes = 0
                     If MenuItem31.Checked = True Then
@@ -619,7 +619,7 @@ Partial Public Class dalderixInventorySto
 
                         FSno1 = FSno
                         DirS0 = FSno1
-                        Y1 = FillerWriteFile22(FSno, FSno1)
+                        Y1 = FindRecordPlace(FSno, FSno1)
                         If Y1 = -2 Then
 
                             HideWaitCursor()
@@ -647,26 +647,26 @@ Partial Public Class dalderixInventorySto
 
                     ShowWaitCursor()
                     ' File.Move fails when the target exists, so the old file goes first. Between
-                    ' these two calls the data exists only in OpenTextDir1b.
-                    File.Delete(OpenTextDir1)
-                    File.Move(OpenTextDir1b, OpenTextDir1)
+                    ' these two calls the data exists only in TempRecordFile.
+                    File.Delete(RecordFile)
+                    File.Move(TempRecordFile, RecordFile)
 
-                    ComputeLength()
+                    CountRecordLines()
 
                     Pll.X = 0
                     Pll.Y = 0
                     Panelp2.Location = Pll
                     Panelp2.Visible = True
 
-                    UpButtom = 0
-                    DirS0 = FillerSeqNotext
+                    SelectedRow = 0
+                    DirS0 = SelectedKey
 
                     Dim i, N3, Mlen As Integer
                     Dim N4, Slen As Object
 
-                    Slen = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext).Length
+                    Slen = System.Text.Encoding.UTF8.GetBytes(SelectedKey).Length
                     Dim Abyte89(Slen) As Byte
-                    Abyte89 = System.Text.Encoding.UTF8.GetBytes(FillerSeqNotext)
+                    Abyte89 = System.Text.Encoding.UTF8.GetBytes(SelectedKey)
 
                     Dim Mybarrary(100000) As Byte
                     i = 0
@@ -675,17 +675,17 @@ Partial Public Class dalderixInventorySto
 
                     ' Finds the saved record in the rebuilt file with the same overlapping window
                     ' scan, starting from byte 3.
-                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
                     Mlen = StockReader.BaseStream.Length
                     StockReader.Close()
-                    LGrid1 = Mlen
+                    RecordFileLength = Mlen
 
 
                     N4 = 3
                     Sloc = -1
                     Do
-                        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                         StockReader.BaseStream.Seek(N4, System.IO.SeekOrigin.Begin)
                         StockReader.BaseStream.Read(Mybarrary, 0, 100000)
                         StockReader.Close()
@@ -702,32 +702,32 @@ Partial Public Class dalderixInventorySto
                         ' Same conversion as before: N4 has moved one step past the window that
                         ' matched.
                         Sloc = N4 - 99950 + Sloc
-                        Countd1 = ComputeLength1a(Sloc)
-                        ' When Countd1 is 5 or more and DataLong - 5 is below it, EndPos shows the
+                        TopIndex = RecordIndexAt(Sloc)
+                        ' When TopIndex is 5 or more and DataLong - 5 is below it, EndPos shows the
                         ' end of the data; otherwise the line at Sloc is read. Below 5 the view
                         ' goes back to the first record at byte 3.
-                        If Countd1 >= 5 Then
-                            If DataLong - 5 < Countd1 Then
-                                DgId1 = Sloc
+                        If TopIndex >= 5 Then
+                            If DataLong - 5 < TopIndex Then
+                                TopOffset = Sloc
                                 I2 = 1
-                                Upbot = 1
-                                EditFillerText = FillerSeqNotext
+                                SelectByKey = 1
+                                SelectedRecord = SelectedKey
                                 EndPos()
                             Else
-                                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 ' The reader has buffered nothing yet, so setting the base stream
                                 ' position makes ReadLine start at Sloc.
                                 StockReader.BaseStream.Position = Sloc
-                                FillerSeq = StockReader.ReadLine().ToString
-                                DgId1 = Sloc
+                                RecordLine = StockReader.ReadLine().ToString
+                                TopOffset = Sloc
                             End If
                         Else
-                            Countd1 = 0
+                            TopIndex = 0
                             DataSeqNo = 0
-                            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                             StockReader.BaseStream.Position = 3
-                            DgId1 = 3
-                            FillerSeq = StockReader.ReadLine().ToString
+                            TopOffset = 3
+                            RecordLine = StockReader.ReadLine().ToString
                         End If
                     End If
                     ' Only non-blank unit, group and location values are passed to WriteUnitData.
@@ -746,8 +746,8 @@ Partial Public Class dalderixInventorySto
                     ' case, including when the record was not found.
                     If I2 = 0 Then
 
-                        Upbot = 1
-                        EditFillerText = FillerSeqNotext
+                        SelectByKey = 1
+                        SelectedRecord = SelectedKey
                         InitDraw3()
 
                     End If

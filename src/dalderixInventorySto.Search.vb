@@ -77,8 +77,8 @@ Partial Public Class dalderixInventorySto
         End If
         ' The history file holds two lines: the last search, then a comma-wrapped list of past
         ' terms.
-        OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
-        HistoryReader = New System.IO.StreamReader(OpenTextDir1a, Encoding.Default)
+        SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
+        HistoryReader = New System.IO.StreamReader(SettingsFile, Encoding.Default)
         ' The first line is read only to reach the second.
         Filler = HistoryReader.ReadLine.ToString
         Filler = HistoryReader.ReadLine.ToString
@@ -105,9 +105,9 @@ Partial Public Class dalderixInventorySto
                 End If
             End If
         End If
-        OpenTextDir1a = OpenDataDirTemp & "\InventorySearchtext.txt"
+        SettingsFile = OpenDataDirTemp & "\InventorySearchtext.txt"
         ' The history file is rewritten in full on every search.
-        HistoryWriter = New IO.StreamWriter(OpenTextDir1a, False, Encoding.UTF8)
+        HistoryWriter = New IO.StreamWriter(SettingsFile, False, Encoding.UTF8)
         Dim DtS() As String
         ' The two branches differ only in the trailing flag: "~1" when the date filter was on,
         ' "~0" when it was off. The picker parts are not zero padded, so month 3 day 5 appears as
@@ -148,7 +148,7 @@ Partial Public Class dalderixInventorySto
         HistoryWriter.WriteLine(Filler)
         HistoryWriter.Close()
         ' The byte scan and the date-only read both use the file named by OpenTextDir1c.
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
 
         If TextBox312.Text <> "" Then
             ' The term is lowercased here, and the scan also builds an uppercase copy of it.
@@ -165,7 +165,7 @@ Partial Public Class dalderixInventorySto
             Dim Filler2 As Integer
             Filler2 = 0
             FillerLength = 0
-            StockReader = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New System.IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
             SearchStr = DirS0.ToUpper
@@ -185,7 +185,7 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor()
         FF1 = 0
         Srcount = 0
-        StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
         ' The results file is overwritten on every search. StreamWriter with Encoding.UTF8 writes
         ' a 3-byte byte order mark ahead of the records.
         ResultWriter = New IO.StreamWriter(OpenDataDirData & "\DalderixProductDataTemp.txt", False, Encoding.UTF8)
@@ -196,7 +196,7 @@ Partial Public Class dalderixInventorySto
             ' against both lowercase and uppercase bytes. Otherwise only the lowercase bytes are
             ' used.
             If DigNum = 1 Then
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 SearchStr = DirS0.ToUpper
                 Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                 ' Offsets start at 3 to pass the three bytes of a UTF-8 byte order mark. Fj is
@@ -245,14 +245,14 @@ Partial Public Class dalderixInventorySto
                         If FF22 = Dirsptr.Length Then
                             ' Only a marker offset inside the file is read.
                             If Fj22 < FillerLength Then
-                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 RecordReader.BaseStream.Position = Fj22
                                 ' A separate reader fetches the full record, so the chunk buffer
                                 ' and the position of StockReader stay untouched. The line is copied as
                                 ' is to the results file.
-                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordLine = RecordReader.ReadLine.ToString
                                 RecordReader.Close()
-                                ResultWriter.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(RecordLine)
                                 Srcount = Srcount + 1
                             End If
 
@@ -297,7 +297,7 @@ Partial Public Class dalderixInventorySto
             Else
                 ' This is the same scan as above, but terms without such characters compare only
                 ' the lowercase bytes.
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
 
                 Fj = 3
                 FF1 = 0
@@ -329,11 +329,11 @@ Partial Public Class dalderixInventorySto
                         Next
                         If FF22 = Dirsptr.Length Then
                             If Fj22 < FillerLength Then
-                                RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                 RecordReader.BaseStream.Position = Fj22
-                                FillerSeq = RecordReader.ReadLine.ToString
+                                RecordLine = RecordReader.ReadLine.ToString
                                 RecordReader.Close()
-                                ResultWriter.WriteLine(FillerSeq)
+                                ResultWriter.WriteLine(RecordLine)
                                 Srcount = Srcount + 1
                             End If
                             Fj23 = Fj23 + 1
@@ -373,7 +373,7 @@ Partial Public Class dalderixInventorySto
             ' checked against the range.
             If TextBox312.Text <> "" Then
                 If DigNum = 1 Then
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                     SearchStr = DirS0.ToUpper
                     Dirs2 = System.Text.Encoding.UTF8.GetBytes(SearchStr)
                     Fj = 3
@@ -406,20 +406,20 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
-                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordLine = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
                                     ' The record date is the 8 characters after the first '~', in
                                     ' yyyyMMdd form. It is compared as a string against DtS2 and
                                     ' DtS3, and both ends are inclusive.
-                                    Dates_j = FillerSeq.IndexOf("~")
+                                    Dates_j = RecordLine.IndexOf("~")
                                     ' A line too short to hold the date is skipped without a
                                     ' message.
                                     Try
-                                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            ResultWriter.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(RecordLine)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -458,7 +458,7 @@ Partial Public Class dalderixInventorySto
                     StockReader.Close()
                 Else
 
-                    StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                    StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
 
                     Fj = 3
                     FF1 = 0
@@ -490,16 +490,16 @@ Partial Public Class dalderixInventorySto
                             Next
                             If FF22 = Dirsptr.Length Then
                                 If Fj22 < FillerLength Then
-                                    RecordReader = New IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                                    RecordReader = New IO.StreamReader(RecordFile, System.Text.Encoding.UTF8)
                                     RecordReader.BaseStream.Position = Fj22
-                                    FillerSeq = RecordReader.ReadLine.ToString
+                                    RecordLine = RecordReader.ReadLine.ToString
                                     RecordReader.Close()
-                                    Dates_j = FillerSeq.IndexOf("~")
+                                    Dates_j = RecordLine.IndexOf("~")
                                     Try
-                                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
 
                                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                                            ResultWriter.WriteLine(FillerSeq)
+                                            ResultWriter.WriteLine(RecordLine)
                                             Srcount = Srcount + 1
                                         End If
                                     Catch ex As Exception
@@ -540,14 +540,14 @@ Partial Public Class dalderixInventorySto
             Else
                 ' With a date range only there is no term to scan for, so the file is read line by
                 ' line and each line's date is tested.
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 Do While Not (StockReader.Peek = -1)
-                    FillerSeq = StockReader.ReadLine.ToString
-                    Dates_j = FillerSeq.IndexOf("~")
+                    RecordLine = StockReader.ReadLine.ToString
+                    Dates_j = RecordLine.IndexOf("~")
                     Try
-                        SearchText1 = FillerSeq.Substring(Dates_j + 1, 8)
+                        SearchText1 = RecordLine.Substring(Dates_j + 1, 8)
                         If (SearchText1 >= DtS2) And (SearchText1 <= DtS3) Then
-                            ResultWriter.WriteLine(FillerSeq)
+                            ResultWriter.WriteLine(RecordLine)
                             Srcount = Srcount + 1
                         End If
                     Catch ex As Exception
@@ -573,23 +573,23 @@ Partial Public Class dalderixInventorySto
         End If
         ' DirS0 is cleared so the next search starts without the last term.
         DirS0 = ""
-        OpenTextDir1 = OpenDataDirData & "\DalderixProductDataTemp.txt"
-        If System.IO.File.Exists(OpenTextDir1) Then
-            StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+        RecordFile = OpenDataDirData & "\DalderixProductDataTemp.txt"
+        If System.IO.File.Exists(RecordFile) Then
+            StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
             FillerLength = CInt(StockReader.BaseStream.Length)
             StockReader.Close()
-            LGrid1 = FillerLength
-            DgId1 = 3
-            UpButtom = 0
-            Countd1 = 0
+            RecordFileLength = FillerLength
+            TopOffset = 3
+            SelectedRow = 0
+            TopIndex = 0
             DataSeqNo = 0
             ' A length of 3 or less means no bytes beyond the byte order mark, so nothing is read.
             If (FillerLength > 3) Then
-                ComputeLength()
-                StockReader = New System.IO.StreamReader(OpenTextDir1, Encoding.UTF8)
+                CountRecordLines()
+                StockReader = New System.IO.StreamReader(RecordFile, Encoding.UTF8)
                 ' The 3-byte byte order mark is skipped before the first record is read.
                 StockReader.BaseStream.Position = 3
-                FillerSeq = Trim(StockReader.ReadLine.ToString())
+                RecordLine = Trim(StockReader.ReadLine.ToString())
             End If
         End If
         If ButtomRecord >= 0 Then
@@ -603,7 +603,7 @@ Partial Public Class dalderixInventorySto
         CheckBox5.Visible = False
         m_picker1.Visible = False
         m_picker2.Visible = False
-        GotNo1 = 0
+        IgnoreScroll = 0
         Menu = MainMenu614
         TabA = 313
         MenuItem616.Text = Translate("Done", LanguageMark)
@@ -683,7 +683,7 @@ Partial Public Class dalderixInventorySto
                     ' unchanged.
                     If Tab5 = 6 Then
 
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                         Menu = MainMenu6
                     ElseIf Tab5 = 7 Then
                         Menu = MainMenu7
@@ -697,7 +697,7 @@ Partial Public Class dalderixInventorySto
                     Panel312.Visible = False
                     If Tab5 = 6 Then
                         Menu = MainMenu6
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                     ElseIf Tab5 = 7 Then
 
                         Menu = MainMenu7
@@ -711,7 +711,7 @@ Partial Public Class dalderixInventorySto
                     Panel312.Visible = False
                     If Tab5 = 6 Then
                         Menu = MainMenu6
-                        Me.Text = FillerNew
+                        Me.Text = NewTitle
                     ElseIf Tab5 = 7 Then
                         Menu = MainMenu7
                     End If

@@ -4,22 +4,22 @@ Imports System.Text
 ''' <summary>
 ''' The stock file's list and records: a stock record is
 ''' "^No ~yyyymmddHHmmss~|Barcode~Name~Unit~Quantity~Price~Amount~Class~Location~" and its key the
-''' text up to the second "~". OpenTextDir1 is the stock file, OpenTextDir1b the temp file,
+''' text up to the second "~". RecordFile is the stock file, TempRecordFile the temp file,
 ''' OpenTextDir2 the product file.
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
     Private TabA As Integer
-    Private FillerS3 As String
-    Private FillerPos As String
-    Private FillerSeqSearch As String
-    Private TimeT3 As Integer
+    Private TitlePrefix As String
+    Private ChunkCounts As String
+    Private LastTapKey As String
+    Private LastTapTime As Integer
 
     Private Sub dalderixInventorySto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Point1 As New Point
         Tab9 = 0 : Tab21 = 0 : ButtomRecord = -1
-        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        RecordLine = "" : SelectedKey = "" : SelectedRecord = ""
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
         Panel2.Location = Point1 : Panel2.Visible = True
         MenuItem20.Checked = True
         Label11.Text = Translate("File", LanguageMark)
@@ -86,25 +86,25 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         If Trim(TextBox10.Text) = "" Then Exit Sub
         If TextBox10.Text.IndexOf(".") < 0 Then
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text) & ".txt"
         Else
-            OpenTextDir1 = OpenDataDirStock & "\" & Trim(TextBox10.Text)
+            RecordFile = OpenDataDirStock & "\" & Trim(TextBox10.Text)
         End If
-        OpenTextDir1c = OpenTextDir1
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
-        FillerS3 = Trim(TextBox10.Text) & " "
-        FillerSeq = "" : FillerSeqNotext = "" : EditFillerText = ""
-        UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : DgId1 = 3
-        If File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        OpenTextDir1c = RecordFile
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
+        TitlePrefix = Trim(TextBox10.Text) & " "
+        RecordLine = "" : SelectedKey = "" : SelectedRecord = ""
+        SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : DataLong = 0 : ButtomRecord = -1 : TopOffset = 3
+        If File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             Dim FileLength As Integer = StockReader.BaseStream.Length : StockReader.Close()
             ' Only the byte order mark: no record, so the file goes.
             If FileLength > 3 Then
-                ComputeLength()
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-                StockReader.BaseStream.Position = 3 : FillerSeq = Trim(StockReader.ReadLine())
+                CountRecordLines()
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+                StockReader.BaseStream.Position = 3 : RecordLine = Trim(StockReader.ReadLine())
             Else
-                File.Delete(OpenTextDir1)
+                File.Delete(RecordFile)
             End If
         End If
         Panel2.Visible = False
@@ -115,8 +115,8 @@ Partial Public Class dalderixInventorySto
         If ButtomRecord >= 0 Then
             InitDraw3()
         Else
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
-            Me.Text = FillerS3 & "0/0"
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
+            Me.Text = TitlePrefix & "0/0"
         End If
         Label22.Focus()
     End Sub
@@ -143,17 +143,17 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Counts records as CR bytes from offset 3, as the product screen's ComputeLength: DataLong,
-    ''' ButtomRecord and ButtomRecord6, LGrid1 the file length; above 1,000,000 bytes FillerPos keeps
+    ''' Counts records as CR bytes from offset 3, as the product screen's CountRecordLines: DataLong,
+    ''' ButtomRecord and ButtomRecord6, RecordFileLength the file length; above 1,000,000 bytes ChunkCounts keeps
     ''' the running count at the end of each 100000-byte chunk in 7 digits.
     ''' </summary>
-    Public Function ComputeLength()
-        LGrid1 = CountRecords(OpenTextDir1, FillerPos)
+    Public Function CountRecordLines()
+        RecordFileLength = CountRecords(RecordFile, ChunkCounts)
         ButtomRecord = DataLong : ButtomRecord6 = DataLong + 1
     End Function
 
     ''' <summary>
-    ''' The product list's counts, as ComputeLength counts the stock file: ADataLong, AButtomRecord,
+    ''' The product list's counts, as CountRecordLines counts the stock file: ADataLong, AButtomRecord,
     ''' AButtomRecord6, ALGrid1 and FillerPos1 of OpenTextDir2. DataLong is borrowed as the counter.
     ''' </summary>
     Public Function ComputeLengthA()
@@ -182,7 +182,7 @@ Partial Public Class dalderixInventorySto
                 tcount = FileLength - StartFindRec : ReDim FindArea(tcount)
             End If
             StockReader.BaseStream.Read(FindArea, 0, tcount) : StockReader.Close()
-            FindLength(FindArea)
+            CountLineEnds(FindArea)
             If FileLength > 1000000 Then Pos = Pos & DataLong.ToString("0000000")
             StartFindRec = StartFindRec + 100000
         Loop Until StartFindRec >= FileLength
@@ -192,7 +192,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Adds the CR bytes of list to DataLong and returns the running total.
     ''' </summary>
-    Function FindLength(ByVal list() As Byte) As Integer
+    Function CountLineEnds(ByVal list() As Byte) As Integer
         Dim Index As Integer
         For Index = 0 To list.Length - 1
             If list(Index) = 13 Then DataLong = DataLong + 1
@@ -205,7 +205,7 @@ Partial Public Class dalderixInventorySto
     ''' Returns the byte offset of the (Posin + 1)-th Marker after the byte order mark of Sfn, or -1.
     ''' DataLong is borrowed as the counter and put back.
     ''' </summary>
-    Public Function ComputeLengthBe(ByVal Sfn As String, ByVal Posin As Integer, ByVal Marker As String)
+    Public Function RecordOffset(ByVal Sfn As String, ByVal Posin As Integer, ByVal Marker As String)
         Dim Find1, ReadTot, linew, getchar, tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
@@ -221,7 +221,7 @@ Partial Public Class dalderixInventorySto
                 getchar = ReadTot - linew : ReDim list(getchar)
             End If
             finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
-            Find1 = FindLengthBe(list, Posin, Marker)
+            Find1 = FindRecordMark(list, Posin, Marker)
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
         DataLong = tempvar
@@ -230,9 +230,9 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' As ComputeLengthBe, from byte ComePos with the count preset to ComeBefore.
+    ''' As RecordOffset, from byte ComePos with the count preset to ComeBefore.
     ''' </summary>
-    Public Function ComputeLengthBe1(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
+    Public Function RecordOffsetFrom(ByVal Sfn As String, ByVal Posin As Integer, ByVal ComePos As Integer, ByVal ComeBefore As Integer)
         Dim Find1, ReadTot, linew, getchar, tempvar As Integer
         Dim list(100000) As Byte
         tempvar = DataLong
@@ -248,7 +248,7 @@ Partial Public Class dalderixInventorySto
                 getchar = ReadTot - linew : ReDim list(getchar)
             End If
             finfo1.BaseStream.Read(list, 0, getchar) : finfo1.Close()
-            Find1 = FindLengthBe(list, Posin, "^")
+            Find1 = FindRecordMark(list, Posin, "^")
             If Find1 < 0 Then linew = linew + 100000
         Loop Until linew >= ReadTot Or Find1 >= 0
         DataLong = tempvar
@@ -259,7 +259,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Counts Marker bytes of list into DataLong; returns the index where DataLong reaches Posin1, or -1.
     ''' </summary>
-    Public Function FindLengthBe(ByVal list() As Byte, ByVal Posin1 As Integer, ByVal Marker As String) As Int32
+    Public Function FindRecordMark(ByVal list() As Byte, ByVal Posin1 As Integer, ByVal Marker As String) As Int32
         Dim lin23 As Integer
         Dim str1() As Byte = Encoding.UTF8.GetBytes(Marker)
         For lin23 = 0 To list.Length - 1
@@ -325,10 +325,10 @@ Partial Public Class dalderixInventorySto
     End Function
     ''' <summary>
     ''' Fills DisplayText with one page of up to five stock records and draws it with DataDraw's stock
-    ''' layout (DrawMode 0). FillerSeq holds the top record and StockReader stands just past it; this reads
-    ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row UpButtom,
-    ''' or with Upbot the row whose key is EditFillerText; its key goes to FillerSeqNotext and its
-    ''' line to EditFillerText.
+    ''' layout (DrawMode 0). RecordLine holds the top record and StockReader stands just past it; this reads
+    ''' the next four lines and closes StockReader. The selected row ("B~", the others "W~") is row SelectedRow,
+    ''' or with SelectByKey the row whose key is SelectedRecord; its key goes to SelectedKey and its
+    ''' line to SelectedRecord.
     ''' </summary>
     Private Sub InitDraw3()
         Dim i As Integer
@@ -341,29 +341,29 @@ Partial Public Class dalderixInventorySto
         DrawMode = 0
         OverSeqGameNo = 1 : QuantityNO = 1
         TileWidth = 480 : TileHeight = 264
-        GotNo1 = 1
+        IgnoreScroll = 1
         VScrollBar1.Maximum = ButtomRecord - 5 + 4
-        VScrollBar1.Value = Countd1
-        GotNo1 = 0
+        VScrollBar1.Value = TopIndex
+        IgnoreScroll = 0
         VScrollBar1.BringToFront()
-        aa1 = FillerSeq
+        aa1 = RecordLine
         For i = 0 To 4
             If i > 0 Then
-                If Countd1 + i >= DataLong Then Exit For
+                If TopIndex + i >= DataLong Then Exit For
                 aa1 = StockReader.ReadLine()
             End If
             dd1 = Trim(aa1.Substring(0, aa1.IndexOf("~", aa1.IndexOf("~") + 1) + 1))
-            If (Upbot = 0 And i = UpButtom) Or (Upbot <> 0 And dd1 = EditFillerText) Then
-                UpButtom = i
+            If (SelectByKey = 0 And i = SelectedRow) Or (SelectByKey <> 0 And dd1 = SelectedRecord) Then
+                SelectedRow = i
                 DisplayText(i) = "B~" & aa1 & "~"
-                FillerSeqNotext = dd1
-                EditFillerText = aa1
-                Me.Text = FillerS3 & CStr(Countd1 + 1 + i) & "/" & CStr(DataLong)
+                SelectedKey = dd1
+                SelectedRecord = aa1
+                Me.Text = TitlePrefix & CStr(TopIndex + 1 + i) & "/" & CStr(DataLong)
             Else
                 DisplayText(i) = "W~" & aa1 & "~"
             End If
         Next i
-        Upbot = 0
+        SelectByKey = 0
         StockReader.Close()
         Dim Draw1 As New DataDraw(0)
         Draw1.setLocation(0)
@@ -374,17 +374,17 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Moves to the last page, as AEndPos for the product list: DgId1 ends at the page's first record.
+    ''' Moves to the last page, as AEndPos for the product list: TopOffset ends at the page's first record.
     ''' </summary>
     Public Function EndPos()
         Dim xPos1, CountLF, OldPoint, NewPoint As Int32
-        UpButtom = 0
-        Countd1 = 0
-        DgId1 = 3
+        SelectedRow = 0
+        TopIndex = 0
+        TopOffset = 3
         If ButtomRecord > 4 Then
-            Countd1 = ButtomRecord - 5
-            UpButtom = 4
-            xPos1 = LGrid1
+            TopIndex = ButtomRecord - 5
+            SelectedRow = 4
+            xPos1 = RecordFileLength
             NewPoint = xPos1 - 4096
             OldPoint = 4096
             If NewPoint < 0 Then
@@ -393,7 +393,7 @@ Partial Public Class dalderixInventorySto
             End If
             Dim WindowBytes(OldPoint) As Byte
             Dim WindowText As String
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             StockReader.BaseStream.Seek(NewPoint, SeekOrigin.Begin)
             StockReader.BaseStream.Read(WindowBytes, 0, OldPoint)
             StockReader.Close()
@@ -410,33 +410,33 @@ Partial Public Class dalderixInventorySto
                 End If
             Loop Until CountLF >= 6 Or OldPoint <= 0
             If CountLF < 6 Then
-                Countd1 = 0
+                TopIndex = 0
             Else
                 OldPoint = Encoding.UTF8.GetBytes(WindowText.Substring(OldPoint + 2)).Length
-                DgId1 = xPos1 - OldPoint
+                TopOffset = xPos1 - OldPoint
             End If
         End If
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
-        FillerSeq = StockReader.ReadLine()
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+        StockReader.BaseStream.Position = TopOffset
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
     End Function
 
     ''' <summary>
-    ''' Loads the page at the scroll position, as the product screen's; nothing while GotNo1 is set.
+    ''' Loads the page at the scroll position, as the product screen's; nothing while IgnoreScroll is set.
     ''' </summary>
     Private Sub VScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Dim V, Vtemp1, ComePos, ComeBefore, LastSeekPos As Integer
-        If GotNo1 <> 0 Then Exit Sub
-        Countd1 = VScrollBar1.Value
-        If FillerPos = "" Then
-            DgId1 = ComputeLengthBe(OpenTextDir1, Countd1, "^")
+        If IgnoreScroll <> 0 Then Exit Sub
+        TopIndex = VScrollBar1.Value
+        If ChunkCounts = "" Then
+            TopOffset = RecordOffset(RecordFile, TopIndex, "^")
         Else
-            ' FillerPos holds the count at the end of each 100000-byte chunk: the scan starts at the
+            ' ChunkCounts holds the count at the end of each 100000-byte chunk: the scan starts at the
             ' chunk before the first count above the position.
-            For V = 0 To FillerPos.Length - 1 Step 7
-                Vtemp1 = FillerPos.Substring(V, 7)
-                If Vtemp1 > Countd1 Then
+            For V = 0 To ChunkCounts.Length - 1 Step 7
+                Vtemp1 = ChunkCounts.Substring(V, 7)
+                If Vtemp1 > TopIndex Then
                     ComeBefore = ComePos * 100000 + 3
                     Exit For
                 End If
@@ -444,15 +444,15 @@ Partial Public Class dalderixInventorySto
                 ComePos = ComePos + 1
             Next V
             If ComePos = 0 Then
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1 + 1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex + 1, ComeBefore, LastSeekPos)
             Else
-                DgId1 = ComputeLengthBe1(OpenTextDir1, Countd1, ComeBefore, LastSeekPos)
+                TopOffset = RecordOffsetFrom(RecordFile, TopIndex, ComeBefore, LastSeekPos)
             End If
         End If
-        If DgId1 < 3 Then DgId1 = 3
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
-        FillerSeq = StockReader.ReadLine()
+        If TopOffset < 3 Then TopOffset = 3
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+        StockReader.BaseStream.Position = TopOffset
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
     End Sub
 
@@ -464,18 +464,18 @@ Partial Public Class dalderixInventorySto
         Dim Row, TapTime As Integer
         Dim Again As Boolean
         TapTime = Now.Hour * 3600 + Now.Minute * 60 + Now.Second
-        Again = TimeT3 + 2 >= TapTime
-        TimeT3 = TapTime
+        Again = LastTapTime + 2 >= TapTime
+        LastTapTime = TapTime
         Row = Int(e.Y * 1.06 / 51)
         If Row >= 5 Then Row = 4
         If Row < ButtomRecord Then
-            UpButtom = Row
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            StockReader.BaseStream.Position = DgId1
-            FillerSeq = StockReader.ReadLine()
+            SelectedRow = Row
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+            StockReader.BaseStream.Position = TopOffset
+            RecordLine = StockReader.ReadLine()
             InitDraw3()
-            If Again And FillerSeqSearch = FillerSeqNotext And Tab9 = 0 Then EditMode()
-            FillerSeqSearch = FillerSeqNotext
+            If Again And LastTapKey = SelectedKey And Tab9 = 0 Then EditMode()
+            LastTapKey = SelectedKey
         End If
     End Sub
 
@@ -489,8 +489,8 @@ Partial Public Class dalderixInventorySto
         Tab5 = 6
         MenuItem16.Text = Translate("Done", LanguageMark)
         MenuItem68.Text = Translate("Save", LanguageMark)
-        FillerNew = Translate("New", LanguageMark)
-        Me.Text = FillerNew : Menu = MainMenu6
+        NewTitle = Translate("New", LanguageMark)
+        Me.Text = NewTitle : Menu = MainMenu6
         TextBox1.Focus()
     End Sub
 
@@ -505,11 +505,11 @@ Partial Public Class dalderixInventorySto
     ''' New(Protect): the add form filled from the selected record, its date too.
     ''' </summary>
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle) : Label22.Focus() : Exit Sub
         End If
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         ShowAddForm()
     End Sub
 
@@ -523,8 +523,8 @@ Partial Public Class dalderixInventorySto
         If ButtomRecord > 0 Then
             EndPos()
         Else
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
-            Me.Text = FillerS3 & "0/0"
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
+            Me.Text = TitlePrefix & "0/0"
         End If
         Panel1.Visible = False : Panel6.Visible = False
         Menu = MainMenu1
@@ -537,12 +537,12 @@ Partial Public Class dalderixInventorySto
     ''' </summary>
     Public Function EditMode()
         Dim Point1 As New Point
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Label22.Focus() : Exit Function
         End If
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         FillerMeText = Me.Text
         Panelp2.Visible = False
         Panel6.Location = Point1 : Panel1.Location = Point1
@@ -556,7 +556,7 @@ Partial Public Class dalderixInventorySto
         MenuItem41.Text = Translate("View image", LanguageMark)
         MenuItem42.Text = Translate("Delete image", LanguageMark)
         ' The photo is named by the key without "^", spaces and "~".
-        Filler = OpenDataDirStockPhoto & "\" & FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
+        Filler = OpenDataDirStockPhoto & "\" & SelectedKey.Replace("~", "").Replace(" ", "").Substring(1) & ".jpg"
         MenuItem41.Enabled = File.Exists(Filler) : MenuItem42.Enabled = File.Exists(Filler)
         Tab5 = 7
         TextBox1.Focus()
@@ -573,12 +573,12 @@ Partial Public Class dalderixInventorySto
         Dim Point1 As New Point
         ListBitmap = New Bitmap(480, 264)
         Panelp2.Location = Point1 : Panelp2.Visible = True
-        If Countd1 < 1 Then
-            UpButtom = 0 : Countd1 = 0 : DataSeqNo = 0 : DgId1 = 3
+        If TopIndex < 1 Then
+            SelectedRow = 0 : TopIndex = 0 : DataSeqNo = 0 : TopOffset = 3
         End If
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-        StockReader.BaseStream.Position = DgId1
-        FillerSeq = StockReader.ReadLine()
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+        StockReader.BaseStream.Position = TopOffset
+        RecordLine = StockReader.ReadLine()
         InitDraw3()
         Panel1.Visible = False : Panel6.Visible = False
         Menu = MainMenu1

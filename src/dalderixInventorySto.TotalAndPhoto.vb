@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
-    Private FillerSeqNoJpg As String
+    Private ImportPhotoPath As String
     ''' <summary>
     ''' Where the photo view goes back to: 0 the list, 7 the edit form.
     ''' </summary>
@@ -24,13 +24,13 @@ Partial Public Class dalderixInventorySto
         Dim Day, Product As String
         ' Day in slots 0 to 3, month in 4 to 7: quantity, amount, records, the product's quantity.
         Dim Sums(7) As Double
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        Fields = EditFillerText.Split("~"c)
+        Fields = SelectedRecord.Split("~"c)
         Product = Fields(0) : Day = Fields(1).Substring(0, 8)
-        Dim Sr96 As New StreamReader(OpenTextDir1, Encoding.UTF8)
+        Dim Sr96 As New StreamReader(RecordFile, Encoding.UTF8)
         Sr96.BaseStream.Position = 3
         For i As Integer = 0 To DataLong - 1
             Fields = Trim(Sr96.ReadLine()).Split("~"c)
@@ -51,7 +51,7 @@ Partial Public Class dalderixInventorySto
             DisplayText(100) = DisplayText(100) & Dates(Panel \ 4) & "~" & FormatNumber(Sums(Panel), DecimalPlaces, -1, -1, -1) & "~" & FormatNumber(Sums(Panel + 1), DecimalPlaces, -1, -1, -1) & "~"
             DisplayText(100) = DisplayText(100) & Sums(Panel + 2) & "~" & FormatNumber(Sums(Panel + 3), DecimalPlaces, -1, -1, -1) & "~"
         Next
-        TotalBitmap = MakeBitmap1(Color.White, 10, 30)
+        TotalBitmap = MakeWhiteBitmap(Color.White, 10, 30)
         Dim Tile As New MTotDraw(0)
         PictureBox2.Image = TotalBitmap
         Label23.Text = Translate("Total", LanguageMark)
@@ -74,14 +74,14 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     Private Function StockPhoto() As String
-        Return OpenDataDirStockPhoto & "\" & Trim(FillerSeqNotext.Replace("~", "").Replace(" ", "").Substring(1)) & ".jpg"
+        Return OpenDataDirStockPhoto & "\" & Trim(SelectedKey.Replace("~", "").Replace(" ", "").Substring(1)) & ".jpg"
     End Function
 
     ''' <summary>
     ''' Shows the selected record's photo in Panel4 with MainMenu8, read through a FileStream.
     ''' </summary>
     Public Sub ViewImage()
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -136,7 +136,7 @@ Partial Public Class dalderixInventorySto
         ListView3.Items.Clear()
         ListView3.FullRowSelect = True
         ListView3.Columns.Add(New ColHeader(Translate("File", LanguageMark) & "(jpg)", 236, HorizontalAlignment.Left, True))
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label20.Text = ""
         Label19.Text = Translate("Folder", LanguageMark)
         MenuItem44.Text = Translate("Done", LanguageMark)
@@ -152,7 +152,7 @@ Partial Public Class dalderixInventorySto
         FullDir = e.Node.FullPath
         If FullDir.IndexOf("My Documents") >= 0 Then FillerDir1 = "\" & FullDir Else FillerDir1 = FillerDir0 & "\" & FullDir
         ListView3.Items.Clear()
-        FillerSeqNoJpg = ""
+        ImportPhotoPath = ""
         Label20.Text = ""
         For Each p1 As FileInfo In New DirectoryInfo(FillerDir1).GetFiles("*.jpg")
             ListView3.Items.Add(New ListViewItem(p1.Name))
@@ -161,14 +161,14 @@ Partial Public Class dalderixInventorySto
     End Sub
 
     ''' <summary>
-    ''' Keeps the chosen picture in FillerSeqNoJpg and shows its date and size in Label20.
+    ''' Keeps the chosen picture in ImportPhotoPath and shows its date and size in Label20.
     ''' </summary>
     Private Sub ListView3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView3.SelectedIndexChanged
         Dim Size_file As Integer
         If ListView3.SelectedIndices.Count > 0 Then
-            FillerSeqNoJpg = FillerDir1 & "\" & ListView3.FocusedItem.SubItems(0).Text
-            Filler = File.GetLastWriteTime(FillerSeqNoJpg).ToString("yyyy/M/d")
-            Size_file = New FileInfo(FillerSeqNoJpg).Length
+            ImportPhotoPath = FillerDir1 & "\" & ListView3.FocusedItem.SubItems(0).Text
+            Filler = File.GetLastWriteTime(ImportPhotoPath).ToString("yyyy/M/d")
+            Size_file = New FileInfo(ImportPhotoPath).Length
             If Fix(Size_file / 1024) > 0 Then
                 Filler = Filler & "   " & Fix(Size_file / 1024) & "KB  " & (Size_file Mod 1024) & "Bytes"
             Else
@@ -182,14 +182,14 @@ Partial Public Class dalderixInventorySto
     ''' Accept: copies the chosen picture as the record's photo, asking before it replaces one.
     ''' </summary>
     Private Sub MenuItem45_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
-        If FillerSeqNoJpg = "" Then
+        If ImportPhotoPath = "" Then
             MsgBox(Translate("File not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
         If File.Exists(StockPhoto()) Then
             If MsgBox(Translate("Do you want to overwrite existing file?", LanguageMark), MsgBoxStyle.YesNo, MessageTitle) = MsgBoxResult.No Then Exit Sub
         End If
-        File.Copy(FillerSeqNoJpg, StockPhoto(), True)
+        File.Copy(ImportPhotoPath, StockPhoto(), True)
         MenuItem41.Enabled = True
         MenuItem42.Enabled = True
         MenuItem44_Click(sender, e)
@@ -207,7 +207,7 @@ Partial Public Class dalderixInventorySto
     ''' the edit form (MenuItem42: View and Delete image are disabled).
     ''' </summary>
     Private Sub MenuItem57_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem57.Click, MenuItem42.Click
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             MsgBox(Translate("Data not found.", LanguageMark), MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
@@ -224,9 +224,9 @@ Partial Public Class dalderixInventorySto
             MenuItem41.Enabled = False
             MenuItem42.Enabled = False
         Else
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
-            StockReader.BaseStream.Position = DgId1
-            FillerSeq = StockReader.ReadLine()
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
+            StockReader.BaseStream.Position = TopOffset
+            RecordLine = StockReader.ReadLine()
             InitDraw3()
         End If
     End Sub

@@ -16,17 +16,17 @@ Partial Public Class dalderixInventorySto
     ''' to the front, and a value already listed moves to the front. If the file is missing, it is
     ''' created holding just ",value,".
     ''' </summary>
-    Public Function WriteUnitData(ByVal Strt1 As String, ByVal Strt2 As String)
+    Public Function WriteUnitData(ByVal ListFile As String, ByVal ListEntry As String)
         ' Wrapping the value in commas makes IndexOf match a whole entry only, so "kg" does not
         ' match inside ",kgs,".
-        Dim Strt3 As String = "," & Strt2 & ","
+        Dim Strt3 As String = "," & ListEntry & ","
         Dim Sw1 As StreamWriter
-        If File.Exists(Strt1) = False Then
-            Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+        If File.Exists(ListFile) = False Then
+            Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
             Sw1.WriteLine(Strt3)
             Sw1.Close()
         Else
-            Dim Sr1 As New StreamReader(Strt1, System.Text.Encoding.Default)
+            Dim Sr1 As New StreamReader(ListFile, System.Text.Encoding.Default)
             Filler = Sr1.ReadLine.ToString
             Sr1.Close()
             ' Fp4 = 0 means the value is already first, so the file is left untouched.
@@ -34,7 +34,7 @@ Partial Public Class dalderixInventorySto
             If Fp4 < 0 Then
                 ' The stored line already starts with a comma, so prepending ",value" keeps the
                 ' shape: ",box," with "pcs" becomes ",pcs,box,".
-                Filler = "," & Strt2 & Filler
+                Filler = "," & ListEntry & Filler
                 ' Past 300 characters the oldest entry is dropped. Searching back from Length-2
                 ' skips the trailing comma and finds the comma before the last entry, and the cut
                 ' keeps that comma. Only one entry is dropped per call.
@@ -42,14 +42,14 @@ Partial Public Class dalderixInventorySto
                     Dim Fp1 As Integer = Filler.LastIndexOf(",", Filler.Length - 2)
                     Filler = Filler.Substring(0, Fp1 + 1)
                 End If
-                Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                 Sw1.WriteLine(Filler)
                 Sw1.Close()
             Else
                 If Fp4 > 0 Then
                     Filler = Filler.Replace(Strt3, ",")
-                    Filler = "," & Strt2 & Filler
-                    Sw1 = New StreamWriter(Strt1, False, System.Text.Encoding.UTF8)
+                    Filler = "," & ListEntry & Filler
+                    Sw1 = New StreamWriter(ListFile, False, System.Text.Encoding.UTF8)
                     Sw1.WriteLine(Filler)
                     Sw1.Close()
                 End If
@@ -184,7 +184,7 @@ Partial Public Class dalderixInventorySto
         ' Takes the 6 characters before the closing "~" of the loaded key, so "^A1
         ' ~yyyymmdd000123~" gives "000123". The new key keeps this suffix. The loaded key must be
         ' at least 7 characters long.
-        Dim Cut1 As String = FillerSeqNotext.Substring(FillerSeqNotext.Length - 7, 6)
+        Dim Cut1 As String = SelectedKey.Substring(SelectedKey.Length - 7, 6)
 
 
         MStore3 = MStore3 & Cut1
@@ -199,19 +199,19 @@ Partial Public Class dalderixInventorySto
         ShowWaitCursor()
 
         ' Same key: the record is replaced in place.
-        If MStore2 = FillerSeqNotext Then
+        If MStore2 = SelectedKey Then
             TempField = ""
-            R1 = FillerWriteFile22(MStore2, MStore4)
-            FillerWriteFile4(LView3)
+            R1 = FindRecordPlace(MStore2, MStore4)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 1
-            ' FillerWriteFile22 returns -2 when the key is found.
+            ' FindRecordPlace returns -2 when the key is found.
             If R1 <> -2 Then
                 HideWaitCursor()
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
+            ReplaceRecordInTemp(FoundKeyOffset)
             StockReader.Close()
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
@@ -219,24 +219,24 @@ Partial Public Class dalderixInventorySto
             If Rmsg = MsgBoxResult.No Then Exit Sub
 
         Else
-            Dim TempFl As String = FillerSeqNotext
+            Dim TempFl As String = SelectedKey
             ' A temp file left over from an earlier run is removed before the first pass.
             If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
                 File.Delete(OpenDataDirData & "\TempProductData1.txt")
             End If
-            OpenTextDir1 = OpenTextDir1c
+            RecordFile = OpenTextDir1c
 
-            OpenTextDir1b = OpenDataDirData & "\TempProductData1.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData1.txt"
             ' First pass: writes TempProductData1.
-            R1 = FillerWriteFile21(TempField)
-            FillerWriteFile4(LView3)
+            R1 = FindSelectedRecord(TempField)
+            FindNextRecordStart(FoundKeyOffset)
             LView2 = 2
 
             If R1 <> -2 Then
                 ReadData(MStore4)
                 HideWaitCursor()
-                OpenTextDir1 = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenTextDir1c
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data not found.", LanguageMark)
                 MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
@@ -244,40 +244,40 @@ Partial Public Class dalderixInventorySto
 
                 Exit Sub
             End If
-            FillerWriteFile3(LView3)
-            Dim Fps1 As New StreamReader(OpenTextDir1b, System.Text.Encoding.UTF8)
+            ReplaceRecordInTemp(FoundKeyOffset)
+            Dim Fps1 As New StreamReader(TempRecordFile, System.Text.Encoding.UTF8)
             Dim FpsId As Integer = Fps1.BaseStream.Length
             Fps1.Close()
             ' 3 bytes is only the UTF-8 byte order mark, meaning no records are left, so the file
             ' is removed.
-            If FpsId <= 3 Then File.Delete(OpenTextDir1b)
+            If FpsId <= 3 Then File.Delete(TempRecordFile)
 
 
             ' Second pass: reads the first pass's output and writes TempProductData.
-            OpenTextDir1 = OpenDataDirData + "\TempProductData1.txt"
-            OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+            RecordFile = OpenDataDirData + "\TempProductData1.txt"
+            TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
             ReadData(MStore4)
-            R1 = FillerWriteFile22(MStore2, MStore4)
+            R1 = FindRecordPlace(MStore2, MStore4)
             ' Here -2 means the new key already exists.
             If R1 = -2 Then
                 HideWaitCursor()
                 StockReader.Close()
-                OpenTextDir1 = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenTextDir1c
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
                 Filler = Translate("Data repeat", LanguageMark)
                 Rmsg = MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
                 Exit Sub
             End If
-            FillerWriteFile1(R1)
+            InsertRecordInTemp(R1)
             HideWaitCursor()
             Filler = Translate("Do you want to update?", LanguageMark)
             Rmsg = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
             If Rmsg = MsgBoxResult.No Then
                 StockReader.Close()
-                OpenTextDir1 = OpenTextDir1c
-                OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+                RecordFile = OpenTextDir1c
+                TempRecordFile = OpenDataDirData & "\TempProductData.txt"
                 Exit Sub
             End If
             ' Photo name = key without "^", spaces and "~": "^A1 ~yyyymmdd000123~" becomes
@@ -306,16 +306,16 @@ Partial Public Class dalderixInventorySto
 
         End If
 
-        OpenTextDir1 = OpenTextDir1c
+        RecordFile = OpenTextDir1c
 
-        OpenTextDir1b = OpenDataDirData & "\TempProductData.txt"
+        TempRecordFile = OpenDataDirData & "\TempProductData.txt"
 
 
         ShowWaitCursor()
-        ' The temp output replaces the data file. Every exit path above resets OpenTextDir1 and
-        ' OpenTextDir1b to these defaults.
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
+        ' The temp output replaces the data file. Every exit path above resets RecordFile and
+        ' TempRecordFile to these defaults.
+        File.Delete(RecordFile)
+        File.Move(TempRecordFile, RecordFile)
 
         If File.Exists(OpenDataDirData & "\TempProductData1.txt") Then
             File.Delete(OpenDataDirData & "\TempProductData1.txt")
@@ -325,7 +325,7 @@ Partial Public Class dalderixInventorySto
         Pnt.Y = 0
         Panelp2.Location = Pnt
         Panelp2.Visible = True
-        UpButtom = 0
+        SelectedRow = 0
         DirS0 = MStore2
 
         Dim Po1 As Object
@@ -341,17 +341,17 @@ Partial Public Class dalderixInventorySto
 
         FP2 = 0
 
-        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
         FP1 = StockReader.BaseStream.Length()
         StockReader.Close()
-        LGrid1 = FP1
+        RecordFileLength = FP1
         ' Scanning starts at 3 to skip the byte order mark. Windows of 100000 bytes advance by
         ' 99950, so they overlap by 50 bytes and a key of up to 50 bytes that straddles a window
         ' boundary is still found.
         FP5 = 3
         Fp6 = -1
         Do
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
             StockReader.BaseStream.Read(Sr12, 0, 100000)
             StockReader.Close()
@@ -365,35 +365,35 @@ Partial Public Class dalderixInventorySto
             RP1 = FP5 - 99950 + Fp6
             FP2 = RP1
             ' The number of "^" bytes before the match is the index of this record.
-            Countd1 = ComputeLength1a(RP1)
+            TopIndex = RecordIndexAt(RP1)
 
-            If Countd1 >= 5 Then
+            If TopIndex >= 5 Then
 
                 ' For a record among the last five, the display is positioned from the end
                 ' (EndPos).
-                If DataLong - 5 < Countd1 Then
-                    DgId1 = RP1
+                If DataLong - 5 < TopIndex Then
+                    TopOffset = RP1
                     Sp2 = 1
-                    Upbot = 1
-                    EditFillerText = MStore2
+                    SelectByKey = 1
+                    SelectedRecord = MStore2
                     EndPos()
                 Else
-                    StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                    StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                     StockReader.BaseStream.Position = FP2
 
-                    FillerSeq = StockReader.ReadLine.ToString
-                    DgId1 = RP1
+                    RecordLine = StockReader.ReadLine.ToString
+                    TopOffset = RP1
                 End If
             Else
 
                 ' Fewer than 5 records precede it, so the display starts at the first record, at
                 ' offset 3.
-                Countd1 = 0
+                TopIndex = 0
                 DataSeqNo = 0
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3
-                FillerSeq = StockReader.ReadLine.ToString
+                TopOffset = 3
+                RecordLine = StockReader.ReadLine.ToString
             End If
 
         End If
@@ -412,8 +412,8 @@ Partial Public Class dalderixInventorySto
         End If
 
         If Sp2 = 0 Then
-            Upbot = 1
-            EditFillerText = MStore2
+            SelectByKey = 1
+            SelectedRecord = MStore2
             InitDraw3()
         End If
 
@@ -434,7 +434,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Counts "^" bytes from offset 3 up to Pg1, reading in 100000-byte blocks.
     ''' </summary>
-    Public Function ComputeLength1a(ByVal Pg1 As Integer)
+    Public Function RecordIndexAt(ByVal Pg1 As Integer)
 
         Dim Sr12(100000) As Byte
         Dim FP5 As Integer
@@ -443,7 +443,7 @@ Partial Public Class dalderixInventorySto
         Dim FP2 As Integer = 0
         FP5 = 3
         Do
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP5, SeekOrigin.Begin)
             FP1 = 100000
 
@@ -455,19 +455,19 @@ Partial Public Class dalderixInventorySto
             End If
             StockReader.BaseStream.Read(Sr12, 0, FP1)
             StockReader.Close()
-            NumCount3 = FindLength1a(Sr12)
+            NumCount3 = CountRecordMarks(Sr12)
             FP2 = FP2 + NumCount3
             FP5 = FP5 + 100000
         Loop Until FP5 >= Pg1
 
-        ComputeLength1a = FP2
+        RecordIndexAt = FP2
     End Function
 
     ''' <summary>
     ''' "^" is a single ASCII byte and never occurs inside a multibyte UTF-8 sequence, so each match
     ''' marks a record start.
     ''' </summary>
-    Public Function FindLength1a(ByVal list() As Byte) As Integer
+    Public Function CountRecordMarks(ByVal list() As Byte) As Integer
         Dim Count As Integer = 0
         Dim Array1(0) As Byte
         Array1 = System.Text.Encoding.Default.GetBytes("^")
@@ -493,19 +493,19 @@ Partial Public Class dalderixInventorySto
             Exit Sub
         End If
 
-        If FillerSeqNotext = "" Then
+        If SelectedKey = "" Then
             Filler = Translate("Data not found.", LanguageMark)
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
 
         ShowWaitCursor()
-        ReadData(EditFillerText)
+        ReadData(SelectedRecord)
         Dim R1 As Integer
         ' Passing the key as both arguments finds the record; -2 means it was found.
-        R1 = FillerWriteFile22(FillerSeqNotext, FillerSeqNotext)
+        R1 = FindRecordPlace(SelectedKey, SelectedKey)
 
-        FillerWriteFile4(LView3)
+        FindNextRecordStart(FoundKeyOffset)
         LView2 = 2
         If R1 <> -2 Then
             HideWaitCursor()
@@ -513,7 +513,7 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Exit Sub
         End If
-        FillerWriteFile3(LView3)
+        ReplaceRecordInTemp(FoundKeyOffset)
         StockReader.Close()
         Dim CountX As Integer
 
@@ -526,7 +526,7 @@ Partial Public Class dalderixInventorySto
         Dot1 = MsgBox(Filler, MsgBoxStyle.YesNo, MessageTitle)
         If Dot1 = MsgBoxResult.No Then Exit Sub
         ShowWaitCursor()
-        Filler = FillerSeqNotext.Replace("~", "")
+        Filler = SelectedKey.Replace("~", "")
         Filler = Filler.Replace(" ", "")
         Filler = Filler.Substring(1)
         Dim StockPhotoSave As String = OpenDataDirStockPhoto & "\" & Trim(Filler) & ".jpg"
@@ -543,24 +543,24 @@ Partial Public Class dalderixInventorySto
         End If
 
 
-        File.Delete(OpenTextDir1)
-        File.Move(OpenTextDir1b, OpenTextDir1)
-        StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+        File.Delete(RecordFile)
+        File.Move(TempRecordFile, RecordFile)
+        StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
 
         CountX = StockReader.BaseStream.Length
         StockReader.Close()
         ' More than 3 bytes means records remain beyond the byte order mark.
         If CountX > 3 Then
-            ComputeLength()
+            CountRecordLines()
         Else
-            FillerSeqNotext = ""
+            SelectedKey = ""
 
-            File.Delete(OpenTextDir1)
-            UpButtom = 0
-            Countd1 = 0
+            File.Delete(RecordFile)
+            SelectedRow = 0
+            TopIndex = 0
             DataLong = 0
             DataSeqNo = 0
-            DgId1 = 3
+            TopOffset = 3
             ButtomRecord = 0
 
         End If
@@ -579,7 +579,7 @@ Partial Public Class dalderixInventorySto
             Dim Sr14 As String
             ' Looks back at most 2048 bytes before the deleted record's old position to find where
             ' the previous record starts.
-            FP2 = DgId1
+            FP2 = TopOffset
             FP3 = FP2 - 2048
             FP4 = 2048
             If FP3 < 0 Then
@@ -587,7 +587,7 @@ Partial Public Class dalderixInventorySto
                 FP3 = 0
             End If
             ReDim Sr13(FP4)
-            StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+            StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
             StockReader.BaseStream.Seek(FP3, SeekOrigin.Begin)
             StockReader.BaseStream.Read(Sr13, 0, FP4)
             StockReader.Close()
@@ -607,29 +607,29 @@ Partial Public Class dalderixInventorySto
             ' This also happens when the previous record is longer than the window.
             If KKpl < 2 Then
                 FP2 = 3
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = 3
-                DgId1 = 3 : Countd1 = 0
+                TopOffset = 3 : TopIndex = 0
             Else
                 ' Measured in UTF-8 bytes because string indexes differ from file offsets when
                 ' text is not ASCII.
                 Sr14 = Sr12.Substring(FP4 + 2)
                 FP4 = System.Text.Encoding.UTF8.GetBytes(Sr14).Length
                 FP2 = FP2 - FP4 - 1
-                StockReader = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, System.Text.Encoding.UTF8)
                 StockReader.BaseStream.Position = FP2 + 1
-                DgId1 = FP2 + 1
-                Countd1 = Countd1 - 1
+                TopOffset = FP2 + 1
+                TopIndex = TopIndex - 1
             End If
 
-            FillerSeq = StockReader.ReadLine.ToString
+            RecordLine = StockReader.ReadLine.ToString
             InitDraw3()
 
         Else
             ' The file is now empty: a blank picture is shown and the title becomes "0/0".
             ListBitmap = Nothing
             ListBitmap = New Bitmap(480, 264)
-            PictureBox3.Image = MakeBitmap1(Color.White, 10, 30)
+            PictureBox3.Image = MakeWhiteBitmap(Color.White, 10, 30)
 
             Text = "0/0"
         End If
@@ -677,7 +677,7 @@ Partial Public Class dalderixInventorySto
     ''' <summary>
     ''' Returns a white bitmap the size of PictureBox3.
     ''' </summary>
-    Public Function MakeBitmap1(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
+    Public Function MakeWhiteBitmap(ByVal color As Color, ByVal width As Integer, ByVal height As Integer) As Bitmap
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim gr As Graphics = Graphics.FromImage(bmp)
         gr.FillRectangle(New SolidBrush(Color.White), 0, 0, PictureBox3.Width, PictureBox3.Height)

@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Writing stock records: the search for a key in the stock file (OpenTextDir1) and the temp file
-''' OpenTextDir1b that the save, update and delete handlers then swap in.
+''' Writing stock records: the search for a key in the stock file (RecordFile) and the temp file
+''' TempRecordFile that the save, update and delete handlers then swap in.
 ''' </summary>
 Partial Public Class dalderixInventorySto
     Inherits System.Windows.Forms.Form
@@ -29,10 +29,10 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Builds the form's stock record into DirS0 and its key "^No ~yyyymmddHHmmss~" (the picker's
-    ''' date, the time of saving) into FillerSeqNotext; the amount is quantity x price. Returns as
-    ''' FillerWriteFile22. The FSno argument is overwritten.
+    ''' date, the time of saving) into SelectedKey; the amount is quantity x price. Returns as
+    ''' FindRecordPlace. The FSno argument is overwritten.
     ''' </summary>
-    Function FillerWriteFile2(ByVal FSno As String) As Integer
+    Function BuildRecordAndFindPlace(ByVal FSno As String) As Integer
         Dim Quantity, Price As Double
         Dim Record As String
         If TextBox5.Text <> "" Then Quantity = CDbl(TextBox5.Text)
@@ -43,50 +43,50 @@ Partial Public Class dalderixInventorySto
         Record = Record & TextBox7.Text & "~" & Trim(TextBox8.Text) & "~" & Trim(TextBox9.Text) & "~"
         TextBox1.Text = Trim(TextBox1.Text)
         FSno = "^" & TextBox1.Text & " ~" & m_picker.Value.ToString("yyyyMMdd") & Now.ToString("HHmmss") & "~"
-        FillerSeqNotext = FSno
-        Return FillerWriteFile22(FSno, FSno & Record)
+        SelectedKey = FSno
+        Return FindRecordPlace(FSno, FSno & Record)
     End Function
 
     ''' <summary>
-    ''' Looks for the loaded key FillerSeqNotext, with EditFillerText as the record; returns as
-    ''' FillerWriteFile22. The FSno argument is not used.
+    ''' Looks for the loaded key SelectedKey, with SelectedRecord as the record; returns as
+    ''' FindRecordPlace. The FSno argument is not used.
     ''' </summary>
-    Function FillerWriteFile21(ByVal FSno As String) As Integer
-        Return FillerWriteFile22(FillerSeqNotext, EditFillerText)
+    Function FindSelectedRecord(ByVal FSno As String) As Integer
+        Return FindRecordPlace(SelectedKey, SelectedRecord)
     End Function
 
     ''' <summary>
     ''' As the import screen's two-argument FillerWriteFile2: S6 goes to DirS0 and key FSno is looked
-    ''' for in OpenTextDir1. Returns -2 when it is there (LView3 its offset), else the offset of the
+    ''' for in RecordFile. Returns -2 when it is there (FoundKeyOffset its offset), else the offset of the
     ''' first later key, or -1 (none, no records, no file).
     ''' </summary>
-    Function FillerWriteFile22(ByVal FSno As String, ByVal S6 As String) As Integer
+    Function FindRecordPlace(ByVal FSno As String, ByVal S6 As String) As Integer
         Dim FileLen, FindPosData, ComExamNo As Integer
         Dim B5(100000) As Byte
         Dim A120() As Byte = Encoding.UTF8.GetBytes(FSno)
         DirS0 = S6
         ComExamNo = -1
         ShowWaitCursor()
-        If ButtomRecord >= 0 And File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        If ButtomRecord >= 0 And File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             FileLen = StockReader.BaseStream.Length : StockReader.Close()
             ' Windows of 100000 bytes from byte 3 step 99950, so a key up to 50 bytes long that
             ' straddles a window edge is whole in the next one.
             FindPosData = 3
             Do
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
                 StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
                 StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence(B5, A120)
                 FindPosData = FindPosData + 99950
             Loop Until ComExamNo >= 0 Or FindPosData >= FileLen
             If ComExamNo >= 0 Then
-                LView3 = FindPosData - 99950 + ComExamNo
+                FoundKeyOffset = FindPosData - 99950 + ComExamNo
                 Return -2
             End If
             FindPosData = 3
             Do
-                StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+                StockReader = New StreamReader(RecordFile, Encoding.UTF8)
                 StockReader.BaseStream.Seek(FindPosData, SeekOrigin.Begin)
                 StockReader.BaseStream.Read(B5, 0, 100000) : StockReader.Close()
                 ComExamNo = FindSequence1(B5, A120)
@@ -98,11 +98,11 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' Sets LView4 to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
+    ''' Sets NextRecordOffset to the offset of the next "^" after pg3, looking at no more than 100000 bytes.
     ''' </summary>
-    Function FillerWriteFile4(ByVal pg3 As Integer) As String
+    Function FindNextRecordStart(ByVal pg3 As Integer) As String
         Dim FileLen, CountA, I1 As Integer
-        StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+        StockReader = New StreamReader(RecordFile, Encoding.UTF8)
         FileLen = StockReader.BaseStream.Length
         pg3 = pg3 + 1
         CountA = FileLen - pg3
@@ -113,24 +113,24 @@ Partial Public Class dalderixInventorySto
         For I1 = 0 To CountA - 1
             If B4(I1) = 94 Then Exit For
         Next I1
-        LView4 = pg3 + I1
+        NextRecordOffset = pg3 + I1
     End Function
 
     ''' <summary>
-    ''' Builds OpenTextDir1b as OpenTextDir1 with DirS0 and CR LF inserted at byte pg3 (through
-    ''' FillerWriteFile3); a negative pg3 appends it, or starts a new file (byte order mark, the
+    ''' Builds TempRecordFile as RecordFile with DirS0 and CR LF inserted at byte pg3 (through
+    ''' ReplaceRecordInTemp); a negative pg3 appends it, or starts a new file (byte order mark, the
     ''' record) when there are no records or no file.
     ''' </summary>
-    Public Function FillerWriteFile1(ByVal pg3 As Integer) As String
-        If pg3 < 0 And DataLong > 0 And File.Exists(OpenTextDir1) Then
-            StockReader = New StreamReader(OpenTextDir1, Encoding.UTF8)
+    Public Function InsertRecordInTemp(ByVal pg3 As Integer) As String
+        If pg3 < 0 And DataLong > 0 And File.Exists(RecordFile) Then
+            StockReader = New StreamReader(RecordFile, Encoding.UTF8)
             pg3 = StockReader.BaseStream.Length : StockReader.Close()
         End If
         If pg3 >= 0 Then
-            LView4 = pg3 : LView2 = 1
-            FillerWriteFile3(pg3)
+            NextRecordOffset = pg3 : LView2 = 1
+            ReplaceRecordInTemp(pg3)
         Else
-            Dim Sw2 As New StreamWriter(OpenTextDir1b, False, Encoding.UTF8)
+            Dim Sw2 As New StreamWriter(TempRecordFile, False, Encoding.UTF8)
             Sw2.NewLine = vbCrLf
             Sw2.WriteLine(DirS0) : Sw2.Close()
         End If
@@ -138,7 +138,7 @@ Partial Public Class dalderixInventorySto
 
     ''' <summary>
     ''' Adds the form's product to Data\DalderixProductData.txt when its number is not there
-    ''' (ProFillerWriteFile2, ProFillerWriteFile1). Returns 1, which stops the save, when the trial
+    ''' (ProductBuildRecordAndFindPlace, ProductInsertRecordInTemp). Returns 1, which stops the save, when the trial
     ''' product file already holds 30 records; else 0.
     ''' </summary>
     Public Function WritePro(ByVal Mode As Integer) As Short
@@ -150,7 +150,7 @@ Partial Public Class dalderixInventorySto
             Y1 = ProductReader.BaseStream.Length : ProductReader.Close()
             If Y1 > 3 Then ComputeLengthA()
         End If
-        Y1 = ProFillerWriteFile2("")
+        Y1 = ProductBuildRecordAndFindPlace("")
         If Y1 = -2 Then Return 0
         If NoReg = 1 And ADataLong >= 30 Then
             HideWaitCursor()
@@ -158,9 +158,9 @@ Partial Public Class dalderixInventorySto
             MsgBox(Filler, MsgBoxStyle.OkOnly, MessageTitle)
             Return 1
         End If
-        ProFillerWriteFile1(Y1)
+        ProductInsertRecordInTemp(Y1)
         If File.Exists(OpenTextDir2) Then File.Delete(OpenTextDir2)
-        File.Move(OpenTextDir1b, OpenTextDir2)
+        File.Move(TempRecordFile, OpenTextDir2)
         Return 0
     End Function
 End Class
