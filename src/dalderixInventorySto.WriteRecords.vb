@@ -56,7 +56,7 @@ Partial Public Class dalderixInventorySto
     End Function
 
     ''' <summary>
-    ''' As the import screen's two-argument FillerWriteFile2: S6 goes to DirS0 and key FSno is looked
+    ''' As the import screen's two-argument FindRecordPlace: S6 goes to DirS0 and key FSno is looked
     ''' for in RecordFile. Returns -2 when it is there (FoundKeyOffset its offset), else the offset of the
     ''' first later key, or -1 (none, no records, no file).
     ''' </summary>

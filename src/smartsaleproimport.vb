@@ -1222,9 +1222,9 @@ Public Class smartsaleproimport
             LLtext9 = ""
         Next
         Dim InsertOffset As Integer
-        ' FillerWriteFile2 also stores the whole record in NewRecord, which InsertRecordInTemp and
+        ' FindRecordPlace also stores the whole record in NewRecord, which InsertRecordInTemp and
         ' ReplaceRecordInTemp write out, so it must run before them.
-        InsertOffset = FillerWriteFile2(strContent1, Lc1)
+        InsertOffset = FindRecordPlace(strContent1, Lc1)
         ' If the number is a duplicate and overwrite is unchecked, the row is skipped and the data
         ' file is left unchanged.
         If InsertOffset = -2 And MenuItem3.Checked = False Then Exit Function
@@ -1463,7 +1463,7 @@ Public Class smartsaleproimport
     ''' the byte offset of the matching record. Otherwise it returns the insertion offset from
     ''' FindSequence1, or -1 when no later record exists or the file is absent.
     ''' </summary>
-    Public Function FillerWriteFile2(ByVal FSno As String, ByVal S6 As String) As Integer
+    Public Function FindRecordPlace(ByVal FSno As String, ByVal S6 As String) As Integer
         Dim strBitLength3, tb1, tb2, mmC1, LL4 As Integer
         Dim Cr1, ln1 As Byte()
         Dim LL1, LL3 As Object
